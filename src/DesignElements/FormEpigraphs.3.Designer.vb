@@ -1,0 +1,6 @@
+Namespace DesignElements
+Partial Class FormEpigraphs
+    Inherits System.Windows.Forms.Form
+
+End Class
+End Namespace

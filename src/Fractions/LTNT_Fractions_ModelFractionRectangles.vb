@@ -1,0 +1,36 @@
+#Region " Model Fraction Rectangles "
+Namespace Fractions
+
+    Public Enum FractionRectanglesTaskEnumeration
+        IdentifyFraction
+        ShadeFraction
+    End Enum
+
+    Public Enum HiddenValuesEnumeration
+        Numerators
+        Denominators
+        Mixed
+    End Enum
+
+    ''' <summary>
+    ''' Flags: the values are powers of two so choices combine with Or, and none is zero.
+    ''' </summary>
+    <Flags>
+    Public Enum IncludeEnumerations
+        Proper = 1
+        Improper = 2
+        Equivalent = 4
+        WholeNumber = 8
+    End Enum
+
+    ''' <summary>
+    ''' Values start at zero, so One is 0 and Three is 2; the value is not the count.
+    ''' </summary>
+    Public Enum NumberOfFractionsEnumeration
+        One
+        Two
+        Three
+    End Enum
+
+End Namespace
+#End Region

@@ -1,0 +1,5 @@
+''' <summary>
+''' Holds only the designer layout: one value box with OK and Cancel.
+''' </summary>
+Public Class MagicSquaresEditor
+End Class

@@ -1,0 +1,229 @@
+Imports ZallaLor.MathResourceStudio7.MyCollections
+
+Namespace MetricConversion
+''' <summary>
+''' Dialog that shows and edits a caller's list of metric/US conversions. It changes the list passed
+''' in rather than returning a new one.
+''' </summary>
+Public Class MetricConversionSelector
+    Private _conversion As TCollection(Of ConversionItem)
+    Public Property Conversions As TCollection(Of ConversionItem)
+        Get
+            Return _conversion
+        End Get
+        Set(ByVal value As TCollection(Of ConversionItem))
+            _conversion = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' The conversions collection must not be Nothing, because Load and FormClosing both loop over
+    ''' it. On OK it is cleared and refilled in place, so the caller's own reference sees the new
+    ''' pairs.
+    ''' </summary>
+    Public Sub New(ByVal conversions As TCollection(Of ConversionItem))
+        ' This call is required by the designer.
+        InitializeComponent()
+
+        ' Add any initialization after the InitializeComponent() call.
+        Dim prevFont As Font = System.Drawing.SystemFonts.MessageBoxFont
+        ' This runs after InitializeComponent so that the system message font face, at 9 points,
+        ' replaces the designer's font.
+        Font = New Font(prevFont.Name, 9, prevFont.Style)
+        Me.Conversions = conversions
+    End Sub
+
+    ''' <summary>
+    ''' Restores ticks by matching each checkbox's Text to the stored unit strings. Box captions
+    ''' must stay identical to the UnitMetric/UnitUS values, or saved units will not reappear. This
+    ''' only ticks boxes and never clears them, and the "all" boxes are left unticked.
+    ''' </summary>
+    Private Sub ConversionMeasuresSelector_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        Dim mou As CheckBox() = GetLengthMetricCheckBoxArray()
+        Dim murs As CheckBox() = GetLengthUSCheckBoxArray()
+        Dim mow As CheckBox() = GetMassMetricCheckBoxArray()
+        Dim mos As CheckBox() = GetMassUSCheckBoxArray()
+        Dim vo As CheckBox() = GetVolumeMetricCheckBoxArray()
+        Dim vos As CheckBox() = GetVolumeUSCheckBoxArray()
+        For Each c In Conversions
+            For i As Integer = 0 To mou.Length - 1
+                If mou(i).Text = c.UnitMetric Then
+                    mou(i).Checked = True
+                End If
+            Next
+
+            For i As Integer = 0 To murs.Length - 1
+                If murs(i).Text = c.UnitUS Then
+                    murs(i).Checked = True
+                End If
+            Next
+        Next
+
+        For Each c In Conversions
+            For i As Integer = 0 To mow.Length - 1
+                If mow(i).Text = c.UnitMetric Then
+                    mow(i).Checked = True
+                End If
+            Next
+
+            For i As Integer = 0 To mos.Length - 1
+                If mos(i).Text = c.UnitUS Then
+                    mos(i).Checked = True
+                End If
+            Next
+        Next
+
+        For Each c In Conversions
+            For i As Integer = 0 To vo.Length - 1
+                If vo(i).Text = c.UnitMetric Then
+                    vo(i).Checked = True
+                End If
+            Next
+
+            For i As Integer = 0 To vos.Length - 1
+                If vos(i).Text = c.UnitUS Then
+                    vos(i).Checked = True
+                End If
+            Next
+        Next
+    End Sub
+
+    Private Sub ConversionMeasuresSelector_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        ' Cancel, Escape and the close box give a result other than OK, so the collection keeps
+        ' its old contents.
+        If DialogResult = DialogResult.OK Then
+            Dim mou As CheckBox() = GetLengthMetricCheckBoxArray()
+            Dim murs As CheckBox() = GetLengthUSCheckBoxArray()
+            Dim mow As CheckBox() = GetMassMetricCheckBoxArray()
+            Dim mos As CheckBox() = GetMassUSCheckBoxArray()
+            Dim vo As CheckBox() = GetVolumeMetricCheckBoxArray()
+            Dim vos As CheckBox() = GetVolumeUSCheckBoxArray()
+
+            ' Each kind yields every ticked metric unit crossed with every ticked US unit. For
+            ' example, cm and m against in, ft and yd give 6 items. If either column of a kind has
+            ' nothing ticked, that kind adds nothing.
+            Conversions.Clear()
+            Dim conItem As ConversionItem
+            ' Output order is length, then mass, then volume. Within each kind, the metric array
+            ' order is the outer loop.
+            For i As Integer = 0 To mou.Length - 1
+                If mou(i).Checked Then
+                    For j As Integer = 0 To murs.Length - 1
+                        If murs(j).Checked Then
+                            conItem = New ConversionItem
+                            conItem.UnitMetric = mou(i).Text
+                            conItem.UnitUS = murs(j).Text
+                            Conversions.Add(conItem)
+                        End If
+                    Next
+                End If
+            Next
+
+            For i As Integer = 0 To mow.Length - 1
+                If mow(i).Checked Then
+                    For j As Integer = 0 To mos.Length - 1
+                        If mos(j).Checked Then
+                            conItem = New ConversionItem
+                            conItem.UnitMetric = mow(i).Text
+                            conItem.UnitUS = mos(j).Text
+                            Conversions.Add(conItem)
+                        End If
+                    Next
+                End If
+            Next
+
+            For i As Integer = 0 To vo.Length - 1
+                If vo(i).Checked Then
+                    For j As Integer = 0 To vos.Length - 1
+                        If vos(j).Checked Then
+                            conItem = New ConversionItem
+                            conItem.UnitMetric = vo(i).Text
+                            conItem.UnitUS = vos(j).Text
+                            Conversions.Add(conItem)
+                        End If
+                    Next
+                End If
+            Next
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Array order sets the order of generated pairs: mm up to km here, but kg down to mg for mass.
+    ''' </summary>
+    Private Function GetLengthMetricCheckBoxArray() As CheckBox()
+        Dim ar As CheckBox() = {CheckBox1, CheckBox2, CheckBox3, CheckBox4, CheckBox5, CheckBox6, CheckBox7}
+        Return ar
+    End Function
+
+    Private Function GetLengthUSCheckBoxArray() As CheckBox()
+        Dim ar As CheckBox() = {CheckBox8, CheckBox9, CheckBox10, CheckBox11, CheckBox12}
+        Return ar
+    End Function
+
+    Private Function GetMassMetricCheckBoxArray() As CheckBox()
+        Dim ar As CheckBox() = {CheckBox13, CheckBox14, CheckBox15, CheckBox16, CheckBox17, CheckBox18, CheckBox19}
+        Return ar
+    End Function
+
+    Private Function GetMassUSCheckBoxArray() As CheckBox()
+        Dim ar As CheckBox() = {CheckBox20, CheckBox21, CheckBox22}
+        Return ar
+    End Function
+
+    Private Function GetVolumeMetricCheckBoxArray() As CheckBox()
+        Dim ar As CheckBox() = {CheckBox23, CheckBox24, CheckBox25, CheckBox26, CheckBox27, CheckBox28, CheckBox29}
+        Return ar
+    End Function
+
+    Private Function GetVolumeUSCheckBoxArray() As CheckBox()
+        Dim ar As CheckBox() = {CheckBox30, CheckBox31, CheckBox32, CheckBox33, CheckBox34, CheckBox35, CheckBox36, CheckBox37, CheckBox38, CheckBox39}
+        Return ar
+    End Function
+
+    ''' <summary>
+    ''' This copies the "all" state onto every box in the column, so unticking it also clears boxes
+    ''' ticked by hand. Ticking single boxes never updates the "all" box.
+    ''' </summary>
+    Private Sub CheckBoxLengthMetricAll_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBoxLengthMetricAll.CheckedChanged
+        Dim ar As CheckBox() = GetLengthMetricCheckBoxArray()
+        For i As Integer = 0 To ar.Length - 1
+            ar(i).Checked = CheckBoxLengthMetricAll.Checked
+        Next
+    End Sub
+
+    Private Sub CheckBoxLengthUSAll_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBoxLengthUSAll.CheckedChanged
+        Dim ar As CheckBox() = GetLengthUSCheckBoxArray()
+        For i As Integer = 0 To ar.Length - 1
+            ar(i).Checked = CheckBoxLengthUSAll.Checked
+        Next
+    End Sub
+
+    Private Sub CheckBoxMassMetricAll_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBoxMassMetricAll.CheckedChanged
+        Dim ar As CheckBox() = GetMassMetricCheckBoxArray()
+        For i As Integer = 0 To ar.Length - 1
+            ar(i).Checked = CheckBoxMassMetricAll.Checked
+        Next
+    End Sub
+
+    Private Sub CheckBoxMassUSAll_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBoxMassUSAll.CheckedChanged
+        Dim ar As CheckBox() = GetMassUSCheckBoxArray()
+        For i As Integer = 0 To ar.Length - 1
+            ar(i).Checked = CheckBoxMassUSAll.Checked
+        Next
+    End Sub
+
+    Private Sub CheckBoxVolumeMetricAll_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBoxVolumeMetricAll.CheckedChanged
+        Dim ar As CheckBox() = GetVolumeMetricCheckBoxArray()
+        For i As Integer = 0 To ar.Length - 1
+            ar(i).Checked = CheckBoxVolumeMetricAll.Checked
+        Next
+    End Sub
+
+    Private Sub CheckBoxVolumeUSAll_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBoxVolumeUSAll.CheckedChanged
+        Dim ar As CheckBox() = GetVolumeUSCheckBoxArray()
+        For i As Integer = 0 To ar.Length - 1
+            ar(i).Checked = CheckBoxVolumeUSAll.Checked
+        Next
+    End Sub
+End Class
+End Namespace

@@ -1,0 +1,281 @@
+Namespace Properties.Editors
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class EditorCountByControl
+    Inherits System.Windows.Forms.UserControl
+
+    'UserControl overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel()
+        Me.ButtonOk = New System.Windows.Forms.Button()
+        Me.CheckBox10 = New System.Windows.Forms.CheckBox()
+        Me.CheckBox9 = New System.Windows.Forms.CheckBox()
+        Me.CheckBox8 = New System.Windows.Forms.CheckBox()
+        Me.CheckBox7 = New System.Windows.Forms.CheckBox()
+        Me.CheckBox6 = New System.Windows.Forms.CheckBox()
+        Me.CheckBox5 = New System.Windows.Forms.CheckBox()
+        Me.CheckBox4 = New System.Windows.Forms.CheckBox()
+        Me.CheckBox3 = New System.Windows.Forms.CheckBox()
+        Me.CheckBox2 = New System.Windows.Forms.CheckBox()
+        Me.CheckBox1 = New System.Windows.Forms.CheckBox()
+        Me.ButtonClearAll = New System.Windows.Forms.Button()
+        Me.ButtonSelectAll = New System.Windows.Forms.Button()
+        Me.TableLayoutPanel1.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'TableLayoutPanel1
+        '
+        Me.TableLayoutPanel1.ColumnCount = 5
+        Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 20.0!))
+        Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 20.0!))
+        Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 20.0!))
+        Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 20.0!))
+        Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 20.0!))
+        Me.TableLayoutPanel1.Controls.Add(Me.ButtonOk, 0, 3)
+        Me.TableLayoutPanel1.Controls.Add(Me.CheckBox10, 4, 1)
+        Me.TableLayoutPanel1.Controls.Add(Me.CheckBox9, 3, 1)
+        Me.TableLayoutPanel1.Controls.Add(Me.CheckBox8, 2, 1)
+        Me.TableLayoutPanel1.Controls.Add(Me.CheckBox7, 1, 1)
+        Me.TableLayoutPanel1.Controls.Add(Me.CheckBox6, 0, 1)
+        Me.TableLayoutPanel1.Controls.Add(Me.CheckBox5, 4, 0)
+        Me.TableLayoutPanel1.Controls.Add(Me.CheckBox4, 3, 0)
+        Me.TableLayoutPanel1.Controls.Add(Me.CheckBox3, 2, 0)
+        Me.TableLayoutPanel1.Controls.Add(Me.CheckBox2, 1, 0)
+        Me.TableLayoutPanel1.Controls.Add(Me.CheckBox1, 0, 0)
+        Me.TableLayoutPanel1.Controls.Add(Me.ButtonClearAll, 0, 2)
+        Me.TableLayoutPanel1.Controls.Add(Me.ButtonSelectAll, 2, 2)
+        Me.TableLayoutPanel1.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.TableLayoutPanel1.Location = New System.Drawing.Point(3, 3)
+        Me.TableLayoutPanel1.Margin = New System.Windows.Forms.Padding(1)
+        Me.TableLayoutPanel1.Name = "TableLayoutPanel1"
+        Me.TableLayoutPanel1.RowCount = 4
+        Me.TableLayoutPanel1.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 25.0!))
+        Me.TableLayoutPanel1.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 25.0!))
+        Me.TableLayoutPanel1.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 25.0!))
+        Me.TableLayoutPanel1.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 25.0!))
+        Me.TableLayoutPanel1.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 20.0!))
+        Me.TableLayoutPanel1.Size = New System.Drawing.Size(204, 124)
+        Me.TableLayoutPanel1.TabIndex = 0
+        '
+        'ButtonOk
+        '
+        Me.TableLayoutPanel1.SetColumnSpan(Me.ButtonOk, 5)
+        Me.ButtonOk.DialogResult = System.Windows.Forms.DialogResult.OK
+        Me.ButtonOk.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.ButtonOk.Location = New System.Drawing.Point(0, 93)
+        Me.ButtonOk.Margin = New System.Windows.Forms.Padding(0)
+        Me.ButtonOk.Name = "ButtonOk"
+        Me.ButtonOk.Size = New System.Drawing.Size(204, 31)
+        Me.ButtonOk.TabIndex = 12
+        Me.ButtonOk.Text = "&OK"
+        Me.ButtonOk.UseVisualStyleBackColor = True
+        '
+        'CheckBox10
+        '
+        Me.CheckBox10.Appearance = System.Windows.Forms.Appearance.Button
+        Me.CheckBox10.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.CheckBox10.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.CheckBox10.Location = New System.Drawing.Point(160, 31)
+        Me.CheckBox10.Margin = New System.Windows.Forms.Padding(0)
+        Me.CheckBox10.Name = "CheckBox10"
+        Me.CheckBox10.Size = New System.Drawing.Size(44, 31)
+        Me.CheckBox10.TabIndex = 9
+        Me.CheckBox10.Text = "100"
+        Me.CheckBox10.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.CheckBox10.UseVisualStyleBackColor = True
+        '
+        'CheckBox9
+        '
+        Me.CheckBox9.Appearance = System.Windows.Forms.Appearance.Button
+        Me.CheckBox9.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.CheckBox9.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.CheckBox9.Location = New System.Drawing.Point(120, 31)
+        Me.CheckBox9.Margin = New System.Windows.Forms.Padding(0)
+        Me.CheckBox9.Name = "CheckBox9"
+        Me.CheckBox9.Size = New System.Drawing.Size(40, 31)
+        Me.CheckBox9.TabIndex = 8
+        Me.CheckBox9.Text = "50"
+        Me.CheckBox9.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.CheckBox9.UseVisualStyleBackColor = True
+        '
+        'CheckBox8
+        '
+        Me.CheckBox8.Appearance = System.Windows.Forms.Appearance.Button
+        Me.CheckBox8.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.CheckBox8.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.CheckBox8.Location = New System.Drawing.Point(80, 31)
+        Me.CheckBox8.Margin = New System.Windows.Forms.Padding(0)
+        Me.CheckBox8.Name = "CheckBox8"
+        Me.CheckBox8.Size = New System.Drawing.Size(40, 31)
+        Me.CheckBox8.TabIndex = 7
+        Me.CheckBox8.Text = "20"
+        Me.CheckBox8.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.CheckBox8.UseVisualStyleBackColor = True
+        '
+        'CheckBox7
+        '
+        Me.CheckBox7.Appearance = System.Windows.Forms.Appearance.Button
+        Me.CheckBox7.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.CheckBox7.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.CheckBox7.Location = New System.Drawing.Point(40, 31)
+        Me.CheckBox7.Margin = New System.Windows.Forms.Padding(0)
+        Me.CheckBox7.Name = "CheckBox7"
+        Me.CheckBox7.Size = New System.Drawing.Size(40, 31)
+        Me.CheckBox7.TabIndex = 6
+        Me.CheckBox7.Text = "12"
+        Me.CheckBox7.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.CheckBox7.UseVisualStyleBackColor = True
+        '
+        'CheckBox6
+        '
+        Me.CheckBox6.Appearance = System.Windows.Forms.Appearance.Button
+        Me.CheckBox6.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.CheckBox6.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.CheckBox6.Location = New System.Drawing.Point(0, 31)
+        Me.CheckBox6.Margin = New System.Windows.Forms.Padding(0)
+        Me.CheckBox6.Name = "CheckBox6"
+        Me.CheckBox6.Size = New System.Drawing.Size(40, 31)
+        Me.CheckBox6.TabIndex = 5
+        Me.CheckBox6.Text = "10"
+        Me.CheckBox6.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.CheckBox6.UseVisualStyleBackColor = True
+        '
+        'CheckBox5
+        '
+        Me.CheckBox5.Appearance = System.Windows.Forms.Appearance.Button
+        Me.CheckBox5.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.CheckBox5.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.CheckBox5.Location = New System.Drawing.Point(160, 0)
+        Me.CheckBox5.Margin = New System.Windows.Forms.Padding(0)
+        Me.CheckBox5.Name = "CheckBox5"
+        Me.CheckBox5.Size = New System.Drawing.Size(44, 31)
+        Me.CheckBox5.TabIndex = 4
+        Me.CheckBox5.Text = "5"
+        Me.CheckBox5.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.CheckBox5.UseVisualStyleBackColor = True
+        '
+        'CheckBox4
+        '
+        Me.CheckBox4.Appearance = System.Windows.Forms.Appearance.Button
+        Me.CheckBox4.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.CheckBox4.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.CheckBox4.Location = New System.Drawing.Point(120, 0)
+        Me.CheckBox4.Margin = New System.Windows.Forms.Padding(0)
+        Me.CheckBox4.Name = "CheckBox4"
+        Me.CheckBox4.Size = New System.Drawing.Size(40, 31)
+        Me.CheckBox4.TabIndex = 3
+        Me.CheckBox4.Text = "4"
+        Me.CheckBox4.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.CheckBox4.UseVisualStyleBackColor = True
+        '
+        'CheckBox3
+        '
+        Me.CheckBox3.Appearance = System.Windows.Forms.Appearance.Button
+        Me.CheckBox3.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.CheckBox3.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.CheckBox3.Location = New System.Drawing.Point(80, 0)
+        Me.CheckBox3.Margin = New System.Windows.Forms.Padding(0)
+        Me.CheckBox3.Name = "CheckBox3"
+        Me.CheckBox3.Size = New System.Drawing.Size(40, 31)
+        Me.CheckBox3.TabIndex = 2
+        Me.CheckBox3.Text = "3"
+        Me.CheckBox3.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.CheckBox3.UseVisualStyleBackColor = True
+        '
+        'CheckBox2
+        '
+        Me.CheckBox2.Appearance = System.Windows.Forms.Appearance.Button
+        Me.CheckBox2.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.CheckBox2.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.CheckBox2.Location = New System.Drawing.Point(40, 0)
+        Me.CheckBox2.Margin = New System.Windows.Forms.Padding(0)
+        Me.CheckBox2.Name = "CheckBox2"
+        Me.CheckBox2.Size = New System.Drawing.Size(40, 31)
+        Me.CheckBox2.TabIndex = 1
+        Me.CheckBox2.Text = "2"
+        Me.CheckBox2.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.CheckBox2.UseVisualStyleBackColor = True
+        '
+        'CheckBox1
+        '
+        Me.CheckBox1.Appearance = System.Windows.Forms.Appearance.Button
+        Me.CheckBox1.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.CheckBox1.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.CheckBox1.Location = New System.Drawing.Point(0, 0)
+        Me.CheckBox1.Margin = New System.Windows.Forms.Padding(0)
+        Me.CheckBox1.Name = "CheckBox1"
+        Me.CheckBox1.Size = New System.Drawing.Size(40, 31)
+        Me.CheckBox1.TabIndex = 0
+        Me.CheckBox1.Text = "1"
+        Me.CheckBox1.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.CheckBox1.UseVisualStyleBackColor = True
+        '
+        'ButtonClearAll
+        '
+        Me.TableLayoutPanel1.SetColumnSpan(Me.ButtonClearAll, 2)
+        Me.ButtonClearAll.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.ButtonClearAll.Location = New System.Drawing.Point(0, 62)
+        Me.ButtonClearAll.Margin = New System.Windows.Forms.Padding(0)
+        Me.ButtonClearAll.Name = "ButtonClearAll"
+        Me.ButtonClearAll.Size = New System.Drawing.Size(80, 31)
+        Me.ButtonClearAll.TabIndex = 10
+        Me.ButtonClearAll.Text = "Clear All"
+        Me.ButtonClearAll.UseVisualStyleBackColor = True
+        '
+        'ButtonSelectAll
+        '
+        Me.TableLayoutPanel1.SetColumnSpan(Me.ButtonSelectAll, 3)
+        Me.ButtonSelectAll.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.ButtonSelectAll.Location = New System.Drawing.Point(80, 62)
+        Me.ButtonSelectAll.Margin = New System.Windows.Forms.Padding(0)
+        Me.ButtonSelectAll.Name = "ButtonSelectAll"
+        Me.ButtonSelectAll.Size = New System.Drawing.Size(124, 31)
+        Me.ButtonSelectAll.TabIndex = 11
+        Me.ButtonSelectAll.Text = "Select All"
+        Me.ButtonSelectAll.UseVisualStyleBackColor = True
+        '
+        'EditorCountByControl
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
+        Me.BackColor = System.Drawing.Color.White
+        Me.Controls.Add(Me.TableLayoutPanel1)
+        Me.Font = New System.Drawing.Font("Segoe UI", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.MinimumSize = New System.Drawing.Size(200, 0)
+        Me.Name = "EditorCountByControl"
+        Me.Padding = New System.Windows.Forms.Padding(3)
+        Me.Size = New System.Drawing.Size(210, 130)
+        Me.TableLayoutPanel1.ResumeLayout(False)
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents TableLayoutPanel1 As TableLayoutPanel
+    Friend WithEvents CheckBox1 As CheckBox
+    Friend WithEvents CheckBox10 As CheckBox
+    Friend WithEvents CheckBox9 As CheckBox
+    Friend WithEvents CheckBox8 As CheckBox
+    Friend WithEvents CheckBox7 As CheckBox
+    Friend WithEvents CheckBox6 As CheckBox
+    Friend WithEvents CheckBox5 As CheckBox
+    Friend WithEvents CheckBox4 As CheckBox
+    Friend WithEvents CheckBox3 As CheckBox
+    Friend WithEvents CheckBox2 As CheckBox
+    Friend WithEvents ButtonOk As Button
+    Friend WithEvents ButtonClearAll As Button
+    Friend WithEvents ButtonSelectAll As Button
+End Class
+End Namespace

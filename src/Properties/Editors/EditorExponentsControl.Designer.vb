@@ -1,0 +1,142 @@
+Namespace Properties.Editors
+Partial Class EditorExponentsControl
+    Inherits System.Windows.Forms.UserControl
+
+    'UserControl overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()>
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    Friend WithEvents ButtonOk As System.Windows.Forms.Button
+    Friend WithEvents TableLayoutPanel As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents chk3 As System.Windows.Forms.CheckBox
+    Friend WithEvents chk1 As System.Windows.Forms.CheckBox
+    Friend WithEvents chk2 As System.Windows.Forms.CheckBox
+    Friend WithEvents chk4 As System.Windows.Forms.CheckBox
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()>
+    Private Sub InitializeComponent()
+        Me.ButtonOk = New System.Windows.Forms.Button()
+        Me.TableLayoutPanel = New System.Windows.Forms.TableLayoutPanel()
+        Me.chk4 = New System.Windows.Forms.CheckBox()
+        Me.chk3 = New System.Windows.Forms.CheckBox()
+        Me.chk1 = New System.Windows.Forms.CheckBox()
+        Me.chk2 = New System.Windows.Forms.CheckBox()
+        Me.TableLayoutPanel.SuspendLayout
+        Me.SuspendLayout
+        '
+        'ButtonOk
+        '
+        Me.ButtonOk.Dock = System.Windows.Forms.DockStyle.Bottom
+        Me.ButtonOk.Location = New System.Drawing.Point(3, 35)
+        Me.ButtonOk.Margin = New System.Windows.Forms.Padding(7)
+        Me.ButtonOk.Name = "ButtonOk"
+        Me.ButtonOk.Size = New System.Drawing.Size(144, 27)
+        Me.ButtonOk.TabIndex = 1
+        Me.ButtonOk.Text = "&OK"
+        Me.ButtonOk.UseVisualStyleBackColor = true
+        '
+        'TableLayoutPanel
+        '
+        Me.TableLayoutPanel.ColumnCount = 4
+        Me.TableLayoutPanel.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 25!))
+        Me.TableLayoutPanel.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 25!))
+        Me.TableLayoutPanel.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 25!))
+        Me.TableLayoutPanel.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 25!))
+        Me.TableLayoutPanel.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 23!))
+        Me.TableLayoutPanel.Controls.Add(Me.chk4, 3, 0)
+        Me.TableLayoutPanel.Controls.Add(Me.chk3, 2, 0)
+        Me.TableLayoutPanel.Controls.Add(Me.chk1, 0, 0)
+        Me.TableLayoutPanel.Controls.Add(Me.chk2, 1, 0)
+        Me.TableLayoutPanel.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.TableLayoutPanel.Location = New System.Drawing.Point(3, 3)
+        Me.TableLayoutPanel.Name = "TableLayoutPanel"
+        Me.TableLayoutPanel.RowCount = 1
+        Me.TableLayoutPanel.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 100!))
+        Me.TableLayoutPanel.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 31!))
+        Me.TableLayoutPanel.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 31!))
+        Me.TableLayoutPanel.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 31!))
+        Me.TableLayoutPanel.Size = New System.Drawing.Size(144, 32)
+        Me.TableLayoutPanel.TabIndex = 0
+        '
+        'chk4
+        '
+        Me.chk4.Appearance = System.Windows.Forms.Appearance.Button
+        Me.chk4.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.chk4.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.chk4.Location = New System.Drawing.Point(108, 0)
+        Me.chk4.Margin = New System.Windows.Forms.Padding(0)
+        Me.chk4.Name = "chk4"
+        Me.chk4.Size = New System.Drawing.Size(36, 32)
+        Me.chk4.TabIndex = 3
+        Me.chk4.Text = "4"
+        Me.chk4.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        '
+        'chk3
+        '
+        Me.chk3.Appearance = System.Windows.Forms.Appearance.Button
+        Me.chk3.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.chk3.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.chk3.Location = New System.Drawing.Point(72, 0)
+        Me.chk3.Margin = New System.Windows.Forms.Padding(0)
+        Me.chk3.Name = "chk3"
+        Me.chk3.Size = New System.Drawing.Size(36, 32)
+        Me.chk3.TabIndex = 2
+        Me.chk3.Text = "3"
+        Me.chk3.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        '
+        'chk1
+        '
+        Me.chk1.Appearance = System.Windows.Forms.Appearance.Button
+        Me.chk1.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.chk1.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.chk1.Location = New System.Drawing.Point(0, 0)
+        Me.chk1.Margin = New System.Windows.Forms.Padding(0)
+        Me.chk1.Name = "chk1"
+        Me.chk1.Size = New System.Drawing.Size(36, 32)
+        Me.chk1.TabIndex = 0
+        Me.chk1.Text = "1"
+        Me.chk1.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        '
+        'chk2
+        '
+        Me.chk2.Appearance = System.Windows.Forms.Appearance.Button
+        Me.chk2.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.chk2.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.chk2.Location = New System.Drawing.Point(36, 0)
+        Me.chk2.Margin = New System.Windows.Forms.Padding(0)
+        Me.chk2.Name = "chk2"
+        Me.chk2.Size = New System.Drawing.Size(36, 32)
+        Me.chk2.TabIndex = 1
+        Me.chk2.Text = "2"
+        Me.chk2.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        '
+        'EditorExponentsControl
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(96!, 96!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
+        Me.BackColor = System.Drawing.Color.White
+        Me.Controls.Add(Me.TableLayoutPanel)
+        Me.Controls.Add(Me.ButtonOk)
+        Me.Font = New System.Drawing.Font("Segoe UI", 9!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.MinimumSize = New System.Drawing.Size(150, 0)
+        Me.Name = "EditorExponentsControl"
+        Me.Padding = New System.Windows.Forms.Padding(3)
+        Me.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.Size = New System.Drawing.Size(150, 65)
+        Me.TableLayoutPanel.ResumeLayout(false)
+        Me.ResumeLayout(false)
+
+End Sub
+End Class
+End Namespace

@@ -1,0 +1,90 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class RoundToSelector
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.checkList = New System.Windows.Forms.CheckedListBox()
+        Me.ButtonCancel = New System.Windows.Forms.Button()
+        Me.ButtonOk = New System.Windows.Forms.Button()
+        Me.SuspendLayout()
+        '
+        'checkList
+        '
+        Me.checkList.CheckOnClick = True
+        Me.checkList.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.checkList.FormattingEnabled = True
+        Me.checkList.IntegralHeight = False
+        Me.checkList.Location = New System.Drawing.Point(8, 8)
+        Me.checkList.Name = "checkList"
+        Me.checkList.Size = New System.Drawing.Size(325, 249)
+        Me.checkList.TabIndex = 1
+        '
+        'ButtonCancel
+        '
+        Me.ButtonCancel.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.ButtonCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.ButtonCancel.Location = New System.Drawing.Point(246, 269)
+        Me.ButtonCancel.Name = "ButtonCancel"
+        Me.ButtonCancel.Size = New System.Drawing.Size(87, 27)
+        Me.ButtonCancel.TabIndex = 18
+        Me.ButtonCancel.Text = "Cancel"
+        Me.ButtonCancel.UseVisualStyleBackColor = True
+        '
+        'ButtonOk
+        '
+        Me.ButtonOk.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.ButtonOk.DialogResult = System.Windows.Forms.DialogResult.OK
+        Me.ButtonOk.Location = New System.Drawing.Point(152, 269)
+        Me.ButtonOk.Name = "ButtonOk"
+        Me.ButtonOk.Size = New System.Drawing.Size(87, 27)
+        Me.ButtonOk.TabIndex = 17
+        Me.ButtonOk.Text = "OK"
+        Me.ButtonOk.UseVisualStyleBackColor = True
+        '
+        'RoundToSelector
+        '
+        Me.AcceptButton = Me.ButtonOk
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
+        Me.CancelButton = Me.ButtonCancel
+        Me.ClientSize = New System.Drawing.Size(341, 307)
+        Me.Controls.Add(Me.ButtonCancel)
+        Me.Controls.Add(Me.ButtonOk)
+        Me.Controls.Add(Me.checkList)
+        Me.Font = New System.Drawing.Font("Segoe UI", 9.0!)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "RoundToSelector"
+        Me.Padding = New System.Windows.Forms.Padding(8, 8, 8, 50)
+        Me.ShowIcon = False
+        Me.ShowInTaskbar = False
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.Text = "Round To"
+        Me.ResumeLayout(False)
+
+    End Sub
+
+    Friend WithEvents checkList As System.Windows.Forms.CheckedListBox
+    Friend WithEvents ButtonCancel As System.Windows.Forms.Button
+    Friend WithEvents ButtonOk As System.Windows.Forms.Button
+End Class
