@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 
 Public Class RoundToSelector
-    Public Sub New(ByVal items As MyCollections.TCollection(Of PatternItem))
+    Public Sub New(ByVal items As MyCollections.TCollection(Of Algebra.PatternItem))
 
         ' This call is required by the designer.
         InitializeComponent()
@@ -11,7 +11,7 @@ Public Class RoundToSelector
         ' Keeps the system message font's family and style but fixes the size at 9 points.
         Me.Font = New Font(tempFont.Name, 9, tempFont.Style)
 
-        For Each item As PatternItem In items
+        For Each item As Algebra.PatternItem In items
             checkList.Items.Add(item.Value, item.Active)
         Next
     End Sub

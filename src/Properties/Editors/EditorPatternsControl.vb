@@ -2,7 +2,7 @@ Namespace Properties.Editors
 Public Class EditorPatternsControl
     Friend Property EditorService As System.Windows.Forms.Design.IWindowsFormsEditorService
 
-    Friend Property Items As MyCollections.TCollection(Of PatternItem)
+    Friend Property Items As MyCollections.TCollection(Of Algebra.PatternItem)
     Public Sub New()
         InitializeComponent()
         ' Keeps the message box font face but fixes the size at 9 points.
