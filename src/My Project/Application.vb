@@ -1,0 +1,17 @@
+Namespace My
+    ''' <summary>
+    ''' The start: the splash screen, then the main window as the default instance, so that every
+    ''' FormWorkspace.X call reaches the running window.
+    ''' </summary>
+    Partial Friend Class MyApplication
+
+        Protected Overrides Sub OnCreateSplashScreen()
+            SplashScreen = My.Forms.FormSplash
+        End Sub
+
+        Protected Overrides Sub OnCreateMainForm()
+            MainForm = My.Forms.FormWorkspace
+        End Sub
+
+    End Class
+End Namespace
