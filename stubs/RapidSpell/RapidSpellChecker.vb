@@ -144,21 +144,28 @@ Namespace Global.Keyoti.RapidSpell
             Return Nothing
         End Function
 
-        ' Up to ten words within edit distance 2 of the current bad word, nearest first.
+        ' Up to ten words within edit distance 2 of the current bad word: nearest first, then
+        ' swapped letters, then common words before names.
         Public Function FindSuggestions() As ArrayList
             If CurrentBadWord Is Nothing Then Throw New NoCurrentBadWordException()
             Dim bad As String = CurrentBadWord.GetWord()
-            Dim found As New List(Of KeyValuePair(Of Integer, String))
+            Dim lowerBad As String = bad.ToLowerInvariant()
+            Dim sortedBad As String = New String(lowerBad.OrderBy(Function(c) c).ToArray())
+            Dim found As New List(Of Tuple(Of Integer, Boolean, Boolean, String))
             Dim candidates As IEnumerable(Of String) = If(_words, New HashSet(Of String))
             If _includeUserDictionaryInSuggestions Then candidates = candidates.Concat(UserDictionary.Words)
             For Each candidate As String In candidates
                 If Math.Abs(candidate.Length - bad.Length) > 2 Then Continue For
-                Dim distance As Integer = EditDistance(bad.ToLowerInvariant(), candidate.ToLowerInvariant())
-                If distance <= 2 Then found.Add(New KeyValuePair(Of Integer, String)(distance, candidate))
+                If candidate.EndsWith("'s", StringComparison.Ordinal) AndAlso Not bad.Contains("'") Then Continue For
+                Dim lowerCandidate As String = candidate.ToLowerInvariant()
+                Dim distance As Integer = EditDistance(lowerBad, lowerCandidate)
+                If distance > 2 Then Continue For
+                Dim swapped As Boolean = New String(lowerCandidate.OrderBy(Function(c) c).ToArray()) = sortedBad
+                found.Add(Tuple.Create(distance, Not swapped, candidate <> lowerCandidate, candidate))
             Next
             Dim suggestions As New ArrayList
-            For Each pair In found.OrderBy(Function(p) p.Key).ThenBy(Function(p) p.Value, StringComparer.Ordinal)
-                Dim suggestion As String = pair.Value
+            For Each entry In found.OrderBy(Function(f) f.Item1).ThenBy(Function(f) f.Item2).ThenBy(Function(f) f.Item3).ThenBy(Function(f) f.Item4, StringComparer.OrdinalIgnoreCase)
+                Dim suggestion As String = entry.Item4
                 If Char.IsUpper(bad(0)) Then suggestion = Char.ToUpper(suggestion(0)) & suggestion.Substring(1)
                 If Not suggestions.Contains(suggestion) Then suggestions.Add(suggestion)
                 If suggestions.Count = 10 Then Exit For
