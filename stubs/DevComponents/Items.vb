@@ -170,6 +170,17 @@ Namespace Global.DevComponents.DotNetBar
         End Sub
     End Class
 
+    ''' <summary>Hosts a control at the control's own size.</summary>
+    Friend Class FixedSizeHost
+        Inherits ToolStripControlHost
+        Public Sub New(c As Control)
+            MyBase.New(c)
+        End Sub
+        Public Overrides Function GetPreferredSize(constrainingSize As Size) As Size
+            Return Control.Size
+        End Function
+    End Class
+
     Public Class TextBoxItem
         Inherits BaseItem
 
@@ -178,25 +189,31 @@ Namespace Global.DevComponents.DotNetBar
         Public Property WatermarkColor As Color
 
         Public Sub New()
-            MyBase.New(New ToolStripTextBox)
-            AddHandler CType(ToolItem, ToolStripTextBox).KeyUp, Sub(s, e) RaiseEvent KeyUp(Me, e)
+            MyBase.New(New FixedSizeHost(New TextBox With {.Width = 80}))
+            AddHandler Box.KeyUp, Sub(s, e) RaiseEvent KeyUp(Me, e)
         End Sub
+
+        Private ReadOnly Property Box As TextBox
+            Get
+                Return CType(CType(ToolItem, ToolStripControlHost).Control, TextBox)
+            End Get
+        End Property
 
         Public Property MaxLength As Integer
             Get
-                Return CType(ToolItem, ToolStripTextBox).MaxLength
+                Return Box.MaxLength
             End Get
             Set(value As Integer)
-                CType(ToolItem, ToolStripTextBox).MaxLength = value
+                Box.MaxLength = value
             End Set
         End Property
 
         Public Property TextBoxWidth As Integer
             Get
-                Return ToolItem.Width
+                Return Box.Width
             End Get
             Set(value As Integer)
-                CType(ToolItem, ToolStripTextBox).Size = New Size(value, ToolItem.Height)
+                Box.Width = value
             End Set
         End Property
     End Class
@@ -207,7 +224,7 @@ Namespace Global.DevComponents.DotNetBar
         Public Event Click As EventHandler
 
         Public Sub New()
-            MyBase.New(New ToolStripControlHost(New CheckBox With {.AutoSize = True, .BackColor = Color.Transparent}))
+            MyBase.New(New ToolStripControlHost(New CheckBox With {.AutoSize = True}))
             AddHandler Box.Click, Sub(s, e) RaiseEvent Click(Me, e)
         End Sub
 

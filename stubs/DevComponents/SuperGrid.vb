@@ -425,6 +425,7 @@ Namespace Global.DevComponents.DotNetBar.SuperGrid
         Private ReadOnly m_view As New DataGridView With {.Dock = DockStyle.Fill, .VirtualMode = True, .AllowUserToAddRows = False,
             .AllowUserToResizeRows = False, .BorderStyle = BorderStyle.None, .BackgroundColor = SystemColors.Window, .RowHeadersWidth = 24,
             .ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.AutoSize, .EditMode = DataGridViewEditMode.EditOnKeystrokeOrF2}
+        Private Shared ReadOnly BlankImage As New Bitmap(1, 1)
         Private m_viewBuilt As Boolean
         Private m_pending As GridRow
 
@@ -456,6 +457,7 @@ Namespace Global.DevComponents.DotNetBar.SuperGrid
             AddHandler m_view.EditingControlShowing, AddressOf ViewEditingControlShowing
             AddHandler m_view.CurrentCellDirtyStateChanged, AddressOf ViewDirtyStateChanged
             AddHandler m_view.DataError, Sub(s, e) e.ThrowException = False
+            AddHandler m_view.CellFormatting, Sub(s, e) If e.RowIndex >= PrimaryGrid.Rows.Count AndAlso TypeOf m_view.Columns(e.ColumnIndex) Is DataGridViewImageColumn Then e.Value = BlankImage
         End Sub
 
         Protected Overrides Sub OnCreateControl()
@@ -603,12 +605,13 @@ Namespace Global.DevComponents.DotNetBar.SuperGrid
 
         Private Sub ViewCellValueNeeded(sender As Object, e As DataGridViewCellValueEventArgs)
             If e.ColumnIndex >= PrimaryGrid.Columns.Count Then Return
-            If e.RowIndex >= PrimaryGrid.Rows.Count AndAlso m_pending Is Nothing Then Return
-            Dim cell = CellAt(e.RowIndex, e.ColumnIndex)
+            Dim hasCell = e.RowIndex < PrimaryGrid.Rows.Count OrElse m_pending IsNot Nothing
             If TypeOf m_view.Columns(e.ColumnIndex) Is DataGridViewImageColumn Then
-                e.Value = If(cell.CellStyles.Default.Image, cell.GridColumn.CellStyles.Default.Image)
-            Else
-                e.Value = cell.Value
+                ' An empty image cell shows a blank, not the missing-image mark.
+                Dim image As Image = If(hasCell, CellAt(e.RowIndex, e.ColumnIndex).CellStyles.Default.Image, Nothing)
+                e.Value = If(If(image, PrimaryGrid.Columns(e.ColumnIndex).CellStyles.Default.Image), BlankImage)
+            ElseIf hasCell Then
+                e.Value = CellAt(e.RowIndex, e.ColumnIndex).Value
             End If
         End Sub
 
