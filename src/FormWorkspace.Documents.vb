@@ -34,13 +34,10 @@ Partial Public Class FormWorkspace
     ''' Puts a document in a new tab and selects it.
     ''' </summary>
     Private Function AddDocumentTab(view As UDocumentView) As SuperTabItem
-        Dim panel As New SuperTabControlPanel With {.Dock = DockStyle.Fill, .Tag = view}
-        Dim tab As New SuperTabItem With {.Text = view.FileName, .AttachedControl = panel}
-        panel.TabItem = tab
+        Dim tab = TabControlDocuments.CreateTab(view.FileName)
+        tab.AttachedControl.Tag = view
         view.Dock = DockStyle.Fill
-        panel.Controls.Add(view)
-        TabControlDocuments.Controls.Add(panel)
-        TabControlDocuments.Tabs.Add(tab)
+        tab.AttachedControl.Controls.Add(view)
         TabControlDocuments.SelectedTab = tab
         Return tab
     End Function
