@@ -340,7 +340,7 @@ Public Class InequalitiesExercise
     ''' </summary>
     Public Overrides Function Edit() As Boolean
         ' Edit always returns False after showing the message.
-        MathResourceStudio7.Utilities.ShowNoEditorMessage()
+        Utilities.ShowNoEditorMessage()
         Return False
     End Function
 
