@@ -151,7 +151,7 @@ Public Class FormHeaderFooter
         DrawDisplay()
     End Sub
 
-    Private Sub OnEdit(ByVal sender As Object, ByVal e As ZallaLor.MathResourceStudio7.EventArgs.EditEventArgsExtended)
+    Private Sub OnEdit(ByVal sender As Object, ByVal e As EditEventArgsExtended)
         ' Only the edit button is handled, and properties are matched by name as strings.
         If e.PropertyId = Enumerations.PropertyIdEnumeration.ButtonEditElement1 Then
             Select Case e.PropertyName
@@ -268,7 +268,7 @@ Public Class FormHeaderFooter
         If strFormat IsNot Nothing Then strFormat.Dispose()
     End Sub
 
-    Private Sub MyPropertyGridOnRefresh(sender As Object, e As EventArgs.MyEventArgs) Handles MyPropertyGrid.OnRefresh
+    Private Sub MyPropertyGridOnRefresh(sender As Object, e As MyEventArgs) Handles MyPropertyGrid.OnRefresh
         BuildHeaderFooter()
     End Sub
 

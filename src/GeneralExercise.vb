@@ -67,7 +67,7 @@ Public MustInherit Class GeneralExercise
         Next
     End Sub
 
-    Public Function Clone(clonedExercise As GeneralExercise) As GeneralExercise
+    Public Overloads Function Clone(clonedExercise As GeneralExercise) As GeneralExercise
         If clonedExercise Is Nothing Then Throw New ArgumentNullException(NameOf(clonedExercise))
         ' The collection properties are ReadOnly, so the copies are written to their backing
         ' fields. The caller supplies the instance, which keeps its derived type.

@@ -12,11 +12,11 @@ Public Class HeaderFooterPropertyGridCollection
     ''' <summary>
     ''' Shadows hides any base grid members with these names.
     ''' </summary>
-    Public Shadows Event OnEdit As EventHandler(Of EventArgs.EditEventArgsExtended)
-    Public Shadows Event OnRefresh As EventHandler(Of EventArgs.MyEventArgs)
+    Public Shadows Event OnEdit As EventHandler(Of EditEventArgsExtended)
+    Public Shadows Event OnRefresh As EventHandler(Of MyEventArgs)
 
     Public Sub DoRefresh()
-        RaiseEvent OnRefresh(Me, New EventArgs.MyEventArgs())
+        RaiseEvent OnRefresh(Me, New MyEventArgs())
     End Sub
 #End Region
 
@@ -79,7 +79,7 @@ Public Class HeaderFooterPropertyGridCollection
         ' handle the file browse for a picture into the picture site
         ' so re-raise this event with a new fileset action included
 
-        RaiseEvent OnEdit(Me, New EventArgs.EditEventArgsExtended(CType(e.PropertyEnum.Property.Id, Enumerations.PropertyIdEnumeration), e.PropertyEnum.Property.Name))
+        RaiseEvent OnEdit(Me, New EditEventArgsExtended(CType(e.PropertyEnum.Property.Id, Enumerations.PropertyIdEnumeration), e.PropertyEnum.Property.Name))
         MyBase.OnPropertyButtonClicked(e)
     End Sub
 

@@ -117,7 +117,7 @@ Friend Module PlaceValueUtilities
     ''' Each form falls back to the other when blank, and to "none" when both are blank. Any
     ''' exception, such as an index outside the collection, returns an empty string.
     ''' </summary>
-    Public Function GetSelectedPlaceValue(myDigit As Digit, myPlaceValueNames As MyCollections.TCollection(Of PlaceValueName), includeNumberValue As Boolean) As String
+    Public Function GetSelectedPlaceValue(myDigit As MyMath.Digit, myPlaceValueNames As MyCollections.TCollection(Of PlaceValueName), includeNumberValue As Boolean) As String
         Dim placeValue As String = String.Empty
         Dim singularPlaceValue As String = String.Empty
         Dim pluralPlaceValue As String = String.Empty

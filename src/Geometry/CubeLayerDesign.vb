@@ -130,7 +130,7 @@ Public Class CubeLayerDesign
 	''' A null iterator leaves the layer unchanged. Properties are read first, then both line
 	''' collections.
 	''' </summary>
-	Public Sub ReadXml(ByVal myIterator As XPathNodeIterator)
+	Public Sub ReadXml(ByVal myIterator As XPathNodeIterator) Implements IWriteRead.ReadXml
 		If Not myIterator Is Nothing Then
 			XmlUtilities.ReadProperties(myIterator, Me)
 			TopDepthLines.ReadXml(myIterator, "TopDepthLines", "Geometry.TopCubeLine")

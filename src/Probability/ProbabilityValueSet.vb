@@ -439,7 +439,7 @@ Namespace Probability
 
 #Region "Read/Write XML"
 
-        Public Function WriteXml(ByVal myWriter As XmlWriter) As XmlWriter
+        Public Function WriteXml(ByVal myWriter As XmlWriter) As XmlWriter Implements IWriteRead.WriteXml
             If myWriter IsNot Nothing Then
                 myWriter.WriteStartElement("SpinnerWayToHit", "http://www.mathpublisher.example")
                 'write basic properties
@@ -449,7 +449,7 @@ Namespace Probability
             Return myWriter
         End Function
 
-        Public Sub ReadXml(ByVal myIterator As XPathNodeIterator)
+        Public Sub ReadXml(ByVal myIterator As XPathNodeIterator) Implements IWriteRead.ReadXml
             If myIterator IsNot Nothing Then
                 ' basic properties
                 ReadProperties(myIterator, Me, "Properties", False)
@@ -525,7 +525,7 @@ Namespace Probability
 
 #Region "Read/Write XML"
 
-        Public Function WriteXml(ByVal myWriter As XmlWriter) As XmlWriter
+        Public Function WriteXml(ByVal myWriter As XmlWriter) As XmlWriter Implements IWriteRead.WriteXml
             If myWriter IsNot Nothing Then
                 myWriter.WriteStartElement("SpinnerQuestion", "http://www.mathpublisher.example")
                 'write basic properties
@@ -535,7 +535,7 @@ Namespace Probability
             Return myWriter
         End Function
 
-        Public Sub ReadXml(ByVal myIterator As XPathNodeIterator)
+        Public Sub ReadXml(ByVal myIterator As XPathNodeIterator) Implements IWriteRead.ReadXml
             If myIterator IsNot Nothing Then
                 ' basic properties
                 ReadProperties(myIterator, Me, "Properties", False)

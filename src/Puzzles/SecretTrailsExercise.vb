@@ -79,7 +79,7 @@ Namespace Puzzles
 			m_table.AdjustLocationTop(topAdjustment)
 		End Sub
 
-		Public Overrides Function AcquireImageSolutionSize() As MyMath.CumulativeAnswerBlockSizingInfo
+		Public Overrides Function AcquireImageSolutionSize() As CumulativeAnswerBlockSizingInfo
 			' This moves the table to 0,0 for the solution image; its page position must be set
 			' again afterwards. The extra 6 and 2 pad the image size.
 			m_table.SetLocationLeft(0)
@@ -88,7 +88,7 @@ Namespace Puzzles
 			Dim myWidth As Integer = m_table.Width + 6
 			Dim myHeight As Integer = m_table.Height + 2
 
-			Dim answerBlockSizingInfo As New MyMath.CumulativeAnswerBlockSizingInfo(myWidth, myHeight, True, 0, False)
+			Dim answerBlockSizingInfo As New CumulativeAnswerBlockSizingInfo(myWidth, myHeight, True, 0, False)
 			Return answerBlockSizingInfo
 		End Function
 
