@@ -258,7 +258,9 @@ Namespace Enumerations
 
     Public Enum OperationEnumeration
         Addition
+        Subtraction
         Multiplication
+        Division
     End Enum
 
     Public Enum OperationsEnumeration

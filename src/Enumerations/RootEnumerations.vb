@@ -329,3 +329,14 @@ Namespace ConsumerMath
     End Enum
 
 End Namespace
+
+Namespace MyMath
+
+    Public Enum OperationEnumeration
+        Addition
+        Subtraction
+        Multiplication
+        Division
+    End Enum
+
+End Namespace

@@ -11,7 +11,7 @@ Namespace Fractions
     ''' </summary>
     <Serializable()>
     Partial Public Class Fraction
-        Implements ICloneable
+        Implements ICloneable, IWriteRead
 
         Public Property Numerator As Long
         Public Property Denominator As Long
@@ -181,7 +181,7 @@ Namespace Fractions
             Return MemberwiseClone()
         End Function
 
-        Public Function WriteXml(ByVal writer As XmlWriter) As XmlWriter
+        Public Function WriteXml(ByVal writer As XmlWriter) As XmlWriter Implements IWriteRead.WriteXml
             If writer IsNot Nothing Then
                 writer.WriteStartElement("fraction")
                 writer.WriteAttributeString("numerator", Numerator.ToString(CultureInfo.InvariantCulture))
@@ -198,7 +198,7 @@ Namespace Fractions
         ''' <summary>
         ''' Reads the fraction element the iterator stands on, or else its first fraction child.
         ''' </summary>
-        Public Sub ReadXml(ByVal iterator As XPathNodeIterator)
+        Public Sub ReadXml(ByVal iterator As XPathNodeIterator) Implements IWriteRead.ReadXml
             If iterator Is Nothing OrElse iterator.Current Is Nothing Then Return
             Dim nav As XPathNavigator = iterator.Current.Clone()
             If nav.LocalName <> "fraction" Then
