@@ -1,12 +1,9 @@
 Imports System.Xml
 Imports System.Xml.XPath
 
-''' <summary>
-''' An object that writes itself to a document's XML and reads itself back.
-''' </summary>
 Public Interface IWriteRead
-    Function WriteXml(myWriter As XmlWriter) As XmlWriter
-    Sub ReadXml(myIterator As XPathNodeIterator)
+    Function WriteXml(ByVal myWriter As XmlWriter) As XmlWriter
+    Sub ReadXml(ByVal myIterator As XPathNodeIterator)
 End Interface
 
 ''' <summary>
