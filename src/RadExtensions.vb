@@ -7,6 +7,7 @@ Module RadExtensions
     ''' Sizes the tip's main text to a fixed width and measures its wrapped height, so long text
     ''' wraps instead of growing one wide line.
     ''' </summary>
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub PrepareRadScreenTip(myScreenTip As RadOffice2007ScreenTipElement, myFont As Font)
         myScreenTip.Font = New Font(myFont.FontFamily, 9.75!, myFont.Style)
         Dim minWidth As Integer
