@@ -152,8 +152,28 @@ Namespace Global.Telerik.WinControls
                 If Not _foreColor.IsEmpty Then HostControl.ForeColor = _foreColor
             End If
             Dim tip = TryCast(_screenTip, UI.RadOffice2007ScreenTipElement)
-            If tip IsNot Nothing Then TipProvider.SetToolTip(HostControl, tip.CaptionLabel.Text & vbCrLf & tip.MainTextLabel.Text)
+            If tip IsNot Nothing Then TipProvider.SetToolTip(HostControl, tip.CaptionLabel.Text & vbCrLf & Wrap(tip.MainTextLabel.Text))
         End Sub
+        ''' <summary>Breaks a tip's text into lines of about sixty characters.</summary>
+        Private Shared Function Wrap(text As String) As String
+            Dim result As New System.Text.StringBuilder()
+            For Each paragraph In If(text, String.Empty).Replace(vbCrLf, vbLf).Split(CChar(vbLf))
+                Dim line = 0
+                For Each word In paragraph.Split(" "c)
+                    If line > 0 AndAlso line + word.Length > 60 Then
+                        result.Append(vbCrLf)
+                        line = 0
+                    ElseIf line > 0 Then
+                        result.Append(" ")
+                        line += 1
+                    End If
+                    result.Append(word)
+                    line += word.Length
+                Next
+                result.Append(vbCrLf)
+            Next
+            Return result.ToString().TrimEnd()
+        End Function
     End Class
 
     Public Class VisualElement

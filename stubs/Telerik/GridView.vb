@@ -214,7 +214,7 @@ Namespace Global.Telerik.WinControls.UI
             Dim name = If(c.IsNamedColor, c.Name, String.Format("#{0:X2}{1:X2}{2:X2}", c.R, c.G, c.B))
             Dim selected = (cellState And DataGridViewElementStates.Selected) <> 0
             TextRenderer.DrawText(g, name, cellStyle.Font, New Rectangle(swatch.Right + 4, cellBounds.Y, Math.Max(0, cellBounds.Right - swatch.Right - 4), cellBounds.Height),
-                                  If(selected, cellStyle.SelectionForeColor, cellStyle.ForeColor), TextFormatFlags.VerticalCenter Or TextFormatFlags.Left Or TextFormatFlags.EndEllipsis)
+                                  If(selected, cellStyle.SelectionForeColor, cellStyle.ForeColor), TextFormatFlags.VerticalCenter Or TextFormatFlags.Left Or TextFormatFlags.SingleLine Or TextFormatFlags.EndEllipsis)
         End Sub
     End Class
 
@@ -344,7 +344,7 @@ Namespace Global.Telerik.WinControls.UI
         End Sub
         Public ReadOnly Property Count As Integer
             Get
-                Return _grid.BaseRows.Count
+                Return _grid.BaseRows.Count - If(_grid.AllowUserToAddRows, 1, 0)
             End Get
         End Property
         Default Public ReadOnly Property Item(index As Integer) As GridViewRowInfo
@@ -519,6 +519,13 @@ Namespace Global.Telerik.WinControls.UI
                 Dim f = If(TypeOf cell Is GridCheckBoxHeaderCellElement, DirectCast(cell, GridCheckBoxHeaderCellElement).CheckBox.Font, cell.Font)
                 If f IsNot Nothing Then column.HeaderCell.Style.Font = f
             Next
+        End Sub
+
+        ''' <summary>A column whose widest is its narrowest keeps its width when the others fill.</summary>
+        Protected Overrides Sub OnColumnAdded(e As DataGridViewColumnEventArgs)
+            MyBase.OnColumnAdded(e)
+            Dim column = TryCast(e.Column, GridViewColumn)
+            If column IsNot Nothing AndAlso column.MaxWidth > 0 AndAlso column.MaxWidth <= column.MinimumWidth Then column.AutoSizeMode = DataGridViewAutoSizeColumnMode.None
         End Sub
 
         Protected Overrides Sub OnCellFormatting(e As DataGridViewCellFormattingEventArgs)
