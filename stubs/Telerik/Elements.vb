@@ -136,6 +136,16 @@ Namespace Global.Telerik.WinControls
             End Get
         End Property
         Friend SyncHost As Boolean
+        ''' <summary>Asks the owner (via raise) for this element's screen tip each time the mouse enters its control.</summary>
+        Friend Sub AskScreenTipOnHover(host As Control, raise As Action(Of ScreenTipNeededEventArgs))
+            AddHandler host.MouseEnter, Sub()
+                                            Dim e As New ScreenTipNeededEventArgs(Me)
+                                            raise(e)
+                                            If e.Delay > 0 Then TipProvider.InitialDelay = e.Delay
+                                            If HostControl Is Nothing Then HostControl = host
+                                            OnAppearanceChanged()
+                                        End Sub
+        End Sub
         ''' <summary>Shows this element through a control (ribbon button, status label).</summary>
         Friend Sub Attach(host As Control)
             HostControl = host

@@ -39,6 +39,9 @@ Namespace Global.Telerik.WinControls.UI
             End Set
         End Property
     End Class
+    Public Class TrackBarBodyElement
+        Inherits LightVisualElement
+    End Class
     Public Class ImageEditorZoomElement
         Inherits LightVisualElement
         Public ReadOnly Property TrackBar As New RadTrackBarElement()
@@ -367,6 +370,7 @@ Namespace Global.Telerik.WinControls.UI
         Private ReadOnly _commands As New FlowLayoutPanel() With {.Dock = DockStyle.Left, .FlowDirection = FlowDirection.TopDown, .WrapContents = False, .AutoScroll = True}
         Private ReadOnly _zoom As New TrackBar() With {.Dock = DockStyle.Bottom, .Minimum = 1, .Maximum = 40, .Value = 10, .TickFrequency = 5}
         Private _element As RadImageEditorElement
+        Private ReadOnly _zoomBody As New TrackBarBodyElement()
         Public Event ScreenTipNeeded As ScreenTipNeededEventHandler
         Public Event ToolTipTextNeeded As ToolTipTextNeededEventHandler
 
@@ -406,7 +410,9 @@ Namespace Global.Telerik.WinControls.UI
                         End If
                         _commands.Controls.Add(c)
                         item.Attach(c)
+                        item.AskScreenTipOnHover(c, Sub(e) RaiseEvent ScreenTipNeeded(Me, e))
                     Next
+                    _zoomBody.AskScreenTipOnHover(_zoom, Sub(e) RaiseEvent ScreenTipNeeded(Me, e))
                     AddHandler _element.BitmapChanged, Sub() UpdateCanvas()
                     AddHandler _element.ZoomElement.TrackBar.ValueChanged, Sub()
                                                                                 _zoom.Value = _element.ZoomElement.TrackBar.Value

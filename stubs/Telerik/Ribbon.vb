@@ -154,6 +154,7 @@ Namespace Global.Telerik.WinControls.UI
             End If
             AddHandler b.Click, Sub() item.PerformClick()
             item.Attach(b)
+            item.AskScreenTipOnHover(b, Sub(e) RaiseEvent ScreenTipNeeded(Me, e))
             Return b
         End Function
 
