@@ -511,7 +511,7 @@ Public Class FormGlobalColor
         m_myColorDialogForm.OldColor = Me.RadColorBox1.Value
     End Sub
     Private Sub RadCheckBoxSelectAll_ToggleStateChanged(sender As Object, args As Telerik.WinControls.UI.StateChangedEventArgs) Handles RadCheckBoxSelectAll.ToggleStateChanged
-        If args.ToggleState = Enumerations.ToggleState.On Then
+        If args.ToggleState = Telerik.WinControls.Enumerations.ToggleState.On Then
             ' This selects grid rows for the Apply Selected button. It does not tick the Change
             ' check boxes.
             Me.MyRadGridView1.SelectAll()
