@@ -35,8 +35,18 @@ Namespace Global.VisualHint.SmartPropertyGrid
         Public Property Comment As String = String.Empty
         Public Property ImageIndex As Integer = -1
         Public Property Value As PropertyValue
-        Public Property BackColor As Color = Color.White
-        Public Property ForeColor As Color = Color.Black
+
+        Public ReadOnly Property BackColor As Color
+            Get
+                Return _grid.PropertyLabelBackColor
+            End Get
+        End Property
+
+        Public ReadOnly Property ForeColor As Color
+            Get
+                Return If(IsEnabled, _grid.GridForeColor, SystemColors.GrayText)
+            End Get
+        End Property
 
         Public ReadOnly Property ParentGrid As PropertyGrid
             Get
@@ -263,7 +273,7 @@ Namespace Global.VisualHint.SmartPropertyGrid
                     End If
                 Next
             End If
-            If ValueType Is GetType(String) Then
+            If ValueType Is GetType(String) AndAlso Converter.GetType() Is GetType(StringConverter) Then
                 result = text
                 Return True
             End If

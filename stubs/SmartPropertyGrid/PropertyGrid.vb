@@ -130,7 +130,7 @@ Namespace Global.VisualHint.SmartPropertyGrid
 
         Public Function TransformRectIfRTL(rect As Rectangle) As Rectangle
             If RightToLeft <> RightToLeft.Yes Then Return rect
-            Return New Rectangle(_area.ClientSize.Width - _scroll.Width - rect.Right, rect.Y, rect.Width, rect.Height)
+            Return New Rectangle(RowsWidth - rect.Right, rect.Y, rect.Width, rect.Height)
         End Function
 #End Region
 
@@ -347,7 +347,13 @@ Namespace Global.VisualHint.SmartPropertyGrid
 
         Friend ReadOnly Property LabelColumnWidth As Integer
             Get
-                Return Math.Max(60, CInt((_area.ClientSize.Width - _scroll.Width) * 0.45))
+                Return Math.Max(60, CInt(RowsWidth * 0.45))
+            End Get
+        End Property
+
+        Private ReadOnly Property RowsWidth As Integer
+            Get
+                Return _area.ClientSize.Width - If(_scroll.Visible, _scroll.Width, 0)
             End Get
         End Property
 
@@ -401,7 +407,7 @@ Namespace Global.VisualHint.SmartPropertyGrid
             Dim visible = Math.Max(1, _area.ClientSize.Height)
             _scroll.Maximum = Math.Max(0, _totalHeight)
             _scroll.LargeChange = visible
-            _scroll.Enabled = _totalHeight > visible
+            _scroll.Visible = _totalHeight > visible
             If _scroll.Value > Math.Max(0, _totalHeight - visible) Then _scroll.Value = Math.Max(0, _totalHeight - visible)
             PlaceEditor()
         End Sub
@@ -420,7 +426,7 @@ Namespace Global.VisualHint.SmartPropertyGrid
         End Function
 
         Private Function RowBounds(index As Integer) As Rectangle
-            Return New Rectangle(0, _tops(index) - _scroll.Value, _area.ClientSize.Width - If(_scroll.Visible, _scroll.Width, 0), RowHeightOf(_rows(index)))
+            Return New Rectangle(0, _tops(index) - _scroll.Value, RowsWidth, RowHeightOf(_rows(index)))
         End Function
 
         Private Function ValueBounds(index As Integer) As Rectangle
@@ -562,7 +568,7 @@ Namespace Global.VisualHint.SmartPropertyGrid
         End Sub
 
         Friend Sub AreaMouseWheel(e As MouseEventArgs)
-            If Not _scroll.Enabled Then Return
+            If Not _scroll.Visible Then Return
             Dim limit = Math.Max(0, _totalHeight - _area.ClientSize.Height)
             _scroll.Value = Math.Max(0, Math.Min(limit, _scroll.Value - Math.Sign(e.Delta) * RowHeight * 3))
         End Sub
@@ -582,7 +588,7 @@ Namespace Global.VisualHint.SmartPropertyGrid
 #Region "Painting"
         Friend Sub PaintArea(g As Graphics)
             EnsureLayout()
-            Dim width = _area.ClientSize.Width - If(_scroll.Visible, _scroll.Width, 0)
+            Dim width = RowsWidth
             Using back As New SolidBrush(GridBackColor)
                 g.FillRectangle(back, 0, 0, width, _area.ClientSize.Height)
             End Using
