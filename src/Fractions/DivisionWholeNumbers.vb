@@ -56,7 +56,7 @@ Public Class DivisionWholeNumbers
 
 #End Region
 
-    Public Overrides Sub GetProperties(propGrid As PropertyGrid)
+    Public Overrides Sub GetProperties(propGrid As VisualHint.SmartPropertyGrid.PropertyGrid)
         If propGrid Is Nothing Then Throw New ArgumentNullException(NameOf(propGrid))
 
         'Information for specific types of SmartPropertyGrid....

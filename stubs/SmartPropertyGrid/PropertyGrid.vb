@@ -50,6 +50,7 @@ Namespace Global.VisualHint.SmartPropertyGrid
         Private _lastSelectedPath As String
         Private _drawManager As LightColorDrawManager
         Private _verticalMargin As Integer = 4
+        Private ReadOnly _tip As New ToolTip
 
         Public Sub New()
             _area = New RowsArea(Me) With {.Dock = DockStyle.Fill}
@@ -567,6 +568,21 @@ Namespace Global.VisualHint.SmartPropertyGrid
             End If
         End Sub
 
+        ''' <summary>Shows a label's or value's whole text as a tip, as ToolTipMode asks.</summary>
+        Friend Sub AreaMouseMove(e As MouseEventArgs)
+            Dim tip As String = String.Empty
+            Dim index = RowIndexAt(e.Y)
+            If index >= 0 Then
+                Dim p = _rows(index)
+                If e.X < LabelColumnWidth OrElse p.Kind <> RowKind.Item Then
+                    If (ToolTipMode And ToolTipModes.ToolTipsOnLabels) <> 0 Then tip = p.DisplayName
+                ElseIf (ToolTipMode And ToolTipModes.ToolTipsOnValues) <> 0 Then
+                    tip = p.Value.GetDisplayedText()
+                End If
+            End If
+            If _tip.GetToolTip(_area) <> tip Then _tip.SetToolTip(_area, tip)
+        End Sub
+
         Friend Sub AreaMouseWheel(e As MouseEventArgs)
             If Not _scroll.Visible Then Return
             Dim limit = Math.Max(0, _totalHeight - _area.ClientSize.Height)
@@ -727,6 +743,11 @@ Namespace Global.VisualHint.SmartPropertyGrid
             Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
                 MyBase.OnMouseDown(e)
                 _grid.AreaMouseDown(e)
+            End Sub
+
+            Protected Overrides Sub OnMouseMove(e As MouseEventArgs)
+                MyBase.OnMouseMove(e)
+                _grid.AreaMouseMove(e)
             End Sub
 
             Protected Overrides Sub OnMouseWheel(e As MouseEventArgs)
