@@ -498,7 +498,7 @@ Public MustInherit Class BasicOperationsExercise
         Return writer
     End Function
 
-    Public Function Clone(clonedExercise As BasicOperationsExercise) As BasicOperationsExercise
+    Public Overloads Function Clone(clonedExercise As BasicOperationsExercise) As BasicOperationsExercise
         If clonedExercise Is Nothing Then Throw New ArgumentNullException("clonedExercise")
 
         ' Only the layout collections, the number group and the exercise number are assigned here;

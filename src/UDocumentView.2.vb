@@ -18,7 +18,7 @@ Partial Public Class UDocumentView
     Private m_scrollPosition As New Point
 
     Private _fileName As String = "File Name"
-    Private _filePath As String = "File Path"
+    Private _filePath As String = String.Empty
 
     Private _documentData As New DocData.DocumentData
 
@@ -573,11 +573,11 @@ Partial Public Class UDocumentView
                 ' A section file has SectionOptions as its root, holding the application info and
                 ' then an Options element, while an element file has Options as its root, so
                 ' anything reading these files must expect the two shapes.
-                writer.WriteStartElement("SectionOptions", "http://www.publisher.example")
+                writer.WriteStartElement("SectionOptions", "http://www.zallalor.com")
 
                 XmlUtilities.WriteApplicationInfo(writer, "SectionOptions")
 
-                writer.WriteStartElement("Options", "http://www.publisher.example")
+                writer.WriteStartElement("Options", "http://www.zallalor.com")
                 section.WriteOptions(writer)
                 writer.WriteEndElement()
 
@@ -636,7 +636,7 @@ Partial Public Class UDocumentView
 
                 ' Options is the root element here, with no application info block, unlike the
                 ' section file.
-                writer.WriteStartElement("Options", "http://www.publisher.example")
+                writer.WriteStartElement("Options", "http://www.zallalor.com")
                 element.WriteOptions(writer)
                 writer.WriteEndElement()
                 writer.WriteEndDocument()

@@ -364,11 +364,11 @@ Partial Public Class UDocumentView
 
                     ' Document, Properties, Sections and Thumbnail all use this one namespace
                     ' URI.
-                    writer.WriteStartElement("Document", "http://www.publisher.example")
+                    writer.WriteStartElement("Document", "http://www.zallalor.com")
 
                     XmlUtilities.WriteApplicationInfo(writer, "Template")
 
-                    writer.WriteStartElement("Properties", "http://www.publisher.example")
+                    writer.WriteStartElement("Properties", "http://www.zallalor.com")
                     ' Document properties and print settings are written into the same
                     ' Properties element, in this order.
                     DocumentData.Properties.WriteProperties(writer)
@@ -377,7 +377,7 @@ Partial Public Class UDocumentView
 
                     writer.WriteEndElement() ' End Properties
 
-                    writer.WriteStartElement("Sections", "http://www.publisher.example")
+                    writer.WriteStartElement("Sections", "http://www.zallalor.com")
                     ' Sections are written in list order. The answer block code reads section
                     ' positions in that same order.
                     For Each s In DocumentData.Sections
@@ -456,7 +456,7 @@ Partial Public Class UDocumentView
                                                                      DocumentPages.Pages.Count)
         If thumbnail Is Nothing Then Return writer
 
-        writer.WriteStartElement("Thumbnail", "http://www.publisher.example")
+        writer.WriteStartElement("Thumbnail", "http://www.zallalor.com")
             ' Write thumbnail image in tag name 'image'
             writer.WriteElementString("image", ImageUtilities.ImageToBase64String(thumbnail))
         writer.WriteEndElement() ' end Thumbnail

@@ -8,8 +8,6 @@ Imports System.Drawing.Drawing2D
 Partial Public Class UDocumentView
     Inherits System.Windows.Forms.UserControl
 
-    Public Property DocumentData As DocData.DocumentData
-
 #Region "Global Settings"
 
     ''' <summary>
