@@ -1,0 +1,103 @@
+Imports ZallaLor.MathResourceStudio7
+Imports ZallaLor.MathResourceStudio7.DocData
+
+''' <summary>
+''' The worksheet as the main window holds it: a document in a tab, Basic Addition added and
+''' generated, saved and opened, deleted and undone.
+''' </summary>
+Public Class DocumentTests
+
+    Private Shared ReadOnly Property Workspace As FormWorkspace
+        Get
+            Return ZallaLor.MathResourceStudio7.My.MyProject.Forms.FormWorkspace
+        End Get
+    End Property
+
+    Private Shared Function NewDocumentWithBasicAddition() As UDocumentView
+        Workspace.NewDocument()
+        Dim document As UDocumentView = Workspace.ActiveDocument
+        document.AddExerciseSetElement("Basic Addition", True, True)
+        Return document
+    End Function
+
+    Private Shared Function ActiveSet(document As UDocumentView) As BasicAddition
+        Return DirectCast(document.AcquireActiveDataSection().AcquireActiveDataElement(), BasicAddition)
+    End Function
+
+    Private Shared Function Exercises(additionSet As BasicAddition) As List(Of String)
+        Dim values As New List(Of String)
+        For Each exercise As BasicAdditionExercise In additionSet.Items
+            values.Add(exercise.NumberGroup.Numbers(0).DecimalValue & "+" & exercise.NumberGroup.Numbers(1).DecimalValue & "=" & exercise.NumberGroup.Solution.DecimalValue)
+        Next
+        Return values
+    End Function
+
+    <Fact>
+    Public Sub GeneratedAnswersAreTheSumsOfTheAddends()
+        Dim document = NewDocumentWithBasicAddition()
+        document.GenerateSet()
+
+        Dim additionSet = ActiveSet(document)
+        Assert.Equal(additionSet.NumberOfExercises, additionSet.Items.Count)
+        For Each exercise As BasicAdditionExercise In additionSet.Items
+            Dim numbers = exercise.NumberGroup.Numbers
+            Assert.Equal(numbers(0).DecimalValue + numbers(1).DecimalValue, exercise.NumberGroup.Solution.DecimalValue)
+            Assert.Contains(exercise.AcquireStringSolution(), additionSet.AnswerBank.Answers)
+        Next
+        Assert.NotEmpty(document.DocumentPages.Pages)
+        Assert.NotEmpty(document.DocumentPages.Pages(0).SectionSegments)
+    End Sub
+
+    <Fact>
+    Public Sub SavedDocumentOpensWithTheSameExercises()
+        Dim document = NewDocumentWithBasicAddition()
+        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".mrd")
+        document.FilePath = path
+        Try
+            Assert.True(document.Save())
+
+            Dim opened As New UDocumentView With {.FileName = "Opened", .FilePath = path, .OpeningSavedDocument = True}
+            Assert.True(opened.Open(path, False))
+            opened.SetupAfterOpenFromFile()
+
+            Assert.Equal(Exercises(ActiveSet(document)), Exercises(ActiveSet(opened)))
+        Finally
+            IO.File.Delete(path)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub UndoAfterDeleteBringsTheElementBack()
+        Dim document = NewDocumentWithBasicAddition()
+        Dim before = Exercises(ActiveSet(document))
+
+        document.DeleteObject()
+        Assert.Empty(document.AcquireActiveDataSection().DataElements)
+
+        document.Undo()
+        Assert.Equal(before, Exercises(ActiveSet(document)))
+    End Sub
+
+    <Fact>
+    Public Sub NumberOfExercisesChangesTheNextGeneration()
+        Dim document = NewDocumentWithBasicAddition()
+        ActiveSet(document).NumberOfExercises = 7
+        document.GenerateSet()
+        Assert.Equal(7, ActiveSet(document).Items.Count)
+    End Sub
+
+    <Fact>
+    Public Sub ManyExercisesRunOntoMorePages()
+        Dim document = NewDocumentWithBasicAddition()
+        ActiveSet(document).NumberOfExercises = 200
+        ActiveSet(document).ExercisesPerRow = 1
+        document.GenerateSet()
+        Assert.True(document.DocumentPages.Pages.Count > 1)
+        For Each page As Page In document.DocumentPages.Pages
+            For Each segment As PageSectionSegment In page.SectionSegments
+                Assert.True(segment.Top + segment.Height <= page.InsideTop + page.InsideHeight)
+            Next
+        Next
+    End Sub
+
+End Class
