@@ -202,10 +202,13 @@ Namespace DocData
 
         Private Sub SetNumberingWidth(widestNumber As String)
             Dim width As Integer
-            If widestNumber <> String.Empty Then width = Utilities.GetStringWidth(widestNumber, Numbering.MyFont) + 5
+            If widestNumber <> String.Empty Then width = Utilities.GetStringWidth(widestNumber, Numbering.MyFont)
             For Each item As Item In Items
                 Dim exercise As Exercise = TryCast(item, Exercise)
-                If exercise IsNot Nothing Then exercise.ExerciseNumberingAreaWidth = width
+                If exercise IsNot Nothing Then
+                    exercise.ExerciseNumberingWidth = width
+                    exercise.ExerciseNumberingAreaWidth = If(width > 0, width + 8, 0)
+                End If
             Next
         End Sub
 
