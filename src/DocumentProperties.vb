@@ -168,7 +168,7 @@ Public Class HeaderProperties
     Public Function WriteProperties(ByVal writer As XmlWriter) As XmlWriter
         ' A Nothing writer is returned as is and nothing is written.
         If writer IsNot Nothing Then
-            writer.WriteStartElement("Header", "http://www.publisher.example")
+            writer.WriteStartElement("Header", "http://www.zallalor.com")
             writer = XmlUtilities.WriteProperties(writer, Me, String.Empty)
             writer.WriteEndElement()
 
@@ -344,7 +344,7 @@ Public Class LineProperties
         Dim lowerName As String = String.Empty
 
         ' Read the cell elements
-        myProperties = myIterator.Current.SelectDescendants(prefix, "http://www.publisher.example", False)
+        myProperties = myIterator.Current.SelectDescendants(prefix, "http://www.zallalor.com", False)
 
         ' Move to the cell
         myProperties.MoveNext()

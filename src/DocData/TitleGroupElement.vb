@@ -839,7 +839,7 @@ Public Class TitleGroupElement
    ''' </summary>
    Public Overrides Function WriteElement(ByVal writer As XmlWriter) As XmlWriter
       If writer Is Nothing Then Throw New ArgumentNullException("writer")
-      writer.WriteStartElement(ElementName, "http://www.worksheetpublisher.example")
+      writer.WriteStartElement(ElementName, "http://www.zallalor.com")
       writer = XmlUtilities.WriteProperties(writer, Me, "General")
       writer = MyProperties.WriteProperties(writer)
       writer.WriteEndElement()
