@@ -929,7 +929,7 @@ Public Class SimplifyExpressionsPatternsEditor
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub ContextMenuStrip1_Opening(sender As Object, e As ComponentModel.CancelEventArgs) Handles ContextMenuStrip1.Opening
+    Private Sub ContextMenuStrip1_Opening(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles ContextMenuStrip1.Opening
         ' The current box may be a grid editor, so it is checked for Nothing and for disposal. If
         ' either check fails, the menu items keep their previous state.
         If CurrentTextBox IsNot Nothing Then

@@ -318,7 +318,7 @@ Partial Public Class FormEpigraphs
 
 #Region "Context Menu"
 
-    Private Sub ContextMenuStrip1_Opening(sender As Object, e As ComponentModel.CancelEventArgs) Handles ContextMenuStrip1.Opening
+    Private Sub ContextMenuStrip1_Opening(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles ContextMenuStrip1.Opening
         ContextMenuStripTextItemSetup()
     End Sub
 

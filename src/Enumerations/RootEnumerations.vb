@@ -340,3 +340,10 @@ Namespace MyMath
     End Enum
 
 End Namespace
+
+' Property ids of the shared appearance properties, apart from the other ids the grids use.
+Public Enum PropertyTypes
+    PropertyTypeBoolean = 101
+    PropertyTypeColor = 102
+    PropertyTypeInteger = 103
+End Enum
