@@ -23,6 +23,15 @@ Partial Class FormWorkspace
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.MenuStripMain = New System.Windows.Forms.MenuStrip()
+        Me.MenuItemAbout = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuItemSelfTest = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuItemCheckForUpdates = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuItemHelp = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuHelp = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuItemKeyColor = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuItemAnswerLines = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuItemGlobalOptions = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuItemPreferences = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripMain = New System.Windows.Forms.ToolStrip()
         Me.TabControlDocuments = New DevComponents.DotNetBar.SuperTabControl()
         Me.PanelZoom = New System.Windows.Forms.Panel()
@@ -113,7 +122,7 @@ Partial Class FormWorkspace
         '
         'MenuStripMain
         '
-        Me.MenuStripMain.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuFile, Me.MenuEdit, Me.MenuInsert, Me.MenuDocument, Me.MenuView})
+        Me.MenuStripMain.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuFile, Me.MenuEdit, Me.MenuInsert, Me.MenuDocument, Me.MenuView, Me.MenuHelp})
         Me.MenuStripMain.Location = New System.Drawing.Point(0, 0)
         Me.MenuStripMain.Name = "MenuStripMain"
         Me.MenuStripMain.Size = New System.Drawing.Size(1184, 24)
@@ -144,7 +153,9 @@ Partial Class FormWorkspace
         Me.MenuItemQuickPrint.Text = "&Quick Print"
         Me.MenuItemExit.Name = "MenuItemExit"
         Me.MenuItemExit.Text = "E&xit"
-        Me.MenuFile.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItemNew, Me.MenuItemNewFromTemplate, Me.MenuItemOpen, Me.MenuItemRecent, Me.Separator1, Me.MenuItemSave, Me.MenuItemSaveAs, Me.MenuItemSaveAsTemplate, Me.MenuItemSaveItemOptions, Me.MenuItemClose, Me.Separator2, Me.MenuItemPageSetup, Me.MenuItemPrint, Me.MenuItemQuickPrint, Me.Separator3, Me.MenuItemExit})
+        Me.MenuItemPreferences.Name = "MenuItemPreferences"
+        Me.MenuItemPreferences.Text = "Pr&eferences..."
+        Me.MenuFile.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItemNew, Me.MenuItemNewFromTemplate, Me.MenuItemOpen, Me.MenuItemRecent, Me.Separator1, Me.MenuItemSave, Me.MenuItemSaveAs, Me.MenuItemSaveAsTemplate, Me.MenuItemSaveItemOptions, Me.MenuItemClose, Me.Separator2, Me.MenuItemPageSetup, Me.MenuItemPrint, Me.MenuItemQuickPrint, Me.MenuItemPreferences, Me.Separator3, Me.MenuItemExit})
         Me.MenuFile.Name = "MenuFile"
         Me.MenuFile.Text = "&File"
         Me.MenuItemUndo.Name = "MenuItemUndo"
@@ -213,7 +224,13 @@ Partial Class FormWorkspace
         Me.MenuItemSerialNumber.Text = "New Serial Number"
         Me.MenuItemIncrementVersion.Name = "MenuItemIncrementVersion"
         Me.MenuItemIncrementVersion.Text = "Increment Version Number"
-        Me.MenuDocument.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItemGenerate, Me.MenuItemGenerateAll, Me.MenuItemShuffle, Me.MenuItemShuffleAll, Me.Separator6, Me.MenuItemAnswerKey, Me.MenuItemShowAnswerBanks, Me.MenuItemHideAnswerBanks, Me.MenuItemShowTitles, Me.MenuItemHideTitles, Me.Separator7, Me.MenuItemNumbering, Me.MenuItemBackground, Me.MenuItemHeader, Me.MenuItemFooter, Me.MenuItemGlobalFonts, Me.MenuItemGlobalColors, Me.Separator8, Me.MenuItemSerialNumber, Me.MenuItemIncrementVersion})
+        Me.MenuItemGlobalOptions.Name = "MenuItemGlobalOptions"
+        Me.MenuItemGlobalOptions.Text = "Answer Banks and &Titles..."
+        Me.MenuItemAnswerLines.Name = "MenuItemAnswerLines"
+        Me.MenuItemAnswerLines.Text = "Answer &Lines..."
+        Me.MenuItemKeyColor.Name = "MenuItemKeyColor"
+        Me.MenuItemKeyColor.Text = "Answer Key C&olor..."
+        Me.MenuDocument.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItemGenerate, Me.MenuItemGenerateAll, Me.MenuItemShuffle, Me.MenuItemShuffleAll, Me.Separator6, Me.MenuItemAnswerKey, Me.MenuItemShowAnswerBanks, Me.MenuItemHideAnswerBanks, Me.MenuItemShowTitles, Me.MenuItemHideTitles, Me.MenuItemGlobalOptions, Me.MenuItemAnswerLines, Me.MenuItemKeyColor, Me.Separator7, Me.MenuItemNumbering, Me.MenuItemBackground, Me.MenuItemHeader, Me.MenuItemFooter, Me.MenuItemGlobalFonts, Me.MenuItemGlobalColors, Me.Separator8, Me.MenuItemSerialNumber, Me.MenuItemIncrementVersion})
         Me.MenuDocument.Name = "MenuDocument"
         Me.MenuDocument.Text = "&Document"
         Me.MenuItemZoomWidth.Name = "MenuItemZoomWidth"
@@ -271,6 +288,17 @@ Partial Class FormWorkspace
         Me.ButtonMoveUp.Text = "Move Up"
         Me.ButtonMoveDown.Name = "ButtonMoveDown"
         Me.ButtonMoveDown.Text = "Move Down"
+        Me.MenuItemHelp.Name = "MenuItemHelp"
+        Me.MenuItemHelp.Text = "&Help"
+        Me.MenuItemCheckForUpdates.Name = "MenuItemCheckForUpdates"
+        Me.MenuItemCheckForUpdates.Text = "Check for &Updates..."
+        Me.MenuItemSelfTest.Name = "MenuItemSelfTest"
+        Me.MenuItemSelfTest.Text = "&Self-Test..."
+        Me.MenuItemAbout.Name = "MenuItemAbout"
+        Me.MenuItemAbout.Text = "&About..."
+        Me.MenuHelp.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItemHelp, Me.MenuItemCheckForUpdates, Me.MenuItemSelfTest, Me.MenuItemAbout})
+        Me.MenuHelp.Name = "MenuHelp"
+        Me.MenuHelp.Text = "&Help"
         '
         'ToolStripMain
         '
@@ -343,6 +371,15 @@ Partial Class FormWorkspace
 
     End Sub
 
+    Friend WithEvents MenuItemPreferences As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItemGlobalOptions As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItemAnswerLines As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItemKeyColor As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuHelp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItemHelp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItemCheckForUpdates As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItemSelfTest As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItemAbout As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuStripMain As System.Windows.Forms.MenuStrip
     Friend WithEvents ToolStripMain As System.Windows.Forms.ToolStrip
     Friend WithEvents TabControlDocuments As DevComponents.DotNetBar.SuperTabControl

@@ -381,6 +381,32 @@ Partial Public Class FormWorkspace
         ActiveDocument?.HideTitles()
     End Sub
 
+    Private Sub MenuItemGlobalOptions_Click(sender As Object, e As System.EventArgs) Handles MenuItemGlobalOptions.Click
+        If ActiveDocument Is Nothing Then Exit Sub
+        Using options As New FormGlobalMisc
+            If options.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+            If options.MyRadRadioButtonAnswerBanksShow.IsChecked Then ActiveDocument.ShowAnswerBanks()
+            If options.MyRadRadioButtonAnswerBanksHide.IsChecked Then ActiveDocument.HideAnswerBanks()
+            If options.MyRadRadioButtonTitlesShow.IsChecked Then ActiveDocument.ShowTitles()
+            If options.MyRadRadioButtonTitlesHide.IsChecked Then ActiveDocument.HideTitles()
+        End Using
+    End Sub
+
+    Private Sub MenuItemAnswerLines_Click(sender As Object, e As System.EventArgs) Handles MenuItemAnswerLines.Click
+        If ActiveDocument Is Nothing Then Exit Sub
+        Using lines As New FormAnswerLines
+            If lines.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+        End Using
+        ActiveDocument.ApplyAnswerLineChange(AppSettings.DefaultAnswerLineVisibility, AppSettings.DefaultAnswerLineColor, AppSettings.DefaultAnswerLineWidth, AppSettings.DefaultAnswerLineDashStyle)
+    End Sub
+
+    Private Sub MenuItemKeyColor_Click(sender As Object, e As System.EventArgs) Handles MenuItemKeyColor.Click
+        If ActiveDocument Is Nothing Then Exit Sub
+        Using colorDialog As New FormColorDialog With {.MyColor = ActiveDocument.DocumentData.Properties.MyKeyColor}
+            If colorDialog.ShowDialog(Me) = DialogResult.OK Then ActiveDocument.ApplyKeyColorChange(colorDialog.MyColor)
+        End Using
+    End Sub
+
     Private Sub MenuItemNumbering_Click(sender As Object, e As System.EventArgs) Handles MenuItemNumbering.Click
         ActiveDocument?.EditNumbering()
     End Sub
