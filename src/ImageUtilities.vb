@@ -21,7 +21,10 @@ Partial Module ImageUtilities
     Public Function GetBitmapFromImage(ByVal myImage As Image) As Bitmap
         If myImage Is Nothing Then Return Nothing
         Dim myBitmap As New Bitmap(myImage)
-        myBitmap.SetResolution(myImage.HorizontalResolution, myImage.VerticalResolution)
+        ' A new in-memory bitmap may report no resolution (0), which SetResolution refuses.
+        If myImage.HorizontalResolution > 0 AndAlso myImage.VerticalResolution > 0 Then
+            myBitmap.SetResolution(myImage.HorizontalResolution, myImage.VerticalResolution)
+        End If
         Return myBitmap
     End Function
 

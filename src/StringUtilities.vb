@@ -234,8 +234,7 @@ Module StringUtilities
         End If
 
         Dim objSizeF As SizeF
-        Using objStringFormat As New StringFormat
-            objStringFormat = StringFormat.GenericDefault
+        Using objStringFormat As StringFormat = StringFormat.GenericDefault
             objStringFormat.FormatFlags = StringFormatFlags.NoClip
             objStringFormat.Alignment = StringAlignment.Near
             objStringFormat.LineAlignment = StringAlignment.Near

@@ -59,7 +59,7 @@ Public Class XLabel
         CalculateHeight()
     End Sub
 
-    Public Sub CalculateWidth()
+    Public Function CalculateWidth() As Integer
         If String.IsNullOrEmpty(Text) Then
             Width = 0
         Else
@@ -67,16 +67,18 @@ Public Class XLabel
         End If
         ' A boxed or circled label keeps 4 units of room around its text.
         If DrawInRectangle OrElse DrawCircle Then Width += 4
-    End Sub
+        Return Width
+    End Function
 
-    Public Sub CalculateHeight()
+    Public Function CalculateHeight() As Integer
         ' An empty label is as tall as one line, so blanks keep their row height.
         If String.IsNullOrEmpty(Text) Then
             Height = StringUtilities.GetSingleLineStringHeight("0", Font)
         Else
             Height = StringUtilities.GetSingleLineStringHeight(Text, Font)
         End If
-    End Sub
+        Return Height
+    End Function
 
     ''' <summary> Width of the text alone, without the padding of a standard measure. </summary>
     Public Function ExactWidth() As Integer

@@ -342,6 +342,7 @@ Namespace Enumerations
         RowSpacingAdjustment
         SingleSelect
         SpellingAnswerLength
+        ExerciseCount
     End Enum
 
     Public Enum PropertyTagEnumeration
@@ -430,6 +431,12 @@ Namespace Enumerations
 
     Public Enum VerticalDivisionFormatEnum
         VerticalDivisionFormat_Standard
+    End Enum
+
+    Public Enum DivisionFormatEnumeration
+        Division
+        Colon
+        Solidus
     End Enum
 
 End Namespace

@@ -310,7 +310,7 @@ Namespace Items
                     rt.Rtf = Me.Rtf
                 Catch ex As ArgumentException
                     rt.Text = Me.Text
-                Catch ex As ComponentModel.Win32Exception
+                Catch ex As System.ComponentModel.Win32Exception
                     rt.Text = Me.Text
                 End Try
                 Dim MyCharacter As RichTextCharacter
@@ -402,7 +402,7 @@ Namespace Items
                     rt.Rtf = Me.Rtf
                 Catch ex As ArgumentException
                     rt.Text = Me.Text
-                Catch ex As ComponentModel.Win32Exception
+                Catch ex As System.ComponentModel.Win32Exception
                     rt.Text = Me.Text
                 End Try
                 Dim MyCharacter As RichTextCharacter
