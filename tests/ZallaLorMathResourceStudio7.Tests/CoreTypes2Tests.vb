@@ -42,4 +42,27 @@ Public Class CoreTypes2Tests
         Assert.False(readBack.Children(1).Expanded)
     End Sub
 
+    <Fact>
+    Public Sub SettingsWrittenAtCloseAreReadAtStart()
+        ' The settings file lives under the user's application data folder; point it at a new one.
+        Dim folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        Directory.CreateDirectory(folder)
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", folder)
+        Environment.SetEnvironmentVariable("APPDATA", folder)
+
+        Dim written As New MyApplicationSettings
+        written.DocumentZoom = 125
+        written.KeyColor = Color.Blue
+        written.MyDefaultFolders.Documents = "worksheets"
+        written.RecentDocuments.Add(New RecentDocument With {.FilePath = "a.mrs", .FileName = "a"})
+        written.WriteProperties()
+
+        Dim read As New MyApplicationSettings
+        read.ReadProperties()
+        Assert.Equal(125, read.DocumentZoom)
+        Assert.Equal(Color.Blue.ToArgb, read.KeyColor.ToArgb)
+        Assert.Equal("worksheets", read.MyDefaultFolders.Documents)
+        Assert.Equal("a.mrs", Assert.Single(read.RecentDocuments).FilePath)
+    End Sub
+
 End Class
