@@ -943,4 +943,29 @@ Friend Module FileUtilities
         Return myFileName
     End Function
 
+    ''' <summary>
+    ''' Opens filePath into fs, locked for reading and writing. Returns why it failed, or an empty string.
+    ''' </summary>
+    Public Function OpenFileStreamReadWrite(ByRef fs As FileStream, ByVal filePath As String) As String
+        Return OpenFileStream(fs, filePath, FileAccess.ReadWrite, FileShare.None)
+    End Function
+
+    ''' <summary>
+    ''' Opens filePath into fs for reading only, as when another program holds it. Returns why it failed, or
+    ''' an empty string.
+    ''' </summary>
+    Public Function OpenFileStreamReadOnly(ByRef fs As FileStream, ByVal filePath As String) As String
+        Return OpenFileStream(fs, filePath, FileAccess.Read, FileShare.ReadWrite)
+    End Function
+
+    Private Function OpenFileStream(ByRef fs As FileStream, ByVal filePath As String, ByVal access As FileAccess, ByVal share As FileShare) As String
+        Try
+            fs = File.Open(filePath, FileMode.Open, access, share)
+            Return String.Empty
+        Catch ex As Exception When TypeOf ex Is IOException OrElse TypeOf ex Is UnauthorizedAccessException OrElse
+                                   TypeOf ex Is ArgumentException OrElse TypeOf ex Is NotSupportedException
+            Return ex.Message
+        End Try
+    End Function
+
 End Module
