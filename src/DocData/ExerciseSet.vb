@@ -291,12 +291,18 @@ Namespace DocData
             displayElement.BackgroundColor = Appearance.MyBackgroundColor
             displayElement.IsActiveActivity = IsActiveActivity
 
-            Dim row As New DisplayRow(innerWidth, innerLeft) With {.SectionIndex = column.SectionIndex}
-            Title.AddToDisplayRow(row, Index, Numbering.MyFont, Numbering.MyColor, True)
-            AddRow(displayElement, row)
+            ' The set's numbering letter goes with the title, or with the instructions when only
+            ' they are shown.
+            Dim titleShows As Boolean = Title.Visible OrElse (Not Instructions.Visible AndAlso Title.NumberingLetter <> String.Empty)
+            Dim row As DisplayRow
+            If titleShows Then
+                row = New DisplayRow(innerWidth, innerLeft) With {.SectionIndex = column.SectionIndex}
+                Title.AddToDisplayRow(row, Index, Numbering.MyFont, Numbering.MyColor, True)
+                AddRow(displayElement, row)
+            End If
 
             row = New DisplayRow(innerWidth, innerLeft) With {.SectionIndex = column.SectionIndex}
-            Instructions.AddToDisplayRow(row, Index, Numbering.MyFont, Numbering.MyColor, Not Title.Visible AndAlso Title.NumberingLetter <> String.Empty)
+            Instructions.AddToDisplayRow(row, Index, Numbering.MyFont, Numbering.MyColor, Not titleShows AndAlso Instructions.NumberingLetter <> String.Empty)
             AddRow(displayElement, row)
 
             Dim perRow As Integer = MyExercisesPerRow
