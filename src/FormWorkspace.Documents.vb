@@ -214,7 +214,7 @@ Partial Public Class FormWorkspace
             Next
             MenuItemActivity.DropDownItems.Add(categoryItem)
         Next
-        For Each name In {"Horizontal Line", "Text Block", "Title", "Vertical Space", "Epigraph", "Picture", "Title Group", "Number Line", "Fraction Line", "Answer Bank"}
+        For Each name As String In {"Horizontal Line", "Text Block", "Title", "Vertical Space", "Epigraph", "Picture", "Title Group", "Number Line", "Fraction Line", "Answer Bank"}
             Dim elementName = name
             MenuItemDesignElement.DropDownItems.Add(elementName, Nothing, Sub() ActiveDocument?.AddDesignElement(elementName))
         Next

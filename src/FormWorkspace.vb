@@ -175,7 +175,7 @@ Public Class FormWorkspace
                 End If
                 If test.CheckBoxDesignElements.Checked Then
                     For n As Integer = 1 To CInt(Val(test.TextBoxDesignElements.Text))
-                        For Each name In {"Horizontal Line", "Text Block", "Title", "Vertical Space", "Epigraph", "Picture", "Title Group", "Number Line", "Fraction Line"}
+                        For Each name As String In {"Horizontal Line", "Text Block", "Title", "Vertical Space", "Epigraph", "Picture", "Title Group", "Number Line", "Fraction Line"}
                             view.AddDesignElement(name)
                         Next
                     Next
