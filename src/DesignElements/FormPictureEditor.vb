@@ -62,7 +62,7 @@ Public Class FormPictureEditor
         Dim originalFont As Font = SystemFonts.MessageBoxFont
         Me.Font = New System.Drawing.Font(originalFont.Name, 9, originalFont.Style)
 
-        Me.RadImageEditor1.ImageEditorElement.DialogFactory = New DesignElements.MyImageEditorDialogFactory()
+        Me.RadImageEditor1.ImageEditorElement.DialogFactory = New MyImageEditorDialogFactory()
         RadRibbonBar1.Font = New System.Drawing.Font(originalFont.Name, 9, originalFont.Style)
         ListViewClipart.Font = New System.Drawing.Font(originalFont.Name, 9, originalFont.Style)
         ListViewClipart.AllowArbitraryItemHeight = True

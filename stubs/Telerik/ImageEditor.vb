@@ -18,6 +18,7 @@ Namespace Global.Telerik.WinControls.UI
 
     Public Class ImageEditorCanvasElement
         Inherits LightVisualElement
+        Public Property BackgroundImage As Image
     End Class
     Public Class ImageEditorCommandsElement
         Inherits LightVisualElement
@@ -446,6 +447,12 @@ Namespace Global.Telerik.WinControls.UI
             _canvas.Invalidate()
         End Sub
         Private Sub PaintCanvas(sender As Object, e As PaintEventArgs)
+            Dim background = ImageEditorElement.CanvasElement.BackgroundImage
+            If background IsNot Nothing Then
+                Using brush As New TextureBrush(background)
+                    e.Graphics.FillRectangle(brush, _canvas.ClientRectangle)
+                End Using
+            End If
             Dim b = ImageEditorElement.CurrentBitmap
             If b Is Nothing Then Return
             Dim w = CInt(b.Width * Zoom), h = CInt(b.Height * Zoom)
