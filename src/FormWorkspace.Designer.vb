@@ -23,6 +23,8 @@ Partial Class FormWorkspace
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.MenuStripMain = New System.Windows.Forms.MenuStrip()
+        Me.ItemPanelDesignGallery = New DevComponents.DotNetBar.ItemPanel()
+        Me.ButtonItemDesignGallery = New DevComponents.DotNetBar.ButtonItem()
         Me.MenuItemAbout = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItemSelfTest = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItemCheckForUpdates = New System.Windows.Forms.ToolStripMenuItem()
@@ -318,6 +320,7 @@ Partial Class FormWorkspace
         '
         'PanelZoom
         '
+        Me.PanelZoom.Controls.Add(Me.ItemPanelDesignGallery)
         Me.PanelZoom.Controls.Add(Me.SliderItemZoom)
         Me.PanelZoom.Controls.Add(Me.LabelZoom)
         Me.PanelZoom.Dock = System.Windows.Forms.DockStyle.Bottom
@@ -325,6 +328,19 @@ Partial Class FormWorkspace
         Me.PanelZoom.Name = "PanelZoom"
         Me.PanelZoom.Size = New System.Drawing.Size(1184, 28)
         Me.PanelZoom.TabIndex = 3
+        '
+        'ItemPanelDesignGallery
+        '
+        Me.ItemPanelDesignGallery.Dock = System.Windows.Forms.DockStyle.Left
+        Me.ItemPanelDesignGallery.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.ButtonItemDesignGallery})
+        Me.ItemPanelDesignGallery.Name = "ItemPanelDesignGallery"
+        Me.ItemPanelDesignGallery.Size = New System.Drawing.Size(160, 28)
+        Me.ItemPanelDesignGallery.TabIndex = 2
+        '
+        'ButtonItemDesignGallery
+        '
+        Me.ButtonItemDesignGallery.Name = "ButtonItemDesignGallery"
+        Me.ButtonItemDesignGallery.Text = "Design Groups"
         '
         'SliderItemZoom
         '
@@ -380,6 +396,8 @@ Partial Class FormWorkspace
     Friend WithEvents MenuItemCheckForUpdates As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuItemSelfTest As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuItemAbout As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ItemPanelDesignGallery As DevComponents.DotNetBar.ItemPanel
+    Friend WithEvents ButtonItemDesignGallery As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents MenuStripMain As System.Windows.Forms.MenuStrip
     Friend WithEvents ToolStripMain As System.Windows.Forms.ToolStrip
     Friend WithEvents TabControlDocuments As DevComponents.DotNetBar.SuperTabControl

@@ -198,6 +198,34 @@ Partial Public Class FormWorkspace
 
 #End Region
 
+#Region "Design groups"
+
+    ''' <summary>
+    ''' The design-group gallery: the saved groups to add to the worksheet, the save command, and
+    ''' the groups to delete.
+    ''' </summary>
+    Private Sub ButtonItemDesignGallery_Click(sender As Object, e As System.EventArgs) Handles ButtonItemDesignGallery.Click
+        If ActiveDocument Is Nothing Then Exit Sub
+        Dim folder = FileUtilities.AcquireZallaLornologiesDocumentsFolder() & "\Design Objects"
+        Dim paths = If(IO.Directory.Exists(folder), IO.Directory.GetFiles(folder, "*.dsg"), New String() {})
+        Dim gallery As New ContextMenuStrip
+        Dim deleteItem As New ToolStripMenuItem("Delete") With {.Enabled = paths.Length > 0}
+        For Each path In paths
+            Dim filePath = path
+            Dim name = IO.Path.GetFileNameWithoutExtension(filePath)
+            gallery.Items.Add(name, Nothing, Sub() ActiveDocument?.LoadDesignGroup(filePath))
+            deleteItem.DropDownItems.Add(name, Nothing, Sub() ActiveDocument?.DeleteDesignGroup(filePath))
+        Next
+        If paths.Length > 0 Then gallery.Items.Add(New ToolStripSeparator)
+        gallery.Items.Add("Save Design Group...", Nothing, Sub() ActiveDocument?.SaveDesignGroup())
+        gallery.Items.Add(deleteItem)
+        AddHandler gallery.Closed, Sub() ButtonItemDesignGallery.Expanded = False
+        ButtonItemDesignGallery.Expanded = True
+        gallery.Show(ItemPanelDesignGallery, New Point(0, 0), ToolStripDropDownDirection.AboveRight)
+    End Sub
+
+#End Region
+
 #Region "Menus"
 
     ''' <summary>
@@ -385,10 +413,10 @@ Partial Public Class FormWorkspace
         If ActiveDocument Is Nothing Then Exit Sub
         Using options As New FormGlobalMisc
             If options.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
-            If options.MyRadRadioButtonAnswerBanksShow.IsChecked Then ActiveDocument.ShowAnswerBanks()
-            If options.MyRadRadioButtonAnswerBanksHide.IsChecked Then ActiveDocument.HideAnswerBanks()
-            If options.MyRadRadioButtonTitlesShow.IsChecked Then ActiveDocument.ShowTitles()
-            If options.MyRadRadioButtonTitlesHide.IsChecked Then ActiveDocument.HideTitles()
+            If options.MyRadRadioButtonAnswerBanksShow.Checked Then ActiveDocument.ShowAnswerBanks()
+            If options.MyRadRadioButtonAnswerBanksHide.Checked Then ActiveDocument.HideAnswerBanks()
+            If options.MyRadRadioButtonTitlesShow.Checked Then ActiveDocument.ShowTitles()
+            If options.MyRadRadioButtonTitlesHide.Checked Then ActiveDocument.HideTitles()
         End Using
     End Sub
 

@@ -117,8 +117,9 @@ Partial Public Class UDocumentView
 
     End Function
 
-    Private Sub DeleteDesignGroup(path As String)
+    Friend Sub DeleteDesignGroup(path As String)
         Dim designGroupsDirectoryPath As String = AcquireZallaLornologiesDocumentsFolder() & "\Design Objects"
+        If path.StartsWith(designGroupsDirectoryPath) AndAlso File.Exists(path) Then File.Delete(path)
     End Sub
 
     'XML output

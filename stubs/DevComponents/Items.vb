@@ -127,6 +127,8 @@ Namespace Global.DevComponents.DotNetBar
         Public Event Click As EventHandler
 
         Public Property ImagePaddingHorizontal As Integer
+        ''' <summary>Whether the item's drop-down (shown by its owner) is open.</summary>
+        Public Property Expanded As Boolean
         Public Property Symbol As String
         Public Property SymbolSize As Single
 
