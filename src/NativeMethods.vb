@@ -50,3 +50,10 @@ Friend Module NativeMethods
     End Function
 
 End Module
+
+''' <summary>
+''' The clipboard formats the program asks for.
+''' </summary>
+Public Enum ClipboardFormat As UInteger
+    CF_ENHMETAFILE = 14
+End Enum
