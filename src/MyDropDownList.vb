@@ -1,15 +1,16 @@
+Imports Telerik.WinControls.UI
+
 ''' <summary>
-''' The font dialog's drop-down lists; each one's list element is a MyListElement.
+''' The font dialog's drop-down list, whose first child is the program's list element.
 ''' </summary>
 Public Class MyDropDownList
-    Inherits Telerik.WinControls.UI.RadDropDownList
+    Inherits RadDropDownList
 
-    Protected Overrides Function CreateDropDownListElement() As Telerik.WinControls.UI.RadDropDownListElement
+    Protected Overrides Function CreateDropDownListElement() As RadDropDownListElement
         Return New MyListElement()
     End Function
-
 End Class
 
 Public Class MyListElement
-    Inherits Telerik.WinControls.UI.RadDropDownListElement
+    Inherits RadDropDownListElement
 End Class
