@@ -64,7 +64,8 @@ Namespace DocData
         Public MustOverride Sub GenerateNewData()
 
         ''' <summary>
-        ''' One scrambled order for the exercises; their index follows their new place.
+        ''' One scrambled order for the exercises; each exercise's index (its answer bank entry)
+        ''' follows its new place.
         ''' </summary>
         Public Overridable Sub Shuffle()
             Dim shuffled As New List(Of Item)
@@ -74,6 +75,8 @@ Namespace DocData
             Items.Clear()
             For Each shuffledItem As Item In shuffled
                 Items.Add(shuffledItem)
+                Dim exercise As Exercise = TryCast(shuffledItem, Exercise)
+                If exercise IsNot Nothing Then exercise.ExerciseIndex = Items.Count - 1
             Next
         End Sub
 
