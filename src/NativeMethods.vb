@@ -54,6 +54,6 @@ End Module
 ''' <summary>
 ''' The clipboard formats the program asks for.
 ''' </summary>
-Friend Enum ClipboardFormat As UInteger
+Public Enum ClipboardFormat As UInteger
     CF_ENHMETAFILE = 14
 End Enum

@@ -1,6 +1,6 @@
 ''' <summary>
-''' Sets the tab order of a form's controls from where they stand: across each row first, or down
-''' each column first; the controls inside a container follow it.
+''' Sets the tab order of a form's controls from where they lie: across each line first, or down
+''' each column first, container by container.
 ''' </summary>
 Public Class TabOrderManager
 
@@ -10,23 +10,27 @@ Public Class TabOrderManager
         DownFirst
     End Enum
 
-    Private ReadOnly m_container As Control
+    Private ReadOnly _container As Control
 
     Public Sub New(container As Control)
-        m_container = container
+        _container = container
     End Sub
 
     Public Sub SetTabOrder(scheme As TabScheme)
-        If scheme <> TabScheme.None Then SetTabOrder(m_container, scheme)
+        If scheme = TabScheme.None Then Return
+        SetTabOrder(_container, scheme)
     End Sub
 
-    Private Shared Sub SetTabOrder(parent As Control, scheme As TabScheme)
-        Dim ordered = parent.Controls.Cast(Of Control)().
-            OrderBy(Function(c) If(scheme = TabScheme.AcrossFirst, c.Top, c.Left)).
-            ThenBy(Function(c) If(scheme = TabScheme.AcrossFirst, c.Left, c.Top)).ToList()
-        For index As Integer = 0 To ordered.Count - 1
-            ordered(index).TabIndex = index
-            SetTabOrder(ordered(index), scheme)
+    Private Shared Sub SetTabOrder(container As Control, scheme As TabScheme)
+        Dim children As New List(Of Control)(container.Controls.Cast(Of Control)())
+        If scheme = TabScheme.AcrossFirst Then
+            children.Sort(Function(a, b) If(a.Top <> b.Top, a.Top.CompareTo(b.Top), a.Left.CompareTo(b.Left)))
+        Else
+            children.Sort(Function(a, b) If(a.Left <> b.Left, a.Left.CompareTo(b.Left), a.Top.CompareTo(b.Top)))
+        End If
+        For i As Integer = 0 To children.Count - 1
+            children(i).TabIndex = i
+            If children(i).HasChildren Then SetTabOrder(children(i), scheme)
         Next
     End Sub
 
