@@ -10,6 +10,13 @@ Namespace Global.VisualHint.SmartPropertyGrid
     ''' </summary>
     Public Class PropertyGrid
         Inherits UserControl
+        Implements System.ComponentModel.ISupportInitialize
+
+        Public Sub BeginInit() Implements System.ComponentModel.ISupportInitialize.BeginInit
+        End Sub
+
+        Public Sub EndInit() Implements System.ComponentModel.ISupportInitialize.EndInit
+        End Sub
 
         <Flags>
         Public Enum EllipsisModes
