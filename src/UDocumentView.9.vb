@@ -525,8 +525,9 @@ Partial Public Class UDocumentView
             DocumentPages.PrintSettings.PrintableAreaWidth = DocumentPages.PrintSettings.PaperWidth - DocumentPages.PrintSettings.MarginsLeft - DocumentPages.PrintSettings.MarginsRight
             DocumentPages.PrintSettings.PrintableAreaHeight = DocumentPages.PrintSettings.PaperHeight - DocumentPages.PrintSettings.MarginsTop - DocumentPages.PrintSettings.MarginsBottom
         End If
-        ' Uses the landscape flag and paper size as applied above, not the stored ones.
-        DocumentPages.SetPageDimensions(PrintDocument1.DefaultPageSettings.Landscape, paperWidth, paperHeight)
+        ' Uses the landscape flag and paper size as applied above; with no printer nothing was
+        ' applied, so the stored flag stands.
+        DocumentPages.SetPageDimensions(If(PrinterInstalled(), PrintDocument1.DefaultPageSettings.Landscape, DocumentPages.PrintSettings.Landscape), paperWidth, paperHeight)
 
     End Sub
 
