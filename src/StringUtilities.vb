@@ -865,7 +865,7 @@ Module StringUtilities
             If Not myRichTextBox Is Nothing Then
 
                 RemoveHandler myRichTextBox.ContentsResized, AddressOf MyRichTextBox_ContentsResized
-                myRichTextBox.Rtf = Nothing
+                myRichTextBox.Clear()
                 myRichTextBox.Dispose()
 
             End If
