@@ -64,6 +64,7 @@ Partial Public Class FormWorkspace
         Dim tab = AddDocumentTab(view)
         tab.Tooltip = view.FilePath
         If view.Open(path, isTemplate) Then
+            view.SetupAfterOpenFromFile()
             If Not isTemplate Then RecentDocumentUtilities.AddToRecentDocuments(path)
         Else
             RemoveDocumentTab(tab)
@@ -360,7 +361,9 @@ Partial Public Class FormWorkspace
     End Sub
 
     Private Sub MenuItemAnswerBlock_Click(sender As Object, e As System.EventArgs) Handles MenuItemAnswerBlock.Click
-        ActiveDocument?.AddAnswerBlock()
+        If ActiveDocument Is Nothing Then Exit Sub
+        ActiveDocument.AddSection(SectionTypeEnumeration.AnswerBlock)
+        ActiveDocument.AddAnswerBlock()
     End Sub
 
     Private Sub MenuItemSaveDesignGroup_Click(sender As Object, e As System.EventArgs) Handles MenuItemSaveDesignGroup.Click

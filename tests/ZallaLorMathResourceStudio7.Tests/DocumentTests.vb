@@ -55,12 +55,13 @@ Public Class DocumentTests
         document.FilePath = path
         Try
             Assert.True(document.Save())
+            Dim saved = Exercises(ActiveSet(document))
+            Workspace.CloseActiveDocument()
 
-            Dim opened As New UDocumentView With {.FileName = "Opened", .FilePath = path, .OpeningSavedDocument = True}
-            Assert.True(opened.Open(path, False))
-            opened.SetupAfterOpenFromFile()
-
-            Assert.Equal(Exercises(ActiveSet(document)), Exercises(ActiveSet(opened)))
+            Workspace.OpenDocument(path, False)
+            Dim opened = Workspace.ActiveDocument
+            Assert.Equal(path, opened.FilePath)
+            Assert.Equal(saved, Exercises(ActiveSet(opened)))
         Finally
             IO.File.Delete(path)
         End Try
@@ -78,12 +79,39 @@ Public Class DocumentTests
         Assert.Equal(before, Exercises(ActiveSet(document)))
     End Sub
 
+    ''' <summary>
+    ''' The row of the document's option grid with that label, searched through every category.
+    ''' </summary>
+    Private Shared Function FindGridProperty(rows As VisualHint.SmartPropertyGrid.PropertyEnumerator, label As String) As VisualHint.SmartPropertyGrid.Property
+        Dim row = rows.GetSiblingEnumerator()
+        While row.Property IsNot Nothing
+            If row.Property.DisplayName = label Then Return row.Property
+            Dim found = FindGridProperty(row.Children, label)
+            If found IsNot Nothing Then Return found
+            row.MoveNext()
+        End While
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' Commits a value as the grid's own editors do when the user accepts an edit.
+    ''' </summary>
+    Private Shared Function EditInGrid(document As UDocumentView, label As String, value As Object) As Boolean
+        Dim grid = document.MyPropertyGrid1
+        Dim row = FindGridProperty(grid.FirstProperty, label)
+        Assert.NotNull(row)
+        Dim commit = GetType(VisualHint.SmartPropertyGrid.PropertyGrid).GetMethod("CommitValue", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+        Return CBool(commit.Invoke(grid, {row, value}))
+    End Function
+
     <Fact>
-    Public Sub NumberOfExercisesChangesTheNextGeneration()
+    Public Sub AnOptionEditedInTheGridRegeneratesTheSet_AndAValueOutOfRangeIsRefused()
         Dim document = NewDocumentWithBasicAddition()
-        ActiveSet(document).NumberOfExercises = 7
-        document.GenerateSet()
+        Assert.True(EditInGrid(document, "Number of Exercises", 7))
         Assert.Equal(7, ActiveSet(document).Items.Count)
+
+        Assert.False(EditInGrid(document, "Number of Exercises", 100000))
+        Assert.Equal(7, ActiveSet(document).NumberOfExercises)
     End Sub
 
     <Fact>
