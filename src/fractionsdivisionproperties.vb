@@ -79,7 +79,7 @@ Public Class FractionsDivisionProperties
   ''' the current values stay.
   ''' </summary>
   Public Function ReadProperties(iterator As XPathNodeIterator, prefix As String) As Boolean
-    Dim general As XPathNodeIterator = iterator.Current.SelectDescendants(prefix, "http://www.publisher.example", True)
+    Dim general As XPathNodeIterator = iterator.Current.SelectDescendants(prefix, "http://www.zallalor.com", True)
     general.MoveNext()
 
     general = general.Current.SelectChildren(XPathNodeType.Element)

@@ -21,6 +21,18 @@ Namespace Fractions
         Improper = 2
         Equivalent = 4
         WholeNumber = 8
+        Mixed = 8
+        Proper_Improper = 3
+        Proper_Equivalent = 5
+        Improper_Equivalent = 6
+        Proper_Improper_Equivalent = 7
+        Proper_Mixed = 9
+        Improper_Mixed = 10
+        Proper_Improper_Mixed = 11
+        Equivalent_Mixed = 12
+        Proper_Equivalent_Mixed = 13
+        Improper_Equivalent_Mixed = 14
+        All = 15
     End Enum
 
     ''' <summary>
