@@ -110,7 +110,7 @@ Namespace Fractions
         Public Function ReadProperties(iterator As System.Xml.XPath.XPathNodeIterator) As Boolean
 
             ' read property values
-            Dim newIterator As XPathNodeIterator = iterator.Current.SelectDescendants("MultipleOpsFraction", "http://www.publisher.example", True)
+            Dim newIterator As XPathNodeIterator = iterator.Current.SelectDescendants("MultipleOpsFraction", "http://www.worksheetpublisher.example", True)
             ' Only the first MultipleOpsFraction descendant is read.
             newIterator.MoveNext()
             ' Both the General and CardinalNumbers values are read from this one set of child
