@@ -12,6 +12,11 @@ Namespace Fractions
             Return CardinalNumber.ToString(CultureInfo.CurrentCulture) & " " & part
         End Function
 
+        ''' <summary>The value in hundredths: 3/8 gives 37.5.</summary>
+        Public Function ToPercent() As Decimal
+            Return ToDecimal() * 100D
+        End Function
+
         ''' <summary>Compares values: 1/2 and 2/4 are equal.</summary>
         Private Shared Function Compare(ByVal f1 As Fraction, ByVal f2 As Fraction) As Integer
             Return (f1.ImproperNumerator() * f2.ImproperDenominator()).CompareTo(f2.ImproperNumerator() * f1.ImproperDenominator())

@@ -1,5 +1,6 @@
 Imports System.ComponentModel
 Imports VisualHint.SmartPropertyGrid
+Imports ZallaLor.MathResourceStudio7.Items
 
 Namespace Fractions
 
@@ -552,7 +553,7 @@ Namespace Fractions
 
             x._valueSets = CType(ValueSets.Clone, MyCollections.TCollection(Of MixedToImproperValueSet))
 
-            x = CType(ExerciseSet.Clone(x), MixedToImproper)
+            x = CType(MyBase.Clone(x), MixedToImproper)
 
             Return x
 

@@ -256,7 +256,7 @@ Public Class RatioConversions
         ' DuplicateCount is reset on every generation, but ShowDuplicates is only ever set to True
         ' below, never back to False.
         Me.DuplicateCount = 0
-        For index = 0 To Me.NumberOfExercises - 1
+        For index As Integer = 0 To Me.NumberOfExercises - 1
             valueSet = New RatioConversionsValueSet
             ' This is reset for each exercise, so every exercise may hold its own single whole
             ' ratio.
@@ -312,7 +312,7 @@ getAnotherPartOfProblem:
     ''' same exercise are checked, so the same ratio can appear in different exercises.
     ''' </summary>
     Private Shared Function IsDuplicate(ByVal ratioValue As RatioValue, ByVal ratioValues As MyCollections.TCollection(Of RatioValue)) As Boolean
-        For index = 0 To ratioValues.Count - 1
+        For index As Integer = 0 To ratioValues.Count - 1
             If ratioValues.Item(index).Fraction.Numerator = ratioValue.Fraction.Numerator And ratioValues.Item(index).Fraction.Denominator = ratioValue.Fraction.Denominator Then
                 Return True
             End If
