@@ -13,7 +13,7 @@ Public Class BasicAdditionRegroupingExercise
     ''' its decimal places come from the sum itself. Decimal padding is on only for vertical layout.
     ''' </summary>
     Public Overrides Sub CalculateSolution()
-        Operation = OperationEnumeration.Addition
+        Operation = Enumerations.OperationEnumeration.Addition
         Dim num1 As Number = Me.NumberGroup.Numbers.Item(0)
         Dim num2 As Number = Me.NumberGroup.Numbers.Item(1)
         Me.NumberGroup.Solution.DecimalValue = num1.DecimalValue + num2.DecimalValue

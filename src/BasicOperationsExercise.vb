@@ -21,6 +21,13 @@ Public MustInherit Class BasicOperationsExercise
     Public Property HiddenValueIsAnswerOnly As Boolean
 
 
+    Public Enum PossibleOperations
+        Addition
+        Subtraction
+        Multiplication
+        Division
+    End Enum
+
     ''' <summary>
     ''' Holds the mathematical operation that will be performed on the operands.
     ''' </summary>
