@@ -116,7 +116,7 @@ Public Class MixedBasicOps
         Return Utilities.GetRandomLong(rangeLow, rangeHigh, distribution, Utilities.SetRanges(rangeLow, rangeHigh))
     End Function
 
-    Private Function IsDuplicate(ByVal group As NumberGroup) As Boolean
+    Protected Function IsDuplicate(ByVal group As NumberGroup) As Boolean
         For Each other As NumberGroup In NumberSet.Groups
             If other.Operation = group.Operation AndAlso other.Numbers(0).GeneratedValue = group.Numbers(0).GeneratedValue AndAlso other.Numbers(1).GeneratedValue = group.Numbers(1).GeneratedValue Then Return True
         Next
