@@ -111,4 +111,25 @@ Public Class NumberOperationsActivitiesTests
         Next
     End Sub
 
+    <Theory>
+    <InlineData("AdvancedAddition")>
+    <InlineData("AdvancedSubtraction")>
+    <InlineData("AdvancedMultiplication")>
+    <InlineData("AdvancedMultiplicationPowers")>
+    <InlineData("MultipleAddends")>
+    <InlineData("BasicAdditionConstantAddend")>
+    <InlineData("BasicAdditionDoubles")>
+    <InlineData("BasicMultiplicationConstantFactor")>
+    <InlineData("InputOutput")>
+    <InlineData("PictorialAddition")>
+    <InlineData("AdvancedOps.MultipleOperations")>
+    Public Sub ActivityGeneratesItsExercises(className As String)
+        Dim activity = AddSet(Of ExerciseSet)(className)
+        activity.Refresh()
+        Assert.Equal(activity.NumberOfExercises, activity.Items.Count)
+        For Each exercise As Items.Exercise In activity.Items
+            Assert.True(exercise.Width > 0 AndAlso exercise.Height > 0)
+        Next
+    End Sub
+
 End Class
