@@ -3,7 +3,7 @@ Namespace CircleDrills
     ''' One circle drill: a center Target, the values shown on the ring, and the answer for each
     ''' ring value.
     ''' </summary>
-    Public Class CircleDrillValueSet
+    Partial Public Class CircleDrillValueSet
         Implements ICloneable
 
         ''' <summary>

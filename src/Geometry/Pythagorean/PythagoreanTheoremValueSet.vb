@@ -5,7 +5,7 @@ Imports System.Xml.XPath
 Namespace Geometry.Pythagorean
 
     ''' <summary>   Value set for Pythagorean Theorem problems.    </summary>
-    Public Class PythagoreanTheoremValueSet
+    Partial Public Class PythagoreanTheoremValueSet
         Implements ICloneable
 
         Private _shapeType As Integer
