@@ -154,7 +154,7 @@ Public MustInherit Class DataGraph
         DrawText(graphics, m_title, New RectangleF(topLeft.X, Top * zoom - offsetTop, bottomRight.X - topLeft.X, TextHeight * zoom * 1.5F), StringAlignment.Center, zoom, True)
         DrawText(graphics, m_xTitle, New RectangleF(topLeft.X, bottomRight.Y + (TextHeight + 4) * zoom, bottomRight.X - topLeft.X, TextHeight * zoom), StringAlignment.Center, zoom, False)
         If m_font IsNot Nothing AndAlso m_yTitle.Length > 0 Then
-            Dim state As Drawing2D.GraphicsState = graphics.Save()
+            Dim state As GraphicsState = graphics.Save()
             graphics.TranslateTransform(Left * zoom - offsetLeft, (topLeft.Y + bottomRight.Y) / 2)
             graphics.RotateTransform(-90)
             DrawText(graphics, m_yTitle, New RectangleF(-(bottomRight.Y - topLeft.Y) / 2, 0, bottomRight.Y - topLeft.Y, TextHeight * zoom), StringAlignment.Center, zoom, False)

@@ -250,7 +250,6 @@ Public Class AreaShapes
         CreateExercises()
         CreateStructure()
         RefreshStructure()
-        UpdateAnswerBank()
     End Sub
 
     Public Overrides Function WriteElement(writer As XmlWriter) As XmlWriter

@@ -172,7 +172,6 @@ Public Class Cubes
         CreateExercises()
         CreateStructure()
         RefreshStructure()
-        UpdateAnswerBank()
     End Sub
 
     Public Overrides Function WriteElement(writer As XmlWriter) As XmlWriter

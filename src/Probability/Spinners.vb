@@ -135,7 +135,8 @@ Public Class Spinners
 
     Private Sub CalculateSolutions()
         For Each valueSet As SpinnerValueSet In ValueSets
-            valueSet.CreateHitValues()
+            ' The odd/even counts are not saved, so a spinner read from a file is made anew.
+            If valueSet.WaysToHitOddEven.Count = 0 Then valueSet.CreateHitValues()
             valueSet.CalculateSolution(ProbabilityFormat)
         Next
     End Sub
@@ -174,7 +175,6 @@ Public Class Spinners
         CreateExercises()
         CreateStructure()
         RefreshStructure()
-        UpdateAnswerBank()
     End Sub
 
     Public Overrides Function WriteElement(writer As XmlWriter) As XmlWriter

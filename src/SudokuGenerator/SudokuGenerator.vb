@@ -52,7 +52,8 @@ Namespace SudokuGenerator
         Public Property LevelChanged As Boolean
 
         Public Sub m(ByVal cells As CellStateClass(,))
-            Dim givens As Integer = New Integer() {40, 34, 30, 28}(m_level)
+            Dim givensByLevel As Integer() = {40, 34, 30, 28}
+            Dim givens As Integer = givensByLevel(m_level)
             Dim grid(8, 8) As Integer
             For r As Integer = 0 To 8
                 For c As Integer = 0 To 8
