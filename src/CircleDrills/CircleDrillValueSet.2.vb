@@ -12,4 +12,12 @@ Namespace CircleDrills
 
     End Class
 
+    ''' <summary>The operation of a circle drill, in the order of CircleDrillValueSet.Operation.</summary>
+    Public Enum OperationType
+        Add
+        Subtract
+        Multiply
+        Divide
+    End Enum
+
 End Namespace

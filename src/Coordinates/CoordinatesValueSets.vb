@@ -146,6 +146,10 @@ Namespace Coordinates
         Public Property Slope As Single
         Public Property Intercept As Integer
 
+        ''' <summary>The answer is the line the key draws from Slope and Intercept; there is nothing else to work out.</summary>
+        Public Sub CalculateSolution()
+        End Sub
+
         Public Function WriteXml(ByVal writer As XmlWriter) As XmlWriter
             If writer IsNot Nothing Then
                 writer.WriteStartElement("valueSet")

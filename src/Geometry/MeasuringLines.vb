@@ -103,14 +103,14 @@ Public Class MeasuringLines
 
     Public Sub New()
         MyBase.New()
-        ExerciseSet.ElementName = "Geometry.MeasuringLines"
-        ExerciseSet.Name = "Measuring Lines"
-        ExerciseSet.Instructions.Text = "Measure the lines."
-        ExerciseSet.Title.Text = ExerciseSet.Name
-        ExerciseSet.HasAnswerBank = True
+        MyBase.ElementName = "Geometry.MeasuringLines"
+        MyBase.Name = "Measuring Lines"
+        MyBase.Instructions.Text = "Measure the lines."
+        MyBase.Title.Text = MyBase.Name
+        MyBase.HasAnswerBank = True
 
-        ExerciseSet.Appearance.HasAnswerLines = False
-        ExerciseSet.Appearance.HasBackgroundGrid = False
+        MyBase.Appearance.HasAnswerLines = False
+        MyBase.Appearance.HasBackgroundGrid = False
 
     End Sub
 

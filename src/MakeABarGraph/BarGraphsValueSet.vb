@@ -20,7 +20,7 @@ Namespace MakeABarGraph
                 writer.WriteAttributeString("scaleEnd", CStr(ScaleEnd))
 
                 writer.WriteStartElement("values")
-                For val = 0 To Values.Count - 1
+                For val As Integer = 0 To Values.Count - 1
                     Values(val).WriteXml(writer)
                 Next
                 writer.WriteEndElement()

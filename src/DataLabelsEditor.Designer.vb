@@ -1,5 +1,5 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Partial Class DataItemsEditor
+Partial Class DataLabelsEditor
     Inherits System.Windows.Forms.Form
 
     'Form overrides dispose to clean up the component list.
@@ -75,7 +75,7 @@ Partial Class DataItemsEditor
         Me.ButtonOk.Text = "&OK"
         Me.ButtonOk.UseVisualStyleBackColor = True
         '
-        'DataItemsEditor
+        'DataLabelsEditor
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
@@ -87,7 +87,7 @@ Partial Class DataItemsEditor
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.MaximizeBox = False
         Me.MinimizeBox = False
-        Me.Name = "DataItemsEditor"
+        Me.Name = "DataLabelsEditor"
         Me.ShowIcon = False
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
