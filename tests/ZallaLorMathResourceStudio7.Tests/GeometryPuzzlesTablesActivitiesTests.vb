@@ -3,22 +3,22 @@ Imports ZallaLor.MathResourceStudio7.Geometry
 Imports ZallaLor.MathResourceStudio7.Puzzles
 
 ''' <summary>
-''' Activities of geometry, puzzles and tables, added to a document as the main window adds them:
-''' the values they generate follow the activity's rule, and a saved sheet opens the same.
+''' Activities of geometry, puzzles and tables, created by class name as the document creates them:
+''' the values they generate follow the activity's rule, and what they write they read back.
 ''' </summary>
 Public Class GeometryPuzzlesTablesActivitiesTests
 
-    Private Shared Function AddSet(Of T As DocData.ExerciseSet)(listName As String) As T
-        Dim workspace As FormWorkspace = ZallaLor.MathResourceStudio7.My.MyProject.Forms.FormWorkspace
-        workspace.NewDocument()
-        Dim document As UDocumentView = workspace.ActiveDocument
-        document.AddExerciseSetElement(listName, True, True)
-        Return DirectCast(document.AcquireActiveDataSection().AcquireActiveDataElement(), T)
+    ''' <summary>Creates the activity by its class name, as the document does, then loads and generates it.</summary>
+    Private Shared Function AddSet(Of T As DocData.ExerciseSet)(className As String) As T
+        Dim activity = DirectCast(Activator.CreateInstance(GetType(FormWorkspace).Assembly.GetType("ZallaLor.MathResourceStudio7." & className)), T)
+        activity.Load()
+        activity.ExerciseSetGenerate()
+        Return activity
     End Function
 
     <Fact>
     Public Sub AdditionBoxCellsAreTheSumsOfTheirRowAndColumnNumbers()
-        Dim box = AddSet(Of AdditionBox)("Addition Box")
+        Dim box = AddSet(Of AdditionBox)("Puzzles.AdditionBox")
         Assert.Equal(box.NumberOfExercises, box.ValueSets.Count)
         For Each valueSet As AdditionBoxValueSet In box.ValueSets
             Dim table = valueSet.ValuesTable
@@ -35,7 +35,7 @@ Public Class GeometryPuzzlesTablesActivitiesTests
 
     <Fact>
     Public Sub MultiplicationTableDrillCellsAreProducts()
-        Dim drill = AddSet(Of TableDrillMultiplication)("Table Drill Multiplication")
+        Dim drill = AddSet(Of TableDrillMultiplication)("TableDrillMultiplication")
         Assert.Equal(drill.NumberOfExercises, drill.Items.Count)
         For Each exercise As TableDrillMultiplicationExercise In drill.Items
             Dim table = exercise.MyValuesTable
@@ -48,8 +48,29 @@ Public Class GeometryPuzzlesTablesActivitiesTests
     End Sub
 
     <Fact>
+    Public Sub TableDrillReadsBackTheTablesItWrites()
+        Dim drill = AddSet(Of TableDrillMultiplication)("TableDrillMultiplication")
+        Dim text As New Text.StringBuilder
+        Using writer = Xml.XmlWriter.Create(text)
+            drill.WriteElement(writer)
+        End Using
+        Dim iterator = New Xml.XPath.XPathDocument(New IO.StringReader(text.ToString())).CreateNavigator().SelectChildren(Xml.XPath.XPathNodeType.Element)
+        iterator.MoveNext()
+        Dim opened As New TableDrillMultiplication
+        opened.ReadElement(iterator)
+        opened.SetupAfterOpen(600)
+
+        Assert.Equal(drill.Items.Count, opened.Items.Count)
+        For i As Integer = 0 To drill.Items.Count - 1
+            Dim written = DirectCast(drill.Items(i), TableExercise).MyValuesTable.Cells
+            Dim read = DirectCast(opened.Items(i), TableExercise).MyValuesTable.Cells
+            Assert.Equal(written.Select(Function(c) c.Value), read.Select(Function(c) c.Value))
+        Next
+    End Sub
+
+    <Fact>
     Public Sub AreaShapeAreaCountsItsSquaresAndPerimeterItsOuterEdges()
-        Dim shapes = AddSet(Of AreaShapes)("Area Shapes")
+        Dim shapes = AddSet(Of AreaShapes)("Geometry.AreaShapes")
         For Each valueSet As AreaShapesValueSet In shapes.ValueSets
             Dim n As Integer = valueSet.AreaSize
             Dim cells As New HashSet(Of Integer)
@@ -71,7 +92,7 @@ Public Class GeometryPuzzlesTablesActivitiesTests
 
     <Fact>
     Public Sub DiamondMathSumAndProductMatchTheTwoNumbers()
-        Dim diamonds = AddSet(Of DiamondMath)("Diamond Math")
+        Dim diamonds = AddSet(Of DiamondMath)("Puzzles.DiamondMath")
         For Each valueSet As DiamondMathValueSet In diamonds.ValueSets
             Assert.Equal(valueSet.FirstValue + valueSet.SecondValue, valueSet.Sum)
             Assert.Equal(valueSet.FirstValue * valueSet.SecondValue, valueSet.Product)
