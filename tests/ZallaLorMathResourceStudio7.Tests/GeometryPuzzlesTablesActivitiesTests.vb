@@ -1,0 +1,103 @@
+Imports ZallaLor.MathResourceStudio7
+Imports ZallaLor.MathResourceStudio7.Geometry
+Imports ZallaLor.MathResourceStudio7.Puzzles
+
+''' <summary>
+''' Activities of geometry, puzzles and tables, created by class name as the document creates them:
+''' the values they generate follow the activity's rule, and what they write they read back.
+''' </summary>
+Public Class GeometryPuzzlesTablesActivitiesTests
+
+    ''' <summary>Creates the activity by its class name, as the document does, then loads and generates it.</summary>
+    Private Shared Function AddSet(Of T As DocData.ExerciseSet)(className As String) As T
+        Dim activity = DirectCast(Activator.CreateInstance(GetType(FormWorkspace).Assembly.GetType("ZallaLor.MathResourceStudio7." & className)), T)
+        activity.Load()
+        activity.ExerciseSetGenerate()
+        Return activity
+    End Function
+
+    <Fact>
+    Public Sub AdditionBoxCellsAreTheSumsOfTheirRowAndColumnNumbers()
+        Dim box = AddSet(Of AdditionBox)("Puzzles.AdditionBox")
+        Assert.Equal(box.NumberOfExercises, box.ValueSets.Count)
+        For Each valueSet As AdditionBoxValueSet In box.ValueSets
+            Dim table = valueSet.ValuesTable
+            Dim hidden As Integer = 0
+            For r As Integer = 1 To table.Size - 1
+                For c As Integer = 1 To table.Size - 1
+                    Assert.Equal(table.Cell(r, 0).Value + table.Cell(0, c).Value, table.Cell(r, c).Value)
+                    If table.Cell(r, c).Hidden Then hidden += 1
+                Next
+            Next
+            Assert.True(hidden > 0)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub MultiplicationTableDrillCellsAreProducts()
+        Dim drill = AddSet(Of TableDrillMultiplication)("TableDrillMultiplication")
+        Assert.Equal(drill.NumberOfExercises, drill.Items.Count)
+        For Each exercise As TableDrillMultiplicationExercise In drill.Items
+            Dim table = exercise.MyValuesTable
+            For r As Integer = 1 To table.Rows - 1
+                For c As Integer = 1 To table.Columns - 1
+                    Assert.Equal(table.Cells(r * table.Columns).Value * table.Cells(c).Value, table.Cells(r * table.Columns + c).Value)
+                Next
+            Next
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub TableDrillReadsBackTheTablesItWrites()
+        Dim drill = AddSet(Of TableDrillMultiplication)("TableDrillMultiplication")
+        Dim text As New Text.StringBuilder
+        Using writer = Xml.XmlWriter.Create(text)
+            drill.WriteElement(writer)
+        End Using
+        Dim iterator = New Xml.XPath.XPathDocument(New IO.StringReader(text.ToString())).CreateNavigator().SelectChildren(Xml.XPath.XPathNodeType.Element)
+        iterator.MoveNext()
+        Dim opened As New TableDrillMultiplication
+        opened.ReadElement(iterator)
+        opened.SetupAfterOpen(600)
+
+        Assert.Equal(drill.Items.Count, opened.Items.Count)
+        For i As Integer = 0 To drill.Items.Count - 1
+            Dim written = DirectCast(drill.Items(i), TableExercise).MyValuesTable.Cells
+            Dim read = DirectCast(opened.Items(i), TableExercise).MyValuesTable.Cells
+            Assert.Equal(written.Select(Function(c) c.Value), read.Select(Function(c) c.Value))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub AreaShapeAreaCountsItsSquaresAndPerimeterItsOuterEdges()
+        Dim shapes = AddSet(Of AreaShapes)("Geometry.AreaShapes")
+        For Each valueSet As AreaShapesValueSet In shapes.ValueSets
+            Dim n As Integer = valueSet.AreaSize
+            Dim cells As New HashSet(Of Integer)
+            For Each part As String In valueSet.VisibleCells.Split("|"c)
+                cells.Add(CInt(part))
+            Next
+            Dim edges As Integer = 0
+            For Each index As Integer In cells
+                Dim r As Integer = index \ n, c As Integer = index Mod n
+                If r = 0 OrElse Not cells.Contains(index - n) Then edges += 1
+                If r = n - 1 OrElse Not cells.Contains(index + n) Then edges += 1
+                If c = 0 OrElse Not cells.Contains(index - 1) Then edges += 1
+                If c = n - 1 OrElse Not cells.Contains(index + 1) Then edges += 1
+            Next
+            Assert.Equal(CStr(cells.Count), valueSet.Area)
+            Assert.Equal(edges, valueSet.Perimeter)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub DiamondMathSumAndProductMatchTheTwoNumbers()
+        Dim diamonds = AddSet(Of DiamondMath)("Puzzles.DiamondMath")
+        For Each valueSet As DiamondMathValueSet In diamonds.ValueSets
+            Assert.Equal(valueSet.FirstValue + valueSet.SecondValue, valueSet.Sum)
+            Assert.Equal(valueSet.FirstValue * valueSet.SecondValue, valueSet.Product)
+            Assert.InRange(valueSet.FirstValue, diamonds.RangeLow, diamonds.RangeHigh)
+        Next
+    End Sub
+
+End Class
