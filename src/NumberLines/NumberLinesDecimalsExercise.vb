@@ -59,7 +59,7 @@ Public Class NumberLinesDecimalsExercise : Inherits Items.Exercise
         m_currentColumnWidth = columnWidth
 
         ' IMPORTANT: Only pass Setup the the column width, reduced by the width of the exercise number area
-        m_numberLine.Setup(columnWidth - Items.Exercise.ExerciseNumberingAreaWidth)
+        m_numberLine.Setup(columnWidth - ExerciseNumberingAreaWidth)
 
     End Sub
 
@@ -77,7 +77,7 @@ Public Class NumberLinesDecimalsExercise : Inherits Items.Exercise
         InnerWidth = m_numberLine.Width
         ' InnerWidth is the line alone and OuterWidth adds the numbering strip, so a 400-wide line
         ' with a 40-wide strip takes up 440.
-        OuterWidth = m_numberLine.Width + Items.Exercise.ExerciseNumberingAreaWidth
+        OuterWidth = m_numberLine.Width + ExerciseNumberingAreaWidth
 
 
     End Sub
