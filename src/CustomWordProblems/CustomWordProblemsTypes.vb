@@ -1,0 +1,15 @@
+Namespace CustomWordProblems
+    ''' <summary>One parsed part of a custom word problem's question.</summary>
+    Public Class WordProblemsParseComponent
+    End Class
+
+    ''' <summary>The program's button, as the custom word problem dialogs name it.</summary>
+    Public Class MyRadButton
+        Inherits Global.ZallaLor.MathResourceStudio7.MyRadButton
+    End Class
+
+    ''' <summary>The program's tooltip, as the custom word problem dialogs name it.</summary>
+    Public Class MySuperTooltip
+        Inherits Global.ZallaLor.MathResourceStudio7.MySuperTooltip
+    End Class
+End Namespace
