@@ -231,3 +231,116 @@ Namespace ConsumerMath
         End Sub
     End Class
 End Namespace
+
+Namespace WordProblems
+    Public Class ProblemsAdditionTemplateEditor
+        Inherits WholeNumberTemplateEditor
+
+        Public Sub New(ByVal templates As TCollection(Of WordProblemTemplate), ByVal numberFormat As NumberFormatType, ByVal names As TCollection(Of ProblemName), ByVal objects As TCollection(Of ProblemObject), ByVal filePath As String)
+            MyBase.New("Addition Problem Templates", "AdditionProblemTemplates", templates, numberFormat, names, objects, filePath)
+        End Sub
+
+        Protected Overrides Sub CheckTemplate(ByVal template As String, ByVal solveFor As Integer)
+            Dim checker As New ProblemsAdditionTemplateChecker
+            checker.NumberFormat = NumberFormat
+            checker.FirstValueRangeLow = FirstValueRangeLow
+            checker.FirstValueRangeHigh = FirstValueRangeHigh
+            checker.SecondValueRangeLow = SecondValueRangeLow
+            checker.SecondValueRangeHigh = SecondValueRangeHigh
+            ShowChecker(checker, template)
+        End Sub
+    End Class
+
+    Public Class ProblemsSubtractionTemplateEditor
+        Inherits WholeNumberTemplateEditor
+
+        Public Sub New(ByVal templates As TCollection(Of WordProblemTemplate), ByVal numberFormat As NumberFormatType, ByVal names As TCollection(Of ProblemName), ByVal objects As TCollection(Of ProblemObject), ByVal filePath As String)
+            MyBase.New("Subtraction Problem Templates", "SubtractionProblemTemplates", templates, numberFormat, names, objects, filePath)
+        End Sub
+
+        Protected Overrides Sub CheckTemplate(ByVal template As String, ByVal solveFor As Integer)
+            Dim checker As New ProblemsSubtractionTemplateChecker
+            checker.NumberFormat = NumberFormat
+            checker.FirstValueRangeLow = FirstValueRangeLow
+            checker.FirstValueRangeHigh = FirstValueRangeHigh
+            checker.SecondValueRangeLow = SecondValueRangeLow
+            checker.SecondValueRangeHigh = SecondValueRangeHigh
+            ShowChecker(checker, template)
+        End Sub
+    End Class
+
+    Public Class ProblemsMultiplicationTemplateEditor
+        Inherits WholeNumberTemplateEditor
+
+        Public Sub New(ByVal templates As TCollection(Of WordProblemTemplate), ByVal numberFormat As NumberFormatType, ByVal names As TCollection(Of ProblemName), ByVal objects As TCollection(Of ProblemObject), ByVal filePath As String)
+            MyBase.New("Multiplication Problem Templates", "MultiplicationProblemTemplates", templates, numberFormat, names, objects, filePath)
+        End Sub
+
+        Protected Overrides Sub CheckTemplate(ByVal template As String, ByVal solveFor As Integer)
+            Dim checker As New ProblemsMultiplicationTemplateChecker
+            checker.NumberFormat = NumberFormat
+            checker.FirstValueRangeLow = FirstValueRangeLow
+            checker.FirstValueRangeHigh = FirstValueRangeHigh
+            checker.SecondValueRangeLow = SecondValueRangeLow
+            checker.SecondValueRangeHigh = SecondValueRangeHigh
+            ShowChecker(checker, template)
+        End Sub
+    End Class
+End Namespace
+
+Namespace WordProblems
+    Public Class ProblemsPercentTemplateEditor
+        Inherits TemplateGridEditor
+
+        Public Property ValueRangeHigh As Integer
+        Public Property ValueRangeLow As Integer
+        Public Property Decimals As String = "0"
+        Public Property Round As Boolean
+        Public Property Distribution As Enumerations.DistributionEnumeration
+        Public Property PercentRangeHigh As Integer
+        Public Property PercentRangeLow As Integer
+        Public Property PercentDecimals As String = "0"
+        Public Property FavorNonFractionalAnswers As Boolean
+
+        Public Sub New(ByVal templates As TCollection(Of WordProblemTemplate), ByVal names As TCollection(Of ProblemName), ByVal objects As TCollection(Of ProblemObject), ByVal filePath As String)
+            MyBase.New(templates, filePath)
+            ProblemNames = names
+            ProblemObjects = objects
+        End Sub
+
+        Protected Overrides ReadOnly Property Caption As String
+            Get
+                Return "Percent Problem Templates"
+            End Get
+        End Property
+        Protected Overrides ReadOnly Property FileType As String
+            Get
+                Return "PercentProblemTemplates"
+            End Get
+        End Property
+        Protected Overrides ReadOnly Property SolveForChoices As String()
+            Get
+                Return {"Total Value", "Percent of Value", "Remaining Value"}
+            End Get
+        End Property
+
+        Protected Overrides Sub CheckTemplate(ByVal template As String, ByVal solveFor As Integer)
+            Using p As New ProblemPercentTemplateChecker
+                p.TemplateText = template
+                p.ProblemNames = ProblemNames
+                p.ProblemObjects1 = ProblemObjects
+                p.ValueRangeHigh = ValueRangeHigh
+                p.ValueRangeLow = ValueRangeLow
+                p.Decimals = Decimals
+                p.Round = Round
+                p.Distribution = Distribution
+                p.PercentRangeHigh = PercentRangeHigh
+                p.PercentRangeLow = PercentRangeLow
+                p.PercentDecimals = PercentDecimals
+                p.FavorNonFractionalAnswers = FavorNonFractionalAnswers
+                p.SolveFor = solveFor
+                p.ShowDialog(Me)
+            End Using
+        End Sub
+    End Class
+End Namespace
