@@ -229,9 +229,9 @@ Namespace FractionWordProblems
         Public Sub CreateExercises()
             Items.Clear()
             For i As Integer = 0 To ValueSets.Count - 1
-                Dim newExercise As Exercise = NewExercise(ValueSets(i))
-                newExercise.ExerciseIndex = i
-                Items.Add(newExercise)
+                Dim item As Exercise = NewExercise(ValueSets(i))
+                item.ExerciseIndex = i
+                Items.Add(item)
             Next
         End Sub
 

@@ -11,9 +11,9 @@ Namespace FractionWordProblems
     ''' division); names and objects use the tags of the whole-number word problems. The solution is
     ''' the one value whose tag the template leaves out; "?" when none or more than one is left out.
     ''' </summary>
-    Friend Module FractionTextUtilities
+    Friend NotInheritable Class FractionTextUtilities
         ''' <summary>"3/4", "1 3/4" or "2".</summary>
-        Public Function FractionText(ByVal value As Fraction) As String
+        Public Shared Function FractionText(ByVal value As Fraction) As String
             If value Is Nothing Then Return String.Empty
             If value.Numerator = 0 OrElse value.Denominator = 0 Then Return CStr(value.CardinalNumber)
             Dim part As String = value.Numerator & "/" & value.Denominator
@@ -21,7 +21,7 @@ Namespace FractionWordProblems
             Return part
         End Function
 
-        Public Function GetProblemText(ByVal tags As String(), ByVal value1 As Fraction, ByVal value2 As Fraction, ByVal result As Fraction, ByVal template As String,
+        Public Shared Function GetProblemText(ByVal tags As String(), ByVal value1 As Fraction, ByVal value2 As Fraction, ByVal result As Fraction, ByVal template As String,
                                        ByVal name1 As String, ByVal name2 As String, ByVal nameMale1 As String, ByVal nameMale2 As String,
                                        ByVal nameFemale1 As String, ByVal nameFemale2 As String, ByVal singularObject As String, ByVal pluralObject As String) As String
             Dim s As String = template
@@ -33,7 +33,7 @@ Namespace FractionWordProblems
             Return StringUtilities.CapitalizeText(s)
         End Function
 
-        Public Function GetSolution(ByVal tags As String(), ByVal template As String, ByVal value1 As Fraction, ByVal value2 As Fraction, ByVal result As Fraction) As String
+        Public Shared Function GetSolution(ByVal tags As String(), ByVal template As String, ByVal value1 As Fraction, ByVal value2 As Fraction, ByVal result As Fraction) As String
             Dim missing As New List(Of Fraction)
             If Not template.Contains(tags(0)) Then missing.Add(value1)
             If Not template.Contains(tags(1)) Then missing.Add(value2)
@@ -42,90 +42,90 @@ Namespace FractionWordProblems
             Return FractionText(missing(0))
         End Function
 
-        Public Function MakeTemplates(ByVal texts As String()) As TCollection(Of WordProblemTemplate)
+        Public Shared Function MakeTemplates(ByVal texts As String()) As TCollection(Of WordProblemTemplate)
             Return ProblemTextUtilities.MakeTemplates(texts)
         End Function
-    End Module
+    End Class
 
     ''' <summary>Addition: &lt;a1&gt; + &lt;a2&gt; = &lt;s&gt;.</summary>
-    Public Module ProblemsAdditionUtilities
-        Private ReadOnly Tags As String() = {"<a1>", "<a2>", "<s>"}
-        Public Function GetProblemText(ByVal value1 As Fraction, ByVal value2 As Fraction, ByVal result As Fraction, ByVal template As String, ByVal name1 As String, ByVal name2 As String, ByVal nameMale1 As String, ByVal nameMale2 As String, ByVal nameFemale1 As String, ByVal nameFemale2 As String, ByVal singularObject As String, ByVal pluralObject As String, ByVal forWorksheet As Boolean) As String
+    Public NotInheritable Class ProblemsAdditionUtilities
+        Private Shared ReadOnly Tags As String() = {"<a1>", "<a2>", "<s>"}
+        Public Shared Function GetProblemText(ByVal value1 As Fraction, ByVal value2 As Fraction, ByVal result As Fraction, ByVal template As String, ByVal name1 As String, ByVal name2 As String, ByVal nameMale1 As String, ByVal nameMale2 As String, ByVal nameFemale1 As String, ByVal nameFemale2 As String, ByVal singularObject As String, ByVal pluralObject As String, ByVal forWorksheet As Boolean) As String
             Return FractionTextUtilities.GetProblemText(Tags, value1, value2, result, template, name1, name2, nameMale1, nameMale2, nameFemale1, nameFemale2, singularObject, pluralObject)
         End Function
-        Public Function GetSolution(ByVal template As String, ByVal value1 As Fraction, ByVal value2 As Fraction, ByVal result As Fraction, ByVal forWorksheet As Boolean) As String
+        Public Shared Function GetSolution(ByVal template As String, ByVal value1 As Fraction, ByVal value2 As Fraction, ByVal result As Fraction, ByVal forWorksheet As Boolean) As String
             Return FractionTextUtilities.GetSolution(Tags, template, value1, value2, result)
         End Function
-        Public Function GetDefaultTemplates() As TCollection(Of WordProblemTemplate)
+        Public Shared Function GetDefaultTemplates() As TCollection(Of WordProblemTemplate)
             Return FractionTextUtilities.MakeTemplates({
                 "<n1> ate <a1> of a pizza and <n2> ate <a2> of it. How much of the pizza did they eat in all?",
                 "<nm1> walked <a1> miles in the morning and <a2> miles in the afternoon. How far did he walk altogether?",
                 "<nf1> used <a1> cups of flour for bread and <a2> cups for muffins. How many cups of flour did she use?"})
         End Function
-        Public Function GetSafetyProblemTemplate() As WordProblemTemplate
+        Public Shared Function GetSafetyProblemTemplate() As WordProblemTemplate
             Return FractionTextUtilities.MakeTemplates({"<n1> has <a1> of a cake and gets <a2> of a cake more. How much cake does <n1> have now?"})(0)
         End Function
-    End Module
+    End Class
 
     ''' <summary>Subtraction: &lt;min&gt; - &lt;sub&gt; = &lt;d&gt;.</summary>
-    Public Module ProblemsSubtractionUtilities
-        Private ReadOnly Tags As String() = {"<min>", "<sub>", "<d>"}
-        Public Function GetProblemText(ByVal value1 As Fraction, ByVal value2 As Fraction, ByVal result As Fraction, ByVal template As String, ByVal name1 As String, ByVal name2 As String, ByVal nameMale1 As String, ByVal nameMale2 As String, ByVal nameFemale1 As String, ByVal nameFemale2 As String, ByVal singularObject As String, ByVal pluralObject As String, ByVal forWorksheet As Boolean) As String
+    Public NotInheritable Class ProblemsSubtractionUtilities
+        Private Shared ReadOnly Tags As String() = {"<min>", "<sub>", "<d>"}
+        Public Shared Function GetProblemText(ByVal value1 As Fraction, ByVal value2 As Fraction, ByVal result As Fraction, ByVal template As String, ByVal name1 As String, ByVal name2 As String, ByVal nameMale1 As String, ByVal nameMale2 As String, ByVal nameFemale1 As String, ByVal nameFemale2 As String, ByVal singularObject As String, ByVal pluralObject As String, ByVal forWorksheet As Boolean) As String
             Return FractionTextUtilities.GetProblemText(Tags, value1, value2, result, template, name1, name2, nameMale1, nameMale2, nameFemale1, nameFemale2, singularObject, pluralObject)
         End Function
-        Public Function GetSolution(ByVal template As String, ByVal value1 As Fraction, ByVal value2 As Fraction, ByVal result As Fraction, ByVal forWorksheet As Boolean) As String
+        Public Shared Function GetSolution(ByVal template As String, ByVal value1 As Fraction, ByVal value2 As Fraction, ByVal result As Fraction, ByVal forWorksheet As Boolean) As String
             Return FractionTextUtilities.GetSolution(Tags, template, value1, value2, result)
         End Function
-        Public Function GetDefaultTemplates() As TCollection(Of WordProblemTemplate)
+        Public Shared Function GetDefaultTemplates() As TCollection(Of WordProblemTemplate)
             Return FractionTextUtilities.MakeTemplates({
                 "<n1> had <min> of a pie and ate <sub> of it. How much of the pie is left?",
                 "<nm1> had <min> yards of rope. He cut off <sub> yards. How much rope does he have left?",
                 "<nf1> had <min> cups of milk. She used <sub> cups in a recipe. How much milk is left?"})
         End Function
-        Public Function GetSafetyProblemTemplate() As WordProblemTemplate
+        Public Shared Function GetSafetyProblemTemplate() As WordProblemTemplate
             Return FractionTextUtilities.MakeTemplates({"<n1> had <min> of a cake and gave <sub> of a cake away. How much cake is left?"})(0)
         End Function
-    End Module
+    End Class
 
     ''' <summary>Multiplication: &lt;f1&gt; × &lt;f2&gt; = &lt;p&gt;.</summary>
-    Public Module ProblemsMultiplicationUtilities
-        Private ReadOnly Tags As String() = {"<f1>", "<f2>", "<p>"}
-        Public Function GetProblemText(ByVal value1 As Fraction, ByVal value2 As Fraction, ByVal result As Fraction, ByVal template As String, ByVal name1 As String, ByVal name2 As String, ByVal nameMale1 As String, ByVal nameMale2 As String, ByVal nameFemale1 As String, ByVal nameFemale2 As String, ByVal singularObject As String, ByVal pluralObject As String, ByVal forWorksheet As Boolean) As String
+    Public NotInheritable Class ProblemsMultiplicationUtilities
+        Private Shared ReadOnly Tags As String() = {"<f1>", "<f2>", "<p>"}
+        Public Shared Function GetProblemText(ByVal value1 As Fraction, ByVal value2 As Fraction, ByVal result As Fraction, ByVal template As String, ByVal name1 As String, ByVal name2 As String, ByVal nameMale1 As String, ByVal nameMale2 As String, ByVal nameFemale1 As String, ByVal nameFemale2 As String, ByVal singularObject As String, ByVal pluralObject As String, ByVal forWorksheet As Boolean) As String
             Return FractionTextUtilities.GetProblemText(Tags, value1, value2, result, template, name1, name2, nameMale1, nameMale2, nameFemale1, nameFemale2, singularObject, pluralObject)
         End Function
-        Public Function GetSolution(ByVal template As String, ByVal value1 As Fraction, ByVal value2 As Fraction, ByVal result As Fraction, ByVal forWorksheet As Boolean) As String
+        Public Shared Function GetSolution(ByVal template As String, ByVal value1 As Fraction, ByVal value2 As Fraction, ByVal result As Fraction, ByVal forWorksheet As Boolean) As String
             Return FractionTextUtilities.GetSolution(Tags, template, value1, value2, result)
         End Function
-        Public Function GetDefaultTemplates() As TCollection(Of WordProblemTemplate)
+        Public Shared Function GetDefaultTemplates() As TCollection(Of WordProblemTemplate)
             Return FractionTextUtilities.MakeTemplates({
                 "<n1> has <f1> of a bag of <op>. <n1> gives away <f2> of what is in the bag. What part of the whole bag is given away?",
                 "<nm1> runs <f1> miles each day. How many miles does he run in <f2> days?",
                 "A recipe needs <f1> cups of sugar. <nf1> makes <f2> of the recipe. How many cups of sugar does she use?"})
         End Function
-        Public Function GetSafetyProblemTemplate() As WordProblemTemplate
+        Public Shared Function GetSafetyProblemTemplate() As WordProblemTemplate
             Return FractionTextUtilities.MakeTemplates({"What is <f1> of <f2>?"})(0)
         End Function
-    End Module
+    End Class
 
     ''' <summary>Division: &lt;dvd&gt; ÷ &lt;dvs&gt; = &lt;q&gt; (the first value is the divisor).</summary>
-    Public Module ProblemsDivisionUtilities
-        Private ReadOnly Tags As String() = {"<dvs>", "<dvd>", "<q>"}
-        Public Function GetProblemText(ByVal value1 As Fraction, ByVal value2 As Fraction, ByVal result As Fraction, ByVal template As String, ByVal name1 As String, ByVal name2 As String, ByVal nameMale1 As String, ByVal nameMale2 As String, ByVal nameFemale1 As String, ByVal nameFemale2 As String, ByVal singularObject As String, ByVal pluralObject As String, ByVal forWorksheet As Boolean) As String
+    Public NotInheritable Class ProblemsDivisionUtilities
+        Private Shared ReadOnly Tags As String() = {"<dvs>", "<dvd>", "<q>"}
+        Public Shared Function GetProblemText(ByVal value1 As Fraction, ByVal value2 As Fraction, ByVal result As Fraction, ByVal template As String, ByVal name1 As String, ByVal name2 As String, ByVal nameMale1 As String, ByVal nameMale2 As String, ByVal nameFemale1 As String, ByVal nameFemale2 As String, ByVal singularObject As String, ByVal pluralObject As String, ByVal forWorksheet As Boolean) As String
             Return FractionTextUtilities.GetProblemText(Tags, value1, value2, result, template, name1, name2, nameMale1, nameMale2, nameFemale1, nameFemale2, singularObject, pluralObject)
         End Function
-        Public Function GetSolution(ByVal template As String, ByVal value1 As Fraction, ByVal value2 As Fraction, ByVal result As Fraction, ByVal forWorksheet As Boolean) As String
+        Public Shared Function GetSolution(ByVal template As String, ByVal value1 As Fraction, ByVal value2 As Fraction, ByVal result As Fraction, ByVal forWorksheet As Boolean) As String
             Return FractionTextUtilities.GetSolution(Tags, template, value1, value2, result)
         End Function
-        Public Function GetDefaultTemplates() As TCollection(Of WordProblemTemplate)
+        Public Shared Function GetDefaultTemplates() As TCollection(Of WordProblemTemplate)
             Return FractionTextUtilities.MakeTemplates({
                 "<n1> has <dvd> pounds of <op>. <n1> puts them into bags that each hold <dvs> of a pound. How many bags does <n1> fill?",
                 "<nm1> has <dvd> yards of ribbon. He cuts it into pieces <dvs> of a yard long. How many pieces does he get?",
                 "<nf1> has <dvd> cups of juice. Each glass holds <dvs> of a cup. How many glasses can she fill?"})
         End Function
-        Public Function GetSafetyProblemTemplate() As WordProblemTemplate
+        Public Shared Function GetSafetyProblemTemplate() As WordProblemTemplate
             Return FractionTextUtilities.MakeTemplates({"How many <dvs> are there in <dvd>?"})(0)
         End Function
-    End Module
+    End Class
 
     ''' <summary>
     ''' One fraction word problem of subtraction, multiplication or division: the values, names and
