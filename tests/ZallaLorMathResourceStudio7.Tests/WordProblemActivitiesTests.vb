@@ -1,0 +1,86 @@
+Imports ZallaLor.MathResourceStudio7
+Imports ZallaLor.MathResourceStudio7.DocData
+
+''' <summary>
+''' Word problem activities as the main window creates them: the answers fit the values drawn,
+''' the template tags pick the unknown, and a written set reads back with its problems.
+''' </summary>
+Public Class WordProblemActivitiesTests
+
+    ''' <summary>Creates the activity by its class name, as the main window does, and generates it.</summary>
+    Private Shared Function NewActivity(Of T)(ByVal className As String) As T
+        Dim activity As ExerciseSet = DirectCast(MyMath.Utilities.CreateInstance("ZallaLor.MathResourceStudio7." & className), ExerciseSet)
+        activity.Load()
+        activity.ExerciseSetGenerate()
+        Return DirectCast(CObj(activity), T)
+    End Function
+
+    <Fact>
+    Public Sub DivisionProblemsDivideExactlyAndAnswerTheMissingValue()
+        Dim division = NewActivity(Of WordProblems.ProblemsDivision)("WordProblems.ProblemsDivision")
+        Assert.Equal(division.NumberOfExercises, division.Items.Count)
+        For Each valueSet As WordProblems.ProblemsDivisionValueSet In division.ValueSets
+            Assert.Equal(valueSet.Value1 * valueSet.Result, valueSet.Value2)
+            Dim expected As Integer = If(valueSet.ProblemTemplate.Contains("<s>"), valueSet.Value1, valueSet.Result)
+            Assert.Equal(MyMath.Utilities.NumberToCurrentCultureFormat(expected), valueSet.Solution)
+            Assert.DoesNotContain("<", valueSet.ProblemText)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub TheSolutionIsTheOneValueTheTemplateLeavesOut()
+        Dim template = "<n1> has <a1> <op> and <n2> has <a2>. How many are there in all?"
+        Assert.Equal("12", WordProblems.ProblemsAdditionUtilities.GetSolution(template, 5, 7, 12))
+        Assert.Equal("7", WordProblems.ProblemsAdditionUtilities.GetSolution("<a1> and some make <s>.", 5, 7, 12))
+        Assert.Equal("?", WordProblems.ProblemsAdditionUtilities.GetSolution("<a1> and <a2> make <s>.", 5, 7, 12))
+        Assert.Equal("Ann has five apples and Ben has seven. How many are there in all?",
+                     WordProblems.ProblemsAdditionUtilities.GetProblemText(5, 7, 12, template, "Ann", "Ben", "", "", "", "", "apple", "apples", WordProblems.NumberFormatType.NumbersLessThanTenAsWords))
+    End Sub
+
+    <Fact>
+    Public Sub ShoppingTotalsAreTheSumOfPriceTimesQuantity()
+        Dim shopping = NewActivity(Of ConsumerMath.ShoppingProblems)("ConsumerMath.ShoppingProblems")
+        shopping.ActiveProblems = "1000"
+        shopping.ExerciseSetGenerate()
+        Assert.Equal(shopping.NumberOfExercises, shopping.Items.Count)
+        For Each valueSet As ConsumerMath.ShoppingProblemsValueSet In shopping.ValueSets
+            Dim total = valueSet.Items.Sum(Function(item) item.UnitPrice * item.Quantity)
+            Assert.Equal(FormatCurrency(total, 2), valueSet.ProblemSolution)
+            Assert.InRange(valueSet.Items.Count, 1, shopping.NumberOfItems)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub WrittenSetReadsBackWithTheSameProblems()
+        Dim subtraction = NewActivity(Of WordProblems.ProblemsSubtraction)("WordProblems.ProblemsSubtraction")
+        Dim text As New IO.StringWriter
+        Using writer = Xml.XmlWriter.Create(text)
+            subtraction.WriteElement(writer)
+        End Using
+        Dim iterator = New Xml.XPath.XPathDocument(New IO.StringReader(text.ToString())).CreateNavigator().SelectChildren(Xml.XPath.XPathNodeType.Element)
+        iterator.MoveNext()
+        Dim read As New WordProblems.ProblemsSubtraction
+        read.ReadElement(iterator)
+        Assert.Equal(subtraction.ValueSets.Select(Function(v) v.ProblemText & "=" & v.Solution), read.ValueSets.Select(Function(v) v.ProblemText & "=" & v.Solution))
+        For Each valueSet As WordProblems.ProblemsSubtractionValueSet In subtraction.ValueSets
+            Assert.True(valueSet.Result >= 0)
+            Assert.Equal(valueSet.Value1 - valueSet.Value2, valueSet.Result)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub TemplatesSavedToAFileLoadBack()
+        Dim templates = WordProblems.ProblemsDivisionUtilities.GetDefaultTemplates()
+        templates(1).Active = False
+        templates(2).SolveFor = 2
+        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xml")
+        Try
+            Assert.True(WordProblems.ProblemUtilities.SaveList(path, "DivisionProblemTemplates", "Templates", Sub(w) WordProblems.ProblemUtilities.WriteTemplates(w, templates, True)))
+            Dim loaded = WordProblems.ProblemUtilities.LoadTemplates2(New Xml.XPath.XPathDocument(path).CreateNavigator())
+            Assert.Equal(templates.Select(Function(t) t.Active & t.SolveFor & t.Text), loaded.Select(Function(t) t.Active & t.SolveFor & t.Text))
+        Finally
+            IO.File.Delete(path)
+        End Try
+    End Sub
+
+End Class
