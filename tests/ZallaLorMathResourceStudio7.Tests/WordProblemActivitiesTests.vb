@@ -38,6 +38,16 @@ Public Class WordProblemActivitiesTests
     End Sub
 
     <Fact>
+    Public Sub FractionAdditionAnswersAreTheSums()
+        Dim addition = NewActivity(Of FractionWordProblems.ProblemsAddition)("FractionWordProblems.ProblemsAddition")
+        Assert.Equal(addition.NumberOfExercises, addition.Items.Count)
+        For Each valueSet As FractionWordProblems.ProblemsAdditionValueSet In addition.ValueSets
+            Assert.Equal(Math.Round(valueSet.Value1.ToDecimal() + valueSet.Value2.ToDecimal(), 6), Math.Round(valueSet.Result.ToDecimal(), 6))
+            Assert.DoesNotContain("<", valueSet.ProblemText)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub ShoppingTotalsAreTheSumOfPriceTimesQuantity()
         Dim shopping = NewActivity(Of ConsumerMath.ShoppingProblems)("ConsumerMath.ShoppingProblems")
         shopping.ActiveProblems = "1000"
