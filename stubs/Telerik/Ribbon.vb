@@ -31,7 +31,7 @@ Namespace Global.Telerik.WinControls.UI
     End Class
 
     Public Class RadRibbonBarElement
-        Inherits RadElement
+        Inherits RadItem
         Public Sub New()
             Children.Add(New FillPrimitive())
             Children.Add(New BorderPrimitive())
