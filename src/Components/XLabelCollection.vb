@@ -20,6 +20,12 @@ Public Class XLabelCollection
         MyBase.Add(item)
     End Sub
 
+    ''' <summary> The type is kept in the label's Tag1. </summary>
+    Public Overloads Sub Add(ByVal item As XLabel, ByVal key As String, ByVal type As String)
+        Add(item, key)
+        item.Tag1 = type
+    End Sub
+
     ''' <summary> A missing key returns Nothing. </summary>
     Default Public Overloads ReadOnly Property Item(ByVal key As String) As XLabel
         Get

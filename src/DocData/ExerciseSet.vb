@@ -40,9 +40,12 @@ Namespace DocData
 
         ''' <summary>
         ''' ExercisesPerRow within the limit the activity sets (2, 4 or 5), and 1 when the activity
-        ''' has no per-row option.
+        ''' has no per-row option. Setting it sets ExercisesPerRow.
         ''' </summary>
-        Public ReadOnly Property MyExercisesPerRow As Integer
+        Public Property MyExercisesPerRow As Integer
+            Set(value As Integer)
+                ExercisesPerRow = value
+            End Set
             Get
                 If Not HasExercisesPerRow Then Return 1
                 Dim perRow As Integer = Math.Max(1, ExercisesPerRow)

@@ -140,6 +140,7 @@ Namespace Enumerations
 
     Public Enum FractionGridsTaskEnumeration
         IdentifyFraction
+        ShadeFraction
     End Enum
 
     Public Enum FractionStyleEnumeration
@@ -149,6 +150,9 @@ Namespace Enumerations
 
     Public Enum GameLevelEnum
         VeryEasy
+        Easy
+        Medium
+        Hard
     End Enum
 
     Public Enum HiddenStyleEnumeration
@@ -160,10 +164,12 @@ Namespace Enumerations
     End Enum
 
     Public Enum HiddenValueEnumeration
+        Value1
+        Value2
         Answer
         Random
-        Value1AndAnswer
         Value1AndValue2
+        Value1AndAnswer
         Value2AndAnswer
     End Enum
 

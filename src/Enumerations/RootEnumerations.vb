@@ -46,8 +46,8 @@ Public Enum CountingDirectionEnumeration
 End Enum
 
 Public Enum FractionStyleEnumerationExpanded
-    ImproperFraction
     MixedNumber
+    ImproperFraction
     StandAlone
 End Enum
 
