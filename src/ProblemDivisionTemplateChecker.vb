@@ -216,20 +216,20 @@ Public Class ProblemDivisionTemplateChecker
 
         'convert fraction if cardinal numbers are used
         If Me.Divisor.CardinalNumbers.UseCardinalNumbers Then
-            If Me.Divisor.CardinalNumbers.DisplayAs = Enumerations.FractionStyleEnumerationExpanded.ImproperFraction Then
+            If Me.Divisor.CardinalNumbers.DisplayAs = FractionStyleEnumerationExpanded.ImproperFraction Then
                 fraction1.ToImproperFraction()
                 ' AllowCardinalNumberZero is cleared only on the improper-fraction path. The
                 ' stand-alone path leaves it as constructed.
                 fraction1.AllowCardinalNumberZero = False
-            ElseIf Me.Divisor.CardinalNumbers.DisplayAs = Enumerations.FractionStyleEnumerationExpanded.StandAlone Then
+            ElseIf Me.Divisor.CardinalNumbers.DisplayAs = FractionStyleEnumerationExpanded.StandAlone Then
                 fraction1.ToStandAloneWholeNumber()
             End If
         End If
         If Me.Dividend.CardinalNumbers.UseCardinalNumbers Then
-            If Me.Dividend.CardinalNumbers.DisplayAs = Enumerations.FractionStyleEnumerationExpanded.ImproperFraction Then
+            If Me.Dividend.CardinalNumbers.DisplayAs = FractionStyleEnumerationExpanded.ImproperFraction Then
                 fraction2.ToImproperFraction()
                 fraction2.AllowCardinalNumberZero = False
-            ElseIf Me.Dividend.CardinalNumbers.DisplayAs = Enumerations.FractionStyleEnumerationExpanded.StandAlone Then
+            ElseIf Me.Dividend.CardinalNumbers.DisplayAs = FractionStyleEnumerationExpanded.StandAlone Then
                 fraction2.ToStandAloneWholeNumber()
             End If
         End If

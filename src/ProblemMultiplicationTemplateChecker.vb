@@ -215,18 +215,18 @@ Public Class ProblemMultiplicationTemplateChecker
 
         'convert fraction if cardinal numbers are used
         If Me.Factor1.CardinalNumbers.UseCardinalNumbers Then
-            If Me.Factor1.CardinalNumbers.DisplayAs = Enumerations.FractionStyleEnumerationExpanded.ImproperFraction Then
+            If Me.Factor1.CardinalNumbers.DisplayAs = FractionStyleEnumerationExpanded.ImproperFraction Then
                 fraction1.ToImproperFraction()
                 fraction1.AllowCardinalNumberZero = False
-            ElseIf Me.Factor1.CardinalNumbers.DisplayAs = Enumerations.FractionStyleEnumerationExpanded.StandAlone Then
+            ElseIf Me.Factor1.CardinalNumbers.DisplayAs = FractionStyleEnumerationExpanded.StandAlone Then
                 fraction1.ToStandAloneWholeNumber()
             End If
         End If
         If Me.Factor2.CardinalNumbers.UseCardinalNumbers Then
-            If Me.Factor2.CardinalNumbers.DisplayAs = Enumerations.FractionStyleEnumerationExpanded.ImproperFraction Then
+            If Me.Factor2.CardinalNumbers.DisplayAs = FractionStyleEnumerationExpanded.ImproperFraction Then
                 fraction2.ToImproperFraction()
                 fraction2.AllowCardinalNumberZero = False
-            ElseIf Me.Factor2.CardinalNumbers.DisplayAs = Enumerations.FractionStyleEnumerationExpanded.StandAlone Then
+            ElseIf Me.Factor2.CardinalNumbers.DisplayAs = FractionStyleEnumerationExpanded.StandAlone Then
                 fraction2.ToStandAloneWholeNumber()
             End If
         End If

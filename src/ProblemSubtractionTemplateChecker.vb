@@ -75,7 +75,7 @@ Public Class ProblemSubtractionTemplateChecker
         End If
         Dim CardinalFraction1 As Fractions.Fraction
         If Minuend.CardinalNumbers.UseCardinalNumbers Then
-            If Minuend.CardinalNumbers.DisplayAs = Enumerations.FractionStyleEnumerationExpanded.StandAlone Then
+            If Minuend.CardinalNumbers.DisplayAs = FractionStyleEnumerationExpanded.StandAlone Then
                 ' For a stand-alone whole number, the minuend's whole number must exceed the
                 ' subtrahend's, because no fractional part is left to break a tie. If the range
                 ' tops out below that, the value is forced past the range. For example, a
@@ -143,7 +143,7 @@ Public Class ProblemSubtractionTemplateChecker
             Else
                 ' Without regrouping in mixed numbers, the fractional parts alone must already
                 ' subtract, as when the whole numbers are equal.
-                If Me.NoRegrouping AndAlso Minuend.CardinalNumbers.DisplayAs = Enumerations.FractionStyleEnumerationExpanded.MixedNumber Then
+                If Me.NoRegrouping AndAlso Minuend.CardinalNumbers.DisplayAs = FractionStyleEnumerationExpanded.MixedNumber Then
                     If Me.CommonDenominators Then
                         If Denominator1 = 2 Then
                             Numerator1 = 1
@@ -181,7 +181,7 @@ Public Class ProblemSubtractionTemplateChecker
             If Subtrahend.LowestTerms Then Fraction2.NormalizeNumerator()
             ' Only the fractional parts are compared here, which keeps regrouping out of the
             ' answer.
-            If NoRegrouping AndAlso Minuend.CardinalNumbers.DisplayAs = Enumerations.FractionStyleEnumerationExpanded.MixedNumber Then
+            If NoRegrouping AndAlso Minuend.CardinalNumbers.DisplayAs = FractionStyleEnumerationExpanded.MixedNumber Then
                 CardinalFraction1 = New Fractions.Fraction(Numerator1, Denominator1, 0)
                 CardinalFraction2 = New Fractions.Fraction(Numerator2, Denominator2, 0)
                 If CardinalFraction2 < CardinalFraction1 Then
@@ -196,18 +196,18 @@ Public Class ProblemSubtractionTemplateChecker
         Next
         ' Display styles are applied only after the pair has been chosen.
         If Minuend.CardinalNumbers.UseCardinalNumbers Then
-            If Minuend.CardinalNumbers.DisplayAs = Enumerations.FractionStyleEnumerationExpanded.ImproperFraction Then
+            If Minuend.CardinalNumbers.DisplayAs = FractionStyleEnumerationExpanded.ImproperFraction Then
                 Fraction1.ToImproperFraction()
                 Fraction1.AllowCardinalNumberZero = False
-            ElseIf Minuend.CardinalNumbers.DisplayAs = Enumerations.FractionStyleEnumerationExpanded.StandAlone Then
+            ElseIf Minuend.CardinalNumbers.DisplayAs = FractionStyleEnumerationExpanded.StandAlone Then
                 Fraction1.ToStandAloneWholeNumber()
             End If
         End If
         If Subtrahend.CardinalNumbers.UseCardinalNumbers Then
-            If Subtrahend.CardinalNumbers.DisplayAs = Enumerations.FractionStyleEnumerationExpanded.ImproperFraction Then
+            If Subtrahend.CardinalNumbers.DisplayAs = FractionStyleEnumerationExpanded.ImproperFraction Then
                 Fraction2.ToImproperFraction()
                 Fraction2.AllowCardinalNumberZero = False
-            ElseIf Subtrahend.CardinalNumbers.DisplayAs = Enumerations.FractionStyleEnumerationExpanded.StandAlone Then
+            ElseIf Subtrahend.CardinalNumbers.DisplayAs = FractionStyleEnumerationExpanded.StandAlone Then
                 Fraction2.ToStandAloneWholeNumber()
             End If
         End If

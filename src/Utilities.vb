@@ -247,6 +247,10 @@ Namespace MyMath
             Return wholeNumber.ToString(Globalization.CultureInfo.CurrentCulture) & " " & fractionText
         End Function
 
+        Public Function GetNewTooltip(ByVal title As String, ByVal text As String) As DevComponents.DotNetBar.SuperTooltipInfo
+            Return New DevComponents.DotNetBar.SuperTooltipInfo(title, "", text, Nothing, Nothing, DevComponents.DotNetBar.eTooltipColor.System)
+        End Function
+
 #End Region
 
     End Module

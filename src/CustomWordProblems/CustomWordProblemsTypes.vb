@@ -12,4 +12,14 @@ Namespace CustomWordProblems
     Public Class MySuperTooltip
         Inherits Global.ZallaLor.MathResourceStudio7.MySuperTooltip
     End Class
+
+    ''' <summary>Property grid row ids of the custom word problems' settings.</summary>
+    Public Enum PropertyGridLocationEnumeration
+        Templates = 12
+        ProblemObjects1
+        ProblemObjects2
+        Names
+        FavorNonFractionalAnswers
+        NumberFormat
+    End Enum
 End Namespace

@@ -144,14 +144,14 @@ Public Class MyWordProblems
             Me.LoadDefaultTemplates()
         Else
             ' If an templates file path has been stored, load those templates.
-            Dim document As System.Xml.XmlDocument = Utilities.XmlUtilities.GetNewXmlDocumentForRead(TemplatesFilePath)
+            Dim document As System.Xml.XmlDocument = XmlUtilities.GetNewXmlDocumentForRead(TemplatesFilePath)
 
             If document Is Nothing Then
                 Me.LoadDefaultTemplates()
             Else
                 Dim navigator As XPathNavigator = document.CreateNavigator
 
-                If Utilities.XmlUtilities.DataFileTypeIsMatch(navigator, "CustomWordProblemTemplates") = False Then
+                If XmlUtilities.DataFileTypeIsMatch(navigator, "CustomWordProblemTemplates") = False Then
                     Me.LoadDefaultTemplates()
                 Else
                     Dim iterator As XPathNodeIterator = navigator.SelectDescendants("WordProblemTemplates", "http://www.zallalor.com", True)
@@ -252,7 +252,7 @@ Public Class MyWordProblems
             templateCollection.Add(WordProblemsUtilities.GetSafetyProblemTemplate)
         End If
 
-        Dim templateIndices As List(Of Integer) = Nothing
+        Dim templateIndices As ArrayList = Nothing
         templateIndices = Utilities.GetRandomIndexArray(templateCollection.Count, NumberOfExercises)
 
         Dim templates As New TCollection(Of WordProblemTemplate)
@@ -266,7 +266,7 @@ Public Class MyWordProblems
         Next
 
         Dim problemObjectsCollection1 As TCollection(Of ProblemObject) = ProblemUtilities.GetActiveObjectsCollection(ProblemObjects1)
-        Dim objectIndices1 As List(Of Integer) = Nothing
+        Dim objectIndices1 As ArrayList = Nothing
         objectIndices1 = Utilities.GetRandomIndexArray(problemObjectsCollection1.Count, NumberOfExercises * 6)
 
         Dim objects1 As New TCollection(Of ProblemObject)
@@ -277,7 +277,7 @@ Public Class MyWordProblems
         Next
 
         Dim problemObjectsCollection2 As TCollection(Of ProblemObject) = ProblemUtilities.GetActiveObjectsCollection(ProblemObjects2)
-        Dim objectIndices2 As List(Of Integer) = Nothing
+        Dim objectIndices2 As ArrayList = Nothing
         objectIndices2 = Utilities.GetRandomIndexArray(problemObjectsCollection2.Count, NumberOfExercises * 6)
 
         Dim objects2 As New TCollection(Of ProblemObject)
@@ -684,7 +684,7 @@ TryAgain:
         writer.WriteStartElement(ElementName, "http://www.zallalor.com")
 
         ' Options
-        writer = Utilities.XmlUtilities.WriteProperties(writer, Me, "General")
+        writer = XmlUtilities.WriteProperties(writer, Me, "General")
         writer = MyBase.WriteElement(writer)
 
         ' Mixing information.
@@ -706,7 +706,7 @@ TryAgain:
         If writer Is Nothing Then Throw New ArgumentNullException("writer")
 
         ' Options
-        writer = Utilities.XmlUtilities.WriteProperties(writer, Me, "General")
+        writer = XmlUtilities.WriteProperties(writer, Me, "General")
         writer = MyBase.WriteOptions(writer)
 
         Return writer
@@ -718,7 +718,7 @@ TryAgain:
         If iterator Is Nothing Then Exit Sub
 
         ' Options
-        Utilities.XmlUtilities.ReadProperties(iterator, Me, "General", False)
+        XmlUtilities.ReadProperties(iterator, Me, "General", False)
         MyBase.ReadElement(iterator)
 
         ' Value sets
@@ -745,7 +745,7 @@ TryAgain:
         If iterator Is Nothing Then Exit Sub
 
         ' Options
-        Utilities.XmlUtilities.ReadProperties(iterator, Me, "General", False)
+        XmlUtilities.ReadProperties(iterator, Me, "General", False)
         MyBase.ReadOptions(iterator)
 
     End Sub

@@ -193,7 +193,7 @@ Public Class FractionsDivision
 
 
             ' write properties for this settings module
-            writer = Utilities.XmlUtilities.WriteProperties(writer, Me, "General")
+            writer = XmlUtilities.WriteProperties(writer, Me, "General")
 
 
             ' write cardinal number properties
@@ -236,7 +236,7 @@ Public Class FractionsDivision
         ' unchanged.
         If subIterator.Count > 0 Then
             ' get non-cardinal number properties
-            Utilities.XmlUtilities.ReadProperties(subIterator, Me, "General", False)
+            XmlUtilities.ReadProperties(subIterator, Me, "General", False)
 
             ' get cardinal number properties
             Me.CardinalNumbers.ReadProperties(subIterator)
