@@ -371,7 +371,7 @@ Namespace CustomWordProblems
                 Select Case FormulaTags(i).TagType
                     Case TagTypeEnumeration.Number
                         '' get the number value from the name of the number object
-                        objKvp = TemplateTags(key)
+                        objKvp = TemplateTags.Find(Function(t) t.Key = key)
                         If objKvp IsNot Nothing Then
                             value = objKvp.Value
                             template &= value

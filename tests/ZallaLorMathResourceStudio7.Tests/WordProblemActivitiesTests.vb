@@ -48,6 +48,30 @@ Public Class WordProblemActivitiesTests
     End Sub
 
     <Fact>
+    Public Sub FractionSubtractionAnswersAreTheDifferences()
+        Dim subtraction = NewActivity(Of FractionWordProblems.ProblemsSubtraction)("FractionWordProblems.ProblemsSubtraction")
+        Assert.Equal(subtraction.NumberOfExercises, subtraction.Items.Count)
+        For Each valueSet As FractionWordProblems.ProblemsSubtractionValueSet In subtraction.ValueSets
+            Assert.True(valueSet.Result.ToDecimal() >= 0)
+            Assert.Equal(Math.Round(valueSet.Value1.ToDecimal() - valueSet.Value2.ToDecimal(), 6), Math.Round(valueSet.Result.ToDecimal(), 6))
+            Assert.DoesNotContain("<", valueSet.ProblemText)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub CustomWordProblemsAnswerEveryQuestion()
+        Dim custom = NewActivity(Of CustomWordProblems.MyWordProblems)("CustomWordProblems.MyWordProblems")
+        custom.NumberFormat = WordProblems.NumberFormatType.AllNumbersAsNumerals
+        custom.ExerciseSetGenerate()
+        Assert.Equal(custom.NumberOfExercises, custom.Items.Count)
+        For Each valueSet As CustomWordProblems.WordProblemsValueSet In custom.ValueSets
+            Assert.DoesNotContain("<", valueSet.QuestionText)
+            Assert.NotEmpty(valueSet.SolutionValue)
+            Assert.Contains(valueSet.SolutionValue, valueSet.AnswerText)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub ShoppingTotalsAreTheSumOfPriceTimesQuantity()
         Dim shopping = NewActivity(Of ConsumerMath.ShoppingProblems)("ConsumerMath.ShoppingProblems")
         shopping.ActiveProblems = "1000"
