@@ -72,7 +72,15 @@ Namespace MyMath
                     Return New Imaging.Metafile(myAssembly.GetManifestResourceStream(resourceName))
                 End If
             Next
-            Return New Bitmap(100, 100)
+            ' A missing picture is a blank metafile placeholder.
+            Using reference As New Bitmap(1, 1), g As Graphics = Graphics.FromImage(reference)
+                Dim hdc As IntPtr = g.GetHdc()
+                Try
+                    Return New Imaging.Metafile(New MemoryStream(), hdc, New RectangleF(0, 0, 100, 100), Imaging.MetafileFrameUnit.Pixel, Imaging.EmfType.EmfOnly)
+                Finally
+                    g.ReleaseHdc(hdc)
+                End Try
+            End Using
         End Function
 
 #End Region
