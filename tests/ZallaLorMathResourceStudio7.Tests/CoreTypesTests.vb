@@ -122,4 +122,17 @@ Public Class CoreTypesTests
         Return iterator
     End Function
 
+    <Fact>
+    Public Sub BalancedRandomNumbersStayInRangeAndFavourNoDigitCount()
+        Dim bands = MyMath.Utilities.SetRanges(5, 500)
+        Dim oneDigit As Integer
+        For i As Integer = 1 To 3000
+            Dim value = MyMath.Utilities.GetDistributedRandomInteger(5, 500, DistributionEnumeration.Balanced, bands)
+            Assert.InRange(value, 5, 500)
+            If value < 10 Then oneDigit += 1
+        Next
+        ' Each of the three digit bands comes up about a third of the time.
+        Assert.InRange(oneDigit, 800, 1200)
+    End Sub
+
 End Class
