@@ -11,6 +11,12 @@ Public MustInherit Class NumberQuestionActivity
 
 	Protected _valueSets As New TCollection(Of NumberQuestionValueSet)
 
+	Public ReadOnly Property ValueSets As TCollection(Of NumberQuestionValueSet)
+		Get
+			Return _valueSets
+		End Get
+	End Property
+
 	Protected MustOverride ReadOnly Property Kind As NumberQuestionKind
 
 	''' <summary> Adds the value set unless it repeats one, retrying up to 1000 times through makeValues. </summary>

@@ -64,6 +64,12 @@ Public Class OrderingNumbers
 
 #Region "COLLECTIONS"
     Private _valueSets As New TCollection(Of OrderingNumbersValueSet)
+
+    Public ReadOnly Property ValueSets As TCollection(Of OrderingNumbersValueSet)
+        Get
+            Return _valueSets
+        End Get
+    End Property
 #End Region
 
 #Region "CONSTRUCTOR"
