@@ -6,7 +6,7 @@ Imports ZallaLor.MathResourceStudio7.MyMath
 
 ''' <summary>
 ''' One question on whole numbers, with the answer on a line that the key fills in: the factors or
-''' multiples of a number, prime or composite, or the sign comparing two numbers.
+''' multiples of a number, prime or composite, the sign comparing two numbers, or how many pictures.
 ''' </summary>
 Public Class NumberQuestionExercise
 	Inherits GeneralExercise
@@ -123,6 +123,7 @@ Public Enum NumberQuestionKind
 	Multiples
 	Prime
 	Compare
+	Count
 End Enum
 
 Public Class NumberQuestionValueSet
@@ -153,6 +154,9 @@ Public Class NumberQuestionValueSet
 				Question = number
 				Question2 = Utilities.NumberToCurrentCultureFormat(Value2)
 				Answer = If(Value1 > Value2, ">", If(Value1 < Value2, "<", "="))
+			Case NumberQuestionKind.Count
+				Question = "How many?"
+				Answer = number
 		End Select
 	End Sub
 
