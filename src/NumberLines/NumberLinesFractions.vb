@@ -1,0 +1,156 @@
+Imports VisualHint.SmartPropertyGrid
+Imports System.ComponentModel
+Imports ZallaLor.MathResourceStudio7.Enumerations
+Imports ZallaLor.MathResourceStudio7.MyCollections
+Imports System.Xml
+Imports System.Xml.XPath
+
+Namespace NumberLines
+''' <summary>
+''' Fraction number lines: each displayed point is a whole number from a random start in the start
+''' range, divided by the denominator; the pupil places the fractions asked for.
+''' </summary>
+Public Class NumberLinesFractions
+    Inherits NumberLinesActivity
+
+    <PropertyValidatorAttribute(GetType(PropertyValidatorMinMax), 0, 1000), Browsable(True)>
+    Public Property MinimumStartPoint As Integer = 0
+
+    <PropertyValidatorAttribute(GetType(PropertyValidatorMinMax), 0, 1000), Browsable(True)>
+    Public Property MaximumStartPoint As Integer = 10
+
+    <PropertyValidatorAttribute(GetType(PropertyValidatorMinMax), 2, 16), Browsable(True)>
+    Public Property Denominator As Integer = 4
+
+    Private m_valueSets As New TCollection(Of NumberLinesFractionsValueSet)
+
+    Public ReadOnly Property ValueSets As TCollection(Of NumberLinesFractionsValueSet)
+        Get
+            Return m_valueSets
+        End Get
+    End Property
+
+    Public Sub New()
+        ElementName = "NumberLines.NumberLinesFractions"
+        Name = "Number Lines - Fractions"
+        Title.Text = Name
+    End Sub
+
+    Public Overrides Sub GetProperties(propGrid As VisualHint.SmartPropertyGrid.PropertyGrid)
+        If propGrid Is Nothing Then Throw New ArgumentNullException("propGrid")
+        Dim p0, p1, p2 As PropertyEnumerator
+        p0 = GetInitialProperties(propGrid)
+        p1 = propGrid.AppendSubCategory(p0, 1, "Points")
+
+        p2 = propGrid.AppendProperty(p1, 1, "Minimum Start Point", Me, "MinimumStartPoint", "")
+        p2.Property.Feel = propGrid.GetRegisteredFeel("editupdown")
+        p2.Property.Comment = "Sets the lowest value a number line can start at. Valid values: 0 - 1000."
+        p2.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
+
+        p2 = propGrid.AppendProperty(p1, 1, "Maximum Start Point", Me, "MaximumStartPoint", "")
+        p2.Property.Feel = propGrid.GetRegisteredFeel("editupdown")
+        p2.Property.Comment = "Sets the highest value a number line can start at. Valid values: 0 - 1000."
+        p2.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
+
+        p2 = propGrid.AppendProperty(p1, 1, "Denominator", Me, "Denominator", "")
+        p2.Property.Feel = propGrid.GetRegisteredFeel("editupdown")
+        p2.Property.Comment = "Sets the number of parts each unit of the number lines is divided into. Valid values: 2 - 16."
+        p2.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
+
+        GetPointProperties(propGrid, p1)
+        GetLineProperties(propGrid, p0)
+        GetFinalProperties(propGrid)
+    End Sub
+
+    Public Overrides Sub GenerateNewData()
+        m_valueSets.Clear()
+        DuplicateCount = 0
+        Dim low As Integer = Math.Min(MinimumStartPoint, MaximumStartPoint)
+        Dim high As Integer = Math.Max(MinimumStartPoint, MaximumStartPoint)
+        For i As Integer = 0 To NumberOfExercises - 1
+            Dim vs As New NumberLinesFractionsValueSet
+            vs.NumberOfDisplayedPoints = NumberOfDisplayedPoints
+            vs.NumberOfPlacementPoints = PlacementPointCount
+            vs.Denominator = Denominator
+            vs.DisplayedPointValues = DisplayedPointValues
+            ' Up to 11 tries for a start not used yet; the last duplicate is kept and counted.
+            For j As Integer = 0 To 10
+                vs.StartPoint = FormWorkspace.MyRandom.Next(low, high + 1)
+                If Not IsDuplicate(vs.StartPoint) Then Exit For
+                If j = 10 Then DuplicateCount += 1
+            Next
+            vs.CreatePoints()
+            m_valueSets.Add(vs)
+        Next
+        ShowDuplicates = DuplicateCount > 0
+    End Sub
+
+    Private Function IsDuplicate(startPoint As Integer) As Boolean
+        For Each vs As NumberLinesFractionsValueSet In m_valueSets
+            If vs.StartPoint = startPoint Then Return True
+        Next
+        Return False
+    End Function
+
+    Protected Overrides Sub CreatePointsAfterOpen()
+        For Each vs As NumberLinesFractionsValueSet In m_valueSets
+            vs.CreatePointsAfterOpen()
+        Next
+    End Sub
+
+    Public Overrides Sub CreateExercises()
+        Items.Clear()
+        For i As Integer = 0 To m_valueSets.Count - 1
+            Dim e As New NumberLinesFractionsExercise(m_valueSets(i))
+            e.ExerciseIndex = i
+            Items.Add(e)
+        Next
+    End Sub
+
+    Public Overrides Sub RefreshStructure()
+        For Each e As NumberLinesFractionsExercise In Items
+            e.RefreshStructureFormat(Appearance.MyFont, Appearance.MyColor, Appearance.MyKeyColor, ShowPlacementPoints, LineColor, LineWidth, LineFont, LineFontColor)
+            e.RefreshExerciseNumber(Numbering.MyFont, Numbering.MyColor)
+        Next
+    End Sub
+
+    Protected Overrides Sub SetupExercises(cellWidth As Integer)
+        For Each e As NumberLinesFractionsExercise In Items
+            e.Setup(cellWidth)
+        Next
+    End Sub
+
+    Public Overrides Sub Shuffle()
+        Dim order = MyMath.Utilities.GetScrambledIntegers(m_valueSets.Count)
+        Dim sets As New TCollection(Of NumberLinesFractionsValueSet)
+        For i As Integer = 0 To m_valueSets.Count - 1
+            sets.Add(m_valueSets(order(i)))
+        Next
+        m_valueSets = sets
+        CreateExercises()
+        CreateStructure()
+        RefreshStructure()
+    End Sub
+
+    Public Overrides Function WriteElement(writer As XmlWriter) As XmlWriter
+        Return WriteElementWith(writer, m_valueSets, Function(vs, w) CType(vs, NumberLinesFractionsValueSet).WriteXml(w))
+    End Function
+
+    Public Overrides Sub ReadElement(iterator As XPathNodeIterator)
+        m_valueSets.Clear()
+        ReadElementWith(iterator, Sub(i)
+                                      Dim vs As New NumberLinesFractionsValueSet
+                                      vs.ReadXml(i)
+                                      m_valueSets.Add(vs)
+                                  End Sub)
+    End Sub
+
+    Public Overrides Function Clone() As Object
+        Dim copy As NumberLinesFractions = CType(MemberwiseClone(), NumberLinesFractions)
+        copy = CType(Clone(copy), NumberLinesFractions)
+        copy.m_valueSets = CType(m_valueSets.Clone, TCollection(Of NumberLinesFractionsValueSet))
+        Return copy
+    End Function
+
+End Class
+End Namespace
