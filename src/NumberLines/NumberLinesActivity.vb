@@ -88,6 +88,8 @@ Public MustInherit Class NumberLinesActivity
     Protected Sub New()
         Instructions.Text = "Place the points on the number line."
         HasAnswerBank = False
+        ' One line per row, as wide as the column.
+        HasExercisesPerRow = False
         Appearance.HasAnswerLines = False
         Appearance.HasBackgroundGrid = False
         NumberOfExercises = 4

@@ -1,0 +1,78 @@
+Imports ZallaLor.MathResourceStudio7
+Imports ZallaLor.MathResourceStudio7.DocData
+Imports ZallaLor.MathResourceStudio7.NumberLines
+
+''' <summary>
+''' Number concept and number line activities added to a document as the main window adds them.
+''' </summary>
+Public Class NumberConceptsActivitiesTests
+
+    Private Shared Function AddSet(listName As String) As UDocumentView
+        Dim workspace As FormWorkspace = ZallaLor.MathResourceStudio7.My.MyProject.Forms.FormWorkspace
+        workspace.NewDocument()
+        Dim document As UDocumentView = workspace.ActiveDocument
+        document.AddExerciseSetElement(listName, True, True)
+        document.GenerateSet()
+        Return document
+    End Function
+
+    Private Shared Function ActiveSet(Of T As ExerciseSet)(document As UDocumentView) As T
+        Return DirectCast(document.AcquireActiveDataSection().AcquireActiveDataElement(), T)
+    End Function
+
+    <Fact>
+    Public Sub ExponentAnswersAreThePowers()
+        Dim powers = ActiveSet(Of Exponents)(AddSet("Exponents"))
+        Assert.Equal(powers.NumberOfExercises, powers.Items.Count)
+        For Each valueSet As ExponentsValueSet In powers.ValueSets
+            Assert.Contains(valueSet.Exponent, {2, 3})
+            Assert.Equal(CLng(Math.Pow(valueSet.Base, valueSet.Exponent)), CLng(valueSet.WholeNumber.Replace(",", "")))
+            Assert.Contains(valueSet.WholeNumber, powers.AnswerBank.Answers)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub RootAnswersRaisedGiveTheRadicands()
+        Dim roots = ActiveSet(Of Roots)(AddSet("Roots"))
+        For Each valueSet As RootsValueSet In roots.ValueSets
+            Assert.Equal(valueSet.Radicand, CInt(valueSet.Answer ^ valueSet.Root))
+            Assert.InRange(valueSet.Radicand, 1, 144)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub IntegerNumberLineAnswersLieOnTheLine()
+        Dim lines = ActiveSet(Of NumberLinesIntegers)(AddSet("Number Lines - Integers"))
+        Assert.Equal(lines.NumberOfExercises, lines.Items.Count)
+        For Each valueSet As NumberLinesIntegersValueSet In lines.ValueSets
+            Assert.InRange(valueSet.StartPoint, lines.MinimumStartPoint, lines.MaximumStartPoint)
+            Dim last As Long = valueSet.StartPoint + (lines.NumberOfDisplayedPoints - 1) * lines.DisplayedPointIncrement
+            Dim answers = valueSet.Points.Where(Function(p) p.IsAnswerPoint).ToList()
+            Assert.Equal(4, answers.Count)
+            For Each point As NumberLinePoint In answers
+                Assert.InRange(point.Value, valueSet.StartPoint, last)
+                Assert.False(point.IsDisplayedPointLabel)
+            Next
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub NumberLinesSavedAndOpenedKeepTheirAnswerPoints()
+        Dim document = AddSet("Number Lines - Fractions")
+        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".mrd")
+        document.FilePath = path
+        Try
+            Assert.True(document.Save())
+            Dim opened As New UDocumentView With {.FileName = "Opened", .FilePath = path, .OpeningSavedDocument = True}
+            Assert.True(opened.Open(path, False))
+            opened.SetupAfterOpenFromFile()
+
+            Dim answerValues = Function(d As UDocumentView) ActiveSet(Of NumberLinesFractions)(d).ValueSets.
+                Select(Function(v) String.Join(" ", v.Points.Where(Function(p) p.IsAnswerPoint).Select(Function(p) p.Value.ToString("0.##")))).ToList()
+            Assert.Equal(answerValues(document), answerValues(opened))
+        Finally
+            IO.File.Delete(path)
+        End Try
+    End Sub
+
+End Class
