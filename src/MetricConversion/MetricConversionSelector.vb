@@ -1,4 +1,5 @@
 Imports ZallaLor.MathResourceStudio7.MyCollections
+Imports ZallaLor.MathResourceStudio7.Measurement
 
 Namespace MetricConversion
 ''' <summary>
