@@ -1,0 +1,68 @@
+Imports ZallaLor.MathResourceStudio7
+Imports ZallaLor.MathResourceStudio7.DocData
+Imports ZallaLor.MathResourceStudio7.Measurement
+
+''' <summary>
+''' Measurement and time conversion activities added to a document as the main window adds them.
+''' </summary>
+Public Class MeasurementActivitiesTests
+
+    Private Shared Function AddSet(listName As String) As UDocumentView
+        Dim workspace As FormWorkspace = ZallaLor.MathResourceStudio7.My.MyProject.Forms.FormWorkspace
+        workspace.NewDocument()
+        Dim document As UDocumentView = workspace.ActiveDocument
+        document.AddExerciseSetElement(listName, True, True)
+        document.GenerateSet()
+        Return document
+    End Function
+
+    Private Shared Function ActiveSet(Of T As ExerciseSet)(document As UDocumentView) As T
+        Return DirectCast(document.AcquireActiveDataSection().AcquireActiveDataElement(), T)
+    End Function
+
+    <Fact>
+    Public Sub TemperatureAnswersFollowTheConversionFormula()
+        Dim temperatureSet = ActiveSet(Of TemperatureConversion)(AddSet("Temperature Conversion"))
+        temperatureSet.Task = TemperatureConversionTaskEnumeration.Mixed
+        temperatureSet.ExerciseSetGenerate()
+        Assert.Equal(temperatureSet.NumberOfExercises, temperatureSet.Items.Count)
+        For Each valueSet As TemperatureConversionValueSet In temperatureSet.ValueSets
+            Dim expected As Decimal = If(valueSet.Task = 0, (valueSet.ConversionValue - 32) * 5 / 9, valueSet.ConversionValue * 9 / 5 + 32)
+            Assert.Equal(expected, valueSet.ConvertedValue)
+            Assert.EndsWith(If(valueSet.Task = 0, "F", "C"), valueSet.FormattedQuestion)
+        Next
+        Assert.Contains(DirectCast(temperatureSet.ValueSets(0), TemperatureConversionValueSet).FormattedSolution, temperatureSet.AnswerBank.Answers)
+    End Sub
+
+    <Fact>
+    Public Sub TimeConversionsWithoutRemaindersGiveWholeUnits()
+        Dim timeSet = ActiveSet(Of TimeConversions)(AddSet("Time Conversions"))
+        timeSet.Remainders = TimeConversionRemaindersEnumeration.NoRemainders
+        timeSet.ExerciseSetGenerate()
+        For Each valueSet As TimeConversionValueSet In timeSet.ValueSets
+            ' The default pairs are seconds, minutes and hours, all 60 apart.
+            Assert.True(valueSet.ConvertedValue = valueSet.OriginalValue * 60 OrElse valueSet.ConvertedValue * 60 = valueSet.OriginalValue, valueSet.UnitPairName)
+            Assert.Equal(MyMath.Utilities.NumberToCurrentCultureFormat(valueSet.ConvertedValue) & " " & valueSet.ConvertedAbbreviation, valueSet.FormattedSolution)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub MetricConversionSavedAndOpenedKeepsItsExercises()
+        Dim document = AddSet("Metric Conversion")
+        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".mrd")
+        document.FilePath = path
+        Try
+            Assert.True(document.Save())
+            Dim opened As New UDocumentView With {.FileName = "Opened", .FilePath = path, .OpeningSavedDocument = True}
+            Assert.True(opened.Open(path, False))
+            opened.SetupAfterOpenFromFile()
+            Dim before = ActiveSet(Of MetricConversion.MetricConversion)(document).ValueSets.Select(Function(v) CStr(v.FormattedQuestion & "=" & v.FormattedSolution)).ToList()
+            Dim after = ActiveSet(Of MetricConversion.MetricConversion)(opened).ValueSets.Select(Function(v) CStr(v.FormattedQuestion & "=" & v.FormattedSolution)).ToList()
+            Assert.Equal(before, after)
+            Assert.DoesNotContain(before, Function(s) s.EndsWith("=0"))
+        Finally
+            IO.File.Delete(path)
+        End Try
+    End Sub
+
+End Class
