@@ -65,4 +65,16 @@ Public Class MeasurementActivitiesTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub MetricMeasuresMoveTheDecimalPointOnePlacePerLevel()
+        Dim metricSet = ActiveSet(Of MetricMeasure)(AddSet("Metric Weights and Measures"))
+        Assert.Equal(metricSet.NumberOfExercises, metricSet.Items.Count)
+        For Each valueSet As MetricMeasureValueSet In metricSet.ValueSets
+            ' The default units are mm and cm, one level apart.
+            Dim expected As Decimal = If(valueSet.OriginalUnit.Abbreviation = "cm", valueSet.OriginalUnit.Value * 10D, valueSet.OriginalUnit.Value / 10D)
+            Assert.Equal(expected, valueSet.ConvertedUnit.Value)
+            Assert.NotEqual(valueSet.OriginalUnit.Abbreviation, valueSet.ConvertedUnit.Abbreviation)
+        Next
+    End Sub
+
 End Class
