@@ -20,10 +20,8 @@ Public MustInherit Class ConversionOperations
 
 	''' <summary>A new value set with its solution calculated, or Nothing when no conversion is selected.</summary>
 	Protected MustOverride Function CreateValueSet() As Object
-	Protected MustOverride Function NewEmptyValueSet() As Object
-	''' <summary>Restores what the value set does not save, after it is read.</summary>
-	Protected Overridable Sub CompleteValueSet(ByVal valueSet As Object)
-	End Sub
+	''' <summary>Reads one saved value set; the iterator is on its valueSet element.</summary>
+	Protected MustOverride Function ReadValueSet(ByVal iterator As XPathNodeIterator) As Object
 	Protected Overridable Sub WriteSettings(ByVal writer As XmlWriter)
 	End Sub
 	Protected Overridable Sub ReadSettings(ByVal iterator As XPathNodeIterator)
@@ -96,10 +94,7 @@ Public MustInherit Class ConversionOperations
 			' Each exercise holds one value set element, read from its own iterator.
 			Dim nodeValueSet As XPathNodeIterator = listOfExercises.Current.SelectChildren(XPathNodeType.Element)
 			If nodeValueSet.MoveNext() Then
-				Dim valueSet As Object = NewEmptyValueSet()
-				valueSet.ReadXml(nodeValueSet)
-				CompleteValueSet(valueSet)
-				ValueSets.Add(valueSet)
+				ValueSets.Add(ReadValueSet(nodeValueSet))
 			End If
 		End While
 	End Sub

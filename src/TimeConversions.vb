@@ -126,8 +126,10 @@ Public Class TimeConversions
 		Return valueSet
 	End Function
 
-	Protected Overrides Function NewEmptyValueSet() As Object
-		Return New TimeConversionValueSet
+	Protected Overrides Function ReadValueSet(ByVal iterator As XPathNodeIterator) As Object
+		Dim valueSet As New TimeConversionValueSet
+		valueSet.ReadXml(iterator)
+		Return valueSet
 	End Function
 
 	Protected Overrides Sub WriteSettings(ByVal writer As XmlWriter)

@@ -105,13 +105,12 @@ Public Class TemperatureConversion
 		Return valueSet
 	End Function
 
-	Protected Overrides Function NewEmptyValueSet() As Object
-		Return New TemperatureConversionValueSet
+	Protected Overrides Function ReadValueSet(ByVal iterator As Xml.XPath.XPathNodeIterator) As Object
+		Dim valueSet As New TemperatureConversionValueSet
+		valueSet.ReadXml(iterator)
+		valueSet.CalculateConversion()
+		Return valueSet
 	End Function
-
-	Protected Overrides Sub CompleteValueSet(ByVal valueSet As Object)
-		DirectCast(valueSet, TemperatureConversionValueSet).CalculateConversion()
-	End Sub
 
 End Class
 End Namespace

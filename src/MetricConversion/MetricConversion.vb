@@ -153,12 +153,15 @@ Public Class MetricConversion
 		Return valueSet
 	End Function
 
-	Protected Overrides Function NewEmptyValueSet() As Object
-		Return New MetricConversionValueSet
+	Protected Overrides Function ReadValueSet(ByVal iterator As XPathNodeIterator) As Object
+		Dim valueSet As New MetricConversionValueSet
+		valueSet.ReadXml(iterator)
+		CompleteValueSet(valueSet)
+		Return valueSet
 	End Function
 
 	''' <summary>The value set saves only its units and value; the settings give the rest.</summary>
-	Protected Overrides Sub CompleteValueSet(ByVal valueSet As Object)
+	Private Sub CompleteValueSet(ByVal valueSet As Object)
 		Dim vs As MetricConversionValueSet = DirectCast(valueSet, MetricConversionValueSet)
 		vs.ConversionDirection = ConversionDirection
 		vs.ConversionType = ConversionType

@@ -77,4 +77,35 @@ Public Class MeasurementActivitiesTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub USWeightsWithoutRemaindersKeepTheOunces()
+        Dim usSet = ActiveSet(Of USMeasure)(AddSet("US Weights and Measures"))
+        usSet.Remainders = USMeasureRemaindersEnumeration.NoRemainders
+        usSet.ExerciseSetGenerate()
+        Dim ounces As New Dictionary(Of String, Decimal) From {{"oz", 1D}, {"lb", 16D}, {"t", 32000D}}
+        For Each valueSet As USMeasureValueSet In usSet.ValueSets
+            If valueSet.FormattedSolution.EndsWith(" " & valueSet.ConvertedUnit.Abbreviation) Then
+                Assert.Equal(valueSet.OriginalUnit.Value * ounces(valueSet.OriginalUnit.Abbreviation), valueSet.ConvertedUnit.Value * ounces(valueSet.ConvertedUnit.Abbreviation))
+            End If
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub USMeasureSavedAndOpenedKeepsItsExercises()
+        Dim document = AddSet("US Weights and Measures")
+        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".mrd")
+        document.FilePath = path
+        Try
+            Assert.True(document.Save())
+            Dim opened As New UDocumentView With {.FileName = "Opened", .FilePath = path, .OpeningSavedDocument = True}
+            Assert.True(opened.Open(path, False))
+            opened.SetupAfterOpenFromFile()
+            Dim before = ActiveSet(Of USMeasure)(document).ValueSets.Select(Function(v) CStr(v.FormattedQuestion & "=" & v.FormattedSolution)).ToList()
+            Dim after = ActiveSet(Of USMeasure)(opened).ValueSets.Select(Function(v) CStr(v.FormattedQuestion & "=" & v.FormattedSolution)).ToList()
+            Assert.Equal(before, after)
+        Finally
+            IO.File.Delete(path)
+        End Try
+    End Sub
+
 End Class
