@@ -49,10 +49,14 @@ Public MustInherit Class ConversionOperations
 		If DuplicateCount > 0 Then ShowDuplicates = True
 	End Sub
 
+	Protected Overridable Function NewExercise(ByVal valueSet As Object) As ConversionExercise
+		Return New ConversionExercise(valueSet)
+	End Function
+
 	Public Overrides Sub CreateExercises()
 		Items.Clear()
 		For i As Integer = 0 To ValueSets.Count - 1
-			Dim exercise As New ConversionExercise(ValueSets(i))
+			Dim exercise As ConversionExercise = NewExercise(ValueSets(i))
 			exercise.ExerciseIndex = i
 			Items.Add(exercise)
 		Next

@@ -108,4 +108,19 @@ Public Class MeasurementActivitiesTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub ThermometerTemperaturesLieOnTheScaleMarks()
+        Dim thermometerSet = ActiveSet(Of ReadingThermometers)(AddSet("Reading Thermometers"))
+        thermometerSet.Scale = ReadingThermometersScaleEnumeration.Mixed
+        thermometerSet.ExerciseSetGenerate()
+        Assert.Equal(thermometerSet.NumberOfExercises, thermometerSet.Items.Count)
+        For Each valueSet As ReadingThermometersValueSet In thermometerSet.ValueSets
+            Assert.InRange(valueSet.Value, valueSet.ScaleLow + 1, valueSet.ScaleHigh - 1)
+            Assert.Equal(0, (valueSet.Value - valueSet.ScaleLow) Mod valueSet.ScaleStep)
+        Next
+        Using picture As New Drawing.Bitmap(400, 400), graphics As Drawing.Graphics = Drawing.Graphics.FromImage(picture)
+            thermometerSet.Items(0).Draw(graphics, 0, 0, 1.0F, Drawing.StringFormat.GenericDefault, True, False)
+        End Using
+    End Sub
+
 End Class
