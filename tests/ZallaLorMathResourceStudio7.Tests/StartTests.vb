@@ -9,6 +9,8 @@ Public Class StartTests
     <Fact>
     Public Sub MainWindowStartsWithSettingsActivitiesAndANewDocument_AndItsCloseWritesTheSettings()
         Dim forms = ZallaLor.MathResourceStudio7.My.MyProject.Forms
+        ' A fresh start: the window other tests worked in is let go first.
+        forms.FormWorkspace = Nothing
         Dim workspace As FormWorkspace = forms.FormWorkspace
         workspace.Show()
         Application.DoEvents()
