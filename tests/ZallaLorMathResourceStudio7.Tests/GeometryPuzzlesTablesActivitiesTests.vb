@@ -100,4 +100,16 @@ Public Class GeometryPuzzlesTablesActivitiesTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub CircleDrillAdditionRingAnswersAreTheTargetPlusEachValue()
+        Dim drill = AddSet(Of CircleDrills.CircleDrillAddition)("CircleDrills.CircleDrillAddition")
+        Assert.NotEmpty(drill.ValueSets)
+        For Each valueSet As CircleDrills.CircleDrillValueSet In drill.ValueSets
+            Assert.NotEmpty(valueSet.MyRingValues)
+            For i As Integer = 0 To valueSet.MyRingValues.Count - 1
+                Assert.Equal(valueSet.Target + valueSet.MyRingValues(i), valueSet.MySolutions(i))
+            Next
+        Next
+    End Sub
+
 End Class
