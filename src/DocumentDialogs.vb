@@ -213,13 +213,15 @@ Public Class FormPrintDialog
         _preparing = True
         MyPrinterSettings = DirectCast(document.PrinterSettings.Clone(), PrinterSettings)
         MyPrinterSettings.DefaultPageSettings.Margins = DirectCast(document.DefaultPageSettings.Margins.Clone(), Margins)
+        MyPrinterSettings.DefaultPageSettings.PaperSize = document.DefaultPageSettings.PaperSize
+        MyPrinterSettings.DefaultPageSettings.Landscape = document.DefaultPageSettings.Landscape
         _currentPage = currentPage
         _printers.Items.Clear()
         For Each printerName As String In PrinterSettings.InstalledPrinters
             _printers.Items.Add(printerName)
         Next
         _printers.SelectedItem = MyPrinterSettings.PrinterName
-        _fromPage.Maximum = Math.Max(1, MyPrinterSettings.MaximumPage)
+        _fromPage.Maximum = Math.Max(1, document.PrinterSettings.MaximumPage)
         _toPage.Maximum = _fromPage.Maximum
         _fromPage.Value = 1
         _toPage.Value = _toPage.Maximum

@@ -36,6 +36,7 @@ Public Class FormUpdate
 
         'Get local version numbers and display
         LabelInstalledVersion.Text = "Installed version:   " & Application.ProductVersion
+        LabelReleaseDate.Text = String.Empty
 
 
         ' Any failure, such as a network error, a non-numeric part or too few fields, shows the
@@ -47,7 +48,7 @@ Public Class FormUpdate
             ' This setting lives on ServicePointManager for the whole process, so it also applies
             ' to every later web request in the application.
             System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls Or System.Net.SecurityProtocolType.Tls11 Or System.Net.SecurityProtocolType.Tls12
-            Dim url As New Uri("https://www.zallalor.com/common/versions/mathresourcestudio7pvw.txt")
+            Dim url As New Uri(My.Settings.UpdateAddress)
 
             Dim sr As New StreamReader(strmBld.OpenRead(url))
             Dim sData As String = sr.ReadToEnd

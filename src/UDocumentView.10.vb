@@ -328,10 +328,10 @@ Partial Public Class UDocumentView
                         .Refresh()
 
                         'set the printerSettings
-                        PrintDocument1.PrinterSettings = CType(Utilities.DeepClone(.MyPrinterSettings), PrinterSettings)
+                        PrintDocument1.PrinterSettings = .MyPrinterSettings
 
                         'set the document defaultSettings
-                        PrintDocument1.DefaultPageSettings = CType(Utilities.DeepClone(.MyPrinterSettings.DefaultPageSettings), PageSettings)
+                        PrintDocument1.DefaultPageSettings = CType(.MyPrinterSettings.DefaultPageSettings.Clone(), PageSettings)
 
                         'determine whether or not to collate pages
                         If .RadDropDownListCollating.SelectedIndex = 0 Then
@@ -561,11 +561,19 @@ Partial Public Class UDocumentView
     ''' </summary>
     Private Sub PrintDocument1_PrintPage(ByVal sender As Object, ByVal e As PrintPageEventArgs) Handles PrintDocument1.PrintPage
 
-        Dim iPageLeft As Integer = e.PageSettings.Margins.Left
-        Dim iPageTop As Integer = e.PageSettings.Margins.Top
+        ' Where the graphics origin lies on the paper: at the margins where OriginAtMargins moves it
+        ' (Windows), at the paper's corner where it does not (Mono).
+        Dim iPageLeft As Integer = e.PageSettings.HardMarginX + e.Graphics.Transform.OffsetX
+        Dim iPageTop As Integer = e.PageSettings.HardMarginY + e.Graphics.Transform.OffsetY
 
         Try
-            Me.DocumentPages.Pages(m_printPageCount).Draw(e.Graphics, iPageLeft, iPageTop, 1.0F, m_printKey, True, Me.DocumentPages.Pages.Count)
+            ' Mono's printer graphics places DrawString's text in points while lines are in hundredths
+            ' of an inch, so the page is drawn as the page view draws it, at 300 dpi, then printed.
+            Using pageImage As New Bitmap(DocumentPages.PageWidth * 3, DocumentPages.PageHeight * 3), pageGraphics As Graphics = Graphics.FromImage(pageImage)
+                pageGraphics.Clear(Color.White)
+                Me.DocumentPages.Pages(m_printPageCount).Draw(pageGraphics, 0, 0, 3.0F, m_printKey, True, Me.DocumentPages.Pages.Count)
+                e.Graphics.DrawImage(pageImage, -iPageLeft, -iPageTop, DocumentPages.PageWidth, DocumentPages.PageHeight)
+            End Using
         Catch ex As ArgumentOutOfRangeException
             e.HasMorePages = False
             m_printPageCount = 0

@@ -135,7 +135,7 @@ Partial Public Class UDocumentView
 
     Public Property BoundsWidth() As Integer
         Get
-            Return _boundsWidth
+            Return DocumentPages.PrintSettings.PaperWidth
         End Get
         Set(ByVal value As Integer)
             _boundsWidth = value
@@ -145,7 +145,7 @@ Partial Public Class UDocumentView
 
     Public Property BoundsHeight() As Integer
         Get
-            Return _boundsHeight
+            Return DocumentPages.PrintSettings.PaperHeight
         End Get
         Set(ByVal value As Integer)
             _boundsHeight = value

@@ -427,7 +427,7 @@ Partial Public Class UDocumentView
                         ' Matches the PaperKind enum name against the stored, trimmed string. The
                         ' first match wins.
                         If printerPaperSize.Kind.ToString = DocumentPages.PrintSettings.PaperSizeKind.Trim Then
-                            PrintDocument1.PrinterSettings.DefaultPageSettings.PaperSize = printerPaperSize
+                            PrintDocument1.DefaultPageSettings.PaperSize = printerPaperSize
                             paperSizeFound = True
                             ' The printer's paper of the matching kind can differ in size from the
                             ' stored one. In that case a custom size with the document's own width
@@ -447,11 +447,11 @@ Partial Public Class UDocumentView
                     ' Makes a custom paper size named after the stored kind, using the stored
                     ' width and height in hundredths of an inch.
                     Dim newPaperSize As New PaperSize(DocumentPages.PrintSettings.PaperSizeKind, DocumentPages.PrintSettings.PaperWidth, DocumentPages.PrintSettings.PaperHeight)
-                    PrintDocument1.PrinterSettings.DefaultPageSettings.PaperSize = newPaperSize
+                    PrintDocument1.DefaultPageSettings.PaperSize = newPaperSize
                 End If
                 If paperSizeAltered Then
                     Dim newPaperSize As New PaperSize(DocumentPages.PrintSettings.PaperSizeKind, DocumentPages.PrintSettings.PaperWidth, DocumentPages.PrintSettings.PaperHeight)
-                    PrintDocument1.PrinterSettings.DefaultPageSettings.PaperSize = newPaperSize
+                    PrintDocument1.DefaultPageSettings.PaperSize = newPaperSize
                 End If
 
                 Try
@@ -495,12 +495,12 @@ Partial Public Class UDocumentView
             Else
                 'papersizekind was blank
                 Dim newPaperSize As New PaperSize("Letter", DocumentPages.PrintSettings.PaperWidth, DocumentPages.PrintSettings.PaperHeight)
-                PrintDocument1.PrinterSettings.DefaultPageSettings.PaperSize = newPaperSize
+                PrintDocument1.DefaultPageSettings.PaperSize = newPaperSize
             End If
         Else
             'no printer installed
             Dim newPaperSize As New PaperSize("Letter", DocumentPages.PrintSettings.PaperWidth, DocumentPages.PrintSettings.PaperHeight)
-            PrintDocument1.PrinterSettings.DefaultPageSettings.PaperSize = newPaperSize
+            PrintDocument1.DefaultPageSettings.PaperSize = newPaperSize
         End If
 
         ' If the printer cannot report the size, the document's stored width and height are used.
