@@ -27,7 +27,7 @@ Namespace MyMath
         Public Function DeepClone(Of T)(ByVal source As T) As T
             If source Is Nothing Then Return Nothing
             ' Printer settings hold printer data the runtime may not serialize; their own Clone
-            ' copies them whole.
+            ' copies the printer (under Mono not the page range nor the copies).
             If TypeOf source Is Printing.PrinterSettings Then Return CType(CType(source, ICloneable).Clone(), T)
             Using stream As New MemoryStream()
                 Dim formatter As New BinaryFormatter()
