@@ -35,7 +35,7 @@ Public Class FormDocumentDialog
     End Function
 
     Protected Sub AddButtons()
-        Dim ok As New Button With {.Text = "OK", .DialogResult = DialogResult.OK, .Location = New Point(ClientSize.Width - 174, _nextTop + 4)}
+        Dim ok As New Button With {.Text = "OK", .Location = New Point(ClientSize.Width - 174, _nextTop + 4)}
         Dim cancel As New Button With {.Text = "Cancel", .DialogResult = DialogResult.Cancel, .Location = New Point(ClientSize.Width - 90, _nextTop + 4)}
         AddHandler ok.Click, AddressOf ButtonOK_Click
         Controls.Add(ok)
@@ -53,7 +53,7 @@ Public Class FormDocumentDialog
     End Function
 
     Private Sub ButtonOK_Click(sender As Object, e As System.EventArgs)
-        If Not AcceptValues() Then DialogResult = DialogResult.None
+        If AcceptValues() Then DialogResult = DialogResult.OK
     End Sub
 
 End Class

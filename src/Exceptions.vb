@@ -71,7 +71,7 @@ Public Module Exceptions
                         stackTrace = stackTrace.Substring(index1, stackTrace.Length - index1)
                     End If
                     Dim index2 As Integer = stackTrace.IndexOf(":", StringComparison.OrdinalIgnoreCase)
-                    If index2 <> -1 Then
+                    If index1 <> -1 AndAlso index2 <> -1 Then
                         stackTrace = stackTrace.Substring(index2, stackTrace.Length - index2)
                     End If
                     If stackTrace.IndexOfAny("\".ToCharArray) = -1 Then
@@ -148,7 +148,7 @@ Public Module Exceptions
                         source = source.Substring(index1, source.Length - index1)
                     End If
                     Dim index2 As Integer = source.IndexOf(":", StringComparison.OrdinalIgnoreCase)
-                    If index2 <> -1 Then
+                    If index1 <> -1 AndAlso index2 <> -1 Then
                         source = source.Substring(index2, source.Length - index2)
                     End If
                     If source.IndexOfAny("\".ToCharArray) = -1 Then

@@ -58,13 +58,14 @@ Partial Public Class FormWorkspace
             view.FileName = "Document" & m_documentCount
             view.FilePath = String.Empty
         Else
-            view.FileName = IO.Path.GetFileNameWithoutExtension(path)
+            view.FileName = FileUtilities.GetFileNameFromPath(path)
             view.FilePath = path
         End If
         Dim tab = AddDocumentTab(view)
         tab.Tooltip = view.FilePath
         If view.Open(path, isTemplate) Then
             view.SetupAfterOpenFromFile()
+            view.DocumentIsChanged = False
             If Not isTemplate Then RecentDocumentUtilities.AddToRecentDocuments(path)
         Else
             RemoveDocumentTab(tab)
@@ -169,10 +170,10 @@ Partial Public Class FormWorkspace
     End Sub
 
     Public Sub UpdateMoveButtons()
-        Dim view = ActiveDocument
-        Dim hasSections = view IsNot Nothing AndAlso view.DocumentData.Sections.Count > 0
-        ButtonMoveUp.Enabled = hasSections
-        ButtonMoveDown.Enabled = hasSections
+        Dim section = ActiveDocument?.AcquireActiveDataSection()
+        Dim element = section?.AcquireActiveDataElement()
+        ButtonMoveUp.Enabled = element IsNot Nothing AndAlso element.Index > 0
+        ButtonMoveDown.Enabled = element IsNot Nothing AndAlso element.Index < section.DataElements.Count - 1
     End Sub
 
     Private Sub TabControlDocuments_SelectedTabChanged(sender As Object, e As System.EventArgs) Handles TabControlDocuments.SelectedTabChanged
@@ -322,10 +323,12 @@ Partial Public Class FormWorkspace
 
     Private Sub MenuItemUndo_Click(sender As Object, e As System.EventArgs) Handles MenuItemUndo.Click, ButtonUndo.Click
         ActiveDocument?.Undo()
+        UpdateAllButtons()
     End Sub
 
     Private Sub MenuItemRedo_Click(sender As Object, e As System.EventArgs) Handles MenuItemRedo.Click, ButtonRedo.Click
         ActiveDocument?.Redo()
+        UpdateAllButtons()
     End Sub
 
     Private Sub MenuItemCut_Click(sender As Object, e As System.EventArgs) Handles MenuItemCut.Click, ButtonCut.Click

@@ -420,6 +420,8 @@ Partial Public Class UDocumentView
         ' Post-build drawing follows the last build, and AddUndo comes last, so each call adds
         ' exactly one undo step after the page is final.
         Me.DrawPagePostBuild()
+        FormWorkspace.UpdateEditButtons()
+        FormWorkspace.UpdateMoveButtons()
         Me.AddUndo()
     End Sub
 
@@ -445,6 +447,8 @@ Partial Public Class UDocumentView
             Me.BuildDocument(True)
         End If
         Me.DrawPagePostBuild()
+        FormWorkspace.UpdateEditButtons()
+        FormWorkspace.UpdateMoveButtons()
         Me.AddUndo()
     End Sub
 
@@ -457,6 +461,8 @@ Partial Public Class UDocumentView
         Me.SetDocumentNumberingWidth()
         Me.BuildDocument(True)
         Me.DrawPagePostBuild()
+        FormWorkspace.UpdateEditButtons()
+        FormWorkspace.UpdateMoveButtons()
         Me.AddUndo()
     End Sub
 

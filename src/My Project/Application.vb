@@ -13,5 +13,13 @@ Namespace My
             MainForm = My.Forms.FormWorkspace
         End Sub
 
+        ''' <summary>
+        ''' An exception that no handler caught goes to the program's error report; the program goes on.
+        ''' </summary>
+        Private Sub MyApplication_UnhandledException(sender As Object, e As ApplicationServices.UnhandledExceptionEventArgs) Handles Me.UnhandledException
+            Exceptions.Handle(e.Exception)
+            e.ExitApplication = False
+        End Sub
+
     End Class
 End Namespace

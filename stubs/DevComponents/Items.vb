@@ -192,7 +192,9 @@ Namespace Global.DevComponents.DotNetBar
 
         Public Sub New()
             MyBase.New(New FixedSizeHost(New TextBox With {.Width = 80}))
-            AddHandler Box.KeyUp, Sub(s, e) RaiseEvent KeyUp(Me, e)
+            ' Raised as its box takes each key: Mono drops a key's release while a tool strip holds the
+            ' keyboard, so the box's own KeyUp would not come.
+            AddHandler Box.KeyDown, Sub(s, e) RaiseEvent KeyUp(Me, e)
         End Sub
 
         Private ReadOnly Property Box As TextBox
