@@ -96,7 +96,7 @@ Public Class CountHowManyExercise
 		MyBase.Draw(graphics, offsetLeft, offsetTop, zoom, myStringFormat, drawKey, toPrinter)
 		If Picture Is Nothing Then Exit Sub
 		For i As Integer = 0 To ValueSet.Value1 - 1
-			Dim x As Integer = InnerLeft + (i Mod PicturesPerRow) * (PictureSize + PictureGap)
+			Dim x As Integer = Left + ExerciseNumberingAreaWidth + (i Mod PicturesPerRow) * (PictureSize + PictureGap)
 			Dim y As Integer = Top + (i \ PicturesPerRow) * (PictureSize + PictureGap)
 			graphics.DrawImage(Picture, x * zoom - offsetLeft, y * zoom - offsetTop, PictureSize * zoom, PictureSize * zoom)
 		Next

@@ -15,7 +15,8 @@ Public Class DocumentPages
     Public Property MyHeaderProperties As New HeaderProperties
     Public Property MyFooterProperties As New FooterProperties
     Public Property BackgroundImage As Image
-    Public Property BackgroundStretch As Boolean
+    ''' <summary> As the Background dialog sets it: 1 printable area, 2 margins, 3 page edges. </summary>
+    Public Property BackgroundStretch As Integer
     Public Property BackgroundFirstPageOnly As Boolean
     Public Property BackgroundVisible As Boolean
     Public Property PageWidth As Integer = 850
@@ -89,6 +90,7 @@ Public Class DocumentPages
         If BackgroundVisible AndAlso (Not BackgroundFirstPageOnly OrElse newPage.Index = 0) Then
             newPage.BackgroundImage = BackgroundImage
             newPage.BackgroundStretch = BackgroundStretch
+            newPage.PrintableArea = New Rectangle(PrintSettings.PrintableAreaLeft, PrintSettings.PrintableAreaTop, PrintSettings.PrintableAreaWidth, PrintSettings.PrintableAreaHeight)
         End If
         newPage.InitialTop = newPage.InsideTop + newPage.HeaderHeight
         newPage.CurrentTop = newPage.InitialTop
@@ -190,7 +192,8 @@ Public Class Page
     Public Property MyHeader As Header
     Public Property MyFooter As Footer
     Public Property BackgroundImage As Image
-    Public Property BackgroundStretch As Boolean
+    Public Property BackgroundStretch As Integer
+    Public Property PrintableArea As Rectangle
     Public ReadOnly Property SectionSegments As New TCollection(Of PageSectionSegment)
 
     ''' <summary>
@@ -202,13 +205,18 @@ Public Class Page
         Using myStringFormat As New StringFormat(StringFormat.GenericTypographic)
             myStringFormat.FormatFlags = myStringFormat.FormatFlags Or StringFormatFlags.MeasureTrailingSpaces
             If BackgroundImage IsNot Nothing Then
-                If BackgroundStretch Then
-                    graphics.DrawImage(BackgroundImage, -offsetLeft, -offsetTop, PageWidth * zoom, PageHeight * zoom)
-                Else
-                    Dim imageWidth As Single = BackgroundImage.Width * 100.0F / BackgroundImage.HorizontalResolution
-                    Dim imageHeight As Single = BackgroundImage.Height * 100.0F / BackgroundImage.VerticalResolution
-                    graphics.DrawImage(BackgroundImage, InsideLeft * zoom - offsetLeft, InsideTop * zoom - offsetTop, imageWidth * zoom, imageHeight * zoom)
-                End If
+                Select Case BackgroundStretch
+                    Case 1
+                        graphics.DrawImage(BackgroundImage, PrintableArea.Left * zoom - offsetLeft, PrintableArea.Top * zoom - offsetTop, PrintableArea.Width * zoom, PrintableArea.Height * zoom)
+                    Case 2
+                        graphics.DrawImage(BackgroundImage, InsideLeft * zoom - offsetLeft, InsideTop * zoom - offsetTop, InsideWidth * zoom, InsideHeight * zoom)
+                    Case 3
+                        graphics.DrawImage(BackgroundImage, -offsetLeft, -offsetTop, PageWidth * zoom, PageHeight * zoom)
+                    Case Else
+                        Dim imageWidth As Single = BackgroundImage.Width * 100.0F / BackgroundImage.HorizontalResolution
+                        Dim imageHeight As Single = BackgroundImage.Height * 100.0F / BackgroundImage.VerticalResolution
+                        graphics.DrawImage(BackgroundImage, InsideLeft * zoom - offsetLeft, InsideTop * zoom - offsetTop, imageWidth * zoom, imageHeight * zoom)
+                End Select
             End If
             If MyHeader IsNot Nothing Then
                 MyHeader.SetTotalPageCount(pageCount)
@@ -325,10 +333,9 @@ Public Class DisplayElement
     Public ReadOnly Property Rows As New TCollection(Of DisplayRow)
 
     ''' <summary>
-    ''' Drops the rows; their items belong to the elements and are not disposed.
+    ''' Keeps the rows, which the pages still draw; their items belong to the elements.
     ''' </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
-        Rows.Clear()
     End Sub
 
 End Class

@@ -51,7 +51,7 @@ Public Class PictorialAdditionExercise
         For Each number As Number In NumberGroup.Numbers
             Dim count As Integer = CInt(Math.Max(number.DecimalValue, 0))
             For i As Integer = 0 To count - 1
-                Dim x As Integer = InnerLeft + (i Mod PicturesPerRow) * (PictureSize + PictureGap)
+                Dim x As Integer = Left + ExerciseNumberingAreaWidth + (i Mod PicturesPerRow) * (PictureSize + PictureGap)
                 Dim y As Integer = rowTop + (i \ PicturesPerRow) * (PictureSize + PictureGap)
                 graphics.DrawImage(Picture, x * zoom - offsetLeft, y * zoom - offsetTop, PictureSize * zoom, PictureSize * zoom)
             Next

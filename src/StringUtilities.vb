@@ -17,7 +17,8 @@ Module StringUtilities
     ''' </summary>
     Private MyGraphics As Graphics = MyTextBox.CreateGraphics
     ''' <summary>
-    ''' Set by MyRichTextBox_ContentsResized and read by GetTextLines to size its box.
+    ''' Set by GetTextLines (and by MyRichTextBox_ContentsResized where the box raises it) to size
+    ''' its box.
     ''' </summary>
     Private m_myRichTextBoxHeight As Integer
 
@@ -815,6 +816,8 @@ Module StringUtilities
 
             'Instantiate a new blank RichTextBox with a width slightly less than specified label width
             myRichTextBox = New RichTextBox
+            ' Mono wraps the text only in a box whose handle is made.
+            myRichTextBox.CreateControl()
             AddHandler myRichTextBox.ContentsResized, AddressOf MyRichTextBox_ContentsResized
             myRichTextBox.ScrollBars = RichTextBoxScrollBars.None
             myRichTextBox.ShowSelectionMargin = False 'Set this to true to check calculations
@@ -826,9 +829,9 @@ Module StringUtilities
             ' Wrapping happens at 94% of the requested width, e.g. 300 gives a 282-pixel box, so
             ' lines come out shorter than the width passed in.
             myRichTextBox.Width = CInt(Convert.ToDouble(width) * 0.94)
-            ' Height comes from the last ContentsResized event stored in the module field. If none
-            ' has fired during this call, the height from an earlier call is used. Rows below that
-            ' height are never scanned.
+            ' The content's height, which Mono never reports through ContentsResized: down to the
+            ' foot of the last character's line. Rows below that height are never scanned.
+            m_myRichTextBoxHeight = myRichTextBox.GetPositionFromCharIndex(myRichTextBox.TextLength - 1).Y + myRichTextBox.Font.Height
             myRichTextBox.Height = m_myRichTextBoxHeight
             text1 = String.Empty
 
@@ -841,11 +844,11 @@ Module StringUtilities
                 Dim rowIndex As Integer = myRichTextBox.GetLineFromCharIndex(charIndex)
                 If rowIndex <> previousCharIndex Then
                     previousCharIndex = rowIndex
-                    ' text2 is the start index of the line being collected. The selection runs to
+                    ' text2 is the start index of the line being collected. The line runs to
                     ' just before the new row's first character, so trailing spaces and line
-                    ' breaks stay with the line they end.
-                    myRichTextBox.Select(text2, charIndex - text2)
-                    text1 = myRichTextBox.SelectedText
+                    ' breaks stay with the line they end. It is cut from Text: Mono's Select
+                    ' selects nothing when it starts where the last selection ended.
+                    text1 = myRichTextBox.Text.Substring(text2, charIndex - text2)
                     text2 = charIndex
                     lineArray.Add(CStr(text1.Clone))
                 End If
@@ -853,8 +856,7 @@ Module StringUtilities
             Next y
 
             'Add last line
-            myRichTextBox.Select(text2, myRichTextBox.TextLength - text2)
-            text1 = myRichTextBox.SelectedText
+            text1 = myRichTextBox.Text.Substring(text2)
             lineArray.Add(CStr(text1.Clone))
 
             Return lineArray

@@ -74,6 +74,9 @@ Public Class XLabel
         ' An empty label is as tall as one line, so blanks keep their row height.
         If String.IsNullOrEmpty(Text) Then
             Height = StringUtilities.GetSingleLineStringHeight("0", Font)
+        ElseIf Width > 0 AndAlso Width < StringUtilities.GetNonBufferedStringWidth(Text, Font) Then
+            ' A label narrower than its text wraps at its width.
+            Height = StringUtilities.GetStringHeight(Text, Font, Width)
         Else
             Height = StringUtilities.GetSingleLineStringHeight(Text, Font)
         End If
@@ -107,9 +110,12 @@ Public Class XLabel
             myFormat = DirectCast(myStringFormat.Clone(), StringFormat)
         End If
         myFormat.Alignment = Alignment
-        myFormat.FormatFlags = myFormat.FormatFlags Or StringFormatFlags.NoClip
+        ' A zoomed rectangle can be less than one line of the zoomed font, so no line limit; a
+        ' label of one line does not wrap where the zoomed font runs wider than its rectangle.
+        myFormat.FormatFlags = (myFormat.FormatFlags Or StringFormatFlags.NoClip) And Not StringFormatFlags.LineLimit
         Using myFont As New Font(Font.FontFamily, Font.Size * zoom, Font.Style, Font.Unit),
               myBrush As New SolidBrush(textColor)
+            If Height * zoom * 2 < myFont.Height * 3 Then myFormat.FormatFlags = myFormat.FormatFlags Or StringFormatFlags.NoWrap
             graphics.DrawString(Text, myFont, myBrush, GetRectangle(offsetLeft, offsetTop, zoom), myFormat)
         End Using
         myFormat.Dispose()

@@ -62,16 +62,23 @@ Namespace Items
 #Region " Exercise number "
 
         Public Sub RefreshExerciseNumber(font As Font, color As Color)
+            Dim numberRight As Integer = ExerciseNumber.Left + ExerciseNumber.Width
             ExerciseNumber.Font = font
             ExerciseNumber.Color = color
             ExerciseNumber.CalculateDimensions()
+            ExerciseNumber.Left = numberRight - ExerciseNumber.Width
         End Sub
 
-        ''' <summary> Sets the number's text; circle draws it in a circle (Circle numbering style). </summary>
+        ''' <summary>
+        ''' Sets the number's text; circle draws it in a circle (Circle numbering style). The number
+        ''' keeps its right edge, so it stays beside an exercise that was placed before.
+        ''' </summary>
         Public Sub SetExerciseNumberLabel(text As String, circle As Boolean)
+            Dim numberRight As Integer = ExerciseNumber.Left + ExerciseNumber.Width
             ExerciseNumber.Text = text
             ExerciseNumber.DrawCircle = circle
             ExerciseNumber.CalculateDimensions()
+            ExerciseNumber.Left = numberRight - ExerciseNumber.Width
         End Sub
 
 #End Region
