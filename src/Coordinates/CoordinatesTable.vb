@@ -148,7 +148,7 @@ Namespace Coordinates
         End Sub
     End Class
 
-    ''' <summary>For the plot-points task the pairs are given; otherwise they are answers.</summary>
+    ''' <summary>For the plot-points task the pairs are given; when the points are plotted they are answers.</summary>
     Public Class PlotLinesTable
         Inherits CoordinatesTable
 
@@ -156,7 +156,7 @@ Namespace Coordinates
                            ByVal width As Integer, ByVal task As Integer, ByVal rowSpacing As Integer, ByVal numberOfColumns As Integer)
             Dim names As New List(Of String), values As New List(Of String), answers As New List(Of Boolean)
             For Each c As PlotLinesCoordinate In valueSet.Coordinates
-                names.Add(c.Label) : values.Add(c.Solution) : answers.Add(task <> TaskType.PlotLines_PlotPoints)
+                names.Add(c.Label) : values.Add(c.Solution) : answers.Add(task <> TaskType.PlotLines_GivenPairs)
             Next
             Build(names, values, answers, font, color, keyColor, width, rowSpacing, numberOfColumns)
         End Sub

@@ -6,9 +6,11 @@ Imports ZallaLor.MathResourceStudio7.MyCollections
 
 Namespace Coordinates
 
-    ''' <summary>Task values the plot-lines grid compares against.</summary>
+    ''' <summary>Task values the plot-lines grid compares against: PlotPoints plots the points on the
+    ''' worksheet for the Identify Points task; with GivenPairs the Plot Points task gives only the pairs.</summary>
     Public Enum TaskType
-        PlotLines_PlotPoints = PlotLinesTaskEnumeration.PlotPoints
+        PlotLines_PlotPoints = PlotLinesTaskEnumeration.IdentifyPoints
+        PlotLines_GivenPairs = PlotLinesTaskEnumeration.PlotPoints
     End Enum
 
     ''' <summary>A point of the single-quadrant grid (same data as a four-quadrant point).</summary>

@@ -17,9 +17,9 @@ Namespace CustomWordProblems
     Public Enum PropertyGridLocationEnumeration
         Templates = 12
         ProblemObjects1
-        ProblemObjects2
-        Names
-        FavorNonFractionalAnswers
-        NumberFormat
+        ProblemObjects2 = 16
+        Names = 14
+        FavorNonFractionalAnswers = 2
+        NumberFormat = 3
     End Enum
 End Namespace

@@ -8,8 +8,8 @@ Namespace Enumerations
 
     Public Enum AnglesEnumeration
         Inside
-        InsideAndOutside
         Outside
+        InsideAndOutside
     End Enum
 
     Public Enum AnglesIncrementEnumeration
@@ -21,6 +21,7 @@ Namespace Enumerations
 
     Public Enum AnswerAlignmentEnumeration
         BelowQuestion
+        ToRightOfQuestion
     End Enum
 
     Public Enum AnswerBankColumnsEnumeration
@@ -74,17 +75,26 @@ Namespace Enumerations
     End Enum
 
     Public Enum DecimalRoundingEnumeration
+        RoundTo1
         RoundTo2
         RoundTo3
+        RoundTo4
+        RoundTo5
+        RoundTo6
     End Enum
 
     Public Enum DecimalRoundingPercentEnumeration
         RoundTo2
         RoundTo3
+        RoundTo4
+        RoundTo5
+        RoundTo6
     End Enum
 
     Public Enum DecimalRoundingShortEnumeration
+        RoundTo2
         RoundTo3
+        RoundTo4
     End Enum
 
     Public Enum DistributionEnumeration
@@ -133,9 +143,9 @@ Namespace Enumerations
     End Enum
 
     Public Enum FractionFormatEnumerations
+        Proper
         Improper
         ImproperNoRemainder
-        Proper
     End Enum
 
     Public Enum FractionGridsTaskEnumeration
@@ -144,8 +154,8 @@ Namespace Enumerations
     End Enum
 
     Public Enum FractionStyleEnumeration
-        ImproperFraction
         MixedNumber
+        ImproperFraction
     End Enum
 
     Public Enum GameLevelEnum
@@ -157,10 +167,14 @@ Namespace Enumerations
 
     Public Enum HiddenStyleEnumeration
         Line
+        Box
+        Blank
     End Enum
 
     Public Enum HiddenValueDisplayStyleEnumeration
         Line
+        Box
+        Blank
     End Enum
 
     Public Enum HiddenValueEnumeration
@@ -203,11 +217,11 @@ Namespace Enumerations
     End Enum
 
     Public Enum MetricConversionDirectionEnumeration
+        SmallToLarge
+        SmallToLargest
         LargeToSmall
         LargeToSmallest
         Mixed
-        SmallToLarge
-        SmallToLargest
     End Enum
 
     Public Enum MetricLiterFormatEnumeration
@@ -217,6 +231,7 @@ Namespace Enumerations
 
     Public Enum MoneyInWordsTaskEnumeration
         StandardToWords
+        WordsToStandard
     End Enum
 
     Public Enum NumberPatternsDecimalsEnumeration
@@ -238,8 +253,8 @@ Namespace Enumerations
     End Enum
 
     Public Enum NumberingDirectionEnumeration
-        ByColumn
         ByRow
+        ByColumn
     End Enum
 
     Public Enum NumberingStyle
@@ -277,9 +292,9 @@ Namespace Enumerations
     End Enum
 
     Public Enum OrderEnumeration
+        Random
         Ascending
         Descending
-        Random
     End Enum
 
     Public Enum OrientationEnumeration
@@ -293,23 +308,26 @@ Namespace Enumerations
     End Enum
 
     Public Enum PercentAdvancedHiddenValueType
+        Percent
+        Number
         Answer
         Random
     End Enum
 
     Public Enum PercentBasicHiddenValueType
+        Percent
+        Number
         Answer
         Random
     End Enum
 
     Public Enum PercentDecimalConversionType
-        DecimalToFraction
         FractionToDecimal
+        DecimalToFraction
         Mixed
     End Enum
 
     Public Enum PictureAlignmentEnumeration
-        BelowText
         Left
         Right
     End Enum
@@ -319,6 +337,7 @@ Namespace Enumerations
     End Enum
 
     Public Enum PlotLinesTaskEnumeration
+        IdentifyPoints
         PlotPoints
     End Enum
 
@@ -328,17 +347,20 @@ Namespace Enumerations
     End Enum
 
     Public Enum PropertyIdEnumeration
-        ButtonEditElement1
-        ButtonEditElement2
-        ButtonEditElement3
-        ButtonEditElement4
-        ButtonEditElement5
-        ButtonEditFont
-        ButtonEditInstructionsFont
-        ButtonEditTitleGroupEpigraphFont
-        ButtonEditTitleGroupFieldsFont
-        ButtonEditTitleGroupTitleFont
-        ColumnCount
+        ButtonEditElement1 = 12
+        ButtonEditElement2 = 13
+        ButtonEditElement3 = 14
+        ButtonEditElement4 = 15
+        ButtonEditElement5 = 16
+        ButtonEditFont = 17
+        ButtonEditInstructionsFont = 7
+        ButtonEditNumberingFont = 8
+        ButtonEditQuestionsFont = 9
+        ButtonEditSetTitleFont = 22
+        ButtonEditTitleGroupEpigraphFont = 20
+        ButtonEditTitleGroupFieldsFont = 18
+        ButtonEditTitleGroupTitleFont = 19
+        ColumnCount = 23
         DataType
         Description
         DimensionsHeight
@@ -412,8 +434,8 @@ Namespace Enumerations
 
     Public Enum RomanNumeralsConversionType
         ArabicToRoman
-        Mixed
         RomanToArabic
+        Mixed
     End Enum
 
     Public Enum SectionTypeEnumeration
@@ -425,6 +447,7 @@ Namespace Enumerations
 
     Public Enum SingleRectangularCoordinatesTaskEnumeration
         IdentifyPoints
+        PlotPoints
     End Enum
 
     Public Enum SymbolsEnumeration

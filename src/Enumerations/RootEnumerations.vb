@@ -1,7 +1,7 @@
 Public Enum AnglesTaskEnumeration
     Classify
-    ClassifyAndMeasure
     Measure
+    ClassifyAndMeasure
 End Enum
 
 Public Enum CircleNumbersEnumeration
@@ -17,14 +17,14 @@ Public Enum CircleNumbersGroupingEnumeration
 End Enum
 
 Public Enum CirclesDisplayedValuesEnumeration
-    Diameter
     Radius
+    Diameter
     RadiusAndDiameter
 End Enum
 
 Public Enum CirclesTaskEnumeration
-    Area
     Circumference
+    Area
     CircumferenceAndArea
 End Enum
 
@@ -93,13 +93,17 @@ Public Enum OrderingNumbersOrderEnumeration
     LeastToGreatest
 End Enum
 
+<Flags()>
 Public Enum TellingTimeClockFaceEnumerations
-    Standard
+    Standard = 1
+    Minimal = 2
+    RomanNumeral = 4
+    NoMinuteTicks = 8
 End Enum
 
 Public Enum TellingTimeConversionEnumeration
-    AnalogToDigital
     DigitalToAnalog
+    AnalogToDigital
     Mixed
 End Enum
 
@@ -128,8 +132,12 @@ Public Enum TimeFormat24HourEnumeration
     NoColon
 End Enum
 
+<Flags()>
 Public Enum TimePassagesClockFaceEnumerations
-    Standard
+    Standard = 1
+    Minimal = 2
+    RomanNumeral = 4
+    NoMinuteTicks = 8
 End Enum
 
 Public Enum TimePassagesIncrementEnumeration
@@ -142,9 +150,9 @@ Public Enum TimePassagesIncrementEnumeration
 End Enum
 
 Public Enum TimePassagesTaskEnumeration
-    Mixed
     TimeFuture
     TimePast
+    Mixed
 End Enum
 
 Public Enum USMeasureRemaindersEnumeration
@@ -153,32 +161,34 @@ Public Enum USMeasureRemaindersEnumeration
     Remainders
 End Enum
 
+<Flags()>
 Public Enum ZerosEnumerations
-    Ones
-    Tens
-    Hundreds
+    Ones = 1
+    Tens = 2
+    Hundreds = 4
 End Enum
 
 Namespace AdvancedOps
 
+    ' The saved type codes: 1 is a decimal and 6 to 9 are the operators (MultipleOperationsExpression reads them).
     Public Enum AdvancedOpsComponentTypeEnumeration
-        ExpSymbol
-        Exponent
-        LeftBracket
-        LeftCurlyBrace
-        LeftParenthesis
-        None
-        NumberDecimal
         NumberInteger
-        RightBracket
-        RightCurlyBrace
+        NumberDecimal
+        LeftParenthesis
         RightParenthesis
-        Solution
+        LeftBracket
+        RightBracket
         SymbolAddition
-        SymbolDivision
-        SymbolEquivalent
-        SymbolMultiply
         SymbolSubtraction
+        SymbolDivision
+        SymbolMultiply
+        SymbolEquivalent
+        LeftCurlyBrace
+        RightCurlyBrace
+        Exponent
+        ExpSymbol
+        Solution
+        None
     End Enum
 
 End Namespace
@@ -187,8 +197,8 @@ Namespace BasicNumberOperations
 
     Public Enum MatchingEnumeration
         Letters
-        LettersAndLines
         Lines
+        LettersAndLines
     End Enum
 
 End Namespace
@@ -216,8 +226,9 @@ Namespace Algebra
     End Enum
 
     Public Enum DecimalsEnumeration
-        Mixed
         None
+        Decimals
+        Mixed
     End Enum
 
     <Flags()>
@@ -230,19 +241,20 @@ Namespace Algebra
 
     Public Enum InequalitiesVariableSideEnumeration
         LeftSide
-        Mixed
         RightSide
+        Mixed
     End Enum
 
     Public Enum PreAlgebraVariableSideEnumeration
         Left
+        Right
         Mixed
     End Enum
 
     Public Enum VariableSideEnumeration
         LeftSide
-        Mixed
         RightSide
+        Mixed
     End Enum
 
 End Namespace
@@ -270,11 +282,22 @@ Namespace CustomWordProblems
 
 End Namespace
 
+Namespace CustomQuestions
+
+    ' The values are Custom1EnumLib.PictureAlignment's: above the text is its Inline.
+    Public Enum PictureAlignmentEnumeration
+        BelowText = 0
+        RightOfText = 2
+        AboveText = 1
+    End Enum
+
+End Namespace
+
 Namespace Fractions
 
     Public Enum ConversionType
-        DecimalToFraction
         FractionToDecimal
+        DecimalToFraction
         Mixed
     End Enum
 
@@ -283,9 +306,9 @@ End Namespace
 Namespace ConsumerMath
 
     Public Enum AnswerAsCentsEnumeration
+        None
         Dollar
         Euro
-        None
         Pound
     End Enum
 
@@ -301,30 +324,30 @@ Namespace ConsumerMath
     End Enum
 
     Public Enum CountingMoneyUnitOrderEnumeration
-        Ascending
         Descending
+        Ascending
         Random
     End Enum
 
     Public Enum CountingMoneyUnitSideEnumeration
-        Mixed
         Obverse
         Reverse
+        Mixed
     End Enum
 
     Public Enum CurrencyDisplayEnumeration
         Dollar
+        Pound
         EuroPreceding
         EuroTrailing
-        Pound
         SystemDefault
     End Enum
 
     Public Enum MoneyInWordsCurrencyEnumeration
         Dollar
+        Pound
         EuroPreceding
         EuroTrailing
-        Pound
         SystemDefault
     End Enum
 

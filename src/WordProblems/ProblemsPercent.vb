@@ -45,7 +45,7 @@ Public Class ProblemsPercent
     <Browsable(True)>
     Public Property Round As Boolean
 
-    <PropertyValueDisplayedAs(New String() {"Balanced", "Normal"})>
+    <PropertyValueDisplayedAs(New String() {"Normal", "Balanced"})>
     <Browsable(True)>
     Public Property Distribution As DistributionEnumeration = DistributionEnumeration.Balanced
 

@@ -99,7 +99,7 @@ Namespace Global.VisualHint.SmartPropertyGrid
         End Sub
     End Class
 
-    ''' <summary>Text entry with up and down buttons; the grid's OnPropertyUpDown computes the stepped text.</summary>
+    ''' <summary>Text entry with up and down buttons: a number steps by one unless the grid's OnPropertyUpDown sets another value.</summary>
     Public Class PropInPlaceUpDown
         Inherits Control
         Implements IInPlace
@@ -310,7 +310,7 @@ Namespace Global.VisualHint.SmartPropertyGrid
         End Sub
     End Class
 
-    ''' <summary>A check box for a Boolean; a click toggles and commits.</summary>
+    ''' <summary>A check box for a Boolean, or one box a flag of a Flags enum; a click toggles and commits.</summary>
     Public Class PropInPlaceCheckbox
         Inherits Control
         Implements IInPlace
@@ -347,6 +347,11 @@ Namespace Global.VisualHint.SmartPropertyGrid
             Dim current As Object = _prop.Value.GetValue()
             If TypeOf current Is Boolean Then
                 _grid.CommitValue(_prop, Not CBool(current))
+            ElseIf _prop.Value.IsFlags Then
+                ' The box under the click turns its flag on or off; the others keep theirs.
+                Dim values = _prop.Value.GetPossibleValues()
+                Dim index = location.Y \ Math.Max(1, _grid.RowHeight)
+                If index < values.Length Then _grid.CommitValue(_prop, [Enum].ToObject(current.GetType(), Convert.ToInt64(current) Xor Convert.ToInt64(values(index))))
             Else
                 Dim values = _prop.Value.GetPossibleValues()
                 If values IsNot Nothing AndAlso values.Length > 0 Then _grid.CommitValue(_prop, values((_prop.Value.IndexOfValue(current) + 1) Mod values.Length))

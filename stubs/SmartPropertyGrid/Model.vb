@@ -148,6 +148,13 @@ Namespace Global.VisualHint.SmartPropertyGrid
             End Get
         End Property
 
+        ''' <summary>A Flags enum: its check box row shows one box a flag.</summary>
+        Friend ReadOnly Property IsFlags As Boolean
+            Get
+                Return ValueType.IsEnum AndAlso ValueType.IsDefined(GetType(FlagsAttribute), False)
+            End Get
+        End Property
+
         Friend ReadOnly Property IsReadOnly As Boolean
             Get
                 If _owner.Descriptor IsNot Nothing Then Return _owner.Descriptor.IsReadOnly

@@ -326,6 +326,11 @@ Namespace Global.VisualHint.SmartPropertyGrid
         Friend Function RaiseUpDown(p As [Property], button As PropertyUpDownEventArgs.UpDownButtons, text As String) As String
             Dim e As New PropertyUpDownEventArgs(p.GetEnumerator(), button, text)
             OnPropertyUpDown(e)
+            ' A numeric value the handler leaves as it was steps by one.
+            Dim before, after As Decimal
+            If Decimal.TryParse(text, before) AndAlso Decimal.TryParse(e.Value, after) AndAlso after = before Then
+                Return CStr(before + If(button = PropertyUpDownEventArgs.UpDownButtons.Up, 1, -1))
+            End If
             Return e.Value
         End Function
 
@@ -686,6 +691,16 @@ Namespace Global.VisualHint.SmartPropertyGrid
                 For i = 0 To texts.Length - 1
                     Dim box As New Rectangle(line.X, line.Y + i * RowHeight + (RowHeight - 13) \ 2, 13, 13)
                     ControlPaint.DrawRadioButton(g, box, state Or If(i = index, ButtonState.Checked, ButtonState.Normal))
+                    TextRenderer.DrawText(g, texts(i), Font, New Rectangle(line.X + 18, line.Y + i * RowHeight, line.Width - 18, RowHeight), color, flags)
+                Next
+            ElseIf TypeOf p.Value.Look Is PropertyCheckboxLook AndAlso p.Value.IsFlags Then
+                Dim current = Convert.ToInt64(SafeValue(p))
+                Dim texts = p.Value.GetDisplayedValues()
+                Dim values = p.Value.GetPossibleValues()
+                For i = 0 To Math.Min(texts.Length, values.Length) - 1
+                    Dim flag = Convert.ToInt64(values(i))
+                    Dim box As New Rectangle(line.X, line.Y + i * RowHeight + (RowHeight - 13) \ 2, 13, 13)
+                    ControlPaint.DrawCheckBox(g, box, state Or If(flag <> 0 AndAlso (current And flag) = flag, ButtonState.Checked, ButtonState.Normal))
                     TextRenderer.DrawText(g, texts(i), Font, New Rectangle(line.X + 18, line.Y + i * RowHeight, line.Width - 18, RowHeight), color, flags)
                 Next
             ElseIf TypeOf p.Value.Look Is PropertyCheckboxLook Then
