@@ -437,7 +437,7 @@ Namespace Global.VisualHint.SmartPropertyGrid
         Implements ITypeDescriptorContext, IWindowsFormsEditorService
 
         Private ReadOnly _prop As [Property]
-        Private _dropDown As ToolStripDropDown
+        Private _dropDown As DropDown
         Friend Anchor As Control
 
         Friend Sub New(prop As [Property])
@@ -475,14 +475,14 @@ Namespace Global.VisualHint.SmartPropertyGrid
         End Function
 
         Public Sub CloseDropDown() Implements IWindowsFormsEditorService.CloseDropDown
-            If _dropDown IsNot Nothing Then _dropDown.Close()
+            If _dropDown IsNot Nothing Then _dropDown.Dismiss()
         End Sub
 
         ''' <summary>Shows the control under the editor and returns when it closes.</summary>
         Public Sub DropDownControl(control As Control) Implements IWindowsFormsEditorService.DropDownControl
             Dim anchorCtl = If(Anchor, DirectCast(_prop.ParentGrid, Control))
             Dim host As New ToolStripControlHost(control) With {.Margin = Padding.Empty, .Padding = Padding.Empty, .AutoSize = False, .Size = control.Size}
-            _dropDown = New ToolStripDropDown With {.Padding = Padding.Empty}
+            _dropDown = New DropDown With {.Padding = Padding.Empty}
             _dropDown.Items.Add(host)
             _dropDown.Show(anchorCtl, New Point(anchorCtl.Width - control.Width - 2, anchorCtl.Height))
             control.Focus()
@@ -499,6 +499,15 @@ Namespace Global.VisualHint.SmartPropertyGrid
         Public Function ShowDialog(dialog As Form) As DialogResult Implements IWindowsFormsEditorService.ShowDialog
             Return dialog.ShowDialog(If(Anchor, DirectCast(_prop.ParentGrid, Control)).FindForm())
         End Function
+
+        ''' <summary>Mono lets go of a drop-down (its keyboard capture) when Escape dismisses it, not when Close hides it.</summary>
+        Private Class DropDown
+            Inherits ToolStripDropDown
+
+            Friend Sub Dismiss()
+                ProcessDialogKey(Keys.Escape)
+            End Sub
+        End Class
     End Class
 
 End Namespace

@@ -124,4 +124,28 @@ Public Class EnumerationsGridTests
         Assert.Equal(before + 1, DirectCast(ActiveElement(document), BasicAddition).NumberOfExercises)
     End Sub
 
+    <Fact>
+    Public Sub NothingHoldsADropDownOnceItsEditHasClosedIt()
+        Dim document = NewDocumentWith("Mean Median Mode Range")
+        Dim numbers = Editor(document, "Numbers")
+        ' Mono's message loop sends the next mouse or key input to the drop-down it holds here.
+        Dim held = GetType(Application).GetProperty("KeyboardCapture", BindingFlags.Static Or BindingFlags.NonPublic)
+        Using timer As New Timer With {.Interval = 200}
+            AddHandler timer.Tick, Sub()
+                                       Dim dropDown = TryCast(held.GetValue(Nothing), ToolStripDropDown)
+                                       If dropDown Is Nothing OrElse Not dropDown.Visible Then Return
+                                       timer.Stop()
+                                       Dim ok = AllControls(DirectCast(dropDown.Items(0), ToolStripControlHost).Control).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "OK")
+                                       ok.PerformClick()
+                                   End Sub
+            timer.Start()
+            numbers.GetType().GetMethod("RunEditor", Hidden).Invoke(numbers, {Nothing, EventArgs.Empty})
+        End Using
+        Assert.Null(held.GetValue(Nothing))
+    End Sub
+
+    Private Shared Function AllControls(parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))
+    End Function
+
 End Class
