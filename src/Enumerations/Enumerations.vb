@@ -370,7 +370,7 @@ Namespace Enumerations
         RowSpacingAdjustment
         SingleSelect
         SpellingAnswerLength
-        ExerciseCount
+        ExerciseCount = 5
     End Enum
 
     Public Enum PropertyTagEnumeration

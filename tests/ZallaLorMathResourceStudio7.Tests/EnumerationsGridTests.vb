@@ -117,11 +117,11 @@ Public Class EnumerationsGridTests
 
     <Fact>
     Public Sub UpDownStepsANumericRowByOne()
-        Dim document = NewDocumentWith("Basic Addition")
-        Dim before = DirectCast(ActiveElement(document), BasicAddition).NumberOfExercises
-        Dim upDown = Editor(document, "Number of Exercises")
+        Dim document = NewDocumentWith("Plot Lines")
+        Dim before = DirectCast(ActiveElement(document), Coordinates.PlotLines).NumberOfPoints
+        Dim upDown = Editor(document, "Number of Points")
         upDown.GetType().GetMethod("Stepped", Hidden).Invoke(upDown, {PropertyUpDownEventArgs.UpDownButtons.Up})
-        Assert.Equal(before + 1, DirectCast(ActiveElement(document), BasicAddition).NumberOfExercises)
+        Assert.Equal(before + 1, DirectCast(ActiveElement(document), Coordinates.PlotLines).NumberOfPoints)
     End Sub
 
     <Fact>
