@@ -99,7 +99,7 @@ Namespace Global.VisualHint.SmartPropertyGrid
         End Sub
     End Class
 
-    ''' <summary>Text entry with up and down buttons; the grid's OnPropertyUpDown computes the stepped text.</summary>
+    ''' <summary>Text entry with up and down buttons: a number steps by one unless the grid's OnPropertyUpDown sets another value.</summary>
     Public Class PropInPlaceUpDown
         Inherits Control
         Implements IInPlace
@@ -310,7 +310,7 @@ Namespace Global.VisualHint.SmartPropertyGrid
         End Sub
     End Class
 
-    ''' <summary>A check box for a Boolean; a click toggles and commits.</summary>
+    ''' <summary>A check box for a Boolean, or one box a flag of a Flags enum; a click toggles and commits.</summary>
     Public Class PropInPlaceCheckbox
         Inherits Control
         Implements IInPlace
@@ -347,6 +347,11 @@ Namespace Global.VisualHint.SmartPropertyGrid
             Dim current As Object = _prop.Value.GetValue()
             If TypeOf current Is Boolean Then
                 _grid.CommitValue(_prop, Not CBool(current))
+            ElseIf _prop.Value.IsFlags Then
+                ' The box under the click turns its flag on or off; the others keep theirs.
+                Dim values = _prop.Value.GetPossibleValues()
+                Dim index = location.Y \ Math.Max(1, _grid.RowHeight)
+                If index < values.Length Then _grid.CommitValue(_prop, [Enum].ToObject(current.GetType(), Convert.ToInt64(current) Xor Convert.ToInt64(values(index))))
             Else
                 Dim values = _prop.Value.GetPossibleValues()
                 If values IsNot Nothing AndAlso values.Length > 0 Then _grid.CommitValue(_prop, values((_prop.Value.IndexOfValue(current) + 1) Mod values.Length))
@@ -432,7 +437,7 @@ Namespace Global.VisualHint.SmartPropertyGrid
         Implements ITypeDescriptorContext, IWindowsFormsEditorService
 
         Private ReadOnly _prop As [Property]
-        Private _dropDown As ToolStripDropDown
+        Private _dropDown As DropDown
         Friend Anchor As Control
 
         Friend Sub New(prop As [Property])
@@ -470,14 +475,14 @@ Namespace Global.VisualHint.SmartPropertyGrid
         End Function
 
         Public Sub CloseDropDown() Implements IWindowsFormsEditorService.CloseDropDown
-            If _dropDown IsNot Nothing Then _dropDown.Close()
+            If _dropDown IsNot Nothing Then _dropDown.Dismiss()
         End Sub
 
         ''' <summary>Shows the control under the editor and returns when it closes.</summary>
         Public Sub DropDownControl(control As Control) Implements IWindowsFormsEditorService.DropDownControl
             Dim anchorCtl = If(Anchor, DirectCast(_prop.ParentGrid, Control))
             Dim host As New ToolStripControlHost(control) With {.Margin = Padding.Empty, .Padding = Padding.Empty, .AutoSize = False, .Size = control.Size}
-            _dropDown = New ToolStripDropDown With {.Padding = Padding.Empty}
+            _dropDown = New DropDown With {.Padding = Padding.Empty}
             _dropDown.Items.Add(host)
             _dropDown.Show(anchorCtl, New Point(anchorCtl.Width - control.Width - 2, anchorCtl.Height))
             control.Focus()
@@ -494,6 +499,15 @@ Namespace Global.VisualHint.SmartPropertyGrid
         Public Function ShowDialog(dialog As Form) As DialogResult Implements IWindowsFormsEditorService.ShowDialog
             Return dialog.ShowDialog(If(Anchor, DirectCast(_prop.ParentGrid, Control)).FindForm())
         End Function
+
+        ''' <summary>Mono lets go of a drop-down (its keyboard capture) when Escape dismisses it, not when Close hides it.</summary>
+        Private Class DropDown
+            Inherits ToolStripDropDown
+
+            Friend Sub Dismiss()
+                ProcessDialogKey(Keys.Escape)
+            End Sub
+        End Class
     End Class
 
 End Namespace
