@@ -211,11 +211,13 @@ Public Class MagicSquares
 	End Sub
 
 	''' <summary>
-	''' No GenerateNewData here, so the value sets read by ReadElement are kept. Only solutions,
-	''' exercises and formatting are rebuilt from them.
+	''' No GenerateNewData here, so the value sets read by ReadElement, with their clues, are kept.
+	''' Only solutions, exercises and formatting are rebuilt from them.
 	''' </summary>
 	Public Overrides Sub SetupAfterOpen(width As Integer)
-		SetSolutions()
+		For Each mValueSet As MagicSquaresValueSet In ValueSets
+			mValueSet.CalculateSolution()
+		Next
 		CreateExercises()
 		CreateStructure()
 		RefreshStructure()

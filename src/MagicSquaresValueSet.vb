@@ -70,8 +70,7 @@ Public Class MagicSquaresValueSet
     End Function
 
     ''' <summary>
-    ''' IsHint and MagicNumber are not written, so a loaded set has no hints and a zero sum until
-    ''' SetHints and CalculateSolution run.
+    ''' MagicNumber is not written, so a loaded set has a zero sum until CalculateSolution runs.
     ''' </summary>
     Public Function WriteXml(writer As XmlWriter) As XmlWriter
         If writer IsNot Nothing Then
@@ -81,6 +80,7 @@ Public Class MagicSquaresValueSet
             For i = 0 To Numbers.Count - 1
                 writer.WriteStartElement("number")
                 writer.WriteAttributeString("value", Numbers(i).Value.ToString(Globalization.CultureInfo.InvariantCulture))
+                writer.WriteAttributeString("isHint", CStr(Numbers(i).IsHint))
                 writer.WriteEndElement()
             Next
             writer.WriteEndElement()
@@ -103,6 +103,7 @@ Public Class MagicSquaresValueSet
 
                 Dim number As New MagicSquaresNumber
                 number.Value = Utilities.IntegerStringToInvariantInteger(iterator.Current.Value)
+                If iterator.Current.MoveToNextAttribute() Then number.IsHint = CBool(iterator.Current.Value)
                 Numbers.Add(number)
 
                 iterator.Current.MoveToParent()

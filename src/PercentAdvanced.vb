@@ -289,7 +289,9 @@ Public Class PercentAdvanced
                 End If
                 percent = CDec(perA(Utilities.GetRandomCounter100))
 
-                percent = percent * pMults(Utilities.GetRandomCounter100)
+                ' The decimals are digits below the drawn percent: 15 with 1 decimal gives 15.0 to 15.9.
+                Dim percentMultiplier As Decimal = pMults(Utilities.GetRandomCounter100)
+                percent = percent + Utilities.GetRandomInteger(0, CInt(1 / percentMultiplier)) * percentMultiplier
 
                 ' A value set is a duplicate only if both number and percent match an earlier one.
                 ' The same number with a different percent is accepted.

@@ -555,10 +555,9 @@ Public Class TimePassages
                 nextMinutes = 0
         End Select
 
-        ' Next(1, 13) below gives the twelve clock hours, so the upper bound here is exclusive.
-        ' RangeHigh itself is never drawn: with low 1 and high 6 the later hour is 1 to 5. Equal
-        ' bounds always give that one hour.
-        nextHour = FormWorkspace.MyRandom.Next(rangeLow, rangeHigh)
+        ' Next's upper bound is exclusive, so RangeHigh + 1 lets RangeHigh itself be drawn: with low
+        ' 1 and high 6 the later hour is 1 to 6. Equal bounds always give that one hour.
+        nextHour = FormWorkspace.MyRandom.Next(rangeLow, rangeHigh + 1)
     End Sub
 
 #End Region 'Methods

@@ -637,6 +637,13 @@ Public Class Inequalities
 
     End Sub 'CreateExercises
 
+    ''' <summary>The value sets are shuffled, so the saved document keeps the new order.</summary>
+    Public Overrides Sub Shuffle()
+        NumerationProperties.Shuffle(m_valueSets)
+        Me.CreateExercises()
+        Me.RefreshStructure()
+    End Sub
+
 
 #End Region 'CreateExercises
 

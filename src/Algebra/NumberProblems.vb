@@ -235,12 +235,10 @@ Namespace Algebra
         End Sub
 
         ''' <summary>
-        ''' Only the value sets are loaded from file. Solutions are recomputed, and then exercises,
-        ''' structure, fonts and dimensions are rebuilt from them in this order.
+        ''' Only the value sets are loaded from file, with their saved problems and solutions; then
+        ''' exercises, structure, fonts and dimensions are rebuilt from them in this order.
         ''' </summary>
         Public Overrides Sub SetupAfterOpen(ByVal width As Integer)
-            SetSolutions()
-
             Call CreateExercises()
             Call CreateStructure()
             Call RefreshStructure()

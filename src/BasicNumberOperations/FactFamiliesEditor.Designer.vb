@@ -87,7 +87,6 @@ Partial Class FactFamiliesEditor
         '
         'TextBox2
         '
-        Me.TextBox2.Enabled = False
         Me.TextBox2.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!)
         Me.TextBox2.Location = New System.Drawing.Point(10, 85)
         Me.TextBox2.MaxLength = 4
@@ -99,7 +98,6 @@ Partial Class FactFamiliesEditor
         '
         'TextBox1
         '
-        Me.TextBox1.Enabled = False
         Me.TextBox1.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!)
         Me.TextBox1.Location = New System.Drawing.Point(10, 39)
         Me.TextBox1.MaxLength = 4

@@ -63,7 +63,7 @@ Namespace Fractions
 
 			Fractions.Clear()
 
-			fraction = New Fraction(num, den)
+			fraction = New Fraction(num, den, 0)
 			Fractions.Add(fraction)
 			Dim multiple As Integer, previousMultiple As Integer
 			For i As Integer = 0 To NumberOfEquivalents
@@ -77,7 +77,7 @@ Namespace Fractions
 				' Both parts are scaled by the same factor, e.g. 3/4 with multiple 5 gives 15/20.
 				Dim numerator As Long = num * previousMultiple
 				Dim denomiator As Long = den * previousMultiple
-				fraction = New Fraction(numerator, denomiator)
+				fraction = New Fraction(numerator, denomiator, 0)
 				Fractions.Add(fraction)
 			Next
 		End Sub

@@ -157,16 +157,17 @@ Namespace Fractions
                 d = -d
             End If
             Dim result As New Fraction(n, d, 0)
-            result.ToLowestTerms()
             Return result
         End Function
 
         Public Shared Operator +(ByVal f1 As Fraction, ByVal f2 As Fraction) As Fraction
-            Return FromImproper(f1.ImproperNumerator() * f2.ImproperDenominator() + f2.ImproperNumerator() * f1.ImproperDenominator(), f1.ImproperDenominator() * f2.ImproperDenominator())
+            Dim g As Long = Gcd(f1.ImproperDenominator(), f2.ImproperDenominator())
+            Return FromImproper((f1.ImproperNumerator() * f2.ImproperDenominator() + f2.ImproperNumerator() * f1.ImproperDenominator()) \ g, f1.ImproperDenominator() * f2.ImproperDenominator() \ g)
         End Operator
 
         Public Shared Operator -(ByVal f1 As Fraction, ByVal f2 As Fraction) As Fraction
-            Return FromImproper(f1.ImproperNumerator() * f2.ImproperDenominator() - f2.ImproperNumerator() * f1.ImproperDenominator(), f1.ImproperDenominator() * f2.ImproperDenominator())
+            Dim g As Long = Gcd(f1.ImproperDenominator(), f2.ImproperDenominator())
+            Return FromImproper((f1.ImproperNumerator() * f2.ImproperDenominator() - f2.ImproperNumerator() * f1.ImproperDenominator()) \ g, f1.ImproperDenominator() * f2.ImproperDenominator() \ g)
         End Operator
 
         Public Shared Operator *(ByVal f1 As Fraction, ByVal f2 As Fraction) As Fraction
@@ -184,12 +185,13 @@ Namespace Fractions
         Public Function WriteXml(ByVal writer As XmlWriter) As XmlWriter Implements IWriteRead.WriteXml
             If writer IsNot Nothing Then
                 writer.WriteStartElement("fraction")
+                ' The activities' readers take the attributes by position in this order.
+                writer.WriteAttributeString("cardinalNumber", CardinalNumber.ToString(CultureInfo.InvariantCulture))
                 writer.WriteAttributeString("numerator", Numerator.ToString(CultureInfo.InvariantCulture))
                 writer.WriteAttributeString("denominator", Denominator.ToString(CultureInfo.InvariantCulture))
-                writer.WriteAttributeString("cardinalNumber", CardinalNumber.ToString(CultureInfo.InvariantCulture))
-                writer.WriteAttributeString("allowCardinalNumberZero", CStr(AllowCardinalNumberZero))
                 writer.WriteAttributeString("hiddenNumerator", CStr(HiddenNumerator))
                 writer.WriteAttributeString("hiddenDenominator", CStr(HiddenDenominator))
+                writer.WriteAttributeString("allowCardinalNumberZero", CStr(AllowCardinalNumberZero))
                 writer.WriteEndElement()
             End If
             Return writer

@@ -81,8 +81,7 @@ Public Class FractionRectanglesValueSet
             Fraction.ReadXml(iterator)
 
             'Reduced Fraction
-            ReducedFraction = New Fraction()
-            ReducedFraction.ReadXml(iterator)
+            CalculateSolution()
 
         End If
 

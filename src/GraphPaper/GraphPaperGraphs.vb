@@ -3,9 +3,9 @@ Imports System.Drawing.Drawing2D
 Namespace GraphPaper
 
     ''' <summary>
-    ''' Blank graph paper of columns x rows squares of GraphSize. The bar and line papers number
-    ''' (or letter) the horizontal and vertical axes from a start point by an increment, in either
-    ''' order; MirrorCoordinates repeats the labels on the top and right sides.
+    ''' Blank graph paper of columns x rows squares, GraphSize across its longer side. The bar and
+    ''' line papers number (or letter) the horizontal and vertical axes from a start point by an
+    ''' increment, in either order; MirrorCoordinates repeats the labels on the top and right sides.
     ''' </summary>
     Public MustInherit Class GraphPaperGrid
         Implements ICloneable
@@ -140,7 +140,7 @@ Namespace GraphPaper
             GraphColor = color
             RefreshKeyColor(keyColor)
             m_mirror = mirrorCoordinates
-            CellSize = Math.Max(5, graphSize)
+            CellSize = Math.Max(5, graphSize \ Math.Max(Columns, Rows))
             m_horizontalVisible = horizontalVisible
             m_horizontalStyle = horizontalStyle
             m_horizontalOrder = horizontalOrder
@@ -249,7 +249,7 @@ Namespace GraphPaper
             GraphFont = font
             GraphColor = color
             RefreshKeyColor(keyColor)
-            CellSize = Math.Max(5, graphSize)
+            CellSize = Math.Max(5, graphSize \ Math.Max(Columns, Rows))
             m_horizontalVisible = horizontalVisible
             m_horizontalIncrement = horizontalIncrement
             m_verticalVisible = verticalVisible

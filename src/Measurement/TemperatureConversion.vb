@@ -108,6 +108,7 @@ Public Class TemperatureConversion
 	Protected Overrides Function ReadValueSet(ByVal iterator As Xml.XPath.XPathNodeIterator) As Object
 		Dim valueSet As New TemperatureConversionValueSet
 		valueSet.ReadXml(iterator)
+		valueSet.MaxDecimalPlaces = MaxDecimalPlaces
 		valueSet.CalculateConversion()
 		Return valueSet
 	End Function

@@ -155,7 +155,7 @@ Public Class MetricConversionValueSet
             ' Only the text is rounded; ValueConversion keeps full precision. Decimal.Round rounds
             ' a midpoint to the even digit, so 2.5 at 0 places gives 2. MaxDecimalPlaces must be
             ' between 0 and 28, or Decimal.Round throws.
-            FormattedSolution = MathResourceStudio7.MyMath.Utilities.NumberToCurrentCultureFormat(Decimal.Round(ValueConversion, MaxDecimalPlaces))
+            FormattedSolution = MathResourceStudio7.MyMath.Utilities.NumberToCurrentCultureFormat(Decimal.Round(ValueConversion, MaxDecimalPlaces)) & " " & UnitUS
         Else
             Select Case UnitUS
                 Case "in", "ft", "yd",
@@ -180,7 +180,7 @@ Public Class MetricConversionValueSet
                     End If
             End Select
             FormattedQuestion = MathResourceStudio7.MyMath.Utilities.NumberToCurrentCultureFormat(ValueConvert) & " " & UnitUS
-            FormattedSolution = MathResourceStudio7.MyMath.Utilities.NumberToCurrentCultureFormat(Decimal.Round(ValueConversion, MaxDecimalPlaces))
+            FormattedSolution = MathResourceStudio7.MyMath.Utilities.NumberToCurrentCultureFormat(Decimal.Round(ValueConversion, MaxDecimalPlaces)) & " " & UnitMetric
         End If
 
     End Sub

@@ -196,7 +196,16 @@ Namespace Probability
                 waysToHit.ProbabilityPercent = strPercent
             Next
 
+            ' Shuffling only now spreads the values over the sectors, since every count above
+            ' needed the sorted order.
+            HitValues = RandomizeListOfIntegers(hitValuesList)
+            WaysToHitValue = waysToHitCollection
+            CreateOddEvenValues(hitValuesList)
+        End Sub
 
+        ''' <summary>The odd/even entries from the sectors' values, which a saved spinner keeps.</summary>
+        Public Sub CreateOddEvenValues(ByVal hitValuesList As List(Of Integer))
+            Dim frac As Fraction, strFraction, strDecimal, strPercent As String
             ' build a collection of ways to hit with any odd/even
             ' first, determine number of odd, number of even
             Dim aWaysToHitCollection As New TCollection(Of SpinnerWayToHit)
@@ -243,10 +252,6 @@ Namespace Probability
 
             Next
 
-            ' Shuffling only now spreads the values over the sectors, since every count above
-            ' needed the sorted order.
-            HitValues = RandomizeListOfIntegers(hitValuesList)
-            WaysToHitValue = waysToHitCollection
             WaysToHitOddEven = aWaysToHitCollection
         End Sub
 

@@ -135,8 +135,8 @@ Public Class Spinners
 
     Private Sub CalculateSolutions()
         For Each valueSet As SpinnerValueSet In ValueSets
-            ' The odd/even counts are not saved, so a spinner read from a file is made anew.
-            If valueSet.WaysToHitOddEven.Count = 0 Then valueSet.CreateHitValues()
+            ' The odd/even counts are not saved, so a spinner read from a file counts its sectors.
+            If valueSet.WaysToHitOddEven.Count = 0 Then valueSet.CreateOddEvenValues(valueSet.HitValues)
             valueSet.CalculateSolution(ProbabilityFormat)
         Next
     End Sub

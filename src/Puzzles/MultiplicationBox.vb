@@ -256,9 +256,8 @@ Public Class MultiplicationBox : Inherits ExerciseSet
     End Sub
 
     ''' <summary>
-    ''' A set counts as a duplicate as soon as any one cell position holds the same value as that
-    ''' position in an earlier set. A full match is not required. Cells are compared by index, so
-    ''' every set must have the same cell count.
+    ''' A set counts as a duplicate when every cell position holds the same value as that position
+    ''' in an earlier set. Cells are compared by index, so every set must have the same cell count.
     ''' </summary>
     Private Function IsDuplicate(ByVal valueSet As MultiplicationBoxValueSet) As Boolean
         Dim VS As Integer
@@ -267,10 +266,11 @@ Public Class MultiplicationBox : Inherits ExerciseSet
         'Check each existing value set for a matching cell value
         For VS = 0 To ValueSets.Count - 1
             For cellIndex = 0 To ValueSets(VS).ValuesTable.Cells.Count - 1
-                If ValueSets(VS).ValuesTable.Cells.Item(cellIndex).Value = valueSet.ValuesTable.Cells.Item(cellIndex).Value Then
-                    Return True
+                If ValueSets(VS).ValuesTable.Cells.Item(cellIndex).Value <> valueSet.ValuesTable.Cells.Item(cellIndex).Value Then
+                    Exit For
                 End If
             Next
+            If cellIndex = ValueSets(VS).ValuesTable.Cells.Count Then Return True
         Next
 
         'Return False if no duplicate was found
