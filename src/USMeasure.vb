@@ -136,22 +136,22 @@ Public Class USMeasure
 	End Sub
 
 	''' <summary>
-	''' Two neighbouring units of one category; the value is redrawn until the answer has a whole
-	''' part, and with NoRemainders until nothing is left over.
+	''' Two different units of one category; the units and value are redrawn until the answer has
+	''' a whole part, and with NoRemainders until nothing is left over.
 	''' </summary>
 	Protected Overrides Function CreateValueSet() As Object
 		Dim categoryName As String = CategoryUnits.Keys.ElementAt(If(Category = USMeasureCategoryEnumeration.Mixed, Utilities.GetRandomInteger(0, CategoryUnits.Count), CInt(Category)))
 		Dim units() As String = CategoryUnits(categoryName)
-		Dim first As Integer = Utilities.GetRandomInteger(0, units.Length)
-		Dim second As Integer = If(first = 0 OrElse (first < units.Length - 1 AndAlso Utilities.GetRandomInteger(0, 2) = 0), first + 1, first - 1)
 		Dim valueSet As New USMeasureValueSet
 		valueSet.RemainderOptions = Remainders
 		valueSet.OriginalUnit.Category = categoryName
-		valueSet.OriginalUnit.Abbreviation = units(first)
 		valueSet.ConvertedUnit.Category = categoryName
-		valueSet.ConvertedUnit.Abbreviation = units(second)
 		Dim low As Integer = Utilities.CheckMinValue(RangeLow, RangeHigh)
 		For attempt As Integer = 0 To 100
+			Dim first As Integer = Utilities.GetRandomInteger(0, units.Length)
+			Dim second As Integer = (first + Utilities.GetRandomInteger(1, units.Length)) Mod units.Length
+			valueSet.OriginalUnit.Abbreviation = units(first)
+			valueSet.ConvertedUnit.Abbreviation = units(second)
 			valueSet.OriginalUnit.Value = Utilities.GetRandomInteger(low, RangeHigh + 1)
 			valueSet.CalculateSolution()
 			If (Remainders <> USMeasureRemaindersEnumeration.NoRemainders AndAlso valueSet.ConvertedUnit.Value <> 0) OrElse valueSet.FormattedSolution.EndsWith(" " & units(second)) Then Exit For

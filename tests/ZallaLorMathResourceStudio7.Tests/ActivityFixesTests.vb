@@ -1,0 +1,217 @@
+Imports ZallaLor.MathResourceStudio7
+Imports ZallaLor.MathResourceStudio7.DocData
+Imports ZallaLor.MathResourceStudio7.Fractions
+
+''' <summary>
+''' Single activities' own faults, each through the activity as the main window adds it: generated,
+''' laid out on pages, and saved and opened again.
+''' </summary>
+Public Class ActivityFixesTests
+
+    Private Shared ReadOnly Property Workspace As FormWorkspace
+        Get
+            Return ZallaLor.MathResourceStudio7.My.MyProject.Forms.FormWorkspace
+        End Get
+    End Property
+
+    Private Shared Function AddSet(listName As String) As UDocumentView
+        Workspace.NewDocument()
+        Dim document As UDocumentView = Workspace.ActiveDocument
+        document.AddExerciseSetElement(listName, True, True)
+        Return document
+    End Function
+
+    Private Shared Function ActiveSet(Of T As ExerciseSet)(document As UDocumentView) As T
+        Return DirectCast(document.AcquireActiveDataSection().AcquireActiveDataElement(), T)
+    End Function
+
+    ''' <summary>File > Save As, Close and Open.</summary>
+    Private Shared Function Reopen(document As UDocumentView) As UDocumentView
+        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".mrd")
+        document.FilePath = path
+        Try
+            Assert.True(document.Save())
+            Workspace.CloseActiveDocument()
+            Workspace.OpenDocument(path, False)
+            Return Workspace.ActiveDocument
+        Finally
+            IO.File.Delete(path)
+        End Try
+    End Function
+
+    Private Shared Function Solutions(activity As ExerciseSet) As List(Of String)
+        Return activity.Items.Cast(Of Items.Exercise)().Select(Function(e) e.AcquireStringSolution()).ToList()
+    End Function
+
+    Private Shared Function ElementXml(activity As ExerciseSet) As String
+        Dim text As New IO.StringWriter
+        Using writer = Xml.XmlWriter.Create(text)
+            activity.WriteElement(writer)
+        End Using
+        Return text.ToString()
+    End Function
+
+    <Fact>
+    Public Sub FractionsAdditionOutsideLowestTermsKeepsTheCommonDenominator()
+        Dim activity = ActiveSet(Of FractionsAddition)(AddSet("Fractions Addition"))
+        activity.AnswerInLowestTerms = False
+        activity.FractionGroups(0).Fractions(0) = New Fraction(3, 4, 0)
+        activity.FractionGroups(0).Fractions(1) = New Fraction(3, 4, 0)
+        activity.CreateExercises()
+        Assert.Equal("1 2/4", DirectCast(activity.Items(0), FractionExercise).Solution.ToString())
+    End Sub
+
+    <Theory>
+    <InlineData("Comparing Fractions")>
+    <InlineData("Simplifying Fractions")>
+    <InlineData("Mixed Numbers and Improper Fractions")>
+    <InlineData("Fractions and Decimals")>
+    <InlineData("Multiplication with Whole Numbers")>
+    <InlineData("Division with Whole Numbers")>
+    <InlineData("Mixed Operations with Fractions")>
+    <InlineData("Equivalent Fractions")>
+    <InlineData("Fraction Identification - Rectangles")>
+    <InlineData("Number Problems")>
+    <InlineData("Temperature Conversion")>
+    Public Sub ReopenedActivityKeepsItsExercisesAndAnswers(listName As String)
+        Dim document = AddSet(listName)
+        Dim activity = ActiveSet(Of ExerciseSet)(document)
+        Dim xml = ElementXml(activity), answers = Solutions(activity)
+        Dim opened = ActiveSet(Of ExerciseSet)(Reopen(document))
+        Assert.Equal(xml, ElementXml(opened))
+        Assert.Equal(answers, Solutions(opened))
+    End Sub
+
+    <Fact>
+    Public Sub EquivalentFractionsAreMultiplesOfTheirBase()
+        Dim activity = ActiveSet(Of EquivalentFractions)(AddSet("Equivalent Fractions"))
+        For Each valueSet As EquivalentFractionsValueSet In activity.ValueSets
+            For Each fraction As Fraction In valueSet.Fractions
+                Assert.Equal(0, fraction.CardinalNumber)
+                Assert.Equal(valueSet.BaseFraction.ToDecimal(), fraction.ToDecimal())
+            Next
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub ShuffledInequalitiesReopenInTheirNewOrder()
+        Dim document = AddSet("Inequalities")
+        Dim activity = ActiveSet(Of Algebra.Inequalities)(document)
+        Dim generated = Solutions(activity)
+        Do
+            document.ShuffleSet()
+        Loop While Solutions(activity).SequenceEqual(generated)
+        Dim shuffled = Solutions(activity)
+        Assert.Equal(shuffled, Solutions(ActiveSet(Of Algebra.Inequalities)(Reopen(document))))
+    End Sub
+
+    <Fact>
+    Public Sub FactFamiliesEditorChangesTheFamily()
+        Dim activity = ActiveSet(Of BasicNumberOperations.FactFamilies)(AddSet("Fact Families"))
+        Using timer As New Timer With {.Interval = 100}
+            AddHandler timer.Tick,
+                Sub()
+                    Dim editor = Application.OpenForms.OfType(Of BasicNumberOperations.FactFamiliesEditor)().FirstOrDefault()
+                    If editor Is Nothing Then Return
+                    timer.Stop()
+                    If editor.TextBox1.Enabled AndAlso editor.TextBox2.Enabled Then
+                        editor.TextBox1.Text = "7"
+                        editor.TextBox2.Text = "8"
+                    End If
+                    editor.DialogResult = DialogResult.OK
+                End Sub
+            timer.Start()
+            Assert.True(activity.EditItem(activity.Items(0)))
+        End Using
+        Assert.Equal({7, 8}, {activity.ValueSets(0).Value1, activity.ValueSets(0).Value2})
+    End Sub
+
+    <Theory>
+    <InlineData("Bar Graphs")>
+    <InlineData("Line Graphs")>
+    <InlineData("XY Graphs")>
+    Public Sub GraphPaperIsGraphSizeAcross(listName As String)
+        Dim document = AddSet(listName)
+        document.GenerateSet()
+        ' The default graph size is 300 hundredths of an inch; the labels and number add a little.
+        For Each exercise As Items.Exercise In ActiveSet(Of ExerciseSet)(document).Items
+            Assert.InRange(exercise.OuterWidth, 300, 400)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub ThermometersToShadeAreLaidOut()
+        Dim document = AddSet("Reading Thermometers")
+        Dim activity = ActiveSet(Of Measurement.ReadingThermometers)(document)
+        activity.Task = Measurement.ReadingThermometersActivityEnumeration.ShadeShow
+        document.GenerateSet()
+        Assert.NotEmpty(document.DocumentPages.Pages(0).SectionSegments)
+        document.ApplyKeyColorChange(Color.Blue)
+    End Sub
+
+    <Theory>
+    <InlineData("Metric Conversion")>
+    <InlineData("Time Conversions")>
+    <InlineData("US Weights and Measures")>
+    Public Sub ConversionsNameTheUnitToConvertTo(listName As String)
+        Dim document = AddSet(listName)
+        document.GenerateSet()
+        For Each exercise As ConversionExercise In ActiveSet(Of ExerciseSet)(document).Items
+            ' "68 km = ____ mi" on the worksheet, "42.25 mi" on the key; "96 oz = ____ lb ____ oz".
+            Dim answer() As String = exercise.AcquireStringSolution().Split(" "c)
+            Assert.Equal(answer(1), exercise.Labels("unit").Text.Split(" "c)(0))
+            If listName = "US Weights and Measures" Then Assert.NotEqual("0", answer(0))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub ReopenedSpinnersKeepTheirSectorsOnUpdate()
+        Dim document = AddSet("Probability Spinner")
+        Dim sectors = ActiveSet(Of Probability.Spinners)(document).ValueSets.Select(Function(v) String.Join(",", v.HitValues)).ToList()
+        Dim opened = ActiveSet(Of Probability.Spinners)(Reopen(document))
+        opened.ExerciseSetUpdate()
+        Assert.Equal(sectors, opened.ValueSets.Select(Function(v) String.Join(",", v.HitValues)).ToList())
+    End Sub
+
+    <Fact>
+    Public Sub ReopenedMagicSquaresKeepTheirClues()
+        Dim document = AddSet("Magic Squares")
+        Dim clues = Function(activity As MagicSquares) activity.ValueSets.Select(Function(v) String.Join(",", v.Numbers.Select(Function(n) n.IsHint))).ToList()
+        Dim generated = clues(ActiveSet(Of MagicSquares)(document))
+        Assert.Equal(generated, clues(ActiveSet(Of MagicSquares)(Reopen(document))))
+    End Sub
+
+    <Fact>
+    Public Sub MultiplicationBoxesAreNotCountedAsRepeats()
+        Dim document = AddSet("Multiplication Box")
+        Dim activity = ActiveSet(Of Puzzles.MultiplicationBox)(document)
+        activity.NumberOfExercises = 4
+        document.GenerateSet()
+        Assert.Equal(0, activity.DuplicateCount)
+    End Sub
+
+    <Fact>
+    Public Sub AdvancedPercentsKeepTheirRangeWithDecimals()
+        Dim document = AddSet("Percent of Numbers - Advanced")
+        Dim activity = ActiveSet(Of PercentAdvanced)(document)
+        activity.PercentDecimals = "1"
+        activity.PercentRangeLow = 10
+        activity.PercentRangeHigh = 20
+        document.GenerateSet()
+        For Each valueSet As PercentAdvancedValueSet In activity.ValueSets
+            Assert.InRange(valueSet.Percent, 10D, 20.9D)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub TimePassagesReachesHoursRangeHigh()
+        Dim document = AddSet("Time Passages")
+        Dim activity = ActiveSet(Of TimePassages)(document)
+        activity.RangeLow = 2
+        activity.RangeHigh = 3
+        document.GenerateSet()
+        Assert.Contains(3, activity.ValueSets.Select(Function(v) v.NextHours))
+        Assert.All(activity.ValueSets, Sub(v) Assert.InRange(v.NextHours, 2, 3))
+    End Sub
+
+End Class
