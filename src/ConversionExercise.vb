@@ -5,7 +5,7 @@ Imports ZallaLor.MathResourceStudio7.MyMath
 ''' <summary>
 ''' One unit conversion, "question = answer", for the Time, Temperature and Metric conversion
 ''' sets. The value set brings FormattedQuestion, FormattedSolution, WriteXml and Clone. The
-''' worksheet names the answer's units after the answer line ("68 km = ____ mi").
+''' worksheet shows the answer's units on the answer line ("68 km = ____ mi").
 ''' </summary>
 Public Class ConversionExercise
 	Inherits GeneralExercise
@@ -19,7 +19,7 @@ Public Class ConversionExercise
 	Public Overrides Sub CreateStructure()
 		Labels.Clear()
 		Lines.Clear()
-		For Each key As String In {"question", "equals", "answer", "unit"}
+		For Each key As String In {"question", "equals", "answer"}
 			Dim label As New XLabel
 			label.Alignment = StringAlignment.Near
 			Labels.Add(label, key)
@@ -31,7 +31,6 @@ Public Class ConversionExercise
 		Labels("question").Text = ValueSet.FormattedQuestion
 		Labels("equals").Text = My.Resources.SymbolEquivalent
 		Labels("answer").Text = ValueSet.FormattedSolution
-		Labels("unit").Text = System.Text.RegularExpressions.Regex.Replace(CStr(ValueSet.FormattedSolution), "^\S+ ?|-?\d[\d.,]*", Function(m) If(m.Index = 0, "", "____"))
 		For Each label As XLabel In Labels
 			label.Font = font
 			label.Color = If(label.Key = "answer", keyColor, color)
@@ -58,7 +57,7 @@ Public Class ConversionExercise
 		Dim x As Integer = left + ExerciseNumberingAreaWidth
 		For Each label As XLabel In Labels
 			label.Left = x
-			x += If(label.Key = "answer", Math.Max(label.Width, AnswerLineWidth), label.Width) + 2
+			x += label.Width + 2
 		Next
 		Dim answer As XLabel = Labels("answer")
 		If answer Is Nothing Then Return ' a thermometer to shade has no answer
@@ -80,10 +79,21 @@ Public Class ConversionExercise
 		If Labels("answer") IsNot Nothing Then Labels("answer").Color = keyColor
 	End Sub
 
-	''' <summary>The units show on the worksheet only; the key shows the whole answer.</summary>
+	''' <summary>The answer as the worksheet shows it: its units, with a blank for each number.</summary>
+	Friend ReadOnly Property BlankAnswer As String
+		Get
+			Return System.Text.RegularExpressions.Regex.Replace(CStr(ValueSet.FormattedSolution), "-?\d[\d.,]*", Function(m) Space(m.Length))
+		End Get
+	End Property
+
+	''' <summary>The key shows the answer on its line, the worksheet the answer's units.</summary>
 	Public Overrides Sub Draw(ByVal graphics As Graphics, ByVal offsetLeft As Integer, ByVal offsetTop As Integer, ByVal zoom As Single, ByVal myStringFormat As StringFormat, ByVal drawKey As Boolean, ByVal toPrinter As Boolean)
-		If Labels("unit") IsNot Nothing Then Labels("unit").Visible = Not drawKey
 		MyBase.Draw(graphics, offsetLeft, offsetTop, zoom, myStringFormat, drawKey, toPrinter)
+		If drawKey OrElse Labels("answer") Is Nothing Then Return
+		Dim units As XLabel = DirectCast(Labels("answer").Clone(), XLabel)
+		units.Text = BlankAnswer
+		units.Color = Labels(0).Color
+		units.Draw(graphics, offsetLeft, offsetTop, zoom, myStringFormat, drawKey, toPrinter)
 	End Sub
 
 	Public Overrides Function AcquireStringSolution() As String

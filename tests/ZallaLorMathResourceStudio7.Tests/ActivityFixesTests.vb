@@ -159,7 +159,8 @@ Public Class ActivityFixesTests
         For Each exercise As ConversionExercise In ActiveSet(Of ExerciseSet)(document).Items
             ' "68 km = ____ mi" on the worksheet, "42.25 mi" on the key; "96 oz = ____ lb ____ oz".
             Dim answer() As String = exercise.AcquireStringSolution().Split(" "c)
-            Assert.Equal(answer(1), exercise.Labels("unit").Text.Split(" "c)(0))
+            Assert.Equal(answer(1), exercise.BlankAnswer.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)(0))
+            Assert.DoesNotContain(exercise.BlankAnswer, AddressOf Char.IsDigit)
             If listName = "US Weights and Measures" Then Assert.NotEqual("0", answer(0))
         Next
     End Sub
