@@ -200,7 +200,7 @@ Public Class ActivityFixesTests
         activity.PercentRangeHigh = 20
         document.GenerateSet()
         For Each valueSet As PercentAdvancedValueSet In activity.ValueSets
-            Assert.InRange(valueSet.Percent, 10D, 20.9D)
+            Assert.InRange(valueSet.Percent, 10D, 20D)
         Next
     End Sub
 
