@@ -4,7 +4,8 @@ Imports ZallaLor.MathResourceStudio7.MyMath
 
 ''' <summary>
 ''' One unit conversion, "question = answer", for the Time, Temperature and Metric conversion
-''' sets. The value set brings FormattedQuestion, FormattedSolution, WriteXml and Clone.
+''' sets. The value set brings FormattedQuestion, FormattedSolution, WriteXml and Clone. The
+''' worksheet shows the answer's units on the answer line ("68 km = ____ mi").
 ''' </summary>
 Public Class ConversionExercise
 	Inherits GeneralExercise
@@ -59,6 +60,7 @@ Public Class ConversionExercise
 			x += label.Width + 2
 		Next
 		Dim answer As XLabel = Labels("answer")
+		If answer Is Nothing Then Return ' a thermometer to shade has no answer
 		Lines("answerLine").X1 = answer.Left
 		Lines("answerLine").X2 = answer.Left + Math.Max(answer.Width, AnswerLineWidth)
 	End Sub
@@ -68,12 +70,30 @@ Public Class ConversionExercise
 		For Each label As XLabel In Labels
 			label.Top = top
 		Next
+		If Labels("answer") Is Nothing Then Return
 		Lines("answerLine").Y1 = top + Labels("answer").Height
 		Lines("answerLine").Y2 = Lines("answerLine").Y1
 	End Sub
 
 	Public Overrides Sub ApplyKeyColorChange(ByVal keyColor As Color)
-		Labels("answer").Color = keyColor
+		If Labels("answer") IsNot Nothing Then Labels("answer").Color = keyColor
+	End Sub
+
+	''' <summary>The answer as the worksheet shows it: its units, with a blank for each number.</summary>
+	Friend ReadOnly Property BlankAnswer As String
+		Get
+			Return System.Text.RegularExpressions.Regex.Replace(CStr(ValueSet.FormattedSolution), "-?\d[\d.,]*", Function(m) Space(m.Length))
+		End Get
+	End Property
+
+	''' <summary>The key shows the answer on its line, the worksheet the answer's units.</summary>
+	Public Overrides Sub Draw(ByVal graphics As Graphics, ByVal offsetLeft As Integer, ByVal offsetTop As Integer, ByVal zoom As Single, ByVal myStringFormat As StringFormat, ByVal drawKey As Boolean, ByVal toPrinter As Boolean)
+		MyBase.Draw(graphics, offsetLeft, offsetTop, zoom, myStringFormat, drawKey, toPrinter)
+		If drawKey OrElse Labels("answer") Is Nothing Then Return
+		Dim units As XLabel = DirectCast(Labels("answer").Clone(), XLabel)
+		units.Text = BlankAnswer
+		units.Color = Labels(0).Color
+		units.Draw(graphics, offsetLeft, offsetTop, zoom, myStringFormat, drawKey, toPrinter)
 	End Sub
 
 	Public Overrides Function AcquireStringSolution() As String
