@@ -115,7 +115,7 @@ Public Class PercentAdvanced
         'Percent decimals.
         pev = propGrid.AppendProperty(pc, 1, "Decimals", Me, "PercentDecimals", "")
         pev.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
-        pev.Property.Comment = "Sets the number of decimal places in the percent value."
+        pev.Property.Comment = "Sets the number of decimal places in the percent value. For a specific percent (e.g., 17.5%), set the high and low range to the same value and set the decimals to the appropiate place."
 
         'Numbers.
         vr = (0).ToString("N0", Globalization.CultureInfo.CurrentCulture) + " to " _
@@ -289,10 +289,7 @@ Public Class PercentAdvanced
                 End If
                 percent = CDec(perA(Utilities.GetRandomCounter100))
 
-                ' The decimals are digits below the drawn percent: 15 with 1 decimal gives 15.0 to 15.9,
-                ' and the high end of the range stays whole.
-                Dim percentMultiplier As Decimal = pMults(Utilities.GetRandomCounter100)
-                If percent < PercentRangeHigh Then percent += Utilities.GetRandomInteger(0, CInt(1 / percentMultiplier)) * percentMultiplier
+                percent = percent * pMults(Utilities.GetRandomCounter100)
 
                 ' A value set is a duplicate only if both number and percent match an earlier one.
                 ' The same number with a different percent is accepted.

@@ -192,19 +192,6 @@ Public Class ActivityFixesTests
     End Sub
 
     <Fact>
-    Public Sub AdvancedPercentsKeepTheirRangeWithDecimals()
-        Dim document = AddSet("Percent of Numbers - Advanced")
-        Dim activity = ActiveSet(Of PercentAdvanced)(document)
-        activity.PercentDecimals = "1"
-        activity.PercentRangeLow = 10
-        activity.PercentRangeHigh = 20
-        document.GenerateSet()
-        For Each valueSet As PercentAdvancedValueSet In activity.ValueSets
-            Assert.InRange(valueSet.Percent, 10D, 20D)
-        Next
-    End Sub
-
-    <Fact>
     Public Sub TimePassagesReachesHoursRangeHigh()
         Dim document = AddSet("Time Passages")
         Dim activity = ActiveSet(Of TimePassages)(document)
