@@ -14,12 +14,49 @@ Public Class FormResourcesTests
             Function() New Algebra.PatternsEditor(New TCollection(Of Algebra.PatternItem), ""),
             Function() New Algebra.EquationsIPatternsEditor(New TCollection(Of Algebra.PatternItem), ""),
             Function() New ConsumerMath.CompoundInterestTemplateEditor(New TCollection(Of WordProblems.WordProblemTemplate), ""),
-            Function() New DesignElements.FormEpigraphs()}
+            Function() New DesignElements.FormEpigraphs(),
+            Function() New Algebra.SimplifyExpressionsPatternsEditor(New TCollection(Of Algebra.PatternItem), ""),
+            Function() New Algebra.ProblemSelector(New TCollection(Of Algebra.NumberProblem)),
+            Function() New Algebra.ExpressionSelector(New TCollection(Of Algebra.PatternItem)),
+            Function() New Fractions.PatternsEditor(New TCollection(Of Fractions.PatternItem), ""),
+            Function() New CustomWordProblems.WordProblemsNumberEditor(),
+            Function() New ConsumerMath.FormCurrencyCollection(),
+            Function() New ConsumerMath.ProblemSelector(New TCollection(Of ConsumerMath.ShoppingProblem)),
+            Function() New Properties.Editors.EditorAddendsControl(),
+            Function() New Properties.Editors.EditorSubtrahendsControl(),
+            Function() New Properties.Editors.EditorValuesControl(),
+            Function() New Properties.Editors.EditorDenominatorsHundredthsControl(),
+            Function() New Properties.Editors.EditorSpinnerValuesControl(),
+            Function() New FormNumbering(),
+            Function() New FormColorDialog(),
+            Function() New FormAnswerLines()}
         For Each make In makers
             Using made = make()
                 Assert.True(made.Controls.Count > 0)
             End Using
         Next
+    End Sub
+
+    <Fact>
+    Public Sub DropDownsShowTheirChoicesInOrder()
+        Dim editors As Control() = {New Properties.Editors.EditorAddendsControl(), New Properties.Editors.EditorSubtrahendsControl(),
+            New Properties.Editors.EditorValuesControl(), New Properties.Editors.EditorDenominatorsHundredthsControl(),
+            New Properties.Editors.EditorSpinnerValuesControl()}
+        For Each editor In editors
+            Using editor
+                Dim table = editor.Controls.OfType(Of TableLayoutPanel)().Single()
+                table.PerformLayout()
+                Dim shown = table.Controls.OfType(Of CheckBox)().OrderBy(Function(box) table.GetPositionFromControl(box).Row * 100 + table.GetPositionFromControl(box).Column).Select(Function(box) CInt(box.Text)).ToList()
+                Assert.Equal(shown.OrderBy(Function(value) value), shown)
+            End Using
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub GlobalColorsDialogIsMade_ItsColorColumnTakesItsMinWidth()
+        Using dialog As New FormGlobalColor
+            Assert.Equal(100, dialog.MyRadGridView1.Columns("columnColor").Width)
+        End Using
     End Sub
 
 End Class

@@ -48,7 +48,7 @@ Partial Class EditorSubtrahendsControl
 		resources.ApplyResources(Me.TableLayoutPanel, "TableLayoutPanel")
 		Me.TableLayoutPanel.Controls.Add(Me.chk7, 1, 1)
 		Me.TableLayoutPanel.Controls.Add(Me.chk10, 4, 1)
-		Me.TableLayoutPanel.Controls.Add(Me.chk8, 1, 1)
+		Me.TableLayoutPanel.Controls.Add(Me.chk8, 2, 1)
 		Me.TableLayoutPanel.Controls.Add(Me.chk9, 3, 1)
 		Me.TableLayoutPanel.Controls.Add(Me.chk6, 0, 1)
 		Me.TableLayoutPanel.Controls.Add(Me.chk4, 3, 0)

@@ -57,9 +57,9 @@ Partial Class EditorValuesControl
         '
         resources.ApplyResources(Me.TableLayoutPanel, "TableLayoutPanel")
         Me.TableLayoutPanel.Controls.Add(Me.chk5, 0, 1)
-        Me.TableLayoutPanel.Controls.Add(Me.chk6, 0, 1)
-        Me.TableLayoutPanel.Controls.Add(Me.chk7, 0, 1)
-        Me.TableLayoutPanel.Controls.Add(Me.chk8, 0, 1)
+        Me.TableLayoutPanel.Controls.Add(Me.chk6, 1, 1)
+        Me.TableLayoutPanel.Controls.Add(Me.chk7, 2, 1)
+        Me.TableLayoutPanel.Controls.Add(Me.chk8, 3, 1)
         Me.TableLayoutPanel.Controls.Add(Me.chk4, 3, 0)
         Me.TableLayoutPanel.Controls.Add(Me.chk3, 2, 0)
         Me.TableLayoutPanel.Controls.Add(Me.chk1, 0, 0)
