@@ -160,6 +160,15 @@ Namespace Global.Telerik.WinControls.UI
                 MinimumWidth = Math.Max(2, value)
             End Set
         End Property
+        ''' <summary>A width below MinWidth is taken as MinWidth.</summary>
+        Public Shadows Property Width As Integer
+            Get
+                Return MyBase.Width
+            End Get
+            Set(value As Integer)
+                MyBase.Width = Math.Max(value, MinimumWidth)
+            End Set
+        End Property
         Public Property MaxWidth As Integer
         Public Property AllowFiltering As Boolean = True
         Public Property AllowSort As Boolean
