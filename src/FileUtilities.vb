@@ -290,6 +290,8 @@ Friend Module FileUtilities
         Dim currencyCollectionFilePath As String = FormWorkspace.AppSettings.MyFilePaths.CurrentCurrencyCollectionFilePath
         If currencyCollectionFilePath = String.Empty Then
             currencyCollectionFilePath = AcquireCurrencyCollectionsFolder() + "\currency collection USD.xml"
+            ' The collection that ships beside the program is placed in the user's folder on first use.
+            If Not File.Exists(currencyCollectionFilePath) Then RefreshCurrencyCollectionsFolder()
             If Not File.Exists(currencyCollectionFilePath) Then Return String.Empty
         End If
         If Not File.Exists(currencyCollectionFilePath) Then Return String.Empty

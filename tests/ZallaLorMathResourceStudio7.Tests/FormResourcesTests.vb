@@ -59,4 +59,18 @@ Public Class FormResourcesTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub CountingMoneyMakesExercisesFromTheCurrencyCollectionThatShips()
+        ' The collection as it ships beside the program (the test host starts from elsewhere).
+        Dim paths = ZallaLor.MathResourceStudio7.My.MyProject.Forms.FormWorkspace.AppSettings.MyFilePaths
+        Dim saved = paths.CurrentCurrencyCollectionFilePath
+        paths.CurrentCurrencyCollectionFilePath = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Currency Collections", "currency collection USD.xml")
+        Dim counting = DirectCast(MyMath.Utilities.CreateInstance("ZallaLor.MathResourceStudio7.ConsumerMath.CountingMoney"), ConsumerMath.CountingMoney)
+        counting.Load()
+        counting.ExerciseSetGenerate()
+        paths.CurrentCurrencyCollectionFilePath = saved
+        Assert.Equal(counting.NumberOfExercises, counting.Items.Count)
+        Assert.All(counting.ValueSets, Sub(valueSet) Assert.NotEmpty(valueSet.CurrencyUnits))
+    End Sub
+
 End Class
