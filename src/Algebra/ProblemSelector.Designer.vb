@@ -73,6 +73,7 @@ Partial Class ProblemSelector
         Me.DataGridView.RowHeadersBorderStyle = System.Windows.Forms.DataGridViewHeaderBorderStyle.[Single]
         Me.DataGridView.RowHeadersWidthSizeMode = System.Windows.Forms.DataGridViewRowHeadersWidthSizeMode.DisableResizing
         Me.DataGridView.RowTemplate.DefaultCellStyle.Padding = New System.Windows.Forms.Padding(0, 4, 0, 4)
+        Me.DataGridView.RowTemplate.Height = 30
         Me.DataGridView.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
         Me.DataGridView.ShowCellToolTips = False
         Me.DataGridView.ShowEditingIcon = False

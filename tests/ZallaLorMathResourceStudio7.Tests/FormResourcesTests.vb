@@ -73,4 +73,13 @@ Public Class FormResourcesTests
         Assert.All(counting.ValueSets, Sub(valueSet) Assert.NotEmpty(valueSet.CurrencyUnits))
     End Sub
 
+    <Fact>
+    Public Sub NumberProblemsSelectorRowsHaveRoomForTheirText()
+        Dim problems As New TCollection(Of Algebra.NumberProblem) From {New Algebra.NumberProblem With {.Value = "A number increased by x is y."}}
+        Using selector As New Algebra.ProblemSelector(problems)
+            Dim row = selector.DataGridView.Rows(0)
+            Assert.True(row.Height - row.DefaultCellStyle.Padding.Vertical >= selector.DataGridView.Font.Height)
+        End Using
+    End Sub
+
 End Class
