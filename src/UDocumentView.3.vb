@@ -384,7 +384,8 @@ Partial Public Class UDocumentView
       End If
       documentStream.Close()
     Finally
-
+      ' A read that throws still lets go of the file.
+      If documentStream IsNot Nothing Then documentStream.Close()
     End Try
 
     Return True

@@ -31,10 +31,13 @@ Partial Public Class UDocumentView
         Else
             ' Ordinary elements are not added to an answer block section. If one is active, a new
             ' one-column section is inserted after it and made active before the element is added.
+            ' An answer block goes only into an answer block section, where the answers reach it.
             If newElement.Name <> "Answer Block" Then
                 If DocumentData.Sections(DocumentData.ActiveDataSectionIndex).SectionType = SectionTypeEnumeration.AnswerBlock Then
                     AddSection(SectionTypeEnumeration.OneColumn)
                 End If
+            ElseIf DocumentData.Sections(DocumentData.ActiveDataSectionIndex).SectionType <> SectionTypeEnumeration.AnswerBlock Then
+                AddSection(SectionTypeEnumeration.AnswerBlock)
             End If
         End If
         ' Fetched after any AddSection above, so this is the section that receives the element.

@@ -1,0 +1,73 @@
+Imports ZallaLor.MathResourceStudio7
+Imports ZallaLor.MathResourceStudio7.DocData
+
+''' <summary>
+''' Follow-ups found by use: an answer bank added from the design elements shows the answers of the
+''' activity above it; a worksheet whose reading fails does not keep its file locked.
+''' </summary>
+Public Class FollowUpTests
+
+    Private Shared ReadOnly Property Workspace As FormWorkspace
+        Get
+            Return ZallaLor.MathResourceStudio7.My.MyProject.Forms.FormWorkspace
+        End Get
+    End Property
+
+    Private Shared Function NewDocumentWithBasicAddition() As UDocumentView
+        Workspace.NewDocument()
+        Dim document As UDocumentView = Workspace.ActiveDocument
+        document.AddExerciseSetElement("Basic Addition", True, True)
+        Return document
+    End Function
+
+    <Fact>
+    Public Sub AnAnswerBankShowsTheAnswersOfTheActivityAboveIt()
+        Dim document = NewDocumentWithBasicAddition()
+        Dim additionSet = DirectCast(document.AcquireActiveDataSection().AcquireActiveDataElement(), ExerciseSet)
+        Dim expected As New List(Of String)
+        For Each exercise As Items.Exercise In additionSet.Items
+            expected.Add(exercise.AcquireStringSolution())
+        Next
+
+        document.AddDesignElement("Answer Bank")
+
+        Dim shown As New List(Of String)
+        For Each page As Page In document.DocumentPages.Pages
+            For Each segment As PageSectionSegment In page.SectionSegments
+                For Each column As PageSectionColumn In segment.Columns
+                    For Each elementSegment As PageElementSegment In column.ElementSegments
+                        For Each answer In elementSegment.Items.OfType(Of Items.CumulativeAnswerBlockItem)()
+                            shown.Add(answer.FormattedValue)
+                        Next
+                    Next
+                Next
+            Next
+        Next
+        Assert.Equal(expected, shown)
+    End Sub
+
+    <Fact>
+    Public Sub AWorksheetWhoseReadingFailsLeavesItsFileFree()
+        Dim document = NewDocumentWithBasicAddition()
+        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".mrd")
+        document.FilePath = path
+        Try
+            Assert.True(document.Save())
+            Workspace.CloseActiveDocument()
+            ' An element named for a program class that is no element makes the reading throw.
+            Dim saved = IO.File.ReadAllText(path)
+            IO.File.WriteAllText(path, saved.Replace("</Elements>", "<Properties.Common.PaddingProperties /></Elements>"), System.Text.Encoding.Unicode)
+
+            Assert.ThrowsAny(Of InvalidCastException)(Sub() Workspace.OpenDocument(path, False))
+            Workspace.ActiveDocument.DocumentIsChanged = False
+            Workspace.CloseActiveDocument()
+
+            Using again = IO.File.Open(path, IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.None)
+                Assert.True(again.CanWrite)
+            End Using
+        Finally
+            IO.File.Delete(path)
+        End Try
+    End Sub
+
+End Class
