@@ -113,6 +113,14 @@ Public Class ScientificNotation
 		MyBase.ExerciseSetUpdate()
 	End Sub
 
+	''' <summary> The value sets, which are saved, take the shuffled order; the exercises are rebuilt from them. </summary>
+	Public Overrides Sub Shuffle()
+		NumerationProperties.Shuffle(ValueSets)
+		CreateExercises()
+		CreateStructure()
+		CalculateSolutions()
+	End Sub
+
 	Public Overrides Sub CreateExercises()
 		Items.Clear()
 		For i As Integer = 0 To ValueSets.Count - 1

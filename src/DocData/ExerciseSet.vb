@@ -105,8 +105,35 @@ Namespace DocData
         Public Overrides Sub Load()
         End Sub
 
+        ''' <summary>
+        ''' A font row's "..." (ids as the rows pass them: title 22, instructions 7, exercises 9,
+        ''' numbering 8) opens the font dialog; OK applies the font.
+        ''' </summary>
         Public Overrides Function EditItem(propertyId As PropertyIdEnumeration) As Boolean
-            Return False
+            Dim change As FontChangeEnumeration
+            Dim currentFont As Font
+            Select Case CInt(propertyId)
+                Case 22
+                    change = FontChangeEnumeration.ExerciseSets_Title
+                    currentFont = Title.MyFont
+                Case 7
+                    change = FontChangeEnumeration.ExerciseSets_Instructions
+                    currentFont = Instructions.MyFont
+                Case 9
+                    change = FontChangeEnumeration.ExerciseSets_Questions
+                    currentFont = Appearance.MyFont
+                Case 8
+                    change = FontChangeEnumeration.ExerciseSets_Numbering
+                    currentFont = Numbering.MyFont
+                Case Else
+                    Return False
+            End Select
+            Using fontDialog As New FormFontDialog()
+                fontDialog.MyFont = currentFont
+                If fontDialog.ShowDialog() <> DialogResult.OK Then Return False
+                ApplyFontChange(change, fontDialog.MyFont)
+            End Using
+            Return True
         End Function
 
         Public Overrides Function EditItem(item As Item) As Boolean
@@ -311,8 +338,20 @@ Namespace DocData
             Instructions.AddToDisplayRow(row, Index, Numbering.MyFont, Numbering.MyColor, Not titleShows AndAlso Instructions.NumberingLetter <> String.Empty)
             AddRow(displayElement, row)
 
-            Dim perRow As Integer = MyExercisesPerRow
-            Dim cellWidth As Integer = innerWidth \ perRow
+            ' The activity fits its exercises to the cell first; a row takes no more exercises
+            ' than fit across it.
+            Dim perRow As Integer = MyExercisesPerRow + 1
+            Dim cellWidth As Integer
+            Dim widest As Integer
+            Do
+                perRow -= 1
+                cellWidth = innerWidth \ perRow
+                AdjustQuestionsToFitColumnWidth(cellWidth, perRow)
+                widest = 0
+                For Each item As Item In Items
+                    widest = Math.Max(widest, item.Width)
+                Next
+            Loop While perRow > 1 AndAlso widest > cellWidth
             For first As Integer = 0 To Items.Count - 1 Step perRow
                 row = New DisplayRow(innerWidth, innerLeft) With {.SectionIndex = column.SectionIndex}
                 For i As Integer = first To Math.Min(first + perRow, Items.Count) - 1

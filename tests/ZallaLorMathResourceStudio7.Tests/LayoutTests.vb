@@ -1,0 +1,111 @@
+Imports ZallaLor.MathResourceStudio7
+Imports ZallaLor.MathResourceStudio7.DocData
+
+''' <summary>
+''' How an activity lays out its exercises in the column, opens its font dialog, and keeps its
+''' shuffled order through a save and an open; each activity added as the main window adds it.
+''' </summary>
+Public Class LayoutTests
+
+    Private Shared ReadOnly Property Workspace As FormWorkspace
+        Get
+            Return ZallaLor.MathResourceStudio7.My.MyProject.Forms.FormWorkspace
+        End Get
+    End Property
+
+    Private Shared Function AddActivity(listName As String) As UDocumentView
+        Workspace.NewDocument()
+        Dim document As UDocumentView = Workspace.ActiveDocument
+        document.AddExerciseSetElement(listName, True, True)
+        Return document
+    End Function
+
+    Private Shared Function ActiveSet(document As UDocumentView) As ExerciseSet
+        Return DirectCast(document.AcquireActiveDataSection().AcquireActiveDataElement(), ExerciseSet)
+    End Function
+
+    ''' <summary>
+    ''' Counting Patterns' tables are wider than a quarter of the column; a word problem's text is
+    ''' wider than the whole column until the activity fits it to its cell.
+    ''' </summary>
+    <Theory>
+    <InlineData("Counting Patterns")>
+    <InlineData("Word Problems: Addition")>
+    Public Sub NoTwoExercisesOverlapAtTheDefaultFourPerRow(listName As String)
+        Dim document = AddActivity(listName)
+        Dim activity = ActiveSet(document)
+        Assert.Equal(4, activity.ExercisesPerRow)
+        For Each a As Items.Item In activity.Items
+            Assert.True(a.Width > 0)
+            For Each b As Items.Item In activity.Items
+                If a IsNot b AndAlso a.PageNumber = b.PageNumber AndAlso a.Top < b.Top + b.Height AndAlso b.Top < a.Top + a.Height Then
+                    Assert.True(a.Left + a.Width <= b.Left OrElse b.Left + b.Width <= a.Left, $"{a.Left}+{a.Width} overlaps {b.Left}+{b.Width}")
+                End If
+            Next
+        Next
+    End Sub
+
+    Private Shared Function Solutions(activity As ExerciseSet) As List(Of String)
+        Return activity.Items.Cast(Of Items.Exercise)().Select(Function(e) e.AcquireStringSolution()).ToList()
+    End Function
+
+    <Fact>
+    Public Sub ShuffledExponentsOpenInTheShuffledOrder()
+        Dim document = AddActivity("Exponents")
+        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".mrd")
+        document.FilePath = path
+        Try
+            Dim generated = Solutions(ActiveSet(document))
+            Do
+                document.ShuffleSet()
+            Loop While Solutions(ActiveSet(document)).SequenceEqual(generated)
+            Dim shuffled = Solutions(ActiveSet(document))
+            Assert.True(document.Save())
+            Workspace.CloseActiveDocument()
+
+            Workspace.OpenDocument(path, False)
+            Assert.Equal(shuffled, Solutions(ActiveSet(Workspace.ActiveDocument)))
+        Finally
+            IO.File.Delete(path)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The "..." of the exercises' font row, with the id that row passes, opens the font dialog;
+    ''' the dialog is answered with OK and a 20 point font.
+    ''' </summary>
+    <Fact>
+    Public Sub TheFontRowOpensTheFontDialogAndOkAppliesTheFont()
+        Dim document = AddActivity("Basic Addition")
+        Dim activity = ActiveSet(document)
+        Dim fontRowId As Integer = -1
+        Dim row = document.MyPropertyGrid1.FirstProperty
+        While row.Property IsNot Nothing
+            If row.Property.DisplayName = "Exercise Set Display" Then
+                Dim child = row.Children.GetSiblingEnumerator()
+                While child.Property IsNot Nothing
+                    If child.Property.DisplayName = "Font" Then fontRowId = child.Property.Id
+                    child.MoveNext()
+                End While
+            End If
+            row.MoveNext()
+        End While
+
+        Dim answer As New Timer With {.Interval = 200}
+        AddHandler answer.Tick, Sub()
+                                    Dim dialog = Application.OpenForms.OfType(Of FormFontDialog)().FirstOrDefault()
+                                    If dialog Is Nothing Then Return
+                                    answer.Stop()
+                                    dialog.MyFont = New Font(activity.Appearance.MyFont.FontFamily, 20)
+                                    dialog.DialogResult = DialogResult.OK
+                                End Sub
+        answer.Start()
+        Try
+            Assert.True(activity.EditItem(CType(fontRowId, Enumerations.PropertyIdEnumeration)))
+        Finally
+            answer.Stop()
+        End Try
+        Assert.Equal(20, activity.Appearance.MyFont.Size)
+    End Sub
+
+End Class
