@@ -39,8 +39,9 @@ Namespace DocData
         Public Property ShowDuplicates As Boolean
 
         ''' <summary>
-        ''' ExercisesPerRow within the limit the activity sets (2, 4 or 5), and 1 when the activity
-        ''' has no per-row option. Setting it sets ExercisesPerRow.
+        ''' ExercisesPerRow within the limit the activity sets (2, 4 or 5) and the number that fitted
+        ''' a row at the last layout, and 1 when the activity has no per-row option. Setting it sets
+        ''' ExercisesPerRow.
         ''' </summary>
         Public Property MyExercisesPerRow As Integer
             Set(value As Integer)
@@ -52,9 +53,12 @@ Namespace DocData
                 If HasExercisesPerRowLimited2 Then perRow = Math.Min(perRow, 2)
                 If HasExercisesPerRowLimited4 Then perRow = Math.Min(perRow, 4)
                 If HasExercisesPerRowLimited5 Then perRow = Math.Min(perRow, 5)
+                If _fittedPerRow > 0 Then perRow = Math.Min(perRow, _fittedPerRow)
                 Return perRow
             End Get
         End Property
+
+        Private _fittedPerRow As Integer
 
         Protected Sub New()
             ElementType = ElementTypeEnumeration.ExerciseSet
@@ -340,6 +344,7 @@ Namespace DocData
 
             ' The activity fits its exercises to the cell first; a row takes no more exercises
             ' than fit across it.
+            _fittedPerRow = 0
             Dim perRow As Integer = MyExercisesPerRow + 1
             Dim cellWidth As Integer
             Dim widest As Integer
@@ -352,6 +357,7 @@ Namespace DocData
                     widest = Math.Max(widest, item.Width)
                 Next
             Loop While perRow > 1 AndAlso widest > cellWidth
+            _fittedPerRow = perRow
             For first As Integer = 0 To Items.Count - 1 Step perRow
                 row = New DisplayRow(innerWidth, innerLeft) With {.SectionIndex = column.SectionIndex}
                 For i As Integer = first To Math.Min(first + perRow, Items.Count) - 1

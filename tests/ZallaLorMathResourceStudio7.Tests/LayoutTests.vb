@@ -45,6 +45,17 @@ Public Class LayoutTests
         Next
     End Sub
 
+    ''' <summary> Counting Patterns' tables fit one to a row, so numbering by column counts down that column. </summary>
+    <Fact>
+    Public Sub NumberingByColumnFollowsTheRowsThatFitted()
+        Dim document = AddActivity("Counting Patterns")
+        Dim activity = ActiveSet(document)
+        activity.Numbering.Direction = Enumerations.NumberingDirectionEnumeration.ByColumn
+        document.RefreshActiveElementAndBuild()
+        Dim numbers = activity.Items.Cast(Of Items.Exercise)().Select(Function(e) e.ExerciseNumberValue).ToList()
+        Assert.Equal(Enumerable.Range(1, activity.Items.Count).ToList(), numbers)
+    End Sub
+
     Private Shared Function Solutions(activity As ExerciseSet) As List(Of String)
         Return activity.Items.Cast(Of Items.Exercise)().Select(Function(e) e.AcquireStringSolution()).ToList()
     End Function
