@@ -128,6 +128,7 @@ Module RichTextUtilities
         Dim isCrLine As Boolean = True
         Dim calculatedLineWidth As Single
 
+        m_myRichTextBox.CreateControl() ' Mono places characters only in a box that has a handle.
         m_myRichTextBox.Clear()
         m_myRichTextBox.Height = 0
         ' Widths under 120 are used as given. Wider ones are cut to 96%, so 500 becomes 480.
@@ -277,9 +278,12 @@ Module RichTextUtilities
 #Region " Private Methods "
 
     Private Function GetLineHeight(rtf As String) As Integer
+        m_rtbLineHeight.CreateControl() ' Mono places characters only in a box that has a handle.
         m_rtbLineHeight.Clear()
         m_rtbLineHeight.Height = 0
+        m_lineHeight = 0
         m_rtbLineHeight.Rtf = rtf
+        If m_lineHeight = 0 Then m_lineHeight = m_rtbLineHeight.SelectionFont.Height + 1 ' Mono raises no ContentsResized
         ' The height comes from the ContentsResized handler, which runs while the Rtf above is
         ' loaded. Clearing the box and setting its height to 0 first makes the event report this
         ' content. The 1 is taken off so the height fits the content.
@@ -380,6 +384,15 @@ Module RichTextUtilities
         Dim texLineSelectionAndLength As TextLineStartAndLength
         Dim TextLineStartAndLenghts As New TCollection(Of TextLineStartAndLength)
 
+        ' Mono adds an empty paragraph at each trip through Rtf, raises no ContentsResized (so the
+        ' box is sized here from where its text ends) and reads no selection that starts on a
+        ' wrapped line (so the lines are found wrapped and then read unwrapped).
+        myRichTextBox.WordWrap = False
+        myRichTextBox.Select(myRichTextBox.Text.TrimEnd(ControlChars.Lf).Length, myRichTextBox.TextLength)
+        myRichTextBox.SelectedText = String.Empty
+        myRichTextBox.WordWrap = True
+        If myRichTextBox.ClientRectangle.Height <= 0 Then myRichTextBox.Height = (myRichTextBox.GetPositionFromCharIndex(myRichTextBox.TextLength).Y + 1) * 2
+
         ' Lines are found by stepping down the left edge 5 pixels at a time. Each time the line
         ' index changes, the previous line is closed at the first character of the new line. A
         ' line under 5 pixels tall falls into its neighbour.
@@ -404,6 +417,7 @@ Module RichTextUtilities
         texLineSelectionAndLength.SelectionStart = textLineStart
         texLineSelectionAndLength.SelectionLength = myRichTextBox.TextLength - textLineStart
         TextLineStartAndLenghts.Add(texLineSelectionAndLength)
+        myRichTextBox.WordWrap = False
 
         Return TextLineStartAndLenghts
 

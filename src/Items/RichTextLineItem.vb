@@ -298,6 +298,7 @@ Namespace Items
             '- use a single line text box to calculate the characters that are contained within each line of the control
             Dim rt As New System.Windows.Forms.RichTextBox
             Try
+                rt.CreateControl() ' Mono places characters only in a box that has a handle.
                 rt.Width = Me.Width
                 ' With wrapping off, all text stays on one row, so the X positions from
                 ' GetPositionFromCharIndex increase along a single line.
@@ -341,7 +342,7 @@ Namespace Items
                             ' The last character has no successor to measure against. A trailing
                             ' space takes the width of "f"; other trailing whitespace keeps width
                             ' 0.
-                            If Asc(MyCharacter.Text) = 32 Then
+                            If MyCharacter.Text = " " Then ' Mono gives the closing newline as empty text
                                 '' space
                                 MyCharacter.Width = StringUtilities.GetNonBufferedStringWidthAsSingle("f", MyCharacter.Font)
                             End If
@@ -394,6 +395,7 @@ Namespace Items
             '- use a single line text box to calculate the characters that are contained within each line of the control
             Dim rt As New System.Windows.Forms.RichTextBox
             Try
+                rt.CreateControl() ' Mono places characters only in a box that has a handle.
                 rt.Width = Me.Width
                 rt.WordWrap = False
                 rt.ScrollBars = RichTextBoxScrollBars.None
@@ -431,7 +433,7 @@ Namespace Items
                     Else
                         '' handle last character
                         If MyCharacter.Text.Trim = String.Empty Then
-                            If Asc(MyCharacter.Text) = 32 Then
+                            If MyCharacter.Text = " " Then ' Mono gives the closing newline as empty text
                                 '' space
                                 MyCharacter.Width = StringUtilities.GetNonBufferedStringWidthAsSingle("f", MyCharacter.Font)
                             End If

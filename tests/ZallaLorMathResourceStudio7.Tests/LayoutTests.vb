@@ -45,6 +45,18 @@ Public Class LayoutTests
         Next
     End Sub
 
+    ''' <summary>
+    ''' A fraction word problem is cut into lines of its cell's width: the problem, the gap and the
+    ''' answer take more than three lines' height.
+    ''' </summary>
+    <Fact>
+    Public Sub AFractionWordProblemWrapsInsideItsCell()
+        Dim activity = ActiveSet(AddActivity("Word Problems: Fractions Addition"))
+        For Each problem As Items.Item In activity.Items
+            Assert.True(problem.Height > 3 * activity.Appearance.MyFont.Height, $"height {problem.Height}")
+        Next
+    End Sub
+
     ''' <summary> Counting Patterns' tables fit one to a row, so numbering by column counts down that column. </summary>
     <Fact>
     Public Sub NumberingByColumnFollowsTheRowsThatFitted()
