@@ -110,23 +110,22 @@ Namespace DocData
         End Sub
 
         ''' <summary>
-        ''' A font row's "..." (ids as the rows pass them: title 22, instructions 7, exercises 9,
-        ''' numbering 8) opens the font dialog; OK applies the font.
+        ''' A font row's "..." opens the font dialog; OK applies the font.
         ''' </summary>
         Public Overrides Function EditItem(propertyId As PropertyIdEnumeration) As Boolean
             Dim change As FontChangeEnumeration
             Dim currentFont As Font
-            Select Case CInt(propertyId)
-                Case 22
+            Select Case propertyId
+                Case PropertyIdEnumeration.ButtonEditSetTitleFont
                     change = FontChangeEnumeration.ExerciseSets_Title
                     currentFont = Title.MyFont
-                Case 7
+                Case PropertyIdEnumeration.ButtonEditInstructionsFont
                     change = FontChangeEnumeration.ExerciseSets_Instructions
                     currentFont = Instructions.MyFont
-                Case 9
+                Case PropertyIdEnumeration.ButtonEditQuestionsFont
                     change = FontChangeEnumeration.ExerciseSets_Questions
                     currentFont = Appearance.MyFont
-                Case 8
+                Case PropertyIdEnumeration.ButtonEditNumberingFont
                     change = FontChangeEnumeration.ExerciseSets_Numbering
                     currentFont = Numbering.MyFont
                 Case Else
