@@ -22,6 +22,7 @@ Partial Public Class FormWorkspace
     End Property
 
     Private Sub FormWorkspace_Shown(sender As Object, e As System.EventArgs) Handles Me.Shown
+        SpellingUtilities.LoadSpellCheckDictionary()
         BuildActivityMenu()
         If OpenWithFilePath <> String.Empty Then
             OpenDocument(OpenWithFilePath, False)

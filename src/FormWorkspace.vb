@@ -133,8 +133,9 @@ Public Class FormWorkspace
     ''' </summary>
     Public Function ShowPreferences(showSpelling As Boolean) As DialogResult
         Using preferences As New FormPreferences(AppSettings, showSpelling)
-            Return preferences.ShowDialog(Me)
+            ShowPreferences = preferences.ShowDialog(Me)
         End Using
+        If ShowPreferences = DialogResult.OK Then SpellingUtilities.LoadSpellCheckDictionary()
     End Function
 
     Private Sub MenuItemPreferences_Click(sender As Object, e As System.EventArgs) Handles MenuItemPreferences.Click

@@ -274,6 +274,7 @@ Public Class EquationsIPatternsEditor
         ' The location below is stored even when the close is cancelled.
         If OkToClose() = True Then
             e.Cancel = False
+            If Me.DialogResult = DialogResult.OK Then GridToCollection()
         Else
             e.Cancel = True
         End If

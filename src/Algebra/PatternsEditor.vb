@@ -259,6 +259,7 @@ Public Class PatternsEditor
         ' Check to see if it is OK to close.
         If OkToClose() Then
             e.Cancel = False
+            If Me.DialogResult = DialogResult.OK Then GridToCollection()
         Else
             e.Cancel = True
         End If

@@ -229,6 +229,7 @@ Public Class CompoundInterestTemplateEditor
         If OkToClose() Then
             e.Cancel = False
             If Me.DialogResult = DialogResult.OK Then
+                GridToCollection()
             End If
         Else
             e.Cancel = True

@@ -511,7 +511,7 @@ Namespace CustomQuestions
         End Sub
 
         Public Overrides Function EditItem(ByVal item As Item) As Boolean
-            Return False
+            Return EditElement1()
         End Function
 
         Public Overrides Function EditElement1() As Boolean

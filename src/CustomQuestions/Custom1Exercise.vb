@@ -70,9 +70,9 @@ Namespace CustomQuestions
             ' ANSWER
             m_labels("answer").Text = m_valueSet.AnswerText
             m_labels("answer").Rtf = m_valueSet.AnswerRtf
-            m_labels("answer").CalculateInitialDimensions()
             m_labels("answer").Color = keyColor
             m_labels("answer").Font = New Font(myFont.Name, myFont.Size, myFont.Style)
+            m_labels("answer").CalculateInitialDimensions()
             ' A whitespace-only answer hides the answer label. This method only hides it and never
             ' sets it visible.
             If m_valueSet.AnswerText.Trim = String.Empty Then

@@ -416,8 +416,8 @@ Public Class MyWordProblems
                     formula = template.GetExpressionForSolution()
                     solutionIsValid = template.IsSolutionValid(formula)
 
-                    If solutionIsValid = False Then
-                        ' Bad answer, try again.
+                    If solutionIsValid = False AndAlso j < 5 Then
+                        ' Bad answer, try again. The last attempt goes on, so a wrong formula shows its error as the answer.
                         GoTo TryAgain
                     End If
 

@@ -30,7 +30,7 @@ Partial Class WordProblemsTemplateEditor
     Friend WithEvents PanelTemplate As DevComponents.DotNetBar.PanelEx
     Friend WithEvents PanelEx1 As DevComponents.DotNetBar.PanelEx
     Friend WithEvents SuperTooltipButtons As DevComponents.DotNetBar.SuperTooltip
-    Friend WithEvents SuperTooltip1 As MySuperTooltip
+    Friend WithEvents SuperTooltip1 As ZallaLor.MathResourceStudio7.MySuperTooltip
     Friend WithEvents ButtonActivateAll As DevComponents.DotNetBar.ButtonX
     Friend WithEvents PanelEx2 As DevComponents.DotNetBar.PanelEx
     Friend WithEvents ButtonCheckTemplate As DevComponents.DotNetBar.ButtonX

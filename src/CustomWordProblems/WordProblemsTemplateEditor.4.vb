@@ -177,7 +177,7 @@ Namespace CustomWordProblems
         Private Sub TagButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonObject1.Click, ButtonObject2.Click, ButtonName.Click, ButtonNameMale.Click,
             ButtonNameFemale.Click, ButtonFixedValue.Click, ButtonAddition.Click, ButtonSubtraction.Click, ButtonMultiplication.Click, ButtonDivision.Click,
             ButtonParenthesisLeft.Click, ButtonParenthesisRight.Click, ButtonBracketLeft.Click, ButtonBracketRight.Click, ButtonPi.Click, ButtonExponent.Click,
-            ButtonFormulaNum.Click, ButtonAnswerObject1.Click, ButtonAnswerObject2.Click, ButtonAnswerName.Click, ButtonAnswerNameMale.Click, ButtonAnswerNameFemale.Click
+            ButtonAnswerObject1.Click, ButtonAnswerObject2.Click, ButtonAnswerName.Click, ButtonAnswerNameMale.Click, ButtonAnswerNameFemale.Click
             InsertTag(CType(sender, ButtonX).Text)
         End Sub
 
@@ -188,6 +188,11 @@ Namespace CustomWordProblems
                 Dim index As Integer = System.Text.RegularExpressions.Regex.Matches(TextBoxTemplate.Text, "<num\d").Count + 1
                 InsertTag("<num" & index & "(" & editor.TextBoxLowRange.Text.Trim & ":" & editor.TextBoxHighRange.Text.Trim & ")>")
             End Using
+        End Sub
+
+        ''' <summary>Inserts the formula's next number tag, e.g. "&lt;num2&gt;" for the question's "&lt;num2(3:15)&gt;".</summary>
+        Private Sub ButtonFormulaNum_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonFormulaNum.Click
+            InsertTag("<num" & (System.Text.RegularExpressions.Regex.Matches(TextBoxFormula.Text, "<num\d").Count + 1) & ">")
         End Sub
 
         ''' <summary>Inserts the answer tag with the decimal places the user enters, e.g. "&lt;ans(0:2)&gt;".</summary>
@@ -210,6 +215,14 @@ Namespace CustomWordProblems
         Private Sub _currentRichTextBox_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles _currentRichTextBox.TextChanged
             If m_arrayTemplateTextBox.Contains(_currentRichTextBox) OrElse m_arrayFormulaTextBox.Contains(_currentRichTextBox) OrElse m_arrayAnswerTextBox.Contains(_currentRichTextBox) Then
                 DocumentIsChanged(True)
+            End If
+        End Sub
+
+        ''' <summary>Ctrl+V pastes the clipboard's text without its formatting, as the Paste menu item does.</summary>
+        Private Sub _currentRichTextBox_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles _currentRichTextBox.KeyDown
+            If e.Control AndAlso e.KeyCode = Keys.V Then
+                e.SuppressKeyPress = True
+                PasteToolStripMenuItem_Click(sender, e)
             End If
         End Sub
 

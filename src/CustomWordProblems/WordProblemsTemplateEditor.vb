@@ -32,8 +32,8 @@ Namespace CustomWordProblems
         Friend WithEvents MyRadPanel1 As MyRadPanel
         Friend WithEvents MyRadPanel2 As MyRadPanel
         Friend WithEvents MyRadPanel3 As MyRadPanel
-        Friend WithEvents RadButtonCancel As MyRadButton
-        Friend WithEvents RadButtonOK As MyRadButton
+        Friend WithEvents RadButtonCancel As ZallaLor.MathResourceStudio7.MyRadButton
+        Friend WithEvents RadButtonOK As ZallaLor.MathResourceStudio7.MyRadButton
         Friend WithEvents ButtonObject2 As DevComponents.DotNetBar.ButtonX
         Friend WithEvents ButtonAnswerObject2 As DevComponents.DotNetBar.ButtonX
         Friend WithEvents ButtonFormulaNum As DevComponents.DotNetBar.ButtonX

@@ -101,6 +101,7 @@ Public Class FormEpigraphEditorOptions
         FormWorkspace.AppSettings.AutoSpellCheckerEpigraphsTextEntry = Me.CheckBoxAutoCheckTextEntry.Checked
         FormWorkspace.AppSettings.AutoSpellCheckerEpigraphsDataGrid = Me.CheckBoxAutoCheckGrid.Checked
         FormWorkspace.AppSettings.SpellingDictionaryName = Me.ComboBoxDictionaries.Text
+        SpellingUtilities.LoadSpellCheckDictionary()
     End Sub
 End Class
 End Namespace

@@ -100,7 +100,7 @@ Partial Public Class FormEpigraphs
 	Private Shared Function OpenEpigraphs(ByVal epigraphsFilePath As String) As MyCollections.TCollection(Of Epigraph)
 		Dim returnCollection As MyCollections.TCollection(Of Epigraph) = Nothing
 		If epigraphsFilePath = String.Empty Then
-			Dim defaultCollection As MyCollections.TCollection(Of Epigraph) = Nothing
+			Dim defaultCollection As New MyCollections.TCollection(Of Epigraph)
 			If FileCannotBeOpened() = Windows.Forms.DialogResult.Yes Then defaultCollection = GetDefaultEpigraphs()
 			Return defaultCollection.Clone
 		End If
@@ -109,7 +109,7 @@ Partial Public Class FormEpigraphs
 		EpigraphXmlDocument = XmlUtilities.GetNewXmlDocumentForRead(epigraphsFilePath)
 
 		If EpigraphXmlDocument Is Nothing Then
-			Dim defaultCollection As MyCollections.TCollection(Of Epigraph) = Nothing
+			Dim defaultCollection As New MyCollections.TCollection(Of Epigraph)
 			If FileCannotBeOpened() = Windows.Forms.DialogResult.Yes Then defaultCollection = GetDefaultEpigraphs()
 			Return defaultCollection.Clone
 		End If

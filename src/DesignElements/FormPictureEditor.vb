@@ -611,7 +611,7 @@ Public Class FormPictureEditor
 
     Private Sub RadButtonElementRefresh_Click(sender As Object, e As EventArgs) Handles RadButtonElementRefresh.Click
 
-        GetNewClipartWithThumbnails(FormWorkspace.AppSettings.MyDefaultFolders.ClipartFolder)
+        GetNewClipartWithThumbnails(FileUtilities.AcquireClipartFolder())
         ShowClipartInListView()
         EnableDisableButtonElements()
 
@@ -935,7 +935,7 @@ Public Class FormPictureEditor
         ' The timer is disabled first, so the tick runs only once.
         Timer1.Enabled = False
         If FormWorkspace.MyClipart.Count = 0 Then
-            GetNewClipartWithThumbnails(FormWorkspace.AppSettings.MyDefaultFolders.ClipartFolder)
+            GetNewClipartWithThumbnails(FileUtilities.AcquireClipartFolder())
             ShowClipartInListView()
         Else
             ShowClipartInListView()
@@ -1489,6 +1489,7 @@ Public Class FormPictureEditor
             Return False
 
         End Try
+        If clipboardData Is Nothing Then Return False
 
         ' For a file drop only the first file decides, matching PasteImage.
         If clipboardData.GetDataPresent(DataFormats.FileDrop) Then
