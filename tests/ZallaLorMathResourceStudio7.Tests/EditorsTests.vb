@@ -76,6 +76,29 @@ Public Class EditorsTests
     End Sub
 
     <Fact>
+    Public Sub APictureEditorClipartPictureIsTheEditorsResult_WhenTheClipboardIsEmpty()
+        ' The folder the program ships (the tests run from another program's folder).
+        Workspace.AppSettings.MyDefaultFolders.ClipartFolder = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Clipart")
+        Clipboard.Clear()
+        Answer("MessageBoxForm", DialogResult.OK)
+        Answer("FormPictureEditor",
+               Sub(f)
+                   Dim clipart = DirectCast(f.Controls.Find("ListViewClipart", True)(0), ListView)
+                   Dim waited = Stopwatch.StartNew()
+                   While clipart.Items.Count = 0 AndAlso waited.ElapsedMilliseconds < 10000
+                       Application.DoEvents()
+                   End While
+                   If clipart.Items.Count > 0 Then clipart.Items(0).Selected = True
+                   f.DialogResult = DialogResult.OK
+               End Sub)
+        ' As the picture element's edit button opens it.
+        Using editor As New DesignElements.FormPictureEditor
+            Assert.Equal(DialogResult.OK, editor.ShowDialog())
+            Assert.Equal(New Size(120, 120), editor.ModifiedOriginalImage.Size)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TheSpellingPreCheckFlagsAMisspeltWordOnceTheProgramHasStarted()
         Dim forms = ZallaLor.MathResourceStudio7.My.MyProject.Forms
         forms.FormWorkspace = Nothing
