@@ -90,9 +90,10 @@ Namespace DesignElements
             Handles DataGridView1.CellValueChanged
             If m_blockGridEvents Then Exit Sub
 
-            ' Every committed cell value pushes a full snapshot of the list onto the undo stack.
+            ' Every committed cell value pushes a full snapshot of the list onto the undo stack,
+            ' once the commit has ended: AddUndo's EndEdit would commit the cell again.
             m_documentChanged = True
-            AddUndo()
+            BeginInvoke(New MethodInvoker(AddressOf AddUndo))
             EnableSaveMenu(True)
         End Sub
 

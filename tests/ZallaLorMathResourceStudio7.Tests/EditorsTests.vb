@@ -18,21 +18,25 @@ Public Class EditorsTests
         End Get
     End Property
 
-    ''' <summary>When a form of that type shows (a message box is "MessageBoxForm"), acts on it once.</summary>
-    Private Sub Answer(ByVal typeName As String, ByVal action As Action(Of Form))
+    ''' <summary>
+    ''' When a form of that type shows (a message box is "MessageBoxForm"), acts on it once, or on
+    ''' each one that shows.
+    ''' </summary>
+    Private Sub Answer(ByVal typeName As String, ByVal action As Action(Of Form), Optional ByVal everyOne As Boolean = False)
         Dim timer As New Timer With {.Interval = 150}
         m_timers.Add(timer)
         AddHandler timer.Tick, Sub()
                                    Dim shown = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType().Name = typeName AndAlso f.Visible)
-                                   If shown Is Nothing Then Return
-                                   timer.Stop()
+                                   If shown Is Nothing OrElse shown.Tag Is timer Then Return
+                                   shown.Tag = timer
+                                   If Not everyOne Then timer.Stop()
                                    action(shown)
                                End Sub
         timer.Start()
     End Sub
 
-    Private Sub Answer(ByVal typeName As String, ByVal result As DialogResult)
-        Answer(typeName, Sub(f) f.DialogResult = result)
+    Private Sub Answer(ByVal typeName As String, ByVal result As DialogResult, Optional ByVal everyOne As Boolean = False)
+        Answer(typeName, Sub(f) f.DialogResult = result, everyOne)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -51,6 +55,70 @@ Public Class EditorsTests
 
     Private Shared Sub Click(ByVal button As Button)
         button.PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub TemplateEditorOpensFromTheGrid_AndATemplateWrittenWithItsButtonsGenerates()
+        Dim custom = DirectCast(AddToNewDocument("Custom Word Problems", True), CustomWordProblems.MyWordProblems)
+        custom.NumberFormat = WordProblems.NumberFormatType.AllNumbersAsNumerals
+        custom.ProblemTemplates = New MyCollections.TCollection(Of CustomWordProblems.WordProblemTemplate)
+        Answer("WordProblemsTemplateEditor",
+               Sub(f)
+                   Dim editor = DirectCast(f, CustomWordProblems.WordProblemsTemplateEditor)
+                   Dim type = Sub(box As RichTextBox, text As String)
+                                  editor.CurrentRichTextBox = box
+                                  box.SelectedText = text
+                              End Sub
+                   Answer("WordProblemsNumberEditor", Sub(n)
+                                                          Dim numberEditor = DirectCast(n, CustomWordProblems.WordProblemsNumberEditor)
+                                                          numberEditor.TextBoxLowRange.Text = "2"
+                                                          numberEditor.TextBoxHighRange.Text = "9"
+                                                          numberEditor.DialogResult = DialogResult.OK
+                                                      End Sub)
+                   editor.CurrentRichTextBox = editor.TextBoxTemplate
+                   Click(editor.ButtonNameMale)
+                   type(editor.TextBoxTemplate, " has ")
+                   Click(editor.ButtonNumber)
+                   type(editor.TextBoxTemplate, " ")
+                   Click(editor.ButtonObject1)
+                   type(editor.TextBoxTemplate, " and ")
+                   Answer("WordProblemsNumberEditor", Sub(n)
+                                                          Dim numberEditor = DirectCast(n, CustomWordProblems.WordProblemsNumberEditor)
+                                                          numberEditor.TextBoxLowRange.Text = "10"
+                                                          numberEditor.TextBoxHighRange.Text = "20"
+                                                          numberEditor.DialogResult = DialogResult.OK
+                                                      End Sub)
+                   Click(editor.ButtonNumber)
+                   type(editor.TextBoxTemplate, " more. How many?")
+                   ' (num1 + num2) * pi ^ 0
+                   editor.TextBoxFormula.Text = String.Empty
+                   editor.CurrentRichTextBox = editor.TextBoxFormula
+                   For Each button In {editor.ButtonParenthesisLeft, editor.ButtonFormulaNum, editor.ButtonAddition, editor.ButtonFormulaNum,
+                                       editor.ButtonParenthesisRight, editor.ButtonMultiplication, editor.ButtonPi, editor.ButtonExponent, editor.ButtonFixedValue}
+                       Click(button)
+                   Next
+                   ' The answer template: its answer tag is pasted with Ctrl+V.
+                   editor.TextBoxAnswer.Text = String.Empty
+                   editor.CurrentRichTextBox = editor.TextBoxAnswer
+                   Click(editor.ButtonAnswerNameMale)
+                   type(editor.TextBoxAnswer, " has ")
+                   Clipboard.SetText("<ans(0:0)>")
+                   GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(editor.TextBoxAnswer, {New KeyEventArgs(Keys.Control Or Keys.V)})
+                   Click(editor.ButtonAdd)
+                   Answer("MessageBoxForm", DialogResult.No) ' not saved to a file
+                   Click(editor.RadButtonOK)
+               End Sub)
+
+        Assert.True(custom.EditElement1())
+
+        Assert.Equal(1, custom.ProblemTemplates.Count)
+        Assert.Equal("(<num1>+<num2>)*p^<0>", custom.ProblemTemplates(0).Formula)
+        For Each valueSet As CustomWordProblems.WordProblemsValueSet In custom.ValueSets
+            Dim numbers = Regex.Matches(valueSet.QuestionText, "\d+").Cast(Of Match).Select(Function(m) CInt(m.Value)).ToList()
+            Assert.Equal(2, numbers.Count)
+            Assert.Equal(CStr(numbers(0) + numbers(1)), valueSet.SolutionValue)
+            Assert.Matches("^\w+ has " & valueSet.SolutionValue & "$", valueSet.AnswerText)
+        Next
     End Sub
 
     <Fact>
@@ -73,6 +141,74 @@ Public Class EditorsTests
         Assert.Equal(questions.NumberOfExercises, questions.Items.Count)
         Answer("Custom1QuestionEditor", DialogResult.OK)
         Assert.True(questions.EditItem(questions.Items(0)))
+    End Sub
+
+    ''' <summary>
+    ''' Opens the activity's pattern or template editor as its grid button does, leaves only the
+    ''' first row active and presses OK ("save the changes to a file?" is answered No).
+    ''' </summary>
+    Private Function KeepOnlyTheFirstRowActive(ByVal activity As Element, ByVal editorName As String) As Boolean
+        Answer("MessageBoxForm", DialogResult.No, True)
+        Answer(editorName, Sub(f)
+                               Dim grid = DirectCast(f.Controls.Find("SuperGridControl1", True)(0), DevComponents.DotNetBar.SuperGrid.SuperGridControl)
+                               For i As Integer = 1 To grid.PrimaryGrid.Rows.Count - 1
+                                   DirectCast(grid.PrimaryGrid.Rows(i), DevComponents.DotNetBar.SuperGrid.GridRow).Cells("GridColumnActive").Value = False
+                               Next
+                               f.DialogResult = DialogResult.OK
+                           End Sub)
+        Return activity.EditElement1()
+    End Function
+
+    <Fact>
+    Public Sub ThePatternAndTemplateEditorsApplyTheirEditsOnOK()
+        Dim equations = DirectCast(AddToNewDocument("Equations: Single Variable (One Side)", True), Algebra.EquationsI)
+        Assert.True(KeepOnlyTheFirstRowActive(equations, "EquationsIPatternsEditor"))
+        Assert.Equal(1, equations.Patterns.Cast(Of Algebra.PatternItem).Count(Function(p) p.Active))
+
+        Dim defined = DirectCast(AddToNewDocument("Equations: Defined Variable", True), Algebra.EquationsDefinedVariable)
+        Assert.True(KeepOnlyTheFirstRowActive(defined, "PatternsEditor"))
+        Assert.Equal(1, defined.Patterns.Cast(Of Algebra.PatternItem).Count(Function(p) p.Active))
+
+        Dim interest = DirectCast(AddToNewDocument("Compound Interest", True), ConsumerMath.CompoundInterest)
+        Assert.True(KeepOnlyTheFirstRowActive(interest, "CompoundInterestTemplateEditor"))
+        Assert.Equal(1, interest.ProblemTemplates.Cast(Of WordProblems.WordProblemTemplate).Count(Function(t) t.Active))
+    End Sub
+
+    <Fact>
+    Public Sub TheEpigraphEditorOpensWhenItsDefaultsAreDeclined_AndAnEpigraphTypedIntoItsGridIsTheElementsText()
+        Dim epigraph = DirectCast(AddToNewDocument("Epigraph", False), EpigraphElement)
+        Dim thrown As Exception = Nothing
+        Dim onThrow As Threading.ThreadExceptionEventHandler = Sub(o, e) thrown = e.Exception
+        AddHandler Application.ThreadException, onThrow
+        ' An unreadable file: its warning, "load the defaults?" and later "save the changes?" are answered No.
+        Dim unreadable = IO.Path.GetTempFileName()
+        IO.File.WriteAllText(unreadable, "not an epigraphs file")
+        Workspace.AppSettings.MyFilePaths.CurrentEpigraphsFilePath = unreadable
+        Answer("MessageBoxForm", DialogResult.No, True)
+        Answer("FormEpigraphs", DialogResult.Cancel)
+        Assert.False(epigraph.EditElement1())
+        Assert.Null(thrown)
+
+        ' The default epigraphs: a new one is typed into the last row, then picked.
+        Workspace.AppSettings.MyFilePaths.CurrentEpigraphsFilePath = String.Empty
+        Answer("FormEpigraphs",
+               Sub(f)
+                   Dim grid = DirectCast(f.Controls.Find("DataGridView1", True)(0), DataGridView)
+                   Dim typed = grid.NewRowIndex
+                   grid.CurrentCell = grid.Rows(typed).Cells(1)
+                   grid.BeginEdit(True)
+                   DirectCast(grid.EditingControl, TextBoxBase).SelectedText = "Well begun is half done."
+                   grid.NotifyCurrentCellDirty(True)
+                   grid.EndEdit()
+                   Application.DoEvents()
+                   grid.CurrentCell = grid.Rows(typed).Cells(0)
+                   grid.CurrentCell = grid.Rows(typed).Cells(1)
+                   f.DialogResult = DialogResult.OK
+               End Sub)
+        Assert.True(epigraph.EditElement1())
+        RemoveHandler Application.ThreadException, onThrow
+        Assert.Null(thrown)
+        Assert.Equal("Well begun is half done.", epigraph.Text)
     End Sub
 
     <Fact>
