@@ -4,7 +4,7 @@ Namespace Algebra
     Public Enum PropertyBuilderTypeEnumeration
         [Integer] = 1
         Checkbox = 2
-        Edit = 3
+        Edit = 12
         EditDecimal = 4
         EditUpDown = 5
     End Enum

@@ -143,11 +143,23 @@ Public Class EditorsTests
         Assert.True(questions.EditItem(questions.Items(0)))
     End Sub
 
+    Private Shared Function GridRow(ByVal rows As VisualHint.SmartPropertyGrid.PropertyEnumerator, ByVal label As String) As VisualHint.SmartPropertyGrid.Property
+        Dim row = rows.GetSiblingEnumerator()
+        While row.Property IsNot Nothing
+            If row.Property.DisplayName = label Then Return row.Property
+            Dim found = GridRow(row.Children, label)
+            If found IsNot Nothing Then Return found
+            row.MoveNext()
+        End While
+        Return Nothing
+    End Function
+
     ''' <summary>
-    ''' Opens the activity's pattern or template editor as its grid button does, leaves only the
-    ''' first row active and presses OK ("save the changes to a file?" is answered No).
+    ''' Adds the activity, presses its grid row's "..." button, leaves only the first row of the
+    ''' editor that opens active and presses OK ("save the changes to a file?" is answered No).
     ''' </summary>
-    Private Function KeepOnlyTheFirstRowActive(ByVal activity As Element, ByVal editorName As String) As Boolean
+    Private Function KeepOnlyTheFirstRowActive(ByVal listName As String, ByVal gridLabel As String, ByVal editorName As String) As Element
+        Dim activity = AddToNewDocument(listName, True)
         Answer("MessageBoxForm", DialogResult.No, True)
         Answer(editorName, Sub(f)
                                Dim grid = DirectCast(f.Controls.Find("SuperGridControl1", True)(0), DevComponents.DotNetBar.SuperGrid.SuperGridControl)
@@ -156,21 +168,20 @@ Public Class EditorsTests
                                Next
                                f.DialogResult = DialogResult.OK
                            End Sub)
-        Return activity.EditElement1()
+        Dim optionsGrid = Workspace.ActiveDocument.MyPropertyGrid1
+        GetType(VisualHint.SmartPropertyGrid.PropertyGrid).GetMethod("RaiseButtonClicked", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(optionsGrid, {GridRow(optionsGrid.FirstProperty, gridLabel)})
+        Return activity
     End Function
 
     <Fact>
     Public Sub ThePatternAndTemplateEditorsApplyTheirEditsOnOK()
-        Dim equations = DirectCast(AddToNewDocument("Equations: Single Variable (One Side)", True), Algebra.EquationsI)
-        Assert.True(KeepOnlyTheFirstRowActive(equations, "EquationsIPatternsEditor"))
+        Dim equations = DirectCast(KeepOnlyTheFirstRowActive("Equations: Single Variable (One Side)", "Edit Patterns", "EquationsIPatternsEditor"), Algebra.EquationsI)
         Assert.Equal(1, equations.Patterns.Cast(Of Algebra.PatternItem).Count(Function(p) p.Active))
 
-        Dim defined = DirectCast(AddToNewDocument("Equations: Defined Variable", True), Algebra.EquationsDefinedVariable)
-        Assert.True(KeepOnlyTheFirstRowActive(defined, "PatternsEditor"))
+        Dim defined = DirectCast(KeepOnlyTheFirstRowActive("Equations: Defined Variable", "Edit Patterns", "PatternsEditor"), Algebra.EquationsDefinedVariable)
         Assert.Equal(1, defined.Patterns.Cast(Of Algebra.PatternItem).Count(Function(p) p.Active))
 
-        Dim interest = DirectCast(AddToNewDocument("Compound Interest", True), ConsumerMath.CompoundInterest)
-        Assert.True(KeepOnlyTheFirstRowActive(interest, "CompoundInterestTemplateEditor"))
+        Dim interest = DirectCast(KeepOnlyTheFirstRowActive("Compound Interest", "Edit Problem Templates", "CompoundInterestTemplateEditor"), ConsumerMath.CompoundInterest)
         Assert.Equal(1, interest.ProblemTemplates.Cast(Of WordProblems.WordProblemTemplate).Count(Function(t) t.Active))
     End Sub
 
@@ -219,11 +230,8 @@ Public Class EditorsTests
         Answer("MessageBoxForm", DialogResult.OK)
         Answer("FormPictureEditor",
                Sub(f)
+                   DirectCast(f, DesignElements.FormPictureEditor).RadButtonElementRefresh.PerformClick()
                    Dim clipart = DirectCast(f.Controls.Find("ListViewClipart", True)(0), ListView)
-                   Dim waited = Stopwatch.StartNew()
-                   While clipart.Items.Count = 0 AndAlso waited.ElapsedMilliseconds < 10000
-                       Application.DoEvents()
-                   End While
                    If clipart.Items.Count > 0 Then clipart.Items(0).Selected = True
                    f.DialogResult = DialogResult.OK
                End Sub)
