@@ -486,10 +486,12 @@ Namespace Global.VisualHint.SmartPropertyGrid
             _dropDown.Items.Add(host)
             _dropDown.Show(anchorCtl, New Point(anchorCtl.Width - control.Width - 2, anchorCtl.Height))
             control.Focus()
+            Application.AddMessageFilter(_dropDown)
             While _dropDown.Visible
                 Application.DoEvents()
                 Threading.Thread.Sleep(5)
             End While
+            Application.RemoveMessageFilter(_dropDown)
             _dropDown.Items.Clear()
             control.Parent = Nothing
             _dropDown.Dispose()
@@ -503,10 +505,17 @@ Namespace Global.VisualHint.SmartPropertyGrid
         ''' <summary>Mono lets go of a drop-down (its keyboard capture) when Escape dismisses it, not when Close hides it.</summary>
         Private Class DropDown
             Inherits ToolStripDropDown
+            Implements IMessageFilter
 
             Friend Sub Dismiss()
                 ProcessDialogKey(Keys.Escape)
             End Sub
+
+            ''' <summary>A click outside or Escape closes it, as the library's drop-down does (Mono's DoEvents routes neither to it).</summary>
+            Private Function PreFilterMessage(ByRef m As Message) As Boolean Implements IMessageFilter.PreFilterMessage
+                If (m.Msg = &H201 AndAlso Not Bounds.Contains(MousePosition)) OrElse (m.Msg = &H100 AndAlso m.WParam.ToInt32() = Keys.Escape) Then Dismiss()
+                Return False
+            End Function
         End Class
     End Class
 
