@@ -4,7 +4,7 @@ Imports ZallaLor.MathResourceStudio7.DocData
 Imports VisualHint.SmartPropertyGrid
 
 ''' <summary>What the check of the grid's editors by use found and mended.</summary>
-Public Class Verify1Tests
+Public Class GridDropDownTests
 
     Private Const Hidden As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
 
