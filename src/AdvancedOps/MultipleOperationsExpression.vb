@@ -720,10 +720,9 @@ Namespace AdvancedOps
                         End If
                         If childIterator.Current.MoveToNextAttribute() Then
                             decimalValue = childIterator.Current.Value
-                            ' Only the first two attributes are read, and every component with an
-                            ' operator type code comes back hidden.
+                            ' An operator comes back hidden unless its third attribute says it is shown.
                             If TypeIsOperator(decimalValue) Then
-                                isHiddenOperator = True
+                                isHiddenOperator = Not childIterator.Current.MoveToNextAttribute() OrElse CBool(childIterator.Current.Value)
                             End If
                         End If
                         newComponent = New ParseComponent

@@ -59,7 +59,7 @@ Public Class MeasurementActivitiesTests
             Dim before = ActiveSet(Of MetricConversion.MetricConversion)(document).ValueSets.Select(Function(v) CStr(v.FormattedQuestion & "=" & v.FormattedSolution)).ToList()
             Dim after = ActiveSet(Of MetricConversion.MetricConversion)(opened).ValueSets.Select(Function(v) CStr(v.FormattedQuestion & "=" & v.FormattedSolution)).ToList()
             Assert.Equal(before, after)
-            Assert.DoesNotContain(before, Function(s) s.EndsWith("=0"))
+            Assert.DoesNotContain(before, Function(s) s.Contains("=0 "))
         Finally
             IO.File.Delete(path)
         End Try

@@ -1,0 +1,43 @@
+Imports ZallaLor.MathResourceStudio7
+Imports ZallaLor.MathResourceStudio7.DocData
+
+''' <summary>
+''' Activities checked by use after the merges: what still failed, each through the activity as the
+''' main window adds it, saved and opened again as File > Save As, Close and Open do.
+''' </summary>
+Public Class Verify2Tests
+
+    Private Shared ReadOnly Property Workspace As FormWorkspace
+        Get
+            Return ZallaLor.MathResourceStudio7.My.MyProject.Forms.FormWorkspace
+        End Get
+    End Property
+
+    Private Shared Function AddSet(Of T As ExerciseSet)(listName As String) As T
+        Workspace.NewDocument()
+        Workspace.ActiveDocument.AddExerciseSetElement(listName, True, True)
+        Return DirectCast(Workspace.ActiveDocument.AcquireActiveDataSection().AcquireActiveDataElement(), T)
+    End Function
+
+    Private Shared Function Reopen(Of T As ExerciseSet)() As T
+        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".mrd")
+        Workspace.ActiveDocument.FilePath = path
+        Try
+            Assert.True(Workspace.ActiveDocument.Save())
+            Workspace.CloseActiveDocument()
+            Workspace.OpenDocument(path, False)
+            Return DirectCast(Workspace.ActiveDocument.AcquireActiveDataSection().AcquireActiveDataElement(), T)
+        Finally
+            IO.File.Delete(path)
+        End Try
+    End Function
+
+    ''' <summary> Missing Operators keeps which operators it shows as hints. </summary>
+    <Fact>
+    Public Sub MissingOperatorsReopenWithTheSameOperatorsShown()
+        Dim hidden = Function(activity As AdvancedOps.FindOperators) String.Join(",", activity.Expressions.Select(Function(e) String.Concat(e.ParseComponents.Select(Function(c) If(c.IsHiddenOperator, "h", "-")))))
+        Dim before = hidden(AddSet(Of AdvancedOps.FindOperators)("Multiple Operations: Missing Operators"))
+        Assert.Equal(before, hidden(Reopen(Of AdvancedOps.FindOperators)()))
+    End Sub
+
+End Class
