@@ -98,6 +98,7 @@ Public Class ExpandedNotationExercise
   Public Sub CreateExpandedLines(ByVal numberOfLines As Integer, ByVal expandedLineHeight As Integer)
     ' Creates the lines for the expanded members and sets the height.
     Me.m_expandedLineHeight = expandedLineHeight
+    CalculateInnerHeightHorizontal()
     m_expandedLines.Clear()
     If Not Me.ValueSet.SolutionIsNumber Then
       Dim myLine As ZallaLor.MathResourceStudio7.Components.XLine

@@ -40,4 +40,12 @@ Public Class Verify2Tests
         Assert.Equal(before, hidden(Reopen(Of AdvancedOps.FindOperators)()))
     End Sub
 
+    ''' <summary> Expanded Notation's rows line up after Open: every exercise takes the tallest one's height. </summary>
+    <Fact>
+    Public Sub ExpandedNotationReopensWithExercisesOfOneHeight()
+        AddSet(Of ExpandedNotation)("Expanded Notation")
+        Dim activity = Reopen(Of ExpandedNotation)()
+        Assert.Single(activity.Items.Cast(Of Items.Item)().Select(Function(i) i.Height).Distinct())
+    End Sub
+
 End Class
