@@ -136,8 +136,12 @@ Public Class SpinnerExercise
 
         ' Columns, from left to right.
         totalWidth += MySpinner.Width
-        ' Only the spinner sets the width, and answer lines span exactly that width. With a 150
-        ' spinner and a 30 numbering area, the inner width is 150 and the outer width is 180.
+        ' A question and its answer that run past the spinner widen the exercise; answer lines span
+        ' the spinner's width. With a 150 spinner and a 30 numbering area, the inner width is at
+        ' least 150 and the outer width at least 180.
+        For Each n As String In {"1", "2", "3"}
+            totalWidth = Math.Max(totalWidth, m_questionLabels("question" & n).Width + m_answerLabels("answer" & n).Width)
+        Next
         Me.InnerWidth = totalWidth
         Me.OuterWidth = totalWidth + Me.ExerciseNumberingAreaWidth
     End Sub

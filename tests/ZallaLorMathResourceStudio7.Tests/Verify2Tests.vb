@@ -48,4 +48,14 @@ Public Class Verify2Tests
         Assert.Single(activity.Items.Cast(Of Items.Item)().Select(Function(i) i.Height).Distinct())
     End Sub
 
+    ''' <summary> A spinner's last question and its answer stay inside its exercise, so the next spinner's do not run into them. </summary>
+    <Fact>
+    Public Sub ASpinnersQuestionsStayInsideItsExercise()
+        Dim labels = GetType(Probability.SpinnerExercise).GetField("m_answerLabels", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        For Each exercise As Probability.SpinnerExercise In AddSet(Of Probability.Spinners)("Probability Spinner").Items
+            Dim answer = DirectCast(labels.GetValue(exercise), Components.XLabelCollection)("answer3")
+            Assert.True(answer.Left + answer.Width <= exercise.Left + exercise.Width, $"{answer.Left}+{answer.Width} past {exercise.Left}+{exercise.Width}")
+        Next
+    End Sub
+
 End Class
