@@ -1,0 +1,61 @@
+Imports ZallaLor.MathResourceStudio7
+Imports ZallaLor.MathResourceStudio7.DocData
+
+''' <summary>
+''' Activities checked by use after the merges: what still failed, each through the activity as the
+''' main window adds it, saved and opened again as File > Save As, Close and Open do.
+''' </summary>
+Public Class Verify2Tests
+
+    Private Shared ReadOnly Property Workspace As FormWorkspace
+        Get
+            Return ZallaLor.MathResourceStudio7.My.MyProject.Forms.FormWorkspace
+        End Get
+    End Property
+
+    Private Shared Function AddSet(Of T As ExerciseSet)(listName As String) As T
+        Workspace.NewDocument()
+        Workspace.ActiveDocument.AddExerciseSetElement(listName, True, True)
+        Return DirectCast(Workspace.ActiveDocument.AcquireActiveDataSection().AcquireActiveDataElement(), T)
+    End Function
+
+    Private Shared Function Reopen(Of T As ExerciseSet)() As T
+        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".mrd")
+        Workspace.ActiveDocument.FilePath = path
+        Try
+            Assert.True(Workspace.ActiveDocument.Save())
+            Workspace.CloseActiveDocument()
+            Workspace.OpenDocument(path, False)
+            Return DirectCast(Workspace.ActiveDocument.AcquireActiveDataSection().AcquireActiveDataElement(), T)
+        Finally
+            IO.File.Delete(path)
+        End Try
+    End Function
+
+    ''' <summary> Missing Operators keeps which operators it shows as hints. </summary>
+    <Fact>
+    Public Sub MissingOperatorsReopenWithTheSameOperatorsShown()
+        Dim hidden = Function(activity As AdvancedOps.FindOperators) String.Join(",", activity.Expressions.Select(Function(e) String.Concat(e.ParseComponents.Select(Function(c) If(c.IsHiddenOperator, "h", "-")))))
+        Dim before = hidden(AddSet(Of AdvancedOps.FindOperators)("Multiple Operations: Missing Operators"))
+        Assert.Equal(before, hidden(Reopen(Of AdvancedOps.FindOperators)()))
+    End Sub
+
+    ''' <summary> Expanded Notation's rows line up after Open: every exercise takes the tallest one's height. </summary>
+    <Fact>
+    Public Sub ExpandedNotationReopensWithExercisesOfOneHeight()
+        AddSet(Of ExpandedNotation)("Expanded Notation")
+        Dim activity = Reopen(Of ExpandedNotation)()
+        Assert.Single(activity.Items.Cast(Of Items.Item)().Select(Function(i) i.Height).Distinct())
+    End Sub
+
+    ''' <summary> A spinner's last question and its answer stay inside its exercise, so the next spinner's do not run into them. </summary>
+    <Fact>
+    Public Sub ASpinnersQuestionsStayInsideItsExercise()
+        Dim labels = GetType(Probability.SpinnerExercise).GetField("m_answerLabels", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        For Each exercise As Probability.SpinnerExercise In AddSet(Of Probability.Spinners)("Probability Spinner").Items
+            Dim answer = DirectCast(labels.GetValue(exercise), Components.XLabelCollection)("answer3")
+            Assert.True(answer.Left + answer.Width <= exercise.Left + exercise.Width, $"{answer.Left}+{answer.Width} past {exercise.Left}+{exercise.Width}")
+        Next
+    End Sub
+
+End Class
