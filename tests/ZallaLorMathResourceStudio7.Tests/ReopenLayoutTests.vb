@@ -5,7 +5,7 @@ Imports ZallaLor.MathResourceStudio7.DocData
 ''' Activities checked by use after the merges: what still failed, each through the activity as the
 ''' main window adds it, saved and opened again as File > Save As, Close and Open do.
 ''' </summary>
-Public Class Verify2Tests
+Public Class ReopenLayoutTests
 
     Private Shared ReadOnly Property Workspace As FormWorkspace
         Get
