@@ -51,7 +51,7 @@ Public Class MetricMeasuresCategory
 		Dim node As XPathNavigator = iterator.Current
 		Checked = CBool(node.GetAttribute("checked", String.Empty))
 		IsExpanded = CBool(node.GetAttribute("isExpanded", String.Empty))
-		Dim unitNodes As XPathNodeIterator = node.SelectChildren("unit", String.Empty)
+		Dim unitNodes As XPathNodeIterator = node.SelectChildren("unit", "http://www.worksheet-publisher.example")
 		Dim i As Integer
 		While unitNodes.MoveNext() AndAlso i < Units.Count
 			Units(i).Checked = CBool(unitNodes.Current.GetAttribute("checked", String.Empty))

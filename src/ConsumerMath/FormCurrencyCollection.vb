@@ -538,7 +538,7 @@ Public Class FormCurrencyCollection
             ' The namespace and element names must match those written in SaveCollection. Each
             ' child element of CurrencyUnits is one unit, and its own child elements are handed to
             ' ReadXml.
-            Dim unitsIterator As XPathNodeIterator = navigator.SelectDescendants("CurrencyUnits", "http://www.publisher.example", True)
+            Dim unitsIterator As XPathNodeIterator = navigator.SelectDescendants("CurrencyUnits", "http://www.zallalor.com", True)
             Dim unitIterator As XPathNodeIterator
             unitsIterator.MoveNext()
             unitIterator = unitsIterator.Current.SelectChildren(Xml.XPath.XPathNodeType.Element)
@@ -636,10 +636,10 @@ Public Class FormCurrencyCollection
                 With myWriter
                     ' The element order here is what OpenCollection reads back: root, application
                     ' info, then CurrencyUnits with one child per unit.
-                    .WriteStartElement("CurrencyCollection", "http://www.publisher.example") ' Start "CurrencyCollection".
+                    .WriteStartElement("CurrencyCollection", "http://www.zallalor.com") ' Start "CurrencyCollection".
                     'write element: Application
                     XmlUtilities.WriteApplicationInfo(myWriter, "CurrencyCollection")
-                    .WriteStartElement("CurrencyUnits", "http://www.publisher.example") ' Start "CurrencyUnits".
+                    .WriteStartElement("CurrencyUnits", "http://www.zallalor.com") ' Start "CurrencyUnits".
                     'write currency unit elements
                     For Each unit As CurrencyUnit In MyCurrencyCollection
                         unit.WriteXml(myWriter)
@@ -696,7 +696,7 @@ Public Class FormCurrencyCollection
     Private Function RowHasData(ByVal row As GridRow) As Boolean
         ' Indices follow the designer column order: 2 is Obverse Image and 3 is Reverse Image.
         ' Reordering or inserting columns changes what is tested.
-        If (Not row.Cells(2).IsValueNull) OrElse (Not row.Cells(3).IsValueNull) Then
+        If (row.Cells(2).CellStyles.Default.Image IsNot Nothing) OrElse (row.Cells(3).CellStyles.Default.Image IsNot Nothing) Then
             Return True
         End If
         Return False

@@ -120,7 +120,7 @@ Namespace Fractions
                         LoadDefaultPatterns()
                     Else
                         Dim p As PatternItem
-                        Dim itrParent As XPathNodeIterator = xmlNav.SelectDescendants("Patterns", "http://www.worksheetpublisher.example", True)
+                        Dim itrParent As XPathNodeIterator = xmlNav.SelectDescendants("Patterns", "http://www.zallalor.com", True)
                         itrParent.MoveNext()
                         Dim itrChildren As XPathNodeIterator = itrParent.Current.SelectChildren(XPathNodeType.Element)
                         If itrChildren.Count > 0 Then

@@ -89,7 +89,7 @@ Namespace Fractions
             If writer Is Nothing = False Then
 
                 ' ReadProperties searches for this element name, so the two must stay the same.
-                writer.WriteStartElement("MultipleOpsFraction")
+                writer.WriteStartElement("MultipleOpsFraction", "http://www.worksheetpublisher.example")
 
                 ' The "General" section name must match the one ReadProperties uses.
                 writer = XmlUtilities.WriteProperties(writer, Me, "General")
