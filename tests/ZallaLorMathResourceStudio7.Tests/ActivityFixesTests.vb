@@ -8,12 +8,6 @@ Imports ZallaLor.MathResourceStudio7.Fractions
 ''' </summary>
 Public Class ActivityFixesTests
 
-    Private Shared ReadOnly Property Workspace As FormWorkspace
-        Get
-            Return ZallaLor.MathResourceStudio7.My.MyProject.Forms.FormWorkspace
-        End Get
-    End Property
-
     Private Shared Function AddSet(listName As String) As UDocumentView
         Workspace.NewDocument()
         Dim document As UDocumentView = Workspace.ActiveDocument

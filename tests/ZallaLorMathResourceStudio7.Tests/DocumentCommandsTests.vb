@@ -7,19 +7,6 @@ Imports ZallaLor.MathResourceStudio7.Enumerations
 ''' </summary>
 Public Class DocumentCommandsTests
 
-    Private Shared ReadOnly Property Workspace As FormWorkspace
-        Get
-            Return ZallaLor.MathResourceStudio7.My.MyProject.Forms.FormWorkspace
-        End Get
-    End Property
-
-    Private Shared Function NewDocumentWithBasicAddition() As UDocumentView
-        Workspace.NewDocument()
-        Dim document As UDocumentView = Workspace.ActiveDocument
-        document.AddExerciseSetElement("Basic Addition", True, True)
-        Return document
-    End Function
-
     ''' <summary>
     ''' Closes the next modal form that the program shows (a message box or a report), as its OK
     ''' button would, after handing it to seen.

@@ -7,19 +7,6 @@ Imports ZallaLor.MathResourceStudio7.DocData
 ''' </summary>
 Public Class DocumentTests
 
-    Private Shared ReadOnly Property Workspace As FormWorkspace
-        Get
-            Return ZallaLor.MathResourceStudio7.My.MyProject.Forms.FormWorkspace
-        End Get
-    End Property
-
-    Private Shared Function NewDocumentWithBasicAddition() As UDocumentView
-        Workspace.NewDocument()
-        Dim document As UDocumentView = Workspace.ActiveDocument
-        document.AddExerciseSetElement("Basic Addition", True, True)
-        Return document
-    End Function
-
     Private Shared Function ActiveSet(document As UDocumentView) As BasicAddition
         Return DirectCast(document.AcquireActiveDataSection().AcquireActiveDataElement(), BasicAddition)
     End Function

@@ -12,12 +12,6 @@ Public Class EditorsTests
 
     Private ReadOnly m_timers As New List(Of Timer)
 
-    Private Shared ReadOnly Property Workspace As FormWorkspace
-        Get
-            Return ZallaLor.MathResourceStudio7.My.MyProject.Forms.FormWorkspace
-        End Get
-    End Property
-
     ''' <summary>
     ''' When a form of that type shows (a message box is "MessageBoxForm"), acts on it once, or on
     ''' each one that shows.

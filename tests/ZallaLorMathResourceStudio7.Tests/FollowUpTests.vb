@@ -7,19 +7,6 @@ Imports ZallaLor.MathResourceStudio7.DocData
 ''' </summary>
 Public Class FollowUpTests
 
-    Private Shared ReadOnly Property Workspace As FormWorkspace
-        Get
-            Return ZallaLor.MathResourceStudio7.My.MyProject.Forms.FormWorkspace
-        End Get
-    End Property
-
-    Private Shared Function NewDocumentWithBasicAddition() As UDocumentView
-        Workspace.NewDocument()
-        Dim document As UDocumentView = Workspace.ActiveDocument
-        document.AddExerciseSetElement("Basic Addition", True, True)
-        Return document
-    End Function
-
     <Fact>
     Public Sub AnAnswerBankShowsTheAnswersOfTheActivityAboveIt()
         Dim document = NewDocumentWithBasicAddition()

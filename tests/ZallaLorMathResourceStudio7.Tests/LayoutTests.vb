@@ -7,12 +7,6 @@ Imports ZallaLor.MathResourceStudio7.DocData
 ''' </summary>
 Public Class LayoutTests
 
-    Private Shared ReadOnly Property Workspace As FormWorkspace
-        Get
-            Return ZallaLor.MathResourceStudio7.My.MyProject.Forms.FormWorkspace
-        End Get
-    End Property
-
     Private Shared Function AddActivity(listName As String) As UDocumentView
         Workspace.NewDocument()
         Dim document As UDocumentView = Workspace.ActiveDocument

@@ -6,12 +6,6 @@ Imports ZallaLor.MathResourceStudio7
 ''' </summary>
 Public Class PrintUpdateTests
 
-    Private Shared ReadOnly Property Workspace As FormWorkspace
-        Get
-            Return ZallaLor.MathResourceStudio7.My.MyProject.Forms.FormWorkspace
-        End Get
-    End Property
-
     <Fact>
     Public Sub PrintDialogOkPrintsTheCopiesAndKeysOfTheDocumentsPagesOnItsPaper()
         Workspace.NewDocument()

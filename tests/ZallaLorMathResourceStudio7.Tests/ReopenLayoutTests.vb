@@ -7,12 +7,6 @@ Imports ZallaLor.MathResourceStudio7.DocData
 ''' </summary>
 Public Class ReopenLayoutTests
 
-    Private Shared ReadOnly Property Workspace As FormWorkspace
-        Get
-            Return ZallaLor.MathResourceStudio7.My.MyProject.Forms.FormWorkspace
-        End Get
-    End Property
-
     Private Shared Function AddSet(Of T As ExerciseSet)(listName As String) As T
         Workspace.NewDocument()
         Workspace.ActiveDocument.AddExerciseSetElement(listName, True, True)

@@ -8,12 +8,6 @@ Imports ZallaLor.MathResourceStudio7.DocData
 ''' </summary>
 Public Class XmlNamespaceTests
 
-    Private Shared ReadOnly Property Workspace As FormWorkspace
-        Get
-            Return ZallaLor.MathResourceStudio7.My.MyProject.Forms.FormWorkspace
-        End Get
-    End Property
-
     Private Shared Function AddSet(document As UDocumentView, listName As String) As ExerciseSet
         document.AddExerciseSetElement(listName, True, True)
         Return DirectCast(document.AcquireActiveDataSection().AcquireActiveDataElement(), ExerciseSet)
