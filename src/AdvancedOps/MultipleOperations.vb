@@ -224,6 +224,7 @@ Public Class MultipleOperations
         Dim patternsIterator As XPathNodeIterator = docNav.SelectDescendants("Patterns", "http://www.zallalor.com", True)
         patternsIterator.MoveNext()
         patternsIterator = patternsIterator.Current.SelectChildren(XPathNodeType.Element)
+        Patterns.Clear()
         If patternsIterator.Count > 0 Then
             While patternsIterator.MoveNext()
                 Try

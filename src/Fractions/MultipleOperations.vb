@@ -120,6 +120,7 @@ Namespace Fractions
                         LoadDefaultPatterns()
                     Else
                         Dim p As PatternItem
+                        Patterns.Clear()
                         Dim itrParent As XPathNodeIterator = xmlNav.SelectDescendants("Patterns", "http://www.zallalor.com", True)
                         itrParent.MoveNext()
                         Dim itrChildren As XPathNodeIterator = itrParent.Current.SelectChildren(XPathNodeType.Element)
@@ -413,7 +414,7 @@ Namespace Fractions
                 XmlUtilities.ReadProperties(iterator, Me, "General", False)
                 'Read Sub Properites
                 FractionProperties1.ReadProperties(iterator.Clone())
-                FractionProperties2.ReadProperties(iterator.Clone())
+                FractionProperties2.ReadProperties(iterator.Clone(), 2)
                 'Read Patterns
                 Dim iteratorPatterns As XPathNodeIterator = iterator.Current.SelectDescendants("Patterns", "http://www.worksheetpublisher.example", True)
                 ReadPatternsCollection(iteratorPatterns)
@@ -431,7 +432,7 @@ Namespace Fractions
                 XmlUtilities.ReadProperties(iterator, Me, "General", False)
                 'Read Sub Properites
                 FractionProperties1.ReadProperties(iterator.Clone())
-                FractionProperties2.ReadProperties(iterator.Clone())
+                FractionProperties2.ReadProperties(iterator.Clone(), 2)
                 'Read Base
                 MyBase.ReadOptions(iterator)
             End If

@@ -107,12 +107,14 @@ Namespace Fractions
         End Function
 
         ' read properties
-        Public Function ReadProperties(iterator As System.Xml.XPath.XPathNodeIterator) As Boolean
+        Public Function ReadProperties(iterator As System.Xml.XPath.XPathNodeIterator, Optional position As Integer = 1) As Boolean
 
             ' read property values
             Dim newIterator As XPathNodeIterator = iterator.Current.SelectDescendants("MultipleOpsFraction", "http://www.worksheetpublisher.example", True)
-            ' Only the first MultipleOpsFraction descendant is read.
-            newIterator.MoveNext()
+            ' The MultipleOpsFraction descendant at this position (1 for fraction 1, 2 for fraction 2) is read.
+            For i As Integer = 1 To position
+                newIterator.MoveNext()
+            Next
             ' Both the General and CardinalNumbers values are read from this one set of child
             ' elements.
             newIterator = newIterator.Current.SelectChildren(XPathNodeType.Element)

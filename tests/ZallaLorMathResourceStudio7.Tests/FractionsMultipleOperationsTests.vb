@@ -1,0 +1,82 @@
+Imports ZallaLor.MathResourceStudio7
+Imports ZallaLor.MathResourceStudio7.DocData
+
+''' <summary>
+''' Fractions: Multiple Operations as the main window adds it, saves it and opens it again.
+''' </summary>
+Public Class FractionsMultipleOperationsTests
+
+    Private Shared ReadOnly Property Workspace As FormWorkspace
+        Get
+            Return ZallaLor.MathResourceStudio7.My.MyProject.Forms.FormWorkspace
+        End Get
+    End Property
+
+    Private Shared Function NewSet(Of T As ExerciseSet)(listName As String) As T
+        Workspace.NewDocument()
+        Workspace.ActiveDocument.AddExerciseSetElement(listName, True, True)
+        Return DirectCast(Workspace.ActiveDocument.AcquireActiveDataSection().AcquireActiveDataElement(), T)
+    End Function
+
+    ''' <summary>File > Save As, Close and Open; returns the reopened set.</summary>
+    Private Shared Function Reopen(Of T As ExerciseSet)() As T
+        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".mrd")
+        Workspace.ActiveDocument.FilePath = path
+        Try
+            Assert.True(Workspace.ActiveDocument.Save())
+            Workspace.CloseActiveDocument()
+            Workspace.OpenDocument(path, False)
+            Return DirectCast(Workspace.ActiveDocument.AcquireActiveDataSection().AcquireActiveDataElement(), T)
+        Finally
+            IO.File.Delete(path)
+        End Try
+    End Function
+
+    <Fact>
+    Public Sub EachFractionReopensWithItsOwnSettings()
+        Dim activity = NewSet(Of Fractions.MultipleOperations)("Fractions: Multiple Operations")
+        activity.FractionProperties1.Denominators = "2|7"
+        activity.FractionProperties2.Denominators = "3|5"
+        Dim reopened = Reopen(Of Fractions.MultipleOperations)()
+        Assert.Equal("2|7", reopened.FractionProperties1.Denominators)
+        Assert.Equal("3|5", reopened.FractionProperties2.Denominators)
+    End Sub
+
+    ''' <summary>
+    ''' Fractions: the file saved by Edit Patterns (first pattern unticked). Advanced Number
+    ''' Operations > Multiple Operations: a one-pattern file laid out as its editor writes it.
+    ''' </summary>
+    <Fact>
+    Public Sub APatternsFileIsNotAddedToThePatternsSavedInTheWorksheet()
+        Dim activity = NewSet(Of Fractions.MultipleOperations)("Fractions: Multiple Operations")
+        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xml")
+        Try
+            Using editor As New Fractions.PatternsEditor(activity.Patterns, String.Empty) With {.PatternsFilePath = path}
+                editor.Show()
+                CType(editor.SuperGridControl1.PrimaryGrid.Rows(0), DevComponents.DotNetBar.SuperGrid.GridRow).Cells("GridColumnActive").Value = False
+                editor.RadButtonElementSave.PerformClick()
+                editor.Close()
+            End Using
+            Dim count = activity.Patterns.Count
+            activity.PatternsFilePath = path
+            Assert.Equal(count, Reopen(Of Fractions.MultipleOperations)().Patterns.Count)
+
+            Using writer As New Xml.XmlTextWriter(path, Text.Encoding.Unicode)
+                writer.WriteStartElement("PatternCollection", "http://www.zallalor.com")
+                XmlUtilities.WriteApplicationInfo(writer, "MultipleOperationsPatterns")
+                writer.WriteStartElement("Patterns", "http://www.zallalor.com")
+                writer.WriteStartElement("pattern")
+                writer.WriteAttributeString("active", "True")
+                writer.WriteAttributeString("value", "n + n")
+                writer.WriteEndElement()
+                writer.WriteEndElement()
+                writer.WriteEndElement()
+            End Using
+            NewSet(Of AdvancedOps.MultipleOperations)("Multiple Operations").PatternsFilePath = path
+            Assert.Equal(1, Reopen(Of AdvancedOps.MultipleOperations)().Patterns.Count)
+        Finally
+            IO.File.Delete(path)
+        End Try
+    End Sub
+
+End Class
