@@ -70,8 +70,8 @@ Public Class MeasurementActivitiesTests
         Dim metricSet = ActiveSet(Of MetricMeasure)(AddSet("Metric Weights and Measures"))
         Assert.Equal(metricSet.NumberOfExercises, metricSet.Items.Count)
         For Each valueSet As MetricMeasureValueSet In metricSet.ValueSets
-            ' The default units are mm and cm, one level apart.
-            Dim expected As Decimal = If(valueSet.OriginalUnit.Abbreviation = "cm", valueSet.OriginalUnit.Value * 10D, valueSet.OriginalUnit.Value / 10D)
+            ' Each level between the two units is a factor of ten, whichever units are ticked.
+            Dim expected As Decimal = valueSet.OriginalUnit.Value * CDec(Math.Pow(10, valueSet.OriginalUnit.Level - valueSet.ConvertedUnit.Level))
             Assert.Equal(expected, valueSet.ConvertedUnit.Value)
             Assert.NotEqual(valueSet.OriginalUnit.Abbreviation, valueSet.ConvertedUnit.Abbreviation)
         Next
