@@ -6,32 +6,6 @@ Imports ZallaLor.MathResourceStudio7.DocData
 ''' </summary>
 Public Class FractionsMultipleOperationsTests
 
-    Private Shared ReadOnly Property Workspace As FormWorkspace
-        Get
-            Return ZallaLor.MathResourceStudio7.My.MyProject.Forms.FormWorkspace
-        End Get
-    End Property
-
-    Private Shared Function NewSet(Of T As ExerciseSet)(listName As String) As T
-        Workspace.NewDocument()
-        Workspace.ActiveDocument.AddExerciseSetElement(listName, True, True)
-        Return DirectCast(Workspace.ActiveDocument.AcquireActiveDataSection().AcquireActiveDataElement(), T)
-    End Function
-
-    ''' <summary>File > Save As, Close and Open; returns the reopened set.</summary>
-    Private Shared Function Reopen(Of T As ExerciseSet)() As T
-        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".mrd")
-        Workspace.ActiveDocument.FilePath = path
-        Try
-            Assert.True(Workspace.ActiveDocument.Save())
-            Workspace.CloseActiveDocument()
-            Workspace.OpenDocument(path, False)
-            Return DirectCast(Workspace.ActiveDocument.AcquireActiveDataSection().AcquireActiveDataElement(), T)
-        Finally
-            IO.File.Delete(path)
-        End Try
-    End Function
-
     <Fact>
     Public Sub EachFractionReopensWithItsOwnSettings()
         Dim activity = NewSet(Of Fractions.MultipleOperations)("Fractions: Multiple Operations")

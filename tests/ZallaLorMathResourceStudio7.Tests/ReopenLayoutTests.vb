@@ -7,37 +7,18 @@ Imports ZallaLor.MathResourceStudio7.DocData
 ''' </summary>
 Public Class ReopenLayoutTests
 
-    Private Shared Function AddSet(Of T As ExerciseSet)(listName As String) As T
-        Workspace.NewDocument()
-        Workspace.ActiveDocument.AddExerciseSetElement(listName, True, True)
-        Return DirectCast(Workspace.ActiveDocument.AcquireActiveDataSection().AcquireActiveDataElement(), T)
-    End Function
-
-    Private Shared Function Reopen(Of T As ExerciseSet)() As T
-        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".mrd")
-        Workspace.ActiveDocument.FilePath = path
-        Try
-            Assert.True(Workspace.ActiveDocument.Save())
-            Workspace.CloseActiveDocument()
-            Workspace.OpenDocument(path, False)
-            Return DirectCast(Workspace.ActiveDocument.AcquireActiveDataSection().AcquireActiveDataElement(), T)
-        Finally
-            IO.File.Delete(path)
-        End Try
-    End Function
-
     ''' <summary> Missing Operators keeps which operators it shows as hints. </summary>
     <Fact>
     Public Sub MissingOperatorsReopenWithTheSameOperatorsShown()
         Dim hidden = Function(activity As AdvancedOps.FindOperators) String.Join(",", activity.Expressions.Select(Function(e) String.Concat(e.ParseComponents.Select(Function(c) If(c.IsHiddenOperator, "h", "-")))))
-        Dim before = hidden(AddSet(Of AdvancedOps.FindOperators)("Multiple Operations: Missing Operators"))
+        Dim before = hidden(NewSet(Of AdvancedOps.FindOperators)("Multiple Operations: Missing Operators"))
         Assert.Equal(before, hidden(Reopen(Of AdvancedOps.FindOperators)()))
     End Sub
 
     ''' <summary> Expanded Notation's rows line up after Open: every exercise takes the tallest one's height. </summary>
     <Fact>
     Public Sub ExpandedNotationReopensWithExercisesOfOneHeight()
-        AddSet(Of ExpandedNotation)("Expanded Notation")
+        NewSet(Of ExpandedNotation)("Expanded Notation")
         Dim activity = Reopen(Of ExpandedNotation)()
         Assert.Single(activity.Items.Cast(Of Items.Item)().Select(Function(i) i.Height).Distinct())
     End Sub
@@ -46,7 +27,7 @@ Public Class ReopenLayoutTests
     <Fact>
     Public Sub ASpinnersQuestionsStayInsideItsExercise()
         Dim labels = GetType(Probability.SpinnerExercise).GetField("m_answerLabels", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-        For Each exercise As Probability.SpinnerExercise In AddSet(Of Probability.Spinners)("Probability Spinner").Items
+        For Each exercise As Probability.SpinnerExercise In NewSet(Of Probability.Spinners)("Probability Spinner").Items
             Dim answer = DirectCast(labels.GetValue(exercise), Components.XLabelCollection)("answer3")
             Assert.True(answer.Left + answer.Width <= exercise.Left + exercise.Width, $"{answer.Left}+{answer.Width} past {exercise.Left}+{exercise.Width}")
         Next

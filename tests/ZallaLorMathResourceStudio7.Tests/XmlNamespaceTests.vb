@@ -13,27 +13,8 @@ Public Class XmlNamespaceTests
         Return DirectCast(document.AcquireActiveDataSection().AcquireActiveDataElement(), ExerciseSet)
     End Function
 
-    Private Shared Function NewSet(listName As String) As ExerciseSet
-        Workspace.NewDocument()
-        Return AddSet(Workspace.ActiveDocument, listName)
-    End Function
-
     Private Shared Function TempFile(extension As String) As String
         Return IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & extension)
-    End Function
-
-    ''' <summary>File > Save As, Close and Open; returns the reopened set.</summary>
-    Private Shared Function Reopen() As ExerciseSet
-        Dim path = TempFile(".mrd")
-        Workspace.ActiveDocument.FilePath = path
-        Try
-            Assert.True(Workspace.ActiveDocument.Save())
-            Workspace.CloseActiveDocument()
-            Workspace.OpenDocument(path, False)
-            Return DirectCast(Workspace.ActiveDocument.AcquireActiveDataSection().AcquireActiveDataElement(), ExerciseSet)
-        Finally
-            IO.File.Delete(path)
-        End Try
     End Function
 
     <Fact>
@@ -51,7 +32,7 @@ Public Class XmlNamespaceTests
                 editor.Close()
             End Using
             Workspace.AppSettings.MyFilePaths.CurrentCurrencyCollectionFilePath = path
-            Assert.Equal(7, DirectCast(NewSet("Counting Money"), CountingMoney).MyCurrencyCollection.Count)
+            Assert.Equal(7, NewSet(Of CountingMoney)("Counting Money").MyCurrencyCollection.Count)
         Finally
             Workspace.AppSettings.MyFilePaths.CurrentCurrencyCollectionFilePath = String.Empty
             IO.File.Delete(path)
@@ -60,7 +41,7 @@ Public Class XmlNamespaceTests
 
     <Fact>
     Public Sub FractionsMultipleOperationsSavedOptionsAndPatternsFileComeBackInTheNextSet()
-        Dim activity = DirectCast(NewSet("Fractions: Multiple Operations"), Fractions.MultipleOperations)
+        Dim activity = NewSet(Of Fractions.MultipleOperations)("Fractions: Multiple Operations")
         Dim document = Workspace.ActiveDocument
         Dim path = TempFile(".xml")
         Try
@@ -85,8 +66,8 @@ Public Class XmlNamespaceTests
 
     <Fact>
     Public Sub MetricMeasuresKeepTheirTickedUnits()
-        DirectCast(NewSet("Metric Weights and Measures"), MetricMeasure).Measures(0).Units(2).Checked = True
-        Assert.True(DirectCast(Reopen(), MetricMeasure).Measures(0).Units(2).Checked)
+        NewSet(Of MetricMeasure)("Metric Weights and Measures").Measures(0).Units(2).Checked = True
+        Assert.True(Reopen(Of MetricMeasure)().Measures(0).Units(2).Checked)
     End Sub
 
 End Class
