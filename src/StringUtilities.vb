@@ -165,6 +165,9 @@ Module StringUtilities
         Catch ex As ArgumentException
         End Try
         objStringFormat.Dispose()
+        ' GDI+ pads a GenericDefault measure by 1/6 em at each end, and the layouts count on it;
+        ' Mono's measure has no padding, so it is added there.
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then objSizeF.Width += objFont.SizeInPoints * MyGraphics.DpiX / 216
 
         Return CInt(objSizeF.Width)
 
