@@ -105,7 +105,7 @@ Partial Public Class UDocumentView
             ' Reading PrintableArea queries the printer. It can throw when the printer is missing
             ' or unreachable, or give a value too large for Int32. Left and top then fall back to
             ' the margins, so the margins must be stored first.
-            DocumentPages.PrintSettings.PrintableAreaLeft = Convert.ToInt32(PrintDocument1.DefaultPageSettings.PrintableArea.Left)
+            DocumentPages.PrintSettings.PrintableAreaLeft = Convert.ToInt32(PrinterPrintableArea().Left)
         Catch ex As System.Drawing.Printing.InvalidPrinterException
             DocumentPages.PrintSettings.PrintableAreaLeft = DocumentPages.PrintSettings.MarginsLeft
         Catch ex As System.OverflowException
@@ -115,7 +115,7 @@ Partial Public Class UDocumentView
         End Try
 
         Try
-            DocumentPages.PrintSettings.PrintableAreaTop = Convert.ToInt32(PrintDocument1.DefaultPageSettings.PrintableArea.Top)
+            DocumentPages.PrintSettings.PrintableAreaTop = Convert.ToInt32(PrinterPrintableArea().Top)
         Catch ex As System.Drawing.Printing.InvalidPrinterException
             DocumentPages.PrintSettings.PrintableAreaTop = DocumentPages.PrintSettings.MarginsTop
         Catch ex As System.OverflowException
@@ -127,7 +127,7 @@ Partial Public Class UDocumentView
         Try
             ' The fallback is paper width less both margins. A sheet 850 wide with margins of 100
             ' gives 650, in hundredths of an inch.
-            DocumentPages.PrintSettings.PrintableAreaWidth = Convert.ToInt32(PrintDocument1.DefaultPageSettings.PrintableArea.Width)
+            DocumentPages.PrintSettings.PrintableAreaWidth = Convert.ToInt32(PrinterPrintableArea().Width)
         Catch ex As System.Drawing.Printing.InvalidPrinterException
             DocumentPages.PrintSettings.PrintableAreaWidth = DocumentPages.PrintSettings.PaperWidth - DocumentPages.PrintSettings.MarginsLeft - DocumentPages.PrintSettings.MarginsRight
         Catch ex As System.OverflowException
@@ -137,7 +137,7 @@ Partial Public Class UDocumentView
         End Try
 
         Try
-            DocumentPages.PrintSettings.PrintableAreaHeight = Convert.ToInt32(PrintDocument1.DefaultPageSettings.PrintableArea.Height)
+            DocumentPages.PrintSettings.PrintableAreaHeight = Convert.ToInt32(PrinterPrintableArea().Height)
         Catch ex As System.Drawing.Printing.InvalidPrinterException
             DocumentPages.PrintSettings.PrintableAreaHeight = DocumentPages.PrintSettings.PaperHeight - DocumentPages.PrintSettings.MarginsTop - DocumentPages.PrintSettings.MarginsBottom
         Catch ex As System.OverflowException
@@ -170,6 +170,17 @@ Partial Public Class UDocumentView
         SetGobalPrintProperties()
 
     End Sub
+
+    ''' <summary>
+    ''' The printer's printable area. Mono reports it as 0 x 0 (and the hard margins as 0), so there
+    ''' it is the whole sheet, turned with the page.
+    ''' </summary>
+    Private Function PrinterPrintableArea() As RectangleF
+        With PrintDocument1.DefaultPageSettings
+            If Not .PrintableArea.IsEmpty Then Return .PrintableArea
+            Return If(.Landscape, New RectangleF(0, 0, .PaperSize.Height, .PaperSize.Width), New RectangleF(0, 0, .PaperSize.Width, .PaperSize.Height))
+        End With
+    End Function
 
     ''' <summary>
     ''' Sets Global Print Properties

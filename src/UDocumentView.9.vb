@@ -483,10 +483,10 @@ Partial Public Class UDocumentView
                 Try
                     ' Reads back the printable area for the settings just applied, in hundredths
                     ' of an inch.
-                    DocumentPages.PrintSettings.PrintableAreaLeft = PrintDocument1.DefaultPageSettings.PrintableArea.Left
-                    DocumentPages.PrintSettings.PrintableAreaTop = PrintDocument1.DefaultPageSettings.PrintableArea.Top
-                    DocumentPages.PrintSettings.PrintableAreaWidth = PrintDocument1.DefaultPageSettings.PrintableArea.Width
-                    DocumentPages.PrintSettings.PrintableAreaHeight = PrintDocument1.DefaultPageSettings.PrintableArea.Height
+                    DocumentPages.PrintSettings.PrintableAreaLeft = PrinterPrintableArea().Left
+                    DocumentPages.PrintSettings.PrintableAreaTop = PrinterPrintableArea().Top
+                    DocumentPages.PrintSettings.PrintableAreaWidth = PrinterPrintableArea().Width
+                    DocumentPages.PrintSettings.PrintableAreaHeight = PrinterPrintableArea().Height
                 Catch ex As OverflowException
                 Catch ex As Drawing.Printing.InvalidPrinterException
                 Catch ex As NullReferenceException
