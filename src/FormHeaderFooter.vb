@@ -244,7 +244,7 @@ Public Class FormHeaderFooter
         Dim strFormat As New StringFormat
         ' A fresh bitmap is made on each redraw so its size follows the picture box after a
         ' resize.
-        Me.PictureBox1.Image = New Bitmap(Me.PictureBox1.Width, Me.PictureBox1.Height, Drawing.Imaging.PixelFormat.Format24bppRgb)
+        Me.PictureBox1.Image = New Bitmap(Me.PictureBox1.Width, Me.PictureBox1.Height)
         g = Graphics.FromImage(Me.PictureBox1.Image)
         g.Clear(Color.White)
 

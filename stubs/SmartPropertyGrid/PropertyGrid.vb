@@ -321,6 +321,8 @@ Namespace Global.VisualHint.SmartPropertyGrid
 
         Friend Sub RaiseButtonClicked(p As [Property])
             OnPropertyButtonClicked(New PropertyButtonClickedEventArgs(p.GetEnumerator()))
+            ' The row shows the value that the button's editor wrote to the object.
+            If p Is _selected Then RefreshInPlaceCtrl() Else _area.Invalidate()
         End Sub
 
         Friend Function RaiseUpDown(p As [Property], button As PropertyUpDownEventArgs.UpDownButtons, text As String) As String

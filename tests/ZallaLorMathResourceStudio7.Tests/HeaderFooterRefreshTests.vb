@@ -1,0 +1,75 @@
+Imports System.Reflection
+Imports ZallaLor.MathResourceStudio7
+Imports VisualHint.SmartPropertyGrid
+
+''' <summary>
+''' A font edited through a grid row's "..." button shows at once: in the row, and in the
+''' Header/Footer dialog's preview on the screen.
+''' </summary>
+Public Class HeaderFooterRefreshTests
+
+    Private Const Hidden As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
+
+    ''' <summary>The enumerator of the first row with this label, searched depth first.</summary>
+    Private Shared Function FindRow(rows As PropertyEnumerator, label As String) As PropertyEnumerator
+        Dim current = rows.GetSiblingEnumerator()
+        While current.Property IsNot Nothing
+            If current.Property.DisplayName = label Then Return current
+            Dim found = FindRow(current.Children, label)
+            If found IsNot Nothing Then Return found
+            current.MoveNext()
+        End While
+        Return Nothing
+    End Function
+
+    ''' <summary>Selects the row and presses its "..." button; the font dialog is answered with 20 points. Returns the row's text.</summary>
+    Private Shared Function EditFontThroughTheRow(grid As PropertyGrid, parentLabel As String) As String
+        Dim row = FindRow(FindRow(grid.FirstProperty, parentLabel).Children, "Font").Property
+        GetType(PropertyGrid).GetMethod("SelectRow", Hidden).Invoke(grid, {row, False})
+        Using answer As New Timer With {.Interval = 200}
+            AddHandler answer.Tick, Sub()
+                                        Dim dialog = Application.OpenForms.OfType(Of FormFontDialog)().FirstOrDefault()
+                                        If dialog Is Nothing Then Return
+                                        answer.Stop()
+                                        dialog.MyFont = New Font("Arial", 20, FontStyle.Bold)
+                                        dialog.DialogResult = DialogResult.OK
+                                    End Sub
+            answer.Start()
+            GetType(PropertyGrid).GetMethod("RaiseButtonClicked", Hidden).Invoke(grid, {row})
+        End Using
+        Application.DoEvents()
+        Return DirectCast(GetType(PropertyGrid).GetProperty("InPlaceCtrl", Hidden).GetValue(grid), Control).Controls.OfType(Of TextBox)().Single().Text
+    End Function
+
+    <Fact>
+    Public Sub AnActivityFontRowShowsTheFontItsButtonChose()
+        Dim document = NewDocumentWithBasicAddition()
+        Assert.Equal("Arial, 20, Bold", EditFontThroughTheRow(document.MyPropertyGrid1, "Instructions"))
+    End Sub
+
+    <Fact>
+    Public Sub TheHeaderDialogShowsTheEditedFontInItsRowAndItsPreview()
+        Dim document = NewDocumentWithBasicAddition()
+        Using dialog As New FormHeaderFooter()
+            dialog.IsDocument = True
+            dialog.LoadHeader(document.DocumentData.Properties.MyHeaderProperties, document.FilePath, document.FileName, document.DocumentData.Properties.SerialNumber, document.DocumentPages.Pages.Count, CStr(document.DocumentData.Properties.VersionNumber))
+            dialog.Show()
+            dialog.Activate()
+            Assert.Equal("Arial, 20, Bold", EditFontThroughTheRow(dialog.MyPropertyGrid, "Fields"))
+            dialog.PictureBox1.Refresh()
+            Application.DoEvents()
+            ' What the screen shows in the preview: the header's text and rule are dark.
+            Dim dark As Integer
+            Using shot As New Bitmap(dialog.PictureBox1.Width, dialog.PictureBox1.Height), g = Graphics.FromImage(shot)
+                g.CopyFromScreen(dialog.PictureBox1.PointToScreen(Point.Empty), Point.Empty, shot.Size)
+                For x = 0 To shot.Width - 1
+                    For y = 0 To shot.Height - 1
+                        If shot.GetPixel(x, y).GetBrightness() < 0.5 Then dark += 1
+                    Next
+                Next
+            End Using
+            Assert.True(dark > 100, "dark pixels in the preview: " & dark)
+        End Using
+    End Sub
+
+End Class
