@@ -110,8 +110,8 @@ Namespace Global.VisualHint.SmartPropertyGrid
             _entry = New TextEntry(grid, prop, False)
             Padding = New Padding(2, 3, 0, 0)
             Dim buttons As New Panel With {.Dock = DockStyle.Right, .Width = 16}
-            Dim up As New Button With {.Text = "▲", .Dock = DockStyle.Top, .FlatStyle = FlatStyle.Flat, .TabStop = False, .Font = New Font(FontFamily.GenericSansSerif, 5)}
-            Dim down As New Button With {.Text = "▼", .Dock = DockStyle.Fill, .FlatStyle = FlatStyle.Flat, .TabStop = False, .Font = up.Font}
+            Dim up As New Button With {.Text = "▲", .Dock = DockStyle.Top, .Padding = New Padding(-4), .FlatStyle = FlatStyle.Flat, .TabStop = False, .Font = New Font(FontFamily.GenericSansSerif, 5)}
+            Dim down As New Button With {.Text = "▼", .Dock = DockStyle.Fill, .Padding = up.Padding, .FlatStyle = FlatStyle.Flat, .TabStop = False, .Font = up.Font}
             up.FlatAppearance.BorderSize = 0
             down.FlatAppearance.BorderSize = 0
             AddHandler buttons.Resize, Sub() up.Height = buttons.Height \ 2
@@ -171,7 +171,8 @@ Namespace Global.VisualHint.SmartPropertyGrid
         Friend Sub New(grid As PropertyGrid, prop As [Property])
             _entry = New TextEntry(grid, prop, False)
             Padding = New Padding(2, 3, 0, 0)
-            _button = New Button With {.Text = "...", .Dock = DockStyle.Right, .Width = 24, .FlatStyle = FlatStyle.Flat, .TabStop = False}
+            ' Mono lays a button's text 4 pixels inside its padding, which leaves a row's small buttons no room for it.
+            _button = New Button With {.Text = "...", .Dock = DockStyle.Right, .Width = 24, .Padding = New Padding(-4), .FlatStyle = FlatStyle.Flat, .TabStop = False}
             AddHandler _button.Click, Sub()
                                           Dim p = _entry.Prop
                                           If p IsNot Nothing Then _entry.Grid.RaiseButtonClicked(p)
@@ -217,7 +218,7 @@ Namespace Global.VisualHint.SmartPropertyGrid
             _entry = New TextEntry(grid, prop, False)
             Padding = New Padding(2, 3, 0, 0)
             Dim style = editor.GetEditStyle(prop.Value.Context)
-            _button = New Button With {.Text = If(style = UITypeEditorEditStyle.DropDown, "▼", "..."), .Dock = DockStyle.Right, .Width = 20, .FlatStyle = FlatStyle.Flat, .TabStop = False}
+            _button = New Button With {.Text = If(style = UITypeEditorEditStyle.DropDown, "▼", "..."), .Dock = DockStyle.Right, .Width = 20, .Padding = New Padding(-4), .FlatStyle = FlatStyle.Flat, .TabStop = False}
             If style = UITypeEditorEditStyle.DropDown Then _button.Font = New Font(FontFamily.GenericSansSerif, 6)
             AddHandler _button.Click, AddressOf RunEditor
             Controls.Add(_entry.Box)
