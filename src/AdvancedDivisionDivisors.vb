@@ -131,7 +131,7 @@ Public Class AdvancedDivisionDivisors
 		ElementName = "AdvancedDivisionDivisors"
 		Name = "Advanced Division - Selected Divisors"
 		IsActiveActivity = FormWorkspace.GetSetReferenceIsActive(ElementName)
-		Instructions.Text = My.Resources.Resources.InstructionsMultiplication
+		Instructions.Text = My.Resources.Resources.InstructionsDivision
 		Title.Text = Name
 		HasAnswerBank = True
 	End Sub

@@ -72,7 +72,16 @@ Public MustInherit Class DataGraph
 
     Protected ReadOnly Property GridBottom As Integer
         Get
-            Return Top + Height - 2 * TextHeight - 4
+            Return Top + Height - TextHeight - NamesHeight - 4
+        End Get
+    End Property
+
+    ''' <summary>Room under the axis for the names: a line, or the widest name when names too wide to stand side by side are turned up.</summary>
+    Private ReadOnly Property NamesHeight As Integer
+        Get
+            Dim widest As Integer = 0
+            If m_font IsNot Nothing AndAlso Names.Count > 0 Then widest = Names.Max(Function(name) Utilities.GetStringWidth(name, m_font))
+            Return If(widest > CategoryWidth, widest, TextHeight)
         End Get
     End Property
 
@@ -149,10 +158,18 @@ Public MustInherit Class DataGraph
         End Using
         For i As Integer = 0 To Names.Count - 1
             Dim x As Single = CategoryX(i) * zoom - offsetLeft
-            DrawText(graphics, Names(i), New RectangleF(x - CategoryWidth * zoom / 2, bottomRight.Y + 2 * zoom, CategoryWidth * zoom, TextHeight * zoom), StringAlignment.Center, zoom, False)
+            If NamesHeight = TextHeight Then
+                DrawText(graphics, Names(i), New RectangleF(x - CategoryWidth * zoom / 2, bottomRight.Y + 2 * zoom, CategoryWidth * zoom, TextHeight * zoom), StringAlignment.Center, zoom, False)
+                Continue For
+            End If
+            Dim turned As GraphicsState = graphics.Save()
+            graphics.TranslateTransform(x, bottomRight.Y + 2 * zoom)
+            graphics.RotateTransform(-90)
+            DrawText(graphics, Names(i), New RectangleF(-NamesHeight * zoom, -CategoryWidth * zoom / 2, NamesHeight * zoom, CategoryWidth * zoom), StringAlignment.Far, zoom, False)
+            graphics.Restore(turned)
         Next
         DrawText(graphics, m_title, New RectangleF(topLeft.X, Top * zoom - offsetTop, bottomRight.X - topLeft.X, TextHeight * zoom * 1.5F), StringAlignment.Center, zoom, True)
-        DrawText(graphics, m_xTitle, New RectangleF(topLeft.X, bottomRight.Y + (TextHeight + 4) * zoom, bottomRight.X - topLeft.X, TextHeight * zoom), StringAlignment.Center, zoom, False)
+        DrawText(graphics, m_xTitle, New RectangleF(topLeft.X, bottomRight.Y + (NamesHeight + 4) * zoom, bottomRight.X - topLeft.X, TextHeight * zoom), StringAlignment.Center, zoom, False)
         If m_font IsNot Nothing AndAlso m_yTitle.Length > 0 Then
             Dim state As GraphicsState = graphics.Save()
             graphics.TranslateTransform(Left * zoom - offsetLeft, (topLeft.Y + bottomRight.Y) / 2)

@@ -223,7 +223,7 @@ Namespace Puzzles
 #Region "Diamond Math"
 
     ''' <summary>
-    ''' A diamond cut by its diagonals: the two numbers left and right, their product at the top
+    ''' A diamond cut in four by an X: the two numbers left and right, their product at the top
     ''' and their sum at the bottom. The task says which pair is given and which is the answer.
     ''' </summary>
     Public Class DiamondMathTable
@@ -283,11 +283,11 @@ Namespace Puzzles
             Dim corners As PointF() = {New PointF(x + w / 2, y), New PointF(x + w, y + h / 2), New PointF(x + w / 2, y + h), New PointF(x, y + h / 2)}
             Using pen As New Pen(m_color, Math.Max(1.0F, zoom))
                 graphics.DrawPolygon(pen, corners)
-                graphics.DrawLine(pen, corners(0), corners(2))
-                graphics.DrawLine(pen, corners(1), corners(3))
+                graphics.DrawLine(pen, x + w / 4, y + h / 4, x + 3 * w / 4, y + 3 * h / 4)
+                graphics.DrawLine(pen, x + 3 * w / 4, y + h / 4, x + w / 4, y + 3 * h / 4)
             End Using
             If m_font Is Nothing Then Return
-            ' Centres of the four triangles: left, right, top, bottom.
+            ' Centres of the four parts: left, right, top, bottom.
             Dim centres As PointF() = {New PointF(x + w / 4, y + h / 2), New PointF(x + 3 * w / 4, y + h / 2), New PointF(x + w / 2, y + h / 4), New PointF(x + w / 2, y + 3 * h / 4)}
             Using font As New Font(m_font.FontFamily, m_font.Size * zoom, m_font.Style, m_font.Unit), format As New StringFormat(StringFormat.GenericDefault)
                 format.Alignment = StringAlignment.Center
