@@ -28,6 +28,7 @@ Public Class XLabel
     Public Property HiddenValue As Integer = -1
     Public Property HiddenValueX1 As Integer
     Public Property HiddenValueX2 As Integer
+    ''' <summary> The text is laid out in the label's measured rectangle, with its room (no frame is drawn). </summary>
     Public Property DrawInRectangle As Boolean
     ''' <summary> On the answer key the label is circled in KeyColor. </summary>
     Public Property DrawAnswerCircle As Boolean
@@ -65,7 +66,7 @@ Public Class XLabel
         Else
             Width = StringUtilities.GetNonBufferedStringWidth(Text, Font)
         End If
-        ' A boxed or circled label keeps 4 units of room around its text.
+        ' A label laid out in its rectangle, or circled, keeps 4 units of room around its text.
         If DrawInRectangle OrElse DrawCircle Then Width += 4
         Return Width
     End Function
@@ -141,7 +142,6 @@ Public Class XLabel
         If graphics Is Nothing Then Throw New ArgumentNullException("graphics")
         If Not Visible Then Return
         DrawText(graphics, offsetLeft, offsetTop, zoom, myStringFormat, TextColorFor(drawKey))
-        If DrawInRectangle Then DrawFrame(graphics, offsetLeft, offsetTop, zoom, Color, False)
         If DrawCircle Then DrawFrame(graphics, offsetLeft, offsetTop, zoom, Color, True)
         If DrawAnswerCircle AndAlso drawKey Then DrawFrame(graphics, offsetLeft, offsetTop, zoom, KeyColor, True)
     End Sub
