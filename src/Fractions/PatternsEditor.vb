@@ -145,6 +145,7 @@ Public Class PatternsEditor
         ' OkToClose may prompt to save. Cancel, or a save that fails, keeps the form open.
         If OkToClose() = True Then
             e.Cancel = False
+            If Me.DialogResult = DialogResult.OK Then GridToCollection()
         Else
             e.Cancel = True
         End If
