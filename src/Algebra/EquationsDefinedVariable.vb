@@ -273,10 +273,10 @@ Public Class EquationsDefinedVariable
     Private Sub LoadPatternsCollection()
         'Validate file path
         Dim filePath As String = EquationsIUtilities.VerifyFilePath(PatternsFilePath)
-        ' Every early exit here (no usable path, unreadable XML, wrong data file type) and an
-        ' empty result at the end fall back to the default patterns.
+        ' No usable path keeps the patterns read from the worksheet, if any. The other early exits
+        ' (unreadable XML, wrong data file type) and an empty result fall back to the defaults.
         If filePath = String.Empty Then
-            LoadDefaultPatterns()
+            If Patterns.Count = 0 Then LoadDefaultPatterns()
 
             Exit Sub
         End If

@@ -330,14 +330,14 @@ Namespace Algebra
         End Sub
 
         ''' <summary>
-        ''' Every failure path (bad path, unreadable XML, wrong file type, no usable patterns) ends
-        ''' in LoadDefaultPatterns.
+        ''' A bad path keeps the patterns read from the worksheet, if any. Every other failure path
+        ''' (unreadable XML, wrong file type, no usable patterns) ends in LoadDefaultPatterns.
         ''' </summary>
         Private Sub LoadPatternsCollection()
             'ERROR CHECK - This verifies the path and creates it if it doesn't exist.
             Dim verifiedPath As String = EquationsIUtilities.VerifyFilePath(Me.PatternsFilePath)
             If (verifiedPath = String.Empty) Then
-                LoadDefaultPatterns()
+                If Patterns.Count = 0 Then LoadDefaultPatterns()
                 Exit Sub
             End If
 

@@ -92,16 +92,16 @@ Namespace Fractions
         End Sub
 
         ''' <summary>
-        ''' Defaults are used when the path does not verify, the document does not load, the file
-        ''' type is wrong, or no pattern could be read.
+        ''' Defaults are used when the path does not verify (unless the worksheet's patterns were
+        ''' read), the document does not load, the file type is wrong, or no pattern could be read.
         ''' </summary>
         Private Sub LoadPatternsCollection()
             'Verify File Path
             Dim verifiedPath As String = MultipleOperationsUtilities.VerifyFilePath(PatternsFilePath)
             'Check Path is Valid
             If (verifiedPath = String.Empty) Then
-                'Load Default Patterns
-                LoadDefaultPatterns()
+                'Load Default Patterns, unless the worksheet's were read
+                If Patterns.Count = 0 Then LoadDefaultPatterns()
             Else
                 'Load XmlDocument
                 Dim xmlDoc As New XmlDocument

@@ -3,7 +3,7 @@ Imports ZallaLor.MathResourceStudio7.DocData
 
 ''' <summary>
 ''' Patterns ticked and unticked in an activity's patterns editor: OK applies them to the next
-''' generation.
+''' generation, and the worksheet keeps them when it is saved and opened again.
 ''' </summary>
 Public Class PatternTickTests
     Implements IDisposable
@@ -48,6 +48,21 @@ Public Class PatternTickTests
         Assert.True(activity.EditElement1())
         Assert.Equal({first}, ActiveValues(activity.Patterns))
         Assert.All(activity.Items.Cast(Of Fractions.MultipleOperationsExercise), Sub(e) Assert.Equal(first, e.Expression.Pattern))
+    End Sub
+
+    <Fact>
+    Public Sub TheTickedPatternsAreKeptWhenTheWorksheetIsSavedAndOpenedAgain()
+        For Each listName In {"Equations: Defined Variable", "Equations: Single Variable (One Side)", "Fractions: Multiple Operations"}
+            Dim activity As Object = NewSet(Of ExerciseSet)(listName)
+            Dim patterns As IEnumerable = activity.Patterns
+            For Each p In patterns
+                p.Active = False
+            Next
+            patterns(1).Active = True
+            Dim ticked = ActiveValues(patterns)
+            Dim reopened As Object = Reopen(Of ExerciseSet)()
+            Assert.Equal(ticked, ActiveValues(reopened.Patterns))
+        Next
     End Sub
 
 End Class
