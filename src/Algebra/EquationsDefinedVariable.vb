@@ -276,7 +276,7 @@ Public Class EquationsDefinedVariable
         ' No usable path keeps the patterns read from the worksheet, if any. The other early exits
         ' (unreadable XML, wrong data file type) and an empty result fall back to the defaults.
         If filePath = String.Empty Then
-            If Patterns.Count = 0 Then LoadDefaultPatterns()
+            If Patterns.Count = 0 Then LoadDefaultPatterns() Else EditPatterns = "default patterns"
 
             Exit Sub
         End If

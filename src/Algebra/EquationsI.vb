@@ -337,7 +337,7 @@ Namespace Algebra
             'ERROR CHECK - This verifies the path and creates it if it doesn't exist.
             Dim verifiedPath As String = EquationsIUtilities.VerifyFilePath(Me.PatternsFilePath)
             If (verifiedPath = String.Empty) Then
-                If Patterns.Count = 0 Then LoadDefaultPatterns()
+                If Patterns.Count = 0 Then LoadDefaultPatterns() Else EditPatterns = "default patterns"
                 Exit Sub
             End If
 

@@ -101,7 +101,7 @@ Namespace Fractions
             'Check Path is Valid
             If (verifiedPath = String.Empty) Then
                 'Load Default Patterns, unless the worksheet's were read
-                If Patterns.Count = 0 Then LoadDefaultPatterns()
+                If Patterns.Count = 0 Then LoadDefaultPatterns() Else EditPatterns = "default patterns"
             Else
                 'Load XmlDocument
                 Dim xmlDoc As New XmlDocument
