@@ -38,6 +38,10 @@ Public Class HeaderFooterRefreshTests
             GetType(PropertyGrid).GetMethod("RaiseButtonClicked", Hidden).Invoke(grid, {row})
         End Using
         Application.DoEvents()
+        ' Where the program rebuilt the grid after the edit, the row is selected again.
+        If GetType(PropertyGrid).GetProperty("InPlaceCtrl", Hidden).GetValue(grid) Is Nothing Then
+            GetType(PropertyGrid).GetMethod("SelectRow", Hidden).Invoke(grid, {FindRow(FindRow(grid.FirstProperty, parentLabel).Children, "Font").Property, False})
+        End If
         Return DirectCast(GetType(PropertyGrid).GetProperty("InPlaceCtrl", Hidden).GetValue(grid), Control).Controls.OfType(Of TextBox)().Single().Text
     End Function
 
