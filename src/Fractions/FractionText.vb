@@ -24,7 +24,7 @@ Namespace Fractions
 
         Public Shared Operator =(ByVal f1 As Fraction, ByVal f2 As Fraction) As Boolean
             If f1 Is Nothing OrElse f2 Is Nothing Then Return f1 Is f2
-            Return Compare(f1, f2) = 0
+            Return f1.CardinalNumber = f2.CardinalNumber AndAlso f1.Numerator = f2.Numerator AndAlso f1.Denominator = f2.Denominator
         End Operator
 
         Public Shared Operator <>(ByVal f1 As Fraction, ByVal f2 As Fraction) As Boolean

@@ -1,0 +1,21 @@
+Imports ZallaLor.MathResourceStudio7.DocData
+
+''' <summary>
+''' Activities added at their default settings, as Insert > Activity adds them: no duplicates
+''' warning where the defaults allow enough different exercises.
+''' </summary>
+Public Class DefaultSettingsTests
+
+    ''' <summary>Their defaults (denominators 3, 4, 5, 6, 8) give 21 proper fractions for 20 exercises.</summary>
+    <Theory>
+    <InlineData("Simplifying Fractions")>
+    <InlineData("Fractions and Decimals")>
+    <InlineData("Fraction Identification - Rectangles")>
+    <InlineData("Equivalent Fractions")>
+    Public Sub FractionActivitiesAtDefaultsHaveNoDuplicates(listName As String)
+        Dim activity = NewSet(Of ExerciseSet)(listName)
+        Assert.Equal(0, activity.DuplicateCount)
+        Assert.False(activity.ShowDuplicates)
+    End Sub
+
+End Class
