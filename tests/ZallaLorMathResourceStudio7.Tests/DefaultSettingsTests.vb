@@ -6,7 +6,7 @@ Imports ZallaLor.MathResourceStudio7.DocData
 ''' </summary>
 Public Class DefaultSettingsTests
 
-    ''' <summary>Their defaults (denominators 3, 4, 5, 6, 8) give 21 proper fractions for 20 exercises.</summary>
+    ''' <summary>Their default denominators (3, 4, 5, 6, 8; Rectangles adds 2) give 21 or more proper fractions for 20 exercises, though only 15 different values.</summary>
     <Theory>
     <InlineData("Simplifying Fractions")>
     <InlineData("Fractions and Decimals")>
