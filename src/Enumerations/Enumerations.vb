@@ -142,10 +142,11 @@ Namespace Enumerations
         ExerciseSets_Title
     End Enum
 
+    <Flags()>
     Public Enum FractionFormatEnumerations
-        Proper
-        Improper
-        ImproperNoRemainder
+        Proper = 1
+        Improper = 2
+        ImproperNoRemainder = 4
     End Enum
 
     Public Enum FractionGridsTaskEnumeration

@@ -1,3 +1,4 @@
+Imports ZallaLor.MathResourceStudio7
 Imports ZallaLor.MathResourceStudio7.DocData
 
 ''' <summary>
@@ -16,6 +17,16 @@ Public Class DefaultSettingsTests
         Dim activity = NewSet(Of ExerciseSet)(listName)
         Assert.Equal(0, activity.DuplicateCount)
         Assert.False(activity.ShowDuplicates)
+    End Sub
+
+    ''' <summary>Fraction Formats is a flags value: Improper Fractions - No Remainder alone gives whole-number fractions only.</summary>
+    <Fact>
+    Public Sub SimplifyingFractionsTakesOnlyTheTickedFractionFormat()
+        Dim activity = NewSet(Of Fractions.SimplifyingFractions)("Simplifying Fractions")
+        activity.FractionFormatOptions = Enumerations.FractionFormatEnumerations.ImproperNoRemainder
+        activity.ExerciseSetGenerate()
+        Dim made = DirectCast(GetType(Fractions.SimplifyingFractions).GetField("Fractions", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(activity), IEnumerable(Of Fractions.Fraction))
+        Assert.All(made, Sub(fraction) Assert.Equal(0L, fraction.Numerator Mod fraction.Denominator))
     End Sub
 
 End Class
