@@ -8,29 +8,8 @@ Imports ZallaLor.MathResourceStudio7.Fractions
 ''' </summary>
 Public Class ActivityFixesTests
 
-    Private Shared Function AddSet(listName As String) As UDocumentView
-        Workspace.NewDocument()
-        Dim document As UDocumentView = Workspace.ActiveDocument
-        document.AddExerciseSetElement(listName, True, True)
-        Return document
-    End Function
-
     Private Shared Function ActiveSet(Of T As ExerciseSet)(document As UDocumentView) As T
-        Return DirectCast(document.AcquireActiveDataSection().AcquireActiveDataElement(), T)
-    End Function
-
-    ''' <summary>File > Save As, Close and Open.</summary>
-    Private Shared Function Reopen(document As UDocumentView) As UDocumentView
-        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".mrd")
-        document.FilePath = path
-        Try
-            Assert.True(document.Save())
-            Workspace.CloseActiveDocument()
-            Workspace.OpenDocument(path, False)
-            Return Workspace.ActiveDocument
-        Finally
-            IO.File.Delete(path)
-        End Try
+        Return DirectCast(ActiveElement(document), T)
     End Function
 
     Private Shared Function Solutions(activity As ExerciseSet) As List(Of String)
@@ -47,7 +26,7 @@ Public Class ActivityFixesTests
 
     <Fact>
     Public Sub FractionsAdditionOutsideLowestTermsKeepsTheCommonDenominator()
-        Dim activity = ActiveSet(Of FractionsAddition)(AddSet("Fractions Addition"))
+        Dim activity = NewSet(Of FractionsAddition)("Fractions Addition")
         activity.AnswerInLowestTerms = False
         activity.FractionGroups(0).Fractions(0) = New Fraction(3, 4, 0)
         activity.FractionGroups(0).Fractions(1) = New Fraction(3, 4, 0)
@@ -68,17 +47,17 @@ Public Class ActivityFixesTests
     <InlineData("Number Problems")>
     <InlineData("Temperature Conversion")>
     Public Sub ReopenedActivityKeepsItsExercisesAndAnswers(listName As String)
-        Dim document = AddSet(listName)
+        Dim document = NewDocumentWith(listName)
         Dim activity = ActiveSet(Of ExerciseSet)(document)
         Dim xml = ElementXml(activity), answers = Solutions(activity)
-        Dim opened = ActiveSet(Of ExerciseSet)(Reopen(document))
+        Dim opened = ActiveSet(Of ExerciseSet)(ReopenDocument())
         Assert.Equal(xml, ElementXml(opened))
         Assert.Equal(answers, Solutions(opened))
     End Sub
 
     <Fact>
     Public Sub EquivalentFractionsAreMultiplesOfTheirBase()
-        Dim activity = ActiveSet(Of EquivalentFractions)(AddSet("Equivalent Fractions"))
+        Dim activity = NewSet(Of EquivalentFractions)("Equivalent Fractions")
         For Each valueSet As EquivalentFractionsValueSet In activity.ValueSets
             For Each fraction As Fraction In valueSet.Fractions
                 Assert.Equal(0, fraction.CardinalNumber)
@@ -89,19 +68,19 @@ Public Class ActivityFixesTests
 
     <Fact>
     Public Sub ShuffledInequalitiesReopenInTheirNewOrder()
-        Dim document = AddSet("Inequalities")
+        Dim document = NewDocumentWith("Inequalities")
         Dim activity = ActiveSet(Of Algebra.Inequalities)(document)
         Dim generated = Solutions(activity)
         Do
             document.ShuffleSet()
         Loop While Solutions(activity).SequenceEqual(generated)
         Dim shuffled = Solutions(activity)
-        Assert.Equal(shuffled, Solutions(ActiveSet(Of Algebra.Inequalities)(Reopen(document))))
+        Assert.Equal(shuffled, Solutions(ActiveSet(Of Algebra.Inequalities)(ReopenDocument())))
     End Sub
 
     <Fact>
     Public Sub FactFamiliesEditorChangesTheFamily()
-        Dim activity = ActiveSet(Of BasicNumberOperations.FactFamilies)(AddSet("Fact Families"))
+        Dim activity = NewSet(Of BasicNumberOperations.FactFamilies)("Fact Families")
         Using timer As New Timer With {.Interval = 100}
             AddHandler timer.Tick,
                 Sub()
@@ -125,7 +104,7 @@ Public Class ActivityFixesTests
     <InlineData("Line Graphs")>
     <InlineData("XY Graphs")>
     Public Sub GraphPaperIsGraphSizeAcross(listName As String)
-        Dim document = AddSet(listName)
+        Dim document = NewDocumentWith(listName)
         document.GenerateSet()
         ' The default graph size is 300 hundredths of an inch; the labels and number add a little.
         For Each exercise As Items.Exercise In ActiveSet(Of ExerciseSet)(document).Items
@@ -135,7 +114,7 @@ Public Class ActivityFixesTests
 
     <Fact>
     Public Sub ThermometersToShadeAreLaidOut()
-        Dim document = AddSet("Reading Thermometers")
+        Dim document = NewDocumentWith("Reading Thermometers")
         Dim activity = ActiveSet(Of Measurement.ReadingThermometers)(document)
         activity.Task = Measurement.ReadingThermometersActivityEnumeration.ShadeShow
         document.GenerateSet()
@@ -148,7 +127,7 @@ Public Class ActivityFixesTests
     <InlineData("Time Conversions")>
     <InlineData("US Weights and Measures")>
     Public Sub ConversionsNameTheUnitToConvertTo(listName As String)
-        Dim document = AddSet(listName)
+        Dim document = NewDocumentWith(listName)
         document.GenerateSet()
         For Each exercise As ConversionExercise In ActiveSet(Of ExerciseSet)(document).Items
             ' "68 km = ____ mi" on the worksheet, "42.25 mi" on the key; "96 oz = ____ lb ____ oz".
@@ -161,24 +140,24 @@ Public Class ActivityFixesTests
 
     <Fact>
     Public Sub ReopenedSpinnersKeepTheirSectorsOnUpdate()
-        Dim document = AddSet("Probability Spinner")
+        Dim document = NewDocumentWith("Probability Spinner")
         Dim sectors = ActiveSet(Of Probability.Spinners)(document).ValueSets.Select(Function(v) String.Join(",", v.HitValues)).ToList()
-        Dim opened = ActiveSet(Of Probability.Spinners)(Reopen(document))
+        Dim opened = ActiveSet(Of Probability.Spinners)(ReopenDocument())
         opened.ExerciseSetUpdate()
         Assert.Equal(sectors, opened.ValueSets.Select(Function(v) String.Join(",", v.HitValues)).ToList())
     End Sub
 
     <Fact>
     Public Sub ReopenedMagicSquaresKeepTheirClues()
-        Dim document = AddSet("Magic Squares")
+        Dim document = NewDocumentWith("Magic Squares")
         Dim clues = Function(activity As MagicSquares) activity.ValueSets.Select(Function(v) String.Join(",", v.Numbers.Select(Function(n) n.IsHint))).ToList()
         Dim generated = clues(ActiveSet(Of MagicSquares)(document))
-        Assert.Equal(generated, clues(ActiveSet(Of MagicSquares)(Reopen(document))))
+        Assert.Equal(generated, clues(ActiveSet(Of MagicSquares)(ReopenDocument())))
     End Sub
 
     <Fact>
     Public Sub MultiplicationBoxesAreNotCountedAsRepeats()
-        Dim document = AddSet("Multiplication Box")
+        Dim document = NewDocumentWith("Multiplication Box")
         Dim activity = ActiveSet(Of Puzzles.MultiplicationBox)(document)
         activity.NumberOfExercises = 4
         document.GenerateSet()
@@ -187,7 +166,7 @@ Public Class ActivityFixesTests
 
     <Fact>
     Public Sub TimePassagesReachesHoursRangeHigh()
-        Dim document = AddSet("Time Passages")
+        Dim document = NewDocumentWith("Time Passages")
         Dim activity = ActiveSet(Of TimePassages)(document)
         activity.RangeLow = 2
         activity.RangeHigh = 3

@@ -8,36 +8,7 @@ Imports ZallaLor.MathResourceStudio7.DocData
 ''' picture editors, and the spelling pre-check.
 ''' </summary>
 Public Class EditorsTests
-    Implements IDisposable
-
-    Private ReadOnly m_timers As New List(Of Timer)
-
-    ''' <summary>
-    ''' When a form of that type shows (a message box is "MessageBoxForm"), acts on it once, or on
-    ''' each one that shows.
-    ''' </summary>
-    Private Sub Answer(ByVal typeName As String, ByVal action As Action(Of Form), Optional ByVal everyOne As Boolean = False)
-        Dim timer As New Timer With {.Interval = 150}
-        m_timers.Add(timer)
-        AddHandler timer.Tick, Sub()
-                                   Dim shown = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType().Name = typeName AndAlso f.Visible)
-                                   If shown Is Nothing OrElse shown.Tag Is timer Then Return
-                                   shown.Tag = timer
-                                   If Not everyOne Then timer.Stop()
-                                   action(shown)
-                               End Sub
-        timer.Start()
-    End Sub
-
-    Private Sub Answer(ByVal typeName As String, ByVal result As DialogResult, Optional ByVal everyOne As Boolean = False)
-        Answer(typeName, Sub(f) f.DialogResult = result, everyOne)
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        For Each timer In m_timers
-            timer.Dispose()
-        Next
-    End Sub
+    Inherits DialogAnsweringTests
 
     ''' <summary>Adds the activity or design element to a new document, as the Insert menu does.</summary>
     Private Shared Function AddToNewDocument(ByVal listName As String, ByVal isActivity As Boolean) As Element

@@ -13,33 +13,10 @@ Public Class EnumerationsGridTests
 
     Private Const Hidden As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
 
-    Private Shared Function NewDocumentWith(listName As String) As UDocumentView
-        Dim workspace = ZallaLor.MathResourceStudio7.My.MyProject.Forms.FormWorkspace
-        workspace.NewDocument()
-        Dim document As UDocumentView = workspace.ActiveDocument
-        document.AddExerciseSetElement(listName, True, True)
-        Return document
-    End Function
-
-    Private Shared Function ActiveElement(document As UDocumentView) As Element
-        Return document.AcquireActiveDataSection().AcquireActiveDataElement()
-    End Function
-
     Private Shared Function Row(document As UDocumentView, label As String) As [Property]
         Dim found = FindRow(document.MyPropertyGrid1.FirstProperty, label)
         Assert.NotNull(found)
-        Return found
-    End Function
-
-    Private Shared Function FindRow(rows As PropertyEnumerator, label As String) As [Property]
-        Dim current = rows.GetSiblingEnumerator()
-        While current.Property IsNot Nothing
-            If current.Property.DisplayName = label Then Return current.Property
-            Dim found = FindRow(current.Children, label)
-            If found IsNot Nothing Then Return found
-            current.MoveNext()
-        End While
-        Return Nothing
+        Return found.Property
     End Function
 
     Private Shared Function GridCall(document As UDocumentView, method As String, ParamArray args As Object()) As Object

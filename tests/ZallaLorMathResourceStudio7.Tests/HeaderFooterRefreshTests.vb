@@ -10,18 +10,6 @@ Public Class HeaderFooterRefreshTests
 
     Private Const Hidden As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
 
-    ''' <summary>The enumerator of the first row with this label, searched depth first.</summary>
-    Private Shared Function FindRow(rows As PropertyEnumerator, label As String) As PropertyEnumerator
-        Dim current = rows.GetSiblingEnumerator()
-        While current.Property IsNot Nothing
-            If current.Property.DisplayName = label Then Return current
-            Dim found = FindRow(current.Children, label)
-            If found IsNot Nothing Then Return found
-            current.MoveNext()
-        End While
-        Return Nothing
-    End Function
-
     ''' <summary>Selects the row and presses its "..." button; the font dialog is answered with 20 points. Returns the row's text.</summary>
     Private Shared Function EditFontThroughTheRow(grid As PropertyGrid, parentLabel As String) As String
         Dim row = FindRow(FindRow(grid.FirstProperty, parentLabel).Children, "Font").Property

@@ -7,17 +7,6 @@ Imports ZallaLor.MathResourceStudio7.DocData
 ''' </summary>
 Public Class PageDrawingTests
 
-    Private Shared Function NewDocumentWith(listName As String) As UDocumentView
-        Workspace.NewDocument()
-        Dim document As UDocumentView = Workspace.ActiveDocument
-        document.AddExerciseSetElement(listName, True, True)
-        Return document
-    End Function
-
-    Private Shared Function ActiveElement(document As UDocumentView) As Element
-        Return document.AcquireActiveDataSection().AcquireActiveDataElement()
-    End Function
-
     ''' <summary>The first page drawn as the page view draws it, on white.</summary>
     Private Shared Function DrawFirstPage(document As UDocumentView, zoom As Single) As Bitmap
         Dim page As Page = document.DocumentPages.Pages(0)

@@ -6,28 +6,7 @@ Imports ZallaLor.MathResourceStudio7.DocData
 ''' generation, and the worksheet keeps them when it is saved and opened again.
 ''' </summary>
 Public Class PatternTickTests
-    Implements IDisposable
-
-    Private ReadOnly m_timers As New List(Of Timer)
-
-    ''' <summary>When a form of that type shows, acts on it (on each one that shows).</summary>
-    Private Sub Answer(ByVal typeName As String, ByVal action As Action(Of Form))
-        Dim timer As New Timer With {.Interval = 150}
-        m_timers.Add(timer)
-        AddHandler timer.Tick, Sub()
-                                   Dim shown = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType().Name = typeName AndAlso f.Visible)
-                                   If shown Is Nothing OrElse shown.Tag Is timer Then Return
-                                   shown.Tag = timer
-                                   action(shown)
-                               End Sub
-        timer.Start()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        For Each timer In m_timers
-            timer.Dispose()
-        Next
-    End Sub
+    Inherits DialogAnsweringTests
 
     Private Shared Function ActiveValues(ByVal patterns As IEnumerable) As String()
         Return patterns.Cast(Of Object).Where(Function(p) CBool(p.Active)).Select(Function(p) CStr(p.Value)).ToArray()
@@ -37,7 +16,7 @@ Public Class PatternTickTests
     Public Sub FractionsPatternsUntickedInTheEditorAreLeftOutOfTheNextGeneration()
         Dim activity = NewSet(Of Fractions.MultipleOperations)("Fractions: Multiple Operations")
         Dim first = CStr(activity.Patterns(0).Value)
-        Answer("MessageBoxForm", Sub(f) f.DialogResult = DialogResult.No) ' not saved to a file
+        Answer("MessageBoxForm", DialogResult.No, True) ' not saved to a file
         Answer("PatternsEditor", Sub(f)
                                      Dim grid = DirectCast(f.Controls.Find("SuperGridControl1", True)(0), DevComponents.DotNetBar.SuperGrid.SuperGridControl)
                                      For Each row As DevComponents.DotNetBar.SuperGrid.GridRow In grid.PrimaryGrid.Rows
