@@ -156,20 +156,21 @@ Public MustInherit Class DataGraph
             graphics.DrawLine(axisPen, topLeft.X, topLeft.Y, topLeft.X, bottomRight.Y)
             graphics.DrawLine(axisPen, topLeft.X, bottomRight.Y, bottomRight.X, bottomRight.Y)
         End Using
+        Dim nameRoom As Integer = NamesHeight
         For i As Integer = 0 To Names.Count - 1
             Dim x As Single = CategoryX(i) * zoom - offsetLeft
-            If NamesHeight = TextHeight Then
+            If nameRoom = TextHeight Then
                 DrawText(graphics, Names(i), New RectangleF(x - CategoryWidth * zoom / 2, bottomRight.Y + 2 * zoom, CategoryWidth * zoom, TextHeight * zoom), StringAlignment.Center, zoom, False)
                 Continue For
             End If
             Dim turned As GraphicsState = graphics.Save()
             graphics.TranslateTransform(x, bottomRight.Y + 2 * zoom)
             graphics.RotateTransform(-90)
-            DrawText(graphics, Names(i), New RectangleF(-NamesHeight * zoom, -CategoryWidth * zoom / 2, NamesHeight * zoom, CategoryWidth * zoom), StringAlignment.Far, zoom, False)
+            DrawText(graphics, Names(i), New RectangleF(-nameRoom * zoom, -CategoryWidth * zoom / 2, nameRoom * zoom, CategoryWidth * zoom), StringAlignment.Far, zoom, False)
             graphics.Restore(turned)
         Next
         DrawText(graphics, m_title, New RectangleF(topLeft.X, Top * zoom - offsetTop, bottomRight.X - topLeft.X, TextHeight * zoom * 1.5F), StringAlignment.Center, zoom, True)
-        DrawText(graphics, m_xTitle, New RectangleF(topLeft.X, bottomRight.Y + (NamesHeight + 4) * zoom, bottomRight.X - topLeft.X, TextHeight * zoom), StringAlignment.Center, zoom, False)
+        DrawText(graphics, m_xTitle, New RectangleF(topLeft.X, bottomRight.Y + (nameRoom + 4) * zoom, bottomRight.X - topLeft.X, TextHeight * zoom), StringAlignment.Center, zoom, False)
         If m_font IsNot Nothing AndAlso m_yTitle.Length > 0 Then
             Dim state As GraphicsState = graphics.Save()
             graphics.TranslateTransform(Left * zoom - offsetLeft, (topLeft.Y + bottomRight.Y) / 2)

@@ -21,6 +21,8 @@ Module StringUtilities
     ''' its box.
     ''' </summary>
     Private m_myRichTextBoxHeight As Integer
+    ' Mono's MeasureString adds no padding to a measured string (see GetNonBufferedStringWidth).
+    Private ReadOnly m_measureUnpadded As Boolean = Type.GetType("Mono.Runtime") IsNot Nothing
 
 
 #End Region
@@ -167,7 +169,7 @@ Module StringUtilities
         objStringFormat.Dispose()
         ' GDI+ pads a GenericDefault measure by 1/6 em at each end, and the layouts count on it;
         ' Mono's measure has no padding, so it is added there.
-        If Type.GetType("Mono.Runtime") IsNot Nothing Then objSizeF.Width += objFont.SizeInPoints * MyGraphics.DpiX / 216
+        If m_measureUnpadded Then objSizeF.Width += objFont.SizeInPoints * MyGraphics.DpiX / 216
 
         Return CInt(objSizeF.Width)
 

@@ -177,7 +177,8 @@ Partial Public Class UDocumentView
     ''' </summary>
     Private Function PrinterPrintableArea() As RectangleF
         With PrintDocument1.DefaultPageSettings
-            If Not .PrintableArea.IsEmpty Then Return .PrintableArea
+            Dim area As RectangleF = .PrintableArea
+            If Not area.IsEmpty Then Return area
             Return If(.Landscape, New RectangleF(0, 0, .PaperSize.Height, .PaperSize.Width), New RectangleF(0, 0, .PaperSize.Width, .PaperSize.Height))
         End With
     End Function

@@ -483,10 +483,11 @@ Partial Public Class UDocumentView
                 Try
                     ' Reads back the printable area for the settings just applied, in hundredths
                     ' of an inch.
-                    DocumentPages.PrintSettings.PrintableAreaLeft = PrinterPrintableArea().Left
-                    DocumentPages.PrintSettings.PrintableAreaTop = PrinterPrintableArea().Top
-                    DocumentPages.PrintSettings.PrintableAreaWidth = PrinterPrintableArea().Width
-                    DocumentPages.PrintSettings.PrintableAreaHeight = PrinterPrintableArea().Height
+                    Dim area As RectangleF = PrinterPrintableArea()
+                    DocumentPages.PrintSettings.PrintableAreaLeft = area.Left
+                    DocumentPages.PrintSettings.PrintableAreaTop = area.Top
+                    DocumentPages.PrintSettings.PrintableAreaWidth = area.Width
+                    DocumentPages.PrintSettings.PrintableAreaHeight = area.Height
                 Catch ex As OverflowException
                 Catch ex As Drawing.Printing.InvalidPrinterException
                 Catch ex As NullReferenceException
