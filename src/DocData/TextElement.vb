@@ -220,7 +220,7 @@ Public Class TextElement
     End Sub
 
     Public Overrides Sub ApplyColorChange(applyChangeTo As Enumerations.ColorChangeEnumeration, newColor As Color)
-        If applyChangeTo = Enumerations.ColorChangeEnumeration.ExerciseSets_GraphLines Then
+        If applyChangeTo = Enumerations.ColorChangeEnumeration.DesignElements_TextBlocks Then
             ' Comparing with Nothing compares with Color.Empty, so an empty colour leaves MyColor
             ' unchanged.
             If newColor <> Nothing Then

@@ -221,7 +221,7 @@ Public Class TitleElement
     End Sub
 
     Public Overrides Sub ApplyColorChange(applyChangeTo As Enumerations.ColorChangeEnumeration, newColor As Color)
-        If applyChangeTo = Enumerations.ColorChangeEnumeration.ExerciseSets_GridLines Then
+        If applyChangeTo = Enumerations.ColorChangeEnumeration.DesignElements_Titles Then
             ' Color.Empty, which is what Nothing compares as, is ignored.
             If newColor <> Nothing Then
                 MyColor = newColor

@@ -387,7 +387,9 @@ Namespace Global.Telerik.WinControls.UI
         Friend Sub New(grid As DataGridView)
             _grid = grid
         End Sub
+        ''' <summary>A column whose widest is its narrowest keeps its width when the others fill.</summary>
         Public Sub Add(column As GridViewColumn)
+            If column.MaxWidth > 0 AndAlso column.MaxWidth <= column.MinimumWidth Then column.AutoSizeMode = DataGridViewAutoSizeColumnMode.None
             _grid.Columns.Add(column)
         End Sub
         Public ReadOnly Property Count As Integer
@@ -530,16 +532,11 @@ Namespace Global.Telerik.WinControls.UI
             Next
         End Sub
 
-        ''' <summary>A column whose widest is its narrowest keeps its width when the others fill.</summary>
-        Protected Overrides Sub OnColumnAdded(e As DataGridViewColumnEventArgs)
-            MyBase.OnColumnAdded(e)
-            Dim column = TryCast(e.Column, GridViewColumn)
-            If column IsNot Nothing AndAlso column.MaxWidth > 0 AndAlso column.MaxWidth <= column.MinimumWidth Then column.AutoSizeMode = DataGridViewAutoSizeColumnMode.None
-        End Sub
-
         Protected Overrides Sub OnCellFormatting(e As DataGridViewCellFormattingEventArgs)
             MyBase.OnCellFormatting(e)
             If e.RowIndex < 0 OrElse e.ColumnIndex < 0 Then Return
+            ' Mono's text cell takes "&" as a mnemonic prefix; the grid shows it as it is.
+            If TypeOf e.Value Is String Then e.Value = CStr(e.Value).Replace("&", "&&")
             Dim cell As New GridDataCellElement(RowInfoAt(e.RowIndex), TryCast(MyBase.Columns(e.ColumnIndex), GridViewColumn))
             Dim args As New CellFormattingEventArgs(cell)
             RaiseEvent ViewCellFormatting(Me, args)

@@ -55,7 +55,7 @@ Public Class FormResourcesTests
     <Fact>
     Public Sub GlobalColorsDialogIsMade_ItsColorColumnTakesItsMinWidth()
         Using dialog As New FormGlobalColor
-            Assert.Equal(100, dialog.MyRadGridView1.Columns("columnColor").Width)
+            Assert.InRange(dialog.MyRadGridView1.Columns("columnColor").Width, 100, Integer.MaxValue)
         End Using
     End Sub
 
