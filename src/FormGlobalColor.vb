@@ -46,7 +46,7 @@ Public Class FormGlobalColor
 
         ' These fonts are applied in ViewCellFormatting. They are created here, in the
         ' constructor, before the grid is first shown and formatted.
-        m_myGridCellFont = New System.Drawing.Font(tgtFont.Name, tgtFont.Size, tgtFont.Style)
+        m_myGridCellFont = New System.Drawing.Font(tgtFont.Name, 9.0!, tgtFont.Style)
         m_myGridHeaderFont = New System.Drawing.Font(tgtFont.Name, 9.75, tgtFont.Style)
 
         Dim p As New Padding(0, 0, 4, 0)
