@@ -176,21 +176,27 @@ Namespace Numeration
                     'Adjust the values so that they are divisible by some other factor
                     Select Case Utilities.GetRandomInteger(0, 5)
                         Case 0 'Multiple of 2
-                            value1 = value1 \ 2 * 2
-                            value2 = value2 \ 2 * 2
+                            value1 = (value1 \ 2) * 2
+                            value2 = (value2 \ 2) * 2
                         Case 1 'Multiple of 3
-                            value1 = value1 \ 3 * 3
-                            value2 = value2 \ 3 * 3
+                            value1 = (value1 \ 3) * 3
+                            value2 = (value2 \ 3) * 3
                         Case 2 'Multiple of 5
-                            value1 = value1 \ 5 * 5
-                            value2 = value2 \ 5 * 5
+                            value1 = (value1 \ 5) * 5
+                            value2 = (value2 \ 5) * 5
                         Case 3 'Multiple of 7
-                            value1 = value1 \ 7 * 7
-                            value2 = value2 \ 7 * 7
+                            value1 = (value1 \ 7) * 7
+                            value2 = (value2 \ 7) * 7
                         Case 4 'Multiple of 11
-                            value1 = value1 \ 11 * 11
-                            value2 = value2 \ 11 * 11
+                            value1 = (value1 \ 11) * 11
+                            value2 = (value2 \ 11) * 11
                     End Select
+                    ' Rounding down to a multiple can fall below the range (10 gives 9 or 7); such a
+                    ' pair is drawn again and kept as drawn.
+                    If value1 < lowValue Or value2 < lowValue Then
+                        value1 = MyMath.Utilities.GetDistributedRandomInteger(lowValue, highValue, Distribution, ranges)
+                        value2 = MyMath.Utilities.GetDistributedRandomInteger(lowValue, highValue, Distribution, ranges)
+                    End If
 
                     ' The first 200 zero or equal pairs per exercise are retried. After that, such
                     ' pairs are accepted.

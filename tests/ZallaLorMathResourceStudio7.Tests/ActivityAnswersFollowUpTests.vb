@@ -1,0 +1,28 @@
+Imports System.Reflection
+Imports ZallaLor.MathResourceStudio7
+Imports ZallaLor.MathResourceStudio7.DocData
+
+''' <summary>
+''' Activities whose answers were wrong by use: factors and multiples out of their range, a rod
+''' remainder rounded, an edited equivalent fraction made 0, fraction word problems that ask
+''' something else than their key, and rectangle keys whose label runs into its value.
+''' </summary>
+Public Class ActivityAnswersFollowUpTests
+    Inherits DialogAnsweringTests
+
+    <Theory>
+    <InlineData("Greatest Common Factor")>
+    <InlineData("Lowest Common Multiple")>
+    Public Sub FactorAndMultipleNumbersLieInTheirRange(listName As String)
+        Dim activity As Object = NewSet(Of ExerciseSet)(listName)
+        activity.RangeLow = 10
+        activity.RangeHigh = 40
+        Workspace.ActiveDocument.GenerateSet()
+        For Each exercise As Items.Exercise In activity.Items
+            Dim valueSet As Object = exercise.GetType().GetField("m_valueSet", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(exercise)
+            Assert.InRange(CInt(valueSet.Value1), 10, 40)
+            Assert.InRange(CInt(valueSet.Value2), 10, 40)
+        Next
+    End Sub
+
+End Class
