@@ -8,11 +8,11 @@ Imports System.Xml.XPath
 Public Class USMeasureValueSet
     Implements ICloneable
     ''' <summary>
-    ''' Holds the leftover from the last whole-unit conversion, expressed in the original unit. Its
-    ''' size is always below the divisor, so it fits in an Integer. It is set and reset only inside
+    ''' Holds the leftover from the last whole-unit conversion, expressed in the original unit. It
+    ''' can hold a part of a unit, as 18 ft in rods leaves 1.5 ft. It is set and reset only inside
     ''' CalculateSolution.
     ''' </summary>
-    Private Remainder As Integer
+    Private Remainder As Decimal
 
     ''' <summary>
     ''' Both units are created along with the set, so they are never Nothing unless they are

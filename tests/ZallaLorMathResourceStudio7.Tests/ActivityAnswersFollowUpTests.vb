@@ -25,4 +25,14 @@ Public Class ActivityAnswersFollowUpTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub EighteenFeetAreOneRodAndOneAndAHalfFeet()
+        Dim activity = NewSet(Of USMeasure)("US Weights and Measures")
+        Dim valueSet As USMeasureValueSet = activity.ValueSets(0)
+        valueSet.OriginalUnit = New MeasuresUnit With {.Category = "Linear", .Abbreviation = "ft", .Value = 18}
+        valueSet.ConvertedUnit = New MeasuresUnit With {.Category = "Linear", .Abbreviation = "rd"}
+        Dim reopened = Reopen(Of USMeasure)()
+        Assert.Equal("1 rd 1.5 ft", DirectCast(reopened.Items(0), Items.Exercise).AcquireStringSolution())
+    End Sub
+
 End Class
