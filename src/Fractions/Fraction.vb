@@ -30,6 +30,11 @@ Namespace Fractions
             Me.CardinalNumber = cardinalNumber
         End Sub
 
+        ''' <summary>The fraction numerator/denominator with no cardinal number.</summary>
+        Public Sub New(ByVal numerator As Long, ByVal denominator As Long)
+            Me.New(numerator, denominator, 0)
+        End Sub
+
         ''' <summary>
         ''' The fraction of a decimal value, in tenths, hundredths, ... or, with inThirds, in the
         ''' nearest third (0.33 gives 1/3).

@@ -35,4 +35,22 @@ Public Class ActivityAnswersFollowUpTests
         Assert.Equal("1 rd 1.5 ft", DirectCast(reopened.Items(0), Items.Exercise).AcquireStringSolution())
     End Sub
 
+    <Fact>
+    Public Sub AnEquivalentFractionEditedToTwoThirdsKeepsIt()
+        Dim activity = NewSet(Of Fractions.EquivalentFractions)("Equivalent Fractions")
+        Dim exercise = DirectCast(activity.Items(0), Fractions.EquivalentFractionsExercise)
+        Answer("EquivalentFractionsEditor", Sub(f)
+                                                Dim editor = DirectCast(f, Fractions.EquivalentFractionsEditor)
+                                                editor.txtNum1.Text = "2"
+                                                editor.txtDen1.Text = "3"
+                                                editor.ButtonOk.PerformClick()
+                                            End Sub)
+        Assert.True(exercise.Edit())
+        Assert.Equal({2L, 3L}, {exercise.ValueSet.BaseFraction.Numerator, exercise.ValueSet.BaseFraction.Denominator})
+        For Each equivalent As Fractions.Fraction In exercise.ValueSet.Fractions
+            Assert.Equal(equivalent.Numerator * 3, equivalent.Denominator * 2)
+            Assert.NotEqual(0L, equivalent.Denominator)
+        Next
+    End Sub
+
 End Class
