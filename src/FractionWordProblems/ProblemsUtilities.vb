@@ -58,7 +58,7 @@ Namespace FractionWordProblems
         End Function
         Public Shared Function GetDefaultTemplates() As TCollection(Of WordProblemTemplate)
             Return FractionTextUtilities.MakeTemplates({
-                "<n1> ate <a1> of a pizza and <n2> ate <a2> of it. How much of the pizza did they eat in all?",
+                "<n1> ate <a1> of a pizza and <n2> ate <a2> of another pizza. How much pizza did they eat in all?",
                 "<nm1> walked <a1> miles in the morning and <a2> miles in the afternoon. How far did he walk altogether?",
                 "<nf1> used <a1> cups of flour for bread and <a2> cups for muffins. How many cups of flour did she use?"})
         End Function
@@ -78,7 +78,7 @@ Namespace FractionWordProblems
         End Function
         Public Shared Function GetDefaultTemplates() As TCollection(Of WordProblemTemplate)
             Return FractionTextUtilities.MakeTemplates({
-                "<n1> had <min> of a pie and ate <sub> of it. How much of the pie is left?",
+                "<n1> had <min> of a pie and ate <sub> of a whole pie. How much of the pie is left?",
                 "<nm1> had <min> yards of rope. He cut off <sub> yards. How much rope does he have left?",
                 "<nf1> had <min> cups of milk. She used <sub> cups in a recipe. How much milk is left?"})
         End Function

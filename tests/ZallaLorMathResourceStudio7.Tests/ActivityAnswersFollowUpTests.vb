@@ -53,4 +53,20 @@ Public Class ActivityAnswersFollowUpTests
         Next
     End Sub
 
+    <Theory>
+    <InlineData("Word Problems: Fractions Addition", "Carlos ate 5/8 of a pizza and Ana ate 1/3 of another pizza. How much pizza did they eat in all?", "23/24")>
+    <InlineData("Word Problems: Fractions Subtraction", "Carlos had 5/8 of a pie and ate 1/3 of a whole pie. How much of the pie is left?", "7/24")>
+    Public Sub AFractionWordProblemAsksWhatItsKeyAnswers(listName As String, text As String, key As String)
+        Dim activity = NewSet(Of FractionWordProblems.FractionProblemActivity)(listName)
+        Dim problem As Object = activity.ValueSets(0)
+        problem.ProblemTemplate = activity.ProblemTemplates(0).Text
+        problem.Value1 = New Fractions.Fraction(5, 8, 0)
+        problem.Value2 = New Fractions.Fraction(1, 3, 0)
+        problem.Name1 = "Carlos"
+        problem.Name2 = "Ana"
+        problem.CalculateSolution(True, False)
+        problem.CreateQuestion()
+        Assert.Equal({text, key}, {CStr(problem.ProblemText), CStr(problem.Solution)})
+    End Sub
+
 End Class
