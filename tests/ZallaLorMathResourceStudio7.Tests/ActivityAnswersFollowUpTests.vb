@@ -69,4 +69,17 @@ Public Class ActivityAnswersFollowUpTests
         Assert.Equal({text, key}, {CStr(problem.ProblemText), CStr(problem.Solution)})
     End Sub
 
+    <Fact>
+    Public Sub MeasuringRectanglesKeyLabelsEndInTheirSign()
+        Dim activity = NewSet(Of Geometry.MeasuringRectangles)("Measuring Rectangles")
+        activity.Perimeter = True
+        activity.Area = True
+        Workspace.ActiveDocument.GenerateSet()
+        ' The value is drawn one unit after the label, so the label ends in the sign that sets it apart.
+        For Each name In {"mLabelPerimeter", "mLabelArea"}
+            Dim label = GetType(Geometry.MeasuringRectanglesExercise).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(activity.Items(0))
+            Assert.EndsWith(" =", DirectCast(label, Components.XLabel).Text)
+        Next
+    End Sub
+
 End Class
