@@ -1,0 +1,85 @@
+Imports System.Reflection
+Imports ZallaLor.MathResourceStudio7
+Imports ZallaLor.MathResourceStudio7.DocData
+
+''' <summary>
+''' Activities whose answers were wrong by use: factors and multiples out of their range, a rod
+''' remainder rounded, an edited equivalent fraction made 0, fraction word problems that ask
+''' something else than their key, and rectangle keys whose label runs into its value.
+''' </summary>
+Public Class ActivityAnswersFollowUpTests
+    Inherits DialogAnsweringTests
+
+    <Theory>
+    <InlineData("Greatest Common Factor")>
+    <InlineData("Lowest Common Multiple")>
+    Public Sub FactorAndMultipleNumbersLieInTheirRange(listName As String)
+        Dim activity As Object = NewSet(Of ExerciseSet)(listName)
+        activity.RangeLow = 10
+        activity.RangeHigh = 40
+        Workspace.ActiveDocument.GenerateSet()
+        For Each exercise As Items.Exercise In activity.Items
+            Dim valueSet As Object = exercise.GetType().GetField("m_valueSet", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(exercise)
+            Assert.InRange(CInt(valueSet.Value1), 10, 40)
+            Assert.InRange(CInt(valueSet.Value2), 10, 40)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub EighteenFeetAreOneRodAndOneAndAHalfFeet()
+        Dim activity = NewSet(Of USMeasure)("US Weights and Measures")
+        Dim valueSet As USMeasureValueSet = activity.ValueSets(0)
+        valueSet.OriginalUnit = New MeasuresUnit With {.Category = "Linear", .Abbreviation = "ft", .Value = 18}
+        valueSet.ConvertedUnit = New MeasuresUnit With {.Category = "Linear", .Abbreviation = "rd"}
+        Dim reopened = Reopen(Of USMeasure)()
+        Assert.Equal("1 rd 1.5 ft", DirectCast(reopened.Items(0), Items.Exercise).AcquireStringSolution())
+    End Sub
+
+    <Fact>
+    Public Sub AnEquivalentFractionEditedToTwoThirdsKeepsIt()
+        Dim activity = NewSet(Of Fractions.EquivalentFractions)("Equivalent Fractions")
+        Dim exercise = DirectCast(activity.Items(0), Fractions.EquivalentFractionsExercise)
+        Answer("EquivalentFractionsEditor", Sub(f)
+                                                Dim editor = DirectCast(f, Fractions.EquivalentFractionsEditor)
+                                                editor.txtNum1.Text = "2"
+                                                editor.txtDen1.Text = "3"
+                                                editor.ButtonOk.PerformClick()
+                                            End Sub)
+        Assert.True(exercise.Edit())
+        Assert.Equal({2L, 3L}, {exercise.ValueSet.BaseFraction.Numerator, exercise.ValueSet.BaseFraction.Denominator})
+        For Each equivalent As Fractions.Fraction In exercise.ValueSet.Fractions
+            Assert.Equal(equivalent.Numerator * 3, equivalent.Denominator * 2)
+            Assert.NotEqual(0L, equivalent.Denominator)
+        Next
+    End Sub
+
+    <Theory>
+    <InlineData("Word Problems: Fractions Addition", "Carlos ate 5/8 of a pizza and Ana ate 1/3 of another pizza. How much pizza did they eat in all?", "23/24")>
+    <InlineData("Word Problems: Fractions Subtraction", "Carlos had 5/8 of a pie and ate 1/3 of a whole pie. How much of the pie is left?", "7/24")>
+    Public Sub AFractionWordProblemAsksWhatItsKeyAnswers(listName As String, text As String, key As String)
+        Dim activity = NewSet(Of FractionWordProblems.FractionProblemActivity)(listName)
+        Dim problem As Object = activity.ValueSets(0)
+        problem.ProblemTemplate = activity.ProblemTemplates(0).Text
+        problem.Value1 = New Fractions.Fraction(5, 8, 0)
+        problem.Value2 = New Fractions.Fraction(1, 3, 0)
+        problem.Name1 = "Carlos"
+        problem.Name2 = "Ana"
+        problem.CalculateSolution(True, False)
+        problem.CreateQuestion()
+        Assert.Equal({text, key}, {CStr(problem.ProblemText), CStr(problem.Solution)})
+    End Sub
+
+    <Fact>
+    Public Sub MeasuringRectanglesKeyLabelsEndInTheirSign()
+        Dim activity = NewSet(Of Geometry.MeasuringRectangles)("Measuring Rectangles")
+        activity.Perimeter = True
+        activity.Area = True
+        Workspace.ActiveDocument.GenerateSet()
+        ' The value is drawn one unit after the label, so the label ends in the sign that sets it apart.
+        For Each name In {"mLabelPerimeter", "mLabelArea"}
+            Dim label = GetType(Geometry.MeasuringRectanglesExercise).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(activity.Items(0))
+            Assert.EndsWith(" =", DirectCast(label, Components.XLabel).Text)
+        Next
+    End Sub
+
+End Class
