@@ -297,8 +297,8 @@ Partial Public Class UDocumentView
         ' shows "Section 1".
         activeSection = AcquireActiveDataSection()
 
-        BarOptions.Text = "Section " & (activeSection.Index + 1) & " " & activeSection.ColumnType
-        CheckBoxItemSaveOptions.Enabled = True
+        activeSection.Key = "Section " & (activeSection.Index + 1) & " " & activeSection.ColumnType
+        LoadElementPropertyGrid(activeSection)
         RefreshActiveElementAndBuild()
         ' The page is looked up after the rebuild so it reflects the new layout.
         CurrentPageIndex = GetCurrentPageForSection()
