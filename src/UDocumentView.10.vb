@@ -413,6 +413,7 @@ Partial Public Class UDocumentView
         PrintDocument1.PrinterSettings.MaximumPage = Me.DocumentPages.Pages.Count 'set the pages and selected print range
         PrintDocument1.PrinterSettings.FromPage = 1
         PrintDocument1.PrinterSettings.ToPage = Me.DocumentPages.Pages.Count
+        m_evenOrOddPages = False 'all
 
         'set the printer controller
         PrintDocument1.PrintController = New System.Drawing.Printing.StandardPrintController

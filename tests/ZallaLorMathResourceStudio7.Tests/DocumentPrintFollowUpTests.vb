@@ -26,4 +26,31 @@ Public Class DocumentPrintFollowUpTests
         Assert.Equal("Section 2 (One Column)", loaded.Key)
     End Sub
 
+    <Fact>
+    Public Sub QuickPrintAfterAnEvenPagesPrintPrintsEveryPageOfTheDocumentAndKey()
+        Dim document = NewDocumentWithBasicAddition()
+        Dim additionSet = DirectCast(ActiveElement(document), BasicAddition)
+        additionSet.NumberOfExercises = 200
+        additionSet.ExercisesPerRow = 1
+        document.GenerateSet()
+        ' Each job is drawn into a preview, not sent to the printer, and its pages are counted.
+        Dim pagesPerJob As New List(Of Integer)
+        AddHandler document.PrintDocument1.BeginPrint, Sub(s, e)
+                                                           document.PrintDocument1.PrintController = New PreviewPrintController
+                                                           pagesPerJob.Add(0)
+                                                       End Sub
+        AddHandler document.PrintDocument1.PrintPage, Sub(s, e) pagesPerJob(pagesPerJob.Count - 1) += 1
+        Answer("FormPrintDialog", Sub(f)
+                                      DirectCast(f, FormPrintDialog).RadDropDownListPages.SelectedIndex = 3
+                                      f.AcceptButton.PerformClick()
+                                  End Sub)
+        document.Print()
+        pagesPerJob.Clear()
+
+        document.QuickPrint()
+        Dim pages = document.DocumentPages.Pages.Count
+        Assert.True(pages >= 3)
+        Assert.Equal({pages, pages}, pagesPerJob)
+    End Sub
+
 End Class
