@@ -17,7 +17,22 @@ Public Class PrintGrid
         m_grid = grid
         m_title = title
         AddHandler PrintDocument1.BeginPrint, Sub(s, e) m_nextRow = 0
-        AddHandler PrintDocument1.PrintPage, AddressOf PrintPage
+        AddHandler PrintDocument1.PrintPage, AddressOf PrintPageAsPicture
+    End Sub
+
+    ''' <summary>
+    ''' Mono's printer graphics places DrawString's text in points while lines are in hundredths of
+    ''' an inch, so each page is drawn as a picture at 300 dpi, as the worksheet's pages are, then printed.
+    ''' </summary>
+    Private Sub PrintPageAsPicture(sender As Object, e As PrintPageEventArgs)
+        Using pageImage As New Bitmap(e.PageBounds.Width * 3, e.PageBounds.Height * 3), pageGraphics As Graphics = Graphics.FromImage(pageImage)
+            pageGraphics.Clear(Color.White)
+            pageGraphics.ScaleTransform(3.0F, 3.0F)
+            Dim pageArgs As New PrintPageEventArgs(pageGraphics, e.MarginBounds, e.PageBounds, e.PageSettings)
+            PrintPage(sender, pageArgs)
+            e.HasMorePages = pageArgs.HasMorePages
+            e.Graphics.DrawImage(pageImage, 0, 0, e.PageBounds.Width, e.PageBounds.Height)
+        End Using
     End Sub
 
     Private Sub PrintPage(sender As Object, e As PrintPageEventArgs)

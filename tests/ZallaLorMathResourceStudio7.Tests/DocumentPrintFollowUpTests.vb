@@ -53,4 +53,36 @@ Public Class DocumentPrintFollowUpTests
         Assert.Equal({pages, pages}, pagesPerJob)
     End Sub
 
+    <Fact>
+    Public Sub TheEpigraphEditorsGridPrintsItsRowsOnThePrinter()
+        Workspace.NewDocument()
+        Workspace.ActiveDocument.AddDesignElement("Epigraph")
+        Dim epigraph = ActiveElement(Workspace.ActiveDocument)
+        Workspace.AppSettings.MyFilePaths.CurrentEpigraphsFilePath = String.Empty
+        Dim printed = IO.Path.GetTempFileName()
+        ' The editor's grid printed as its Print button prints it, into a file (Mono queues the file on
+        ' the printer as well).
+        Answer("FormEpigraphs", Sub(f)
+                                    Using grid As New MyControls.PrintGrid(DirectCast(f.Controls.Find("DataGridView1", True)(0), DataGridView), String.Empty)
+                                        grid.PrintDocument1.PrinterSettings.PrintToFile = True
+                                        grid.PrintDocument1.PrinterSettings.PrintFileName = printed
+                                        grid.PrintDocument1.PrintController = New StandardPrintController
+                                        grid.PrintDocument1.Print()
+                                    End Using
+                                    f.DialogResult = DialogResult.Cancel
+                                End Sub)
+        epigraph.EditElement1()
+
+        Dim picture = printed & ".png"
+        Using gs = Process.Start(New ProcessStartInfo("gs", "-q -dNOPAUSE -dBATCH -sDEVICE=pnggray -r20 -sOutputFile=" & picture & " " & printed) With {.UseShellExecute = False})
+            gs.WaitForExit()
+        End Using
+        Using page As New Bitmap(picture)
+            Dim inked = Enumerable.Range(0, page.Height).Count(Function(y) Enumerable.Range(0, page.Width).Any(Function(x) page.GetPixel(x, y).GetBrightness() < 0.8))
+            Assert.True(inked > 6, inked & " inked lines")
+        End Using
+        IO.File.Delete(printed)
+        IO.File.Delete(picture)
+    End Sub
+
 End Class
