@@ -23,8 +23,9 @@ Public Class FormDocumentDialog
         If caption <> String.Empty Then
             Dim label As New Label With {.Text = caption, .AutoSize = True, .Location = New Point(12, _nextTop + 3)}
             Controls.Add(label)
-            control.Location = New Point(150, _nextTop)
-            control.Width = ClientSize.Width - 162
+            Dim left As Integer = Math.Max(150, label.Right + 6)
+            control.Location = New Point(left, _nextTop)
+            control.Width = ClientSize.Width - left - 12
         Else
             control.Location = New Point(12, _nextTop)
             If control.Width < 10 Then control.Width = ClientSize.Width - 24

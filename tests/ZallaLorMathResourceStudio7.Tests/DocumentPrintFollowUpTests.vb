@@ -85,4 +85,19 @@ Public Class DocumentPrintFollowUpTests
         IO.File.Delete(picture)
     End Sub
 
+    <Fact>
+    Public Sub ThePrintDialogsLabelsStandClearOfTheirBoxes()
+        Workspace.NewDocument()
+        Dim overlapped As New List(Of String)
+        Answer("FormPrintDialog", Sub(f)
+                                      For Each label In f.Controls.OfType(Of Label)()
+                                          Dim box = f.Controls.Cast(Of Control)().First(Function(c) Not TypeOf c Is Label AndAlso c.Top <= label.Top AndAlso label.Top < c.Bottom)
+                                          If label.Right > box.Left Then overlapped.Add(label.Text)
+                                      Next
+                                      f.DialogResult = DialogResult.Cancel
+                                  End Sub)
+        Workspace.ActiveDocument.Print()
+        Assert.Empty(overlapped)
+    End Sub
+
 End Class
