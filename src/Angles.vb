@@ -156,7 +156,11 @@ Public Class Angles
 
     Public Overrides Sub SetupAfterOpen(width As Integer)
         ' Opening a file rebuilds exercises from the value sets read from XML, without generating
-        ' new angles or recalculating solutions.
+        ' new angles or recalculating solutions. The value sets do not keep Task, so it is handed on
+        ' to them as generation does, for an edit's CalculateSolution.
+        For Each myValueSet As AnglesValueSet In ValueSets
+            myValueSet.Task() = Me.Task
+        Next
         Me.CreateExercises()
         Me.CreateStructure()
         Me.RefreshStructure()
