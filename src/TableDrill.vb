@@ -42,6 +42,14 @@ Public MustInherit Class TableDrill
 
     Protected MustOverride Sub GetOperandProperties(ByVal propGrid As PropertyGrid, ByVal category As PropertyEnumerator)
 
+    ''' <summary>Writes the operands' properties, each under its operand's name; a drill without operands writes none.</summary>
+    Protected Overridable Sub WriteOperands(ByVal writer As XmlWriter)
+    End Sub
+
+    ''' <summary>Reads the operands' properties that WriteOperands wrote.</summary>
+    Protected Overridable Sub ReadOperands(ByVal iterator As XPathNodeIterator)
+    End Sub
+
     Protected MustOverride Function CreateExercise(ByVal valuesTable As ValuesTable) As TableExercise
 
     Protected Sub New()
@@ -181,6 +189,7 @@ Public MustInherit Class TableDrill
         If writer Is Nothing Then Throw New ArgumentNullException("writer")
         writer.WriteStartElement(ElementName, "http://www.zallalor.com")
         writer = XmlUtilities.WriteProperties(writer, Me, "General")
+        WriteOperands(writer)
         writer = MyBase.WriteElement(writer)
         writer.WriteStartElement("ValueSets", "http://www.zallalor.com")
         For i As Integer = 0 To _valuesTables.Count - 1
@@ -197,6 +206,7 @@ Public MustInherit Class TableDrill
     Public Overrides Function WriteOptions(ByVal writer As XmlWriter) As XmlWriter
         If writer Is Nothing Then Throw New ArgumentNullException("writer")
         writer = XmlUtilities.WriteProperties(writer, Me, "General")
+        WriteOperands(writer)
         writer = MyBase.WriteOptions(writer)
         Return writer
     End Function
@@ -204,6 +214,7 @@ Public MustInherit Class TableDrill
     Public Overrides Sub ReadElement(ByVal iterator As XPathNodeIterator)
         If iterator Is Nothing Then Return
         XmlUtilities.ReadProperties(iterator, Me, "General", False)
+        ReadOperands(iterator)
         MyBase.ReadElement(iterator)
         _valuesTables.Clear()
         m_hintSets.Clear()
@@ -229,6 +240,7 @@ Public MustInherit Class TableDrill
     Public Overrides Sub ReadOptions(ByVal iterator As XPathNodeIterator)
         If iterator Is Nothing Then Return
         XmlUtilities.ReadProperties(iterator, Me, "General", False)
+        ReadOperands(iterator)
         MyBase.ReadOptions(iterator)
     End Sub
 

@@ -42,6 +42,16 @@ Public Class TableDrillAddition
         Addend2.GetProperties(propGrid, category, "Addend 2")
     End Sub
 
+    Protected Overrides Sub WriteOperands(ByVal writer As System.Xml.XmlWriter)
+        XmlUtilities.WriteProperties(writer, Addend1, "Addend1")
+        XmlUtilities.WriteProperties(writer, Addend2, "Addend2")
+    End Sub
+
+    Protected Overrides Sub ReadOperands(ByVal iterator As System.Xml.XPath.XPathNodeIterator)
+        XmlUtilities.ReadProperties(iterator, Addend1, "Addend1")
+        XmlUtilities.ReadProperties(iterator, Addend2, "Addend2")
+    End Sub
+
     Protected Overrides Function CreateExercise(ByVal valuesTable As ValuesTable) As TableExercise
         Return New TableDrillAdditionExercise(valuesTable)
     End Function

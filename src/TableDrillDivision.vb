@@ -42,6 +42,16 @@ Public Class TableDrillDivision
         Divisor.GetProperties(propGrid, category, "Divisor")
     End Sub
 
+    Protected Overrides Sub WriteOperands(ByVal writer As System.Xml.XmlWriter)
+        XmlUtilities.WriteProperties(writer, Dividend, "Dividend")
+        XmlUtilities.WriteProperties(writer, Divisor, "Divisor")
+    End Sub
+
+    Protected Overrides Sub ReadOperands(ByVal iterator As System.Xml.XPath.XPathNodeIterator)
+        XmlUtilities.ReadProperties(iterator, Dividend, "Dividend")
+        XmlUtilities.ReadProperties(iterator, Divisor, "Divisor")
+    End Sub
+
     Protected Overrides Function CreateExercise(ByVal valuesTable As ValuesTable) As TableExercise
         Return New TableDrillDivisionExercise(valuesTable)
     End Function

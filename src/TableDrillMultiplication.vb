@@ -42,6 +42,16 @@ Public Class TableDrillMultiplication
         Factor2.GetProperties(propGrid, category, "Factor 2")
     End Sub
 
+    Protected Overrides Sub WriteOperands(ByVal writer As System.Xml.XmlWriter)
+        XmlUtilities.WriteProperties(writer, Factor1, "Factor1")
+        XmlUtilities.WriteProperties(writer, Factor2, "Factor2")
+    End Sub
+
+    Protected Overrides Sub ReadOperands(ByVal iterator As System.Xml.XPath.XPathNodeIterator)
+        XmlUtilities.ReadProperties(iterator, Factor1, "Factor1")
+        XmlUtilities.ReadProperties(iterator, Factor2, "Factor2")
+    End Sub
+
     Protected Overrides Function CreateExercise(ByVal valuesTable As ValuesTable) As TableExercise
         Return New TableDrillMultiplicationExercise(valuesTable)
     End Function

@@ -42,6 +42,16 @@ Public Class TableDrillSubtraction
         Subtrahend.GetProperties(propGrid, category, "Subtrahend")
     End Sub
 
+    Protected Overrides Sub WriteOperands(ByVal writer As System.Xml.XmlWriter)
+        XmlUtilities.WriteProperties(writer, Minuend, "Minuend")
+        XmlUtilities.WriteProperties(writer, Subtrahend, "Subtrahend")
+    End Sub
+
+    Protected Overrides Sub ReadOperands(ByVal iterator As System.Xml.XPath.XPathNodeIterator)
+        XmlUtilities.ReadProperties(iterator, Minuend, "Minuend")
+        XmlUtilities.ReadProperties(iterator, Subtrahend, "Subtrahend")
+    End Sub
+
     Protected Overrides Function CreateExercise(ByVal valuesTable As ValuesTable) As TableExercise
         Return New TableDrillSubtractionExercise(valuesTable)
     End Function
