@@ -266,20 +266,26 @@ Namespace GraphPaper
                 graphics.DrawLine(pen, x0, oy, x0 + Columns * size, oy)
                 graphics.DrawLine(pen, ox, y0, ox, y0 + Rows * size)
             End Using
-            format.Alignment = StringAlignment.Center
-            format.LineAlignment = StringAlignment.Near
+            ' Each number stands in the square beside its grid line on the side toward the origin, so
+            ' no line runs through it and the end numbers stay inside the border: the negative x
+            ' numbers below the x axis and the positive ones above it, the positive y numbers left of
+            ' the y axis and the negative ones right of it, so that no two share a square.
             If m_horizontalVisible Then
                 For c As Integer = 0 To Columns
                     If c = originColumn Then Continue For
-                    graphics.DrawString(((c - originColumn) * m_horizontalIncrement).ToString(Globalization.CultureInfo.CurrentCulture), font, brush, x0 + c * size, oy + 2 * zoom, format)
+                    format.Alignment = If(c < originColumn, StringAlignment.Near, StringAlignment.Far)
+                    format.LineAlignment = format.Alignment
+                    Dim d As Single = If(c < originColumn, 2, -2) * zoom
+                    graphics.DrawString(((c - originColumn) * m_horizontalIncrement).ToString(Globalization.CultureInfo.CurrentCulture), font, brush, x0 + c * size + d, oy + d, format)
                 Next
             End If
-            format.Alignment = StringAlignment.Far
-            format.LineAlignment = StringAlignment.Center
             If m_verticalVisible Then
                 For r As Integer = 0 To Rows
                     If r = originRow Then Continue For
-                    graphics.DrawString(((originRow - r) * m_verticalIncrement).ToString(Globalization.CultureInfo.CurrentCulture), font, brush, ox - 2 * zoom, y0 + r * size, format)
+                    format.Alignment = If(r < originRow, StringAlignment.Far, StringAlignment.Near)
+                    format.LineAlignment = If(r < originRow, StringAlignment.Near, StringAlignment.Far)
+                    Dim d As Single = If(r < originRow, 2, -2) * zoom
+                    graphics.DrawString(((originRow - r) * m_verticalIncrement).ToString(Globalization.CultureInfo.CurrentCulture), font, brush, ox - d, y0 + r * size + d, format)
                 Next
             End If
         End Sub

@@ -40,4 +40,40 @@ Public Class ActivityOptionsFollowUpTests
                      {operand1.RangeLow, operand1.RangeHigh, operand1.Order, operand2.RangeLow, operand2.RangeHigh, operand2.Order})
     End Sub
 
+    ''' <summary>
+    ''' Draws the first graph at 3 times with white grid lines, with and without its numbers: the
+    ''' pixels that differ are the numbers' ink, which must keep off every grid line and inside the
+    ''' border.
+    ''' </summary>
+    <Fact>
+    Public Sub XYGraphNumbersStandClearOfTheirLinesAndInsideTheBorder()
+        Dim graphs = NewSet(Of XYGraphs)("XY Graphs")
+        graphs.GraphLineColor = Color.White
+        Dim draw = Function(numbers As Boolean)
+                       graphs.XVisible = numbers : graphs.YVisible = numbers
+                       graphs.Refresh()
+                       Dim graph = DirectCast(graphs.Items(0), XYGraphsExercise).Graph
+                       Dim picture As New Bitmap(graph.Width * 3, graph.Height * 3)
+                       Using g = Graphics.FromImage(picture), format As New StringFormat()
+                           g.Clear(Color.White)
+                           graph.Draw(g, graph.Left * 3, graph.Top * 3, 3, format, False, False)
+                       End Using
+                       Return picture
+                   End Function
+        Dim withNumbers = draw(True), without = draw(False)
+        Dim size = 3 * graphs.GraphSize \ 10, x0 = withNumbers.Width - 3 - 10 * size ' 10 by 10 squares, 1 unit to the right
+        Dim ink = 0
+        For x = 0 To withNumbers.Width - 1
+            For y = 0 To withNumbers.Height - 1
+                If withNumbers.GetPixel(x, y) = without.GetPixel(x, y) Then Continue For
+                ink += 1
+                Assert.InRange(x, x0 + 1, x0 + 10 * size - 1)
+                Assert.InRange(y, 1, 10 * size - 1)
+                Assert.NotEqual(0, (x - x0) Mod size)
+                Assert.NotEqual(0, y Mod size)
+            Next
+        Next
+        Assert.True(ink > 0)
+    End Sub
+
 End Class
