@@ -37,7 +37,8 @@ Partial Class FormWorkspace
         Me.ToolStripMain = New System.Windows.Forms.ToolStrip()
         Me.TabControlDocuments = New DevComponents.DotNetBar.SuperTabControl()
         Me.PanelZoom = New System.Windows.Forms.Panel()
-        Me.SliderItemZoom = New System.Windows.Forms.TrackBar()
+        Me.ItemPanelZoom = New DevComponents.DotNetBar.ItemPanel()
+        Me.SliderItemZoom = New DevComponents.DotNetBar.SliderItem()
         Me.LabelZoom = New System.Windows.Forms.Label()
         Me.MenuFile = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItemNew = New System.Windows.Forms.ToolStripMenuItem()
@@ -119,7 +120,6 @@ Partial Class FormWorkspace
         Me.MenuStripMain.SuspendLayout()
         Me.ToolStripMain.SuspendLayout()
         Me.PanelZoom.SuspendLayout()
-        CType(Me.SliderItemZoom, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
         'MenuStripMain
@@ -321,7 +321,7 @@ Partial Class FormWorkspace
         'PanelZoom
         '
         Me.PanelZoom.Controls.Add(Me.ItemPanelDesignGallery)
-        Me.PanelZoom.Controls.Add(Me.SliderItemZoom)
+        Me.PanelZoom.Controls.Add(Me.ItemPanelZoom)
         Me.PanelZoom.Controls.Add(Me.LabelZoom)
         Me.PanelZoom.Dock = System.Windows.Forms.DockStyle.Bottom
         Me.PanelZoom.Location = New System.Drawing.Point(0, 733)
@@ -342,16 +342,19 @@ Partial Class FormWorkspace
         Me.ButtonItemDesignGallery.Name = "ButtonItemDesignGallery"
         Me.ButtonItemDesignGallery.Text = "Design Groups"
         '
+        'ItemPanelZoom
+        '
+        Me.ItemPanelZoom.Dock = System.Windows.Forms.DockStyle.Right
+        Me.ItemPanelZoom.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.SliderItemZoom})
+        Me.ItemPanelZoom.Name = "ItemPanelZoom"
+        Me.ItemPanelZoom.Size = New System.Drawing.Size(200, 28)
+        Me.ItemPanelZoom.TabIndex = 0
+        '
         'SliderItemZoom
         '
-        Me.SliderItemZoom.AutoSize = False
-        Me.SliderItemZoom.Dock = System.Windows.Forms.DockStyle.Right
         Me.SliderItemZoom.Maximum = 400
         Me.SliderItemZoom.Minimum = 10
         Me.SliderItemZoom.Name = "SliderItemZoom"
-        Me.SliderItemZoom.Size = New System.Drawing.Size(200, 28)
-        Me.SliderItemZoom.TabIndex = 0
-        Me.SliderItemZoom.TickStyle = System.Windows.Forms.TickStyle.None
         Me.SliderItemZoom.Value = 100
         '
         'LabelZoom
@@ -381,7 +384,6 @@ Partial Class FormWorkspace
         Me.ToolStripMain.ResumeLayout(False)
         Me.ToolStripMain.PerformLayout()
         Me.PanelZoom.ResumeLayout(False)
-        CType(Me.SliderItemZoom, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
         Me.PerformLayout()
 
@@ -402,7 +404,8 @@ Partial Class FormWorkspace
     Friend WithEvents ToolStripMain As System.Windows.Forms.ToolStrip
     Friend WithEvents TabControlDocuments As DevComponents.DotNetBar.SuperTabControl
     Friend WithEvents PanelZoom As System.Windows.Forms.Panel
-    Friend WithEvents SliderItemZoom As System.Windows.Forms.TrackBar
+    Friend WithEvents ItemPanelZoom As DevComponents.DotNetBar.ItemPanel
+    Friend WithEvents SliderItemZoom As DevComponents.DotNetBar.SliderItem
     Friend WithEvents LabelZoom As System.Windows.Forms.Label
     Friend WithEvents MenuFile As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuItemNew As System.Windows.Forms.ToolStripMenuItem

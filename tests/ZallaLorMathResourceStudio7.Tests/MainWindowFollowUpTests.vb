@@ -1,0 +1,28 @@
+Imports System.Reflection
+Imports ZallaLor.MathResourceStudio7
+
+''' <summary>
+''' Follow-ups of the main window found by use: Ctrl+wheel at the zoom's ends.
+''' </summary>
+Public Class MainWindowFollowUpTests
+
+    Private Shared Sub Raise(target As Control, onEvent As String, e As EventArgs)
+        GetType(Control).GetMethod(onEvent, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {e})
+    End Sub
+
+    <Fact>
+    Public Sub CtrlWheelUpAt400KeepsTheZoomAndItsSettingAt400()
+        Workspace.Show()
+        Dim document = NewDocumentWithBasicAddition()
+        Application.DoEvents()
+        Workspace.SliderItemZoom.Value = 400
+
+        Workspace.CtrlIsDown = True
+        Raise(document.PanelDocumentViewDocumentBase, "OnMouseWheel", New MouseEventArgs(MouseButtons.None, 0, 0, 0, 120))
+        Raise(Workspace, "OnKeyUp", New KeyEventArgs(Keys.ControlKey))
+
+        Assert.Equal(400, document.Zoom)
+        Assert.Equal(400, Workspace.AppSettings.DocumentZoom)
+    End Sub
+
+End Class
