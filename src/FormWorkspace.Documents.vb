@@ -258,6 +258,7 @@ Partial Public Class FormWorkspace
 
     Private Sub BuildRecentDocumentsMenu()
         MenuItemRecent.DropDownItems.Clear()
+        RecentDocumentUtilities.CheckRecentDocuments()
         For Each recent As RecentDocument In AppSettings.RecentDocuments
             Dim filePath = recent.FilePath
             MenuItemRecent.DropDownItems.Add(filePath, Nothing, Sub() OpenDocument(filePath, False))

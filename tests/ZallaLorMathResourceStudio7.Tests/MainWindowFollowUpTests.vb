@@ -2,7 +2,8 @@ Imports System.Reflection
 Imports ZallaLor.MathResourceStudio7
 
 ''' <summary>
-''' Follow-ups of the main window found by use: Ctrl+wheel at the zoom's ends.
+''' Follow-ups of the main window found by use: Ctrl+wheel at the zoom's ends; a missing
+''' file in File > Recent Documents.
 ''' </summary>
 Public Class MainWindowFollowUpTests
 
@@ -23,6 +24,17 @@ Public Class MainWindowFollowUpTests
 
         Assert.Equal(400, document.Zoom)
         Assert.Equal(400, Workspace.AppSettings.DocumentZoom)
+    End Sub
+
+    <Fact>
+    Public Sub AMissingFileLeavesTheRecentDocumentsMenu()
+        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".mrd")
+        RecentDocumentUtilities.AddToRecentDocuments(path)
+
+        Workspace.MenuFile.ShowDropDown()
+        Workspace.MenuFile.HideDropDown()
+
+        Assert.DoesNotContain(Workspace.MenuItemRecent.DropDownItems.Cast(Of ToolStripItem)(), Function(item) item.Text = path)
     End Sub
 
 End Class
