@@ -439,7 +439,9 @@ Partial Public Class FormWorkspace
     Private Sub MenuItemKeyColor_Click(sender As Object, e As System.EventArgs) Handles MenuItemKeyColor.Click
         If ActiveDocument Is Nothing Then Exit Sub
         Using colorDialog As New FormColorDialog With {.MyColor = ActiveDocument.DocumentData.Properties.MyKeyColor}
-            If colorDialog.ShowDialog(Me) = DialogResult.OK Then ActiveDocument.ApplyKeyColorChange(colorDialog.MyColor)
+            If colorDialog.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+            ActiveDocument.DocumentData.Properties.MyKeyColor = colorDialog.MyColor
+            ActiveDocument.ApplyKeyColorChange(colorDialog.MyColor)
         End Using
     End Sub
 

@@ -3,9 +3,10 @@ Imports ZallaLor.MathResourceStudio7
 
 ''' <summary>
 ''' Follow-ups of the main window found by use: Ctrl+wheel at the zoom's ends; a missing
-''' file in File > Recent Documents.
+''' file in File > Recent Documents; the colour Answer Key Color shows again.
 ''' </summary>
 Public Class MainWindowFollowUpTests
+    Inherits DialogAnsweringTests
 
     Private Shared Sub Raise(target As Control, onEvent As String, e As EventArgs)
         GetType(Control).GetMethod(onEvent, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {e})
@@ -35,6 +36,25 @@ Public Class MainWindowFollowUpTests
         Workspace.MenuFile.HideDropDown()
 
         Assert.DoesNotContain(Workspace.MenuItemRecent.DropDownItems.Cast(Of ToolStripItem)(), Function(item) item.Text = path)
+    End Sub
+
+    <Fact>
+    Public Sub AnswerKeyColorReopensWithTheColourChosen()
+        NewDocumentWithBasicAddition()
+        Answer("FormColorDialog", Sub(f)
+                                      DirectCast(f, FormColorDialog).ColorPickerButton1.SelectedColor = Color.Blue
+                                      f.DialogResult = DialogResult.OK
+                                  End Sub)
+        Workspace.MenuItemKeyColor.PerformClick()
+
+        Dim shown As Color
+        Answer("FormColorDialog", Sub(f)
+                                      shown = DirectCast(f, FormColorDialog).ColorPickerButton1.SelectedColor
+                                      f.DialogResult = DialogResult.Cancel
+                                  End Sub)
+        Workspace.MenuItemKeyColor.PerformClick()
+
+        Assert.Equal(Color.Blue.ToArgb(), shown.ToArgb())
     End Sub
 
 End Class
