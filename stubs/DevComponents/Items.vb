@@ -137,6 +137,18 @@ Namespace Global.DevComponents.DotNetBar
             AddHandler ToolItem.Click, Sub(s, e) RaiseEvent Click(Me, e)
         End Sub
 
+        ''' <summary>
+        ''' An item with a symbol shows the symbol in place of its text, drawn from Font Awesome
+        ''' (Debian's fonts-font-awesome), the font that holds the symbols' code points.
+        ''' </summary>
+        Friend Overrides Function ToolItems() As IEnumerable(Of ToolStripItem)
+            If Not String.IsNullOrEmpty(Symbol) Then
+                ToolItem.Text = Symbol
+                ToolItem.Font = New Font("FontAwesome", If(SymbolSize > 0, SymbolSize, ToolItem.Font.Size))
+            End If
+            Return MyBase.ToolItems()
+        End Function
+
         Public Property Image As Image
             Get
                 Return ToolItem.Image

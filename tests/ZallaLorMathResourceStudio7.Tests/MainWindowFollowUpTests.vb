@@ -3,7 +3,8 @@ Imports ZallaLor.MathResourceStudio7
 
 ''' <summary>
 ''' Follow-ups of the main window found by use: Ctrl+wheel at the zoom's ends; a missing
-''' file in File > Recent Documents; the colour Answer Key Color shows again.
+''' file in File > Recent Documents; the colour Answer Key Color shows again;
+''' the symbols of the status bar above the page.
 ''' </summary>
 Public Class MainWindowFollowUpTests
     Inherits DialogAnsweringTests
@@ -56,5 +57,21 @@ Public Class MainWindowFollowUpTests
 
         Assert.Equal(Color.Blue.ToArgb(), shown.ToArgb())
     End Sub
+
+    <Fact>
+    Public Sub TheStatusBarShowsItsButtonsSymbolsInPlaceOfTheirTexts()
+        Workspace.Show()
+        Dim document = NewDocumentWithBasicAddition()
+        Application.DoEvents()
+
+        Dim shown = String.Join(" ", AllControls(document).OfType(Of ToolStrip)().SelectMany(Function(strip) strip.Items.Cast(Of ToolStripItem)()).Select(Function(item) item.Text))
+
+        Assert.DoesNotContain("ButtonItem", shown)
+        Assert.Equal(ChrW(&HF106) & ChrW(&HF106) & ChrW(&HF107), New String(shown.Where(Function(c) c >= ChrW(&HF000)).ToArray()))
+    End Sub
+
+    Private Shared Function AllControls(parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))
+    End Function
 
 End Class
