@@ -704,11 +704,13 @@ Namespace DesignElements
             Utilities.PauseForEvents(100)
             Cursor.Current = Cursors.WaitCursor
 
-            m_epigraphs = OpenEpigraphs(mFilePath)
+            ' OpenEpigraphs has asked about an unreadable file: declining keeps the open collection.
+            Dim openedEpigraphs As TCollection(Of Epigraph) = OpenEpigraphs(mFilePath)
+            If openedEpigraphs Is Nothing Then Cursor.Current = Cursors.Default : Exit Sub
+            m_epigraphs = openedEpigraphs
 
             If m_epigraphs Is Nothing OrElse m_epigraphs.Count = 0 Then
-                ' An empty or unreadable file falls back to the default list only if the user
-                ' answers Yes.
+                ' An empty file falls back to the default list only if the user answers Yes.
                 If FileCannotBeOpened() = Windows.Forms.DialogResult.Yes Then m_epigraphs = GetDefaultEpigraphs()
             End If
 

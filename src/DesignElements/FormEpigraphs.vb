@@ -55,7 +55,7 @@ Partial Public Class FormEpigraphs
 
 		FilePath = FileUtilities.AcquireEpigraphsFilePath()
 		If FilePath <> String.Empty Then
-			m_epigraphs = OpenEpigraphs(FilePath)
+			m_epigraphs = If(OpenEpigraphs(FilePath), New MyCollections.TCollection(Of Epigraph))
 			UpdateFileInfo(FilePath)
 		Else 'Get set of default epigraphs
 			m_epigraphs = GetDefaultEpigraphs()
@@ -95,7 +95,8 @@ Partial Public Class FormEpigraphs
 #Region " File Handling Routines "
 	''' <summary>
 	''' Reads the epigraphs from an XML file. For an empty path or a document that cannot be read,
-	''' the user is asked whether to load the default set instead.
+	''' the user is asked whether to load the default set instead; declining an unreadable
+	''' document gives Nothing.
 	''' </summary>
 	Private Shared Function OpenEpigraphs(ByVal epigraphsFilePath As String) As MyCollections.TCollection(Of Epigraph)
 		Dim returnCollection As MyCollections.TCollection(Of Epigraph) = Nothing
@@ -109,9 +110,9 @@ Partial Public Class FormEpigraphs
 		EpigraphXmlDocument = XmlUtilities.GetNewXmlDocumentForRead(epigraphsFilePath)
 
 		If EpigraphXmlDocument Is Nothing Then
-			Dim defaultCollection As New MyCollections.TCollection(Of Epigraph)
+			Dim defaultCollection As MyCollections.TCollection(Of Epigraph) = Nothing
 			If FileCannotBeOpened() = Windows.Forms.DialogResult.Yes Then defaultCollection = GetDefaultEpigraphs()
-			Return defaultCollection.Clone
+			Return defaultCollection
 		End If
 
 		Dim myNav As Xml.XPath.XPathNavigator

@@ -1,0 +1,57 @@
+Imports ZallaLor.MathResourceStudio7
+Imports ZallaLor.MathResourceStudio7.DocData
+
+''' <summary>
+''' The epigraph editor's default-set question, Preferences' Cancel, and the thesaurus in a cell of
+''' the epigraph grid being edited.
+''' </summary>
+Public Class EditorsFollowUpTests
+    Inherits DialogAnsweringTests
+
+    ''' <summary>The epigraph editor as a new epigraph's grid row opens it, with the default set.</summary>
+    Private Sub EditNewEpigraph(ByVal inEditor As Action(Of DesignElements.FormEpigraphs))
+        Workspace.NewDocument()
+        Workspace.ActiveDocument.AddDesignElement("Epigraph")
+        Workspace.AppSettings.MyFilePaths.CurrentEpigraphsFilePath = String.Empty
+        Answer("FormEpigraphs", Sub(f)
+                                    inEditor(DirectCast(f, DesignElements.FormEpigraphs))
+                                    f.DialogResult = DialogResult.Cancel
+                                End Sub)
+        ActiveElement(Workspace.ActiveDocument).EditElement1()
+    End Sub
+
+    Private Shared Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(AllControls(c)))
+    End Function
+
+    <Fact>
+    Public Sub OpeningAFileThatIsNotAnEpigraphCollectionAsksOnce_AndNoKeepsTheCollectionAndTitle()
+        Dim notEpigraphs = IO.Path.GetTempFileName()
+        IO.File.WriteAllText(notEpigraphs, "not an epigraphs file")
+        Dim questions As Integer
+        Dim title As String = Nothing
+        Dim rows As Integer
+        EditNewEpigraph(Sub(editor)
+                            ' "Close the current collection?" Yes; "load a default set?" No.
+                            Answer("MessageBoxForm", Sub(m)
+                                                         Dim buttons = AllControls(m).OfType(Of Button).Select(Function(b) b.Text.Replace("&", "")).ToList()
+                                                         If buttons.Contains("No") AndAlso Not buttons.Contains("Cancel") Then questions += 1
+                                                         m.DialogResult = If(buttons.Contains("Cancel"), DialogResult.Yes, DialogResult.No)
+                                                     End Sub, True)
+                            Answer("DialogForm", Sub(d)
+                                                     Dim all = AllControls(d).ToList()
+                                                     all.OfType(Of ComboBox).First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso Not c.Text.Contains("(*.")).Text = notEpigraphs
+                                                     Dim open = all.OfType(Of Button).First(Function(b) b.Text = "Open")
+                                                     d.BeginInvoke(New MethodInvoker(AddressOf open.PerformClick))
+                                                 End Sub)
+                            editor.RadButtonElementOpen.PerformClick()
+                            title = editor.Text
+                            rows = editor.DataGridView1.Rows.Count
+                        End Sub)
+        IO.File.Delete(notEpigraphs)
+        Assert.Equal(1, questions)
+        Assert.Equal("Epigraphs:  Default", title)
+        Assert.Equal(7, rows)
+    End Sub
+
+End Class
