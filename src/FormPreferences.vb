@@ -1,10 +1,11 @@
 ''' <summary>
 ''' The preferences: the application settings in a grid. OK keeps the edits; Cancel puts back the
-''' values they replaced.
+''' values the dialog opened with.
 ''' </summary>
 Public Class FormPreferences
 
     Private ReadOnly m_oldValues As New List(Of KeyValuePair(Of GridItem, Object))
+    Private ReadOnly m_openedValues As New Dictionary(Of String, Object)
 
     ''' <summary>
     ''' With showSpelling True the spelling dictionary setting is selected.
@@ -12,6 +13,9 @@ Public Class FormPreferences
     Public Sub New(settings As MyApplicationSettings, showSpelling As Boolean)
         InitializeComponent()
         PropertyGridSettings.SelectedObject = settings
+        For Each setting As ComponentModel.PropertyDescriptor In ComponentModel.TypeDescriptor.GetProperties(settings)
+            m_openedValues(setting.Name) = setting.GetValue(settings)
+        Next
         If showSpelling Then SelectSetting("SpellingDictionaryName")
     End Sub
 
@@ -31,7 +35,8 @@ Public Class FormPreferences
     End Sub
 
     Private Sub PropertyGridSettings_PropertyValueChanged(s As Object, e As PropertyValueChangedEventArgs) Handles PropertyGridSettings.PropertyValueChanged
-        m_oldValues.Add(New KeyValuePair(Of GridItem, Object)(e.ChangedItem, e.OldValue))
+        ' Not e.OldValue: Mono's PropertyGrid gives the new value there.
+        m_oldValues.Add(New KeyValuePair(Of GridItem, Object)(e.ChangedItem, m_openedValues(e.ChangedItem.PropertyDescriptor.Name)))
     End Sub
 
     Private Sub FormPreferences_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing

@@ -54,4 +54,32 @@ Public Class EditorsFollowUpTests
         Assert.Equal(7, rows)
     End Sub
 
+    <Fact>
+    Public Sub PreferencesCancelGivesBackTheValuesTheDialogOpenedWith()
+        Dim settings = Workspace.AppSettings
+        Dim alert = settings.AlertOnlyIfUpdateAvailable
+        Dim format = settings.MultiplicationOfFormat
+        Dim typed As String = Nothing
+        Answer("FormPreferences",
+               Sub(f)
+                   Dim grid = DirectCast(f, FormPreferences).PropertyGridSettings
+                   Dim root = grid.SelectedGridItem
+                   While root.Parent IsNot Nothing
+                       root = root.Parent
+                   End While
+                   Dim rows = root.GridItems.Cast(Of GridItem).SelectMany(Function(c) c.GridItems.Cast(Of GridItem)).ToList()
+                   ' As Mono's grid sets a row: a double click on a True/False row, a typed value.
+                   Dim alertRow = rows.First(Function(r) r.PropertyDescriptor.Name = "AlertOnlyIfUpdateAvailable")
+                   alertRow.GetType().GetMethod("ToggleValue").Invoke(alertRow, Nothing)
+                   Dim formatRow = rows.First(Function(r) r.PropertyDescriptor.Name = "MultiplicationOfFormat")
+                   formatRow.GetType().GetMethod("SetValue").Invoke(formatRow, {"times", Nothing})
+                   typed = settings.MultiplicationOfFormat
+                   f.DialogResult = DialogResult.Cancel
+               End Sub)
+        Workspace.ShowPreferences(False)
+        Assert.Equal("times", typed)
+        Assert.Equal(alert, settings.AlertOnlyIfUpdateAvailable)
+        Assert.Equal(format, settings.MultiplicationOfFormat)
+    End Sub
+
 End Class
