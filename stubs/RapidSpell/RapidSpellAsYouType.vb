@@ -111,6 +111,21 @@ Namespace Global.Keyoti.RapidSpell.Grid
     Public Class AYTDataGridViewTextBoxCell
         Inherits DataGridViewTextBoxCell
 
+        ' Mono's text box cell does not ask EditType: it edits in the control its editingControl
+        ' field holds, making a plain one when the field is empty, and empties it after each edit.
+        Public Sub New()
+            UseAYTTextEditingControl()
+        End Sub
+
+        Public Overrides Sub DetachEditingControl()
+            MyBase.DetachEditingControl()
+            UseAYTTextEditingControl()
+        End Sub
+
+        Private Sub UseAYTTextEditingControl()
+            GetType(DataGridViewTextBoxCell).GetField("editingControl", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.SetValue(Me, New AYTTextEditingControl())
+        End Sub
+
         Public Overrides ReadOnly Property EditType As Type
             Get
                 Return GetType(AYTTextEditingControl)
@@ -127,6 +142,8 @@ Namespace Global.Keyoti.RapidSpell.Grid
                 Return ContextMenuStrip
             End Get
             Set(value As ContextMenuStrip)
+                ' Mono's text box shows its own menu before a ContextMenuStrip.
+                ContextMenu = Nothing
                 ContextMenuStrip = value
             End Set
         End Property

@@ -7,6 +7,14 @@ Imports Telerik.WinControls.Layouts
 Imports Telerik.WinControls.Primitives
 
 Namespace Global.Telerik.WinControls.UI
+    ''' <summary>Takes no focus, as the ribbon's items take none, so a grid cell being edited stays so.</summary>
+    Friend Class RibbonButton
+        Inherits Button
+        Public Sub New()
+            SetStyle(ControlStyles.Selectable, False)
+        End Sub
+    End Class
+
     Public Class RibbonTab
         Inherits RadPageViewItem
         Public ReadOnly Property Items As New RadItemCollection()
@@ -143,7 +151,7 @@ Namespace Global.Telerik.WinControls.UI
                 Return flow
             End If
             Dim element = TryCast(item, RadButtonElement)
-            Dim b As New Button With {.AutoSize = True, .FlatStyle = FlatStyle.Flat, .BackColor = Color.Transparent, .Margin = New Padding(1)}
+            Dim b As New RibbonButton With {.AutoSize = True, .FlatStyle = FlatStyle.Flat, .BackColor = Color.Transparent, .Margin = New Padding(1)}
             b.FlatAppearance.BorderSize = 0
             If element IsNot Nothing Then
                 b.TextImageRelation = element.TextImageRelation

@@ -82,4 +82,32 @@ Public Class EditorsFollowUpTests
         Assert.Equal(format, settings.MultiplicationOfFormat)
     End Sub
 
+    <Fact>
+    Public Sub ThesaurusReplacesTheWordAtTheCaretOfACellBeingEdited_WhoseRightClickIsTheSpellingMenu()
+        Dim edited As String = Nothing
+        Dim menu As ContextMenuStrip = Nothing, spellingMenu As ContextMenuStrip = Nothing
+        EditNewEpigraph(Sub(editor)
+                            Dim grid = editor.DataGridView1
+                            grid.CurrentCell = grid.Rows(0).Cells(1)
+                            ' Edited a second time.
+                            grid.BeginEdit(True)
+                            grid.EndEdit()
+                            grid.BeginEdit(True)
+                            Dim box = DirectCast(grid.EditingControl, TextBox)
+                            box.Text = "A big dog barks."
+                            box.Select(3, 0)
+                            ' Replace with the first synonym, "large"; "save the changes?" No.
+                            Answer("ThesaurusDialogForm", DialogResult.OK)
+                            Answer("MessageBoxForm", DialogResult.No)
+                            editor.RadButtonElementThesaurus.PerformClick()
+                            edited = box.Text
+                            ' A right click shows Mono's own menu of a text box (its context_menu) before the strip.
+                            Dim monoMenu = GetType(Control).GetField("context_menu", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box)
+                            menu = If(monoMenu Is Nothing, box.ContextMenuStrip, Nothing)
+                            spellingMenu = editor.ContextMenuStrip1
+                        End Sub)
+        Assert.Equal("A large dog barks.", edited)
+        Assert.Same(spellingMenu, menu)
+    End Sub
+
 End Class
