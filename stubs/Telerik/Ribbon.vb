@@ -134,7 +134,7 @@ Namespace Global.Telerik.WinControls.UI
         Private Function MakeControl(item As RadItem) As Control
             Dim group = TryCast(item, RadRibbonBarGroup)
             If group IsNot Nothing Then
-                Dim box As New TableLayoutPanel With {.AutoSize = True, .ColumnCount = 1, .RowCount = 2, .Margin = New Padding(2, 0, 6, 0)}
+                Dim box As New FlowLayoutPanel With {.AutoSize = True, .FlowDirection = FlowDirection.TopDown, .WrapContents = False, .Margin = New Padding(2, 0, 6, 0)}
                 box.Controls.Add(MakeFlow(group.Items, FlowDirection.LeftToRight))
                 Dim caption = DirectCast(group.GetChildAt(1), ElementWithCaptionLayoutPanel)
                 If caption.ShowCaption AndAlso Not String.IsNullOrEmpty(group.Text) Then
