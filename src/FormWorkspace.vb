@@ -119,8 +119,6 @@ Public Class FormWorkspace
         CtrlIsDown = e.Control
         If Not CtrlIsDown AndAlso ZoomIsOn Then
             ZoomIsOn = False
-            ' The wheel steps the setting past the slider's ends, where the slider stays.
-            AppSettings.DocumentZoom = SliderItemZoom.Value
             ActiveDocument?.TurnOnScroll()
         End If
         If ActiveDocument IsNot Nothing AndAlso Not e.Control Then ActiveDocument.HandleKeyUp(e)

@@ -151,6 +151,7 @@ Partial Public Class UDocumentView
         If m_isLoading Then Exit Sub
         FormWorkspace.AppSettings.DocumentZoom += step_Renamed
         FormWorkspace.SliderItemZoom.Value = FormWorkspace.AppSettings.DocumentZoom
+        FormWorkspace.AppSettings.DocumentZoom = FormWorkspace.SliderItemZoom.Value 'the slider stays within its ends
     End Sub
 
 #End Region

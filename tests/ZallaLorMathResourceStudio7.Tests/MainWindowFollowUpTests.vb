@@ -22,7 +22,6 @@ Public Class MainWindowFollowUpTests
 
         Workspace.CtrlIsDown = True
         Raise(document.PanelDocumentViewDocumentBase, "OnMouseWheel", New MouseEventArgs(MouseButtons.None, 0, 0, 0, 120))
-        Raise(Workspace, "OnKeyUp", New KeyEventArgs(Keys.ControlKey))
 
         Assert.Equal(400, document.Zoom)
         Assert.Equal(400, Workspace.AppSettings.DocumentZoom)
