@@ -117,7 +117,30 @@ Public Class XLabel
         Using myFont As New Font(Font.FontFamily, Font.Size * zoom, Font.Style, Font.Unit),
               myBrush As New SolidBrush(textColor)
             If Height * zoom * 2 < myFont.Height * 3 Then myFormat.FormatFlags = myFormat.FormatFlags Or StringFormatFlags.NoWrap
-            graphics.DrawString(Text, myFont, myBrush, GetRectangle(offsetLeft, offsetTop, zoom), myFormat)
+            If zoom = 1 OrElse (myFormat.FormatFlags And StringFormatFlags.NoWrap) <> 0 Then
+                graphics.DrawString(Text, myFont, myBrush, GetRectangle(offsetLeft, offsetTop, zoom), myFormat)
+            Else
+                ' A wrapped label is drawn in the lines it was measured in, each in its share of the
+                ' height: under Mono a zoomed font runs wider and taller than zoom times the font
+                ' (its glyphs take whole pixels), and would wrap into more rows than it has room for.
+                Dim lines As New List(Of String)
+                Dim rest As String = Text
+                Dim charactersFitted, linesFilled As Integer
+                myFormat.FormatFlags = myFormat.FormatFlags Or StringFormatFlags.LineLimit
+                Do While rest.Length > 0
+                    graphics.MeasureString(rest, Font, New SizeF(Width, Font.GetHeight(graphics) * 1.5F), myFormat, charactersFitted, linesFilled)
+                    charactersFitted = Math.Max(charactersFitted, 1)
+                    lines.Add(rest.Substring(0, charactersFitted))
+                    rest = rest.Substring(charactersFitted).TrimStart(" "c)
+                Loop
+                myFormat.FormatFlags = (myFormat.FormatFlags Or StringFormatFlags.NoWrap) And Not StringFormatFlags.LineLimit
+                Dim myRectangle As RectangleF = GetRectangle(offsetLeft, offsetTop, zoom)
+                myRectangle.Height /= lines.Count
+                For Each line As String In lines
+                    graphics.DrawString(line, myFont, myBrush, myRectangle, myFormat)
+                    myRectangle.Y += myRectangle.Height
+                Next
+            End If
         End Using
         myFormat.Dispose()
     End Sub

@@ -264,9 +264,9 @@ Namespace Numeration
             m_lines("solution").Y1 = m_labels("solution").Top + m_labels("solution").Height
             m_lines("solution").Y2 = m_labels("solution").Top + m_labels("solution").Height
 
-            ' The lines are spaced at 95% of the solution label height, starting one row below the
-            ' top.
-            Dim rowHeight As Integer = CInt(m_labels("solution").Height * 0.95)
+            ' The lines are spaced at the solution label height, the height of one row of the
+            ' wrapped multiples, each under its row.
+            Dim rowHeight As Integer = m_labels("solution").Height
             Dim yPos As Integer = top + rowHeight
             For Each myXLine As XLine In m_expandedLines1
                 myXLine.Y1 = yPos
@@ -274,8 +274,8 @@ Namespace Numeration
                 yPos += rowHeight
             Next
 
-            ' yPos carries on from the first set, so the second set of lines continues below the
-            ' first.
+            ' The second set of lines starts under the first row of the second multiples label.
+            yPos = m_labels("multiples2").Top + rowHeight
             For Each myXLine As XLine In m_expandedLines2
                 myXLine.Y1 = yPos
                 myXLine.Y2 = yPos
