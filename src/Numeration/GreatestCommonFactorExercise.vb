@@ -249,7 +249,7 @@ Public Class GreatestCommonFactorExercise
         m_lines("solution").Y2 = m_labels("solution").Top + m_labels("solution").Height
 
         'expanded lines
-        Dim answerLineHeight As Integer = CInt(m_labels("solution").Height * 0.95)
+        Dim answerLineHeight As Integer = m_labels("solution").Height
         Dim anchor As Integer = top + answerLineHeight
         Dim line As XLine
         For Each line In Me.m_expandedLines1
@@ -258,6 +258,7 @@ Public Class GreatestCommonFactorExercise
             anchor += answerLineHeight
         Next
 
+        anchor = m_labels("factors2").Top + answerLineHeight
         For Each line In m_expandedLines2
             line.Y1 = anchor
             line.Y2 = anchor
