@@ -7,6 +7,7 @@ Imports ZallaLor.MathResourceStudio7.Fractions
 ''' laid out on pages, and saved and opened again.
 ''' </summary>
 Public Class ActivityFixesTests
+    Inherits DialogAnsweringTests
 
     Private Shared Function ActiveSet(Of T As ExerciseSet)(document As UDocumentView) As T
         Return DirectCast(ActiveElement(document), T)
@@ -81,21 +82,15 @@ Public Class ActivityFixesTests
     <Fact>
     Public Sub FactFamiliesEditorChangesTheFamily()
         Dim activity = NewSet(Of BasicNumberOperations.FactFamilies)("Fact Families")
-        Using timer As New Timer With {.Interval = 100}
-            AddHandler timer.Tick,
-                Sub()
-                    Dim editor = Application.OpenForms.OfType(Of BasicNumberOperations.FactFamiliesEditor)().FirstOrDefault()
-                    If editor Is Nothing Then Return
-                    timer.Stop()
-                    If editor.TextBox1.Enabled AndAlso editor.TextBox2.Enabled Then
-                        editor.TextBox1.Text = "7"
-                        editor.TextBox2.Text = "8"
-                    End If
-                    editor.DialogResult = DialogResult.OK
-                End Sub
-            timer.Start()
-            Assert.True(activity.EditItem(activity.Items(0)))
-        End Using
+        Answer("FactFamiliesEditor", Sub(f)
+                                         Dim editor = DirectCast(f, BasicNumberOperations.FactFamiliesEditor)
+                                         If editor.TextBox1.Enabled AndAlso editor.TextBox2.Enabled Then
+                                             editor.TextBox1.Text = "7"
+                                             editor.TextBox2.Text = "8"
+                                         End If
+                                         editor.DialogResult = DialogResult.OK
+                                     End Sub)
+        Assert.True(activity.EditItem(activity.Items(0)))
         Assert.Equal({7, 8}, {activity.ValueSets(0).Value1, activity.ValueSets(0).Value2})
     End Sub
 

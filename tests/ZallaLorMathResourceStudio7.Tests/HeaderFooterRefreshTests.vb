@@ -7,24 +7,19 @@ Imports VisualHint.SmartPropertyGrid
 ''' Header/Footer dialog's preview on the screen.
 ''' </summary>
 Public Class HeaderFooterRefreshTests
+    Inherits DialogAnsweringTests
 
     Private Const Hidden As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
 
     ''' <summary>Selects the row and presses its "..." button; the font dialog is answered with 20 points. Returns the row's text.</summary>
-    Private Shared Function EditFontThroughTheRow(grid As PropertyGrid, parentLabel As String) As String
+    Private Function EditFontThroughTheRow(grid As PropertyGrid, parentLabel As String) As String
         Dim row = FindRow(FindRow(grid.FirstProperty, parentLabel).Children, "Font").Property
         GetType(PropertyGrid).GetMethod("SelectRow", Hidden).Invoke(grid, {row, False})
-        Using answer As New Timer With {.Interval = 200}
-            AddHandler answer.Tick, Sub()
-                                        Dim dialog = Application.OpenForms.OfType(Of FormFontDialog)().FirstOrDefault()
-                                        If dialog Is Nothing Then Return
-                                        answer.Stop()
-                                        dialog.MyFont = New Font("Arial", 20, FontStyle.Bold)
-                                        dialog.DialogResult = DialogResult.OK
-                                    End Sub
-            answer.Start()
-            GetType(PropertyGrid).GetMethod("RaiseButtonClicked", Hidden).Invoke(grid, {row})
-        End Using
+        Answer("FormFontDialog", Sub(dialog)
+                                     DirectCast(dialog, FormFontDialog).MyFont = New Font("Arial", 20, FontStyle.Bold)
+                                     dialog.DialogResult = DialogResult.OK
+                                 End Sub)
+        GetType(PropertyGrid).GetMethod("RaiseButtonClicked", Hidden).Invoke(grid, {row})
         Application.DoEvents()
         ' Where the program rebuilt the grid after the edit, the row is selected again.
         If GetType(PropertyGrid).GetProperty("InPlaceCtrl", Hidden).GetValue(grid) Is Nothing Then

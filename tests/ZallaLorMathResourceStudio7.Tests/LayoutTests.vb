@@ -6,6 +6,7 @@ Imports ZallaLor.MathResourceStudio7.DocData
 ''' shuffled order through a save and an open; each activity added as the main window adds it.
 ''' </summary>
 Public Class LayoutTests
+    Inherits DialogAnsweringTests
 
     Private Shared Function AddActivity(listName As String) As UDocumentView
         Workspace.NewDocument()
@@ -108,20 +109,11 @@ Public Class LayoutTests
             row.MoveNext()
         End While
 
-        Dim answer As New Timer With {.Interval = 200}
-        AddHandler answer.Tick, Sub()
-                                    Dim dialog = Application.OpenForms.OfType(Of FormFontDialog)().FirstOrDefault()
-                                    If dialog Is Nothing Then Return
-                                    answer.Stop()
-                                    dialog.MyFont = New Font(activity.Appearance.MyFont.FontFamily, 20)
-                                    dialog.DialogResult = DialogResult.OK
-                                End Sub
-        answer.Start()
-        Try
-            Assert.True(activity.EditItem(CType(fontRowId, Enumerations.PropertyIdEnumeration)))
-        Finally
-            answer.Stop()
-        End Try
+        Answer("FormFontDialog", Sub(dialog)
+                                     DirectCast(dialog, FormFontDialog).MyFont = New Font(activity.Appearance.MyFont.FontFamily, 20)
+                                     dialog.DialogResult = DialogResult.OK
+                                 End Sub)
+        Assert.True(activity.EditItem(CType(fontRowId, Enumerations.PropertyIdEnumeration)))
         Assert.Equal(20, activity.Appearance.MyFont.Size)
     End Sub
 

@@ -6,6 +6,7 @@ Imports ZallaLor.MathResourceStudio7.DocData
 ''' prints it (the PDF printer prints to the sheet's edges).
 ''' </summary>
 Public Class PrintBackgroundTests
+    Inherits DialogAnsweringTests
 
     Private Shared Function CornerInked(document As UDocumentView) As Boolean
         Dim page As Page = document.DocumentPages.Pages(0)
@@ -31,17 +32,12 @@ Public Class PrintBackgroundTests
         Assert.True(CornerInked(document), "new document")
 
         ' File > Print..., the printer chosen again in the print dialog, then Cancel.
-        Dim answer As New Timer With {.Interval = 100}
-        AddHandler answer.Tick, Sub()
-                                    Dim dialog = Application.OpenForms.OfType(Of FormPrintDialog)().FirstOrDefault()
-                                    If dialog Is Nothing Then Return
-                                    answer.Stop()
-                                    Dim printers = dialog.Controls.OfType(Of ComboBox)().First()
-                                    printers.SelectedIndex = -1
-                                    printers.SelectedIndex = 0
-                                    dialog.CancelButton.PerformClick()
-                                End Sub
-        answer.Start()
+        Answer("FormPrintDialog", Sub(dialog)
+                                      Dim printers = dialog.Controls.OfType(Of ComboBox)().First()
+                                      printers.SelectedIndex = -1
+                                      printers.SelectedIndex = 0
+                                      dialog.CancelButton.PerformClick()
+                                  End Sub)
         document.Print()
         Assert.True(CornerInked(document), "printer chosen again")
     End Sub

@@ -5,6 +5,7 @@ Imports ZallaLor.MathResourceStudio7
 ''' The print dialog's OK, the Whole Page zoom and Check for Updates, as the main window reaches them.
 ''' </summary>
 Public Class PrintUpdateTests
+    Inherits DialogAnsweringTests
 
     <Fact>
     Public Sub PrintDialogOkPrintsTheCopiesAndKeysOfTheDocumentsPagesOnItsPaper()
@@ -14,16 +15,12 @@ Public Class PrintUpdateTests
         Dim pages = document.DocumentPages.Pages.Count
         Dim toPageMaximum As Decimal
         ' OK on the program's print dialog with 2 document copies and 1 answer key.
-        Dim answer As New Timer With {.Interval = 100}
-        AddHandler answer.Tick, Sub()
-                                    Dim dialog = Application.OpenForms.OfType(Of FormPrintDialog)().FirstOrDefault()
-                                    If dialog Is Nothing Then Return
-                                    answer.Stop()
+        Answer("FormPrintDialog", Sub(dialog)
                                     Dim boxes = dialog.Controls.OfType(Of NumericUpDown)().ToList()
                                     toPageMaximum = boxes(1).Maximum
                                     boxes(2).Value = 2
                                     dialog.AcceptButton.PerformClick()
-                                End Sub
+                                End Sub)
         ' Each print job is recorded and cancelled before it reaches a printer.
         Dim jobs As New List(Of String)
         Dim copies As Integer
@@ -34,7 +31,6 @@ Public Class PrintUpdateTests
                                               e.Cancel = True
                                           End Sub
         AddHandler document.PrintDocument1.BeginPrint, record
-        answer.Start()
         document.Print()
         RemoveHandler document.PrintDocument1.BeginPrint, record
 
