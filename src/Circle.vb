@@ -163,8 +163,9 @@ Public Class Circle
         Dim myBrush As SolidBrush = New SolidBrush(Me.Color)
 
         'draw the length of the line over top of top point
-        Dim stringMeasurementHeight1 As Integer = CInt((Utilities.GetStringHeight(Me.Value, Me.Font, circleWidth)) * zoom)
-        ' The box's bottom edge is the line's y, so the text sits directly on top of the line.
+        Dim stringMeasurementHeight1 As Integer = Utilities.GetStringHeight(Me.Value, circleFont, circleWidth)
+        ' The box is as tall as the text in the zoomed font (under Mono taller than zoom times the
+        ' font's), and its bottom edge is the line's y, so the text sits directly on top of the line.
         Dim stringRect1 = New RectangleF(CSng(diameterX1), CSng(diameterY1 - stringMeasurementHeight1), CSng(stringMeasurementWidth1), CSng(stringMeasurementHeight1))
 
         ' Cloned so changing the alignment here does not alter the caller's format.
