@@ -852,6 +852,8 @@ Namespace Coordinates
 
 
       Dim stringWidth As Single = Utilities.GetStringWidth("x", myFont)
+      ' Placed by the unzoomed font, drawn in it zoomed, so the letters scale with the grid.
+      myFont = New Font(myFont.Name, myFont.Size * zoom, myFont.Style)
 
       Dim myStringFormat2 As StringFormat = CType(myStringFormat.Clone, StringFormat)
       myStringFormat2.Alignment = StringAlignment.Near

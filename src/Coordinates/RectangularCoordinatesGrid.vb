@@ -568,6 +568,8 @@ Namespace Coordinates
       Dim font As Font = FontUtilities.GetFullStyleSerifFont(fontSize, FontStyle.Italic)
       Dim fontHeight As Single = FontUtilities.GetFontHeight(font)
       Dim fontWidth As Single = Utilities.GetStringWidth("x", font)
+      ' Placed by the unzoomed font, drawn in it zoomed, so the letters scale with the grid.
+      font = New Font(font.Name, font.Size * zoom, font.Style)
 
       Dim mySF As StringFormat = CType(myStringFormat.Clone(), StringFormat)
       mySF.Alignment = StringAlignment.Near

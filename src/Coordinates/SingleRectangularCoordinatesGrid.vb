@@ -431,6 +431,8 @@ Namespace Coordinates
          Dim font As Font = FontUtilities.GetFullStyleSerifFont( fontSize, FontStyle.Italic )
          Dim yPos As Single = FontUtilities.GetFontHeight( font )
          Dim xPos As Single = Utilities.GetStringWidth( "x", font )
+         ' Placed by the unzoomed font, drawn in it zoomed, so the letters scale with the grid.
+         font = New Font( font.Name, font.Size * zoom, font.Style )
          Dim sf As StringFormat = CType( myStringFormat.Clone, StringFormat )
          sf.Alignment = StringAlignment.Near
          sf.LineAlignment = StringAlignment.Near

@@ -506,6 +506,8 @@ Namespace Coordinates
             Dim labelFont As Font = FontUtilities.GetFullStyleSerifFont(myFontsize, FontStyle.Italic)
             Dim fontHeight As Single = FontUtilities.GetFontHeight(labelFont)
             Dim fontWidth As Single = Utilities.GetStringWidth("x", labelFont)
+            ' Placed by the unzoomed font, drawn in it zoomed, so the letters scale with the grid.
+            labelFont = New Font(labelFont.Name, labelFont.Size * zoom, labelFont.Style)
 
             ' Alignment is changed on a clone so the caller's StringFormat is left as it was.
             Dim labelFormat As StringFormat = DirectCast(myStringFormat.Clone(), StringFormat)

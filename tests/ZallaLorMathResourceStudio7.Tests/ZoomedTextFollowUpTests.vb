@@ -38,4 +38,34 @@ Public Class ZoomedTextFollowUpTests
         Next
     End Sub
 
+    ''' <summary>The ink of the "x" and "y" drawn at 70, 150 and 300 (print) is the ink at 100 times the zoom squared, within a factor 2.</summary>
+    <Theory>
+    <InlineData("Cartesian Coordinates: Four Quadrants")>
+    <InlineData("Cartesian Coordinates: Single Quadrant")>
+    <InlineData("Plot Lines")>
+    <InlineData("Graph Lines in Slope-Intercept Form")>
+    Public Sub AxisLettersScaleWithTheGrid(listName As String)
+        Dim exercise = DirectCast(ActiveElement(NewDocumentWith(listName)), ExerciseSet).Items(0)
+        Dim grid = exercise.GetType().GetField("m_coordinatesGrid", Flags).GetValue(exercise)
+        Dim inkAt = Function(zoom As Single)
+                        Dim ink = 0
+                        Using picture As New Bitmap(CInt((grid.Width + 80) * zoom), CInt((grid.Height + 80) * zoom)),
+                              graphics As Graphics = Graphics.FromImage(picture), format As New StringFormat()
+                            graphics.Clear(Color.White)
+                            grid.DrawXYLabels(graphics, CInt((grid.Left - 40) * zoom), CInt((grid.Top - 40) * zoom), zoom, format, False, False)
+                            For x = 0 To picture.Width - 1
+                                For y = 0 To picture.Height - 1
+                                    If IsInk(picture, x, y) Then ink += 1
+                                Next
+                            Next
+                        End Using
+                        Return ink
+                    End Function
+        Dim ink100 As Integer = inkAt(1.0F)
+        Assert.True(ink100 > 0)
+        For Each zoom As Single In {0.7F, 1.5F, 3.0F}
+            Assert.InRange(inkAt(zoom) / ink100, zoom * zoom / 2, zoom * zoom * 2)
+        Next
+    End Sub
+
 End Class
