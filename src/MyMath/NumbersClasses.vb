@@ -1530,7 +1530,7 @@ Namespace MyMath
                     End Try
 
                     If iQuotient = 0 Then
-                        iRemainder = iRow
+                        iRemainder = iCol
                     Else
                         ' For 17 and 5, the product is 15 and the remainder 2. The cell stores the
                         ' quotient as Value and this as Remainder.

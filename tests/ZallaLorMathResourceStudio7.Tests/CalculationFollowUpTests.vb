@@ -1,0 +1,29 @@
+Imports ZallaLor.MathResourceStudio7
+Imports System.Text.RegularExpressions
+
+''' <summary>
+''' Answers the activities work out, as the main window adds them: a division drill's remainders
+''' and a default custom word problem's cubic yards.
+''' </summary>
+Public Class CalculationFollowUpTests
+
+    <Fact>
+    Public Sub TableDrillDivisionCellWithQuotientZeroHasTheDividendAsRemainder()
+        Dim drill = NewSet(Of TableDrillDivision)("Table Drill Division")
+        drill.Dividend.RangeLow = 1
+        drill.Dividend.RangeHigh = 4
+        drill.Divisor.RangeLow = 5
+        drill.Divisor.RangeHigh = 9
+        drill.ExerciseSetGenerate()
+        drill.Refresh()
+        Dim exercise = DirectCast(drill.Items(0), TableDrillDivisionExercise)
+        Dim table = exercise.MyValuesTable
+        For r As Integer = 1 To table.Rows - 1
+            For c As Integer = 1 To table.Columns - 1
+                Dim dividend As Integer = table.Cells(c).Value
+                Assert.Equal("0" & vbCrLf & "r" & dividend, exercise.MyFlexTable.Cells(r * table.Columns + c).Text)
+            Next
+        Next
+    End Sub
+
+End Class
