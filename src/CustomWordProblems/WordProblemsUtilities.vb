@@ -79,7 +79,7 @@ Module WordProblemsUtilities
 
         template = New WordProblemTemplate
         template.QuestionTemplate = "If <nm1> wanted to pour a rectangular concrete area that is <num1(50-75)> feet by <num2(50-75)> feet by <num3(4-8)> inches deep to surround a circular pool that is <num4(8-12)> yds in diameter, how many cubic yards of concrete will <nm1> need?"
-        template.Formula = "(((<num1>*<num2>)-((p*(<num4>/<2>)^<2>)*<9>))*<12>*<num3>)/<1296>"
+        template.Formula = "(((<num1>*<num2>)-((p*(<num4>/<2>)^<2>)*<9>))*<num3>/<12>)/<27>"
         template.AnswerTemplate = "<nm1> will need <ans(0:1)> cubic yards of concrete."
         template.Active = True
         returnCollection.Add(template)

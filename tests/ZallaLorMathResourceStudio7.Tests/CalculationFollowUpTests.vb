@@ -26,4 +26,19 @@ Public Class CalculationFollowUpTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub ConcreteAroundAPoolIsAreaTimesDepthInFeetInCubicYards()
+        Dim custom = NewSet(Of CustomWordProblems.MyWordProblems)("Custom Word Problems")
+        custom.NumberFormat = WordProblems.NumberFormatType.AllNumbersAsNumerals
+        custom.ProblemTemplates = New MyCollections.TCollection(Of CustomWordProblems.WordProblemTemplate) From {
+            custom.ProblemTemplates.Cast(Of CustomWordProblems.WordProblemTemplate).First(Function(t) t.QuestionTemplate.Contains("circular pool"))}
+        custom.ExerciseSetGenerate()
+        Assert.NotEmpty(custom.ValueSets)
+        For Each valueSet As CustomWordProblems.WordProblemsValueSet In custom.ValueSets
+            Dim m = Regex.Match(valueSet.QuestionText, "(\d+) feet by (\d+) feet by (\d+) inches deep .* (\d+) yds")
+            Dim squareFeet As Decimal = CDec(m.Groups(1).Value) * CDec(m.Groups(2).Value) - 3.1416D * (CDec(m.Groups(4).Value) / 2) ^ 2 * 9
+            Assert.Equal(Math.Round(squareFeet * CDec(m.Groups(3).Value) / 12 / 27, 1), CDec(valueSet.SolutionValue))
+        Next
+    End Sub
+
 End Class
