@@ -252,11 +252,8 @@ Namespace FractionWordProblems
         End Sub
 
         Public Overrides Sub AdjustQuestionsToFitColumnWidth(ByVal columnWidth As Integer, ByVal numberOfItemColumns As Integer)
-            Dim answerWidth As Integer
-            For Each problem As Exercise In Items
-                answerWidth = Math.Max(answerWidth, problem.AcquireAnswerLabelWidth())
-            Next
-            Dim newWidth As Integer = columnWidth - answerWidth - 4
+            ' The solution sits under the problem at the problem's width, so no answer width is taken off.
+            Dim newWidth As Integer = columnWidth - 4
             If numberOfItemColumns > 1 Then newWidth -= 8
             For Each problem As Exercise In Items
                 problem.ReCalculateDimensions(newWidth)
