@@ -26,11 +26,11 @@ Namespace ConsumerMath
             Return rate.ToString("0.##", Globalization.CultureInfo.CurrentCulture) & "%"
         End Function
 
-        ''' <summary>The items as words, e.g. "a notebook, two pencils and three erasers".</summary>
+        ''' <summary>The items as words with their prices, e.g. "a notebook at $1.25 each, two pencils at $0.30 each and three erasers at $0.45 each".</summary>
         Public Function GetItemsString(ByVal items As MyCollections.TCollection(Of ShoppingItem)) As String
             Dim parts As New List(Of String)
             For Each item As ShoppingItem In items
-                parts.Add(item.ItemString)
+                parts.Add(item.ItemString & " at " & FormatCurrency(item.UnitPrice, 2) & " each")
             Next
             If parts.Count < 2 Then Return String.Join(String.Empty, parts)
             Return String.Join(", ", parts.GetRange(0, parts.Count - 1)) & " and " & parts(parts.Count - 1)

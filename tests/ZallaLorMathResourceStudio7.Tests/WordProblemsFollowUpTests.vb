@@ -2,7 +2,8 @@ Imports ZallaLor.MathResourceStudio7
 Imports ZallaLor.MathResourceStudio7.DocData
 
 ''' <summary>
-''' Fraction word problems keep their width when the page is laid out again.
+''' Fraction word problems keep their width when the page is laid out again, and each shopping
+''' problem names the prices its key adds up.
 ''' </summary>
 Public Class WordProblemsFollowUpTests
 
@@ -16,6 +17,16 @@ Public Class WordProblemsFollowUpTests
             document.AddExerciseSetElement("Basic Addition", True, True)
             document.GenerateSet()
             Assert.Equal(widths, problems.Items.Select(Function(item) item.Width))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub EachShoppingProblemNamesThePricesItsKeyAddsUp()
+        Dim shopping = NewSet(Of ConsumerMath.ShoppingProblems)("Shopping Problems")
+        For Each valueSet As ConsumerMath.ShoppingProblemsValueSet In shopping.ValueSets
+            For Each item As ConsumerMath.ShoppingItem In valueSet.Items
+                Assert.Contains(FormatCurrency(item.UnitPrice, 2), valueSet.ProblemText)
+            Next
         Next
     End Sub
 
