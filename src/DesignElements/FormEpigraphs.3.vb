@@ -487,6 +487,9 @@ Namespace DesignElements
 
                     ' The grid must be in edit mode for the spell check control to display.
                     DataGridView1.CurrentCell = mCurrentRow.Cells(1)
+                    ' Moving here commits the cell checked before, whose undo snapshot is posted;
+                    ' it is taken now, as its EndEdit would end the edit of this cell in the dialog.
+                    Application.DoEvents()
                     ' BeginEdit(False) opens the cell without selecting its text, so the dialog
                     ' has an editing control to check.
                     DataGridView1.BeginEdit(False)
@@ -517,6 +520,7 @@ Namespace DesignElements
 
                     ' The grid must be in edit mode for the spell check control to display.
                     DataGridView1.CurrentCell = mCurrentRow.Cells(1)
+                    Application.DoEvents()
                     DataGridView1.BeginEdit(False)
 
                     ' When in edit mode, DataGridView1.EditingControl turns to a TextBoxBase control.

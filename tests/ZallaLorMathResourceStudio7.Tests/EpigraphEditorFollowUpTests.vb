@@ -1,0 +1,58 @@
+Imports ZallaLor.MathResourceStudio7
+
+''' <summary>
+''' The epigraph editor's grid: Spelling over rows typed into it.
+''' </summary>
+Public Class EpigraphEditorFollowUpTests
+    Inherits DialogAnsweringTests
+
+    ''' <summary>The editor as a new epigraph's grid row opens it; Cancel closes it.</summary>
+    Private Sub EditNewEpigraph(ByVal inEditor As Action(Of DesignElements.FormEpigraphs))
+        Workspace.NewDocument()
+        Workspace.ActiveDocument.AddDesignElement("Epigraph")
+        Workspace.AppSettings.MyFilePaths.CurrentEpigraphsFilePath = String.Empty
+        Answer("FormEpigraphs", Sub(f)
+                                    inEditor(DirectCast(f, DesignElements.FormEpigraphs))
+                                    f.DialogResult = DialogResult.Cancel
+                                End Sub)
+        ' "Spelling check is complete." and "save the changes?" No.
+        Answer("MessageBoxForm", DialogResult.No, True)
+        ActiveElement(Workspace.ActiveDocument).EditElement1()
+    End Sub
+
+    ''' <summary>Types the text into the grid's new row and commits it.</summary>
+    Private Shared Sub TypeIntoNewRow(ByVal grid As DataGridView, ByVal text As String)
+        grid.CurrentCell = grid.Rows(grid.NewRowIndex).Cells(1)
+        grid.BeginEdit(True)
+        DirectCast(grid.EditingControl, TextBoxBase).SelectedText = text
+        grid.NotifyCurrentCellDirty(True)
+        grid.EndEdit()
+        Application.DoEvents()
+    End Sub
+
+    <Fact>
+    Public Sub SpellingKeepsTheChangeMadeInEachOfThreeTypedRows()
+        Dim texts As List(Of String) = Nothing
+        ' As the main window's first showing loads it.
+        SpellingUtilities.LoadSpellCheckDictionary()
+        EditNewEpigraph(Sub(editor)
+                            Dim grid = editor.DataGridView1
+                            editor.RadButtonElementNew.PerformClick()
+                            TypeIntoNewRow(grid, "A perfectt day.")
+                            TypeIntoNewRow(grid, "A good freind.")
+                            TypeIntoNewRow(grid, "See you tommorow.")
+                            grid.CurrentCell = grid.Rows(0).Cells(1)
+                            ' Each word is changed to its first suggestion.
+                            Answer("CustomGuiView", Sub(d) AllControls(d).OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Change").PerformClick(), True)
+                            editor.RadButtonElementSpelling.PerformClick()
+                            Application.DoEvents()
+                            texts = grid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells(1).Value)).ToList()
+                        End Sub)
+        Assert.Equal({"A perfect day.", "A good friend.", "See you tomorrow."}, texts)
+    End Sub
+
+    Private Shared Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(AllControls(c)))
+    End Function
+
+End Class
