@@ -84,6 +84,10 @@ Namespace DesignElements
                 m_rowIsAdded = False
                 NewRowUpdate(m_newRowIndex)
             End If
+            ' Mono raises no RowsAdded for a row typed into the new row: its edit ends while it is
+            ' still the new row, so it is numbered here, with no undo snapshot of its own, as the
+            ' commit has posted one.
+            If e.RowIndex = DataGridView1.NewRowIndex Then m_blockGridEvents = True : NewRowUpdate(e.RowIndex + 1) : m_blockGridEvents = False
         End Sub
 
         Private Sub DataGridView_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) _

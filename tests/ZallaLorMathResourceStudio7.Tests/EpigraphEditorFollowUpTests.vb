@@ -1,7 +1,8 @@
 Imports ZallaLor.MathResourceStudio7
 
 ''' <summary>
-''' The epigraph editor's grid: Spelling over rows typed into it.
+''' The epigraph editor's grid: Spelling over rows typed into it, and the number of a row typed into
+''' its new row.
 ''' </summary>
 Public Class EpigraphEditorFollowUpTests
     Inherits DialogAnsweringTests
@@ -49,6 +50,24 @@ Public Class EpigraphEditorFollowUpTests
                             texts = grid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells(1).Value)).ToList()
                         End Sub)
         Assert.Equal({"A perfect day.", "A good friend.", "See you tomorrow."}, texts)
+    End Sub
+
+    <Fact>
+    Public Sub ARowTypedIntoTheNewRowIsNumberedAtOnce_AndOneUndoTakesItBack()
+        Dim numbers As List(Of Object) = Nothing
+        Dim rowsAfterUndo As Integer
+        EditNewEpigraph(Sub(editor)
+                            Dim grid = editor.DataGridView1
+                            ' The six default epigraphs, numbered 1 to 6.
+                            TypeIntoNewRow(grid, "Well begun is half done.")
+                            TypeIntoNewRow(grid, "Practice makes perfect.")
+                            numbers = grid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) r.Cells(0).Value).ToList()
+                            grid.CurrentCell = grid.Rows(0).Cells(1)
+                            editor.RadButtonElementUndo.PerformClick()
+                            rowsAfterUndo = grid.Rows.Count - 1
+                        End Sub)
+        Assert.Equal(New Object() {1, 2, 3, 4, 5, 6, 7, 8}, numbers.ToArray())
+        Assert.Equal(7, rowsAfterUndo)
     End Sub
 
     Private Shared Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
