@@ -84,6 +84,10 @@ Namespace DesignElements
                 m_rowIsAdded = False
                 NewRowUpdate(m_newRowIndex)
             End If
+            ' Mono raises no RowsAdded for a row typed into the new row: its edit ends while it is
+            ' still the new row, so it is numbered here, with no undo snapshot of its own, as the
+            ' commit has posted one.
+            If e.RowIndex = DataGridView1.NewRowIndex Then m_blockGridEvents = True : NewRowUpdate(e.RowIndex + 1) : m_blockGridEvents = False
         End Sub
 
         Private Sub DataGridView_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) _
@@ -487,6 +491,9 @@ Namespace DesignElements
 
                     ' The grid must be in edit mode for the spell check control to display.
                     DataGridView1.CurrentCell = mCurrentRow.Cells(1)
+                    ' Moving here commits the cell checked before, whose undo snapshot is posted;
+                    ' it is taken now, as its EndEdit would end the edit of this cell in the dialog.
+                    Application.DoEvents()
                     ' BeginEdit(False) opens the cell without selecting its text, so the dialog
                     ' has an editing control to check.
                     DataGridView1.BeginEdit(False)
@@ -517,6 +524,7 @@ Namespace DesignElements
 
                     ' The grid must be in edit mode for the spell check control to display.
                     DataGridView1.CurrentCell = mCurrentRow.Cells(1)
+                    Application.DoEvents()
                     DataGridView1.BeginEdit(False)
 
                     ' When in edit mode, DataGridView1.EditingControl turns to a TextBoxBase control.
