@@ -68,52 +68,53 @@ Partial Public Class UDocumentView
             End If
         Next
 
-        Dim addDesignObjectForm = New FormAddDesignObject()
-        addDesignObjectForm.PictureBoxThumbnail.Image = thumbnail
+        Using addDesignObjectForm = New FormAddDesignObject()
+            addDesignObjectForm.PictureBoxThumbnail.Image = thumbnail
 
-        ' Cancel returns False and writes nothing.
-        Dim result = addDesignObjectForm.ShowDialog()
-        If result = DialogResult.OK Then
-            Dim fs As FileStream = Nothing
-            Try
-                ' The file name is the typed name plus ".dsg". File.Create overwrites an existing
-                ' file of that name. Invalid path characters raise ArgumentException, which is
-                ' caught below.
-                Dim filePath = designGroupsDirectoryPath & "\" & addDesignObjectForm.TextBoxName.Text & ".dsg"
+            ' Cancel returns False and writes nothing.
+            Dim result = addDesignObjectForm.ShowDialog()
+            If result = DialogResult.OK Then
+                Dim fs As FileStream = Nothing
                 Try
-                    ' Every failure here returns False without a message.
-                    fs = File.Create(filePath)
-                Catch ex As ArgumentNullException
-                    Return False
-                Catch ex As ArgumentException
-                    Return False
-                Catch ex As UnauthorizedAccessException
-                    Return False
-                Catch ex As NotSupportedException
-                    Return False
-                Catch ex As DirectoryNotFoundException
-                    Return False
-                Catch ex As PathTooLongException
-                    Return False
-                Catch ex As FileNotFoundException
-                    Return False
-                Catch ex As IOException
-                    Return False
-                End Try
-                WriteDesignGroup(fs)
+                    ' The file name is the typed name plus ".dsg". File.Create overwrites an existing
+                    ' file of that name. Invalid path characters raise ArgumentException, which is
+                    ' caught below.
+                    Dim filePath = designGroupsDirectoryPath & "\" & addDesignObjectForm.TextBoxName.Text & ".dsg"
+                    Try
+                        ' Every failure here returns False without a message.
+                        fs = File.Create(filePath)
+                    Catch ex As ArgumentNullException
+                        Return False
+                    Catch ex As ArgumentException
+                        Return False
+                    Catch ex As UnauthorizedAccessException
+                        Return False
+                    Catch ex As NotSupportedException
+                        Return False
+                    Catch ex As DirectoryNotFoundException
+                        Return False
+                    Catch ex As PathTooLongException
+                        Return False
+                    Catch ex As FileNotFoundException
+                        Return False
+                    Catch ex As IOException
+                        Return False
+                    End Try
+                    WriteDesignGroup(fs)
 
-                Return True
-            Finally
-                ' fs is Nothing when File.Create threw. This Finally also runs on the early
-                ' Returns above.
-                If fs IsNot Nothing Then
-                    fs.Close()
-                    fs.Dispose()
-                End If
-            End Try
-        Else
-            Return False
-        End If
+                    Return True
+                Finally
+                    ' fs is Nothing when File.Create threw. This Finally also runs on the early
+                    ' Returns above.
+                    If fs IsNot Nothing Then
+                        fs.Close()
+                        fs.Dispose()
+                    End If
+                End Try
+            Else
+                Return False
+            End If
+        End Using
 
     End Function
 

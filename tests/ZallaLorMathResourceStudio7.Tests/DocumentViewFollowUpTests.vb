@@ -1,0 +1,32 @@
+Imports ZallaLor.MathResourceStudio7
+Imports ZallaLor.MathResourceStudio7.DocData
+Imports ZallaLor.MathResourceStudio7.Enumerations
+
+''' <summary>
+''' Insert > Save Design Group's dialog after an empty name, and Insert > Cumulative Answer Block
+''' while an empty answer block section is active.
+''' </summary>
+Public Class DocumentViewFollowUpTests
+    Inherits DialogAnsweringTests
+
+    <Fact>
+    Public Sub SaveDesignGroupDisposesItsDialog_AfterTheEmptyNameWarningAndCancel()
+        NewDocumentWithBasicAddition()
+        Dim dialog As Form = Nothing
+        Dim warned As Boolean
+        Answer("MessageBoxForm", Sub(m)
+                                     warned = True
+                                     m.DialogResult = DialogResult.OK
+                                 End Sub)
+        Answer("FormAddDesignObject", Sub(f)
+                                          dialog = f
+                                          f.AcceptButton.PerformClick()
+                                          f.DialogResult = DialogResult.Cancel
+                                      End Sub)
+        Workspace.MenuItemSaveDesignGroup.PerformClick()
+
+        Assert.True(warned)
+        Assert.True(dialog.IsDisposed)
+    End Sub
+
+End Class
