@@ -367,7 +367,7 @@ Partial Public Class FormWorkspace
 
     Private Sub MenuItemAnswerBlock_Click(sender As Object, e As System.EventArgs) Handles MenuItemAnswerBlock.Click
         If ActiveDocument Is Nothing Then Exit Sub
-        ActiveDocument.AddSection(SectionTypeEnumeration.AnswerBlock)
+        If ActiveDocument.DocumentData.Sections.Count < 1 Then ActiveDocument.AddSection(SectionTypeEnumeration.AnswerBlock)
         ActiveDocument.AddAnswerBlock()
     End Sub
 

@@ -29,4 +29,34 @@ Public Class DocumentViewFollowUpTests
         Assert.True(dialog.IsDisposed)
     End Sub
 
+    <Fact>
+    Public Sub ACumulativeAnswerBlockInAnEmptyAnswerBlockSectionListsTheAnswersOfTheSetsBefore()
+        Dim document = NewDocumentWithBasicAddition()
+        document.AddExerciseSetElement("Basic Addition", True, True)
+        Dim expected As New List(Of String)
+        For Each activity As ExerciseSet In document.AcquireActiveDataSection().DataElements
+            For Each exercise As Items.Exercise In activity.Items
+                expected.Add(exercise.AcquireStringSolution())
+            Next
+        Next
+        document.AddSection(SectionTypeEnumeration.AnswerBlock)
+
+        Workspace.MenuItemAnswerBlock.PerformClick()
+
+        Dim shown As New List(Of String)
+        For Each page As Page In document.DocumentPages.Pages
+            For Each segment As PageSectionSegment In page.SectionSegments
+                For Each column As PageSectionColumn In segment.Columns
+                    For Each elementSegment As PageElementSegment In column.ElementSegments
+                        For Each shownAnswer In elementSegment.Items.OfType(Of Items.CumulativeAnswerBlockItem)()
+                            shown.Add(shownAnswer.FormattedValue)
+                        Next
+                    Next
+                Next
+            Next
+        Next
+        Assert.Equal(40, expected.Count)
+        Assert.Equal(expected, shown)
+    End Sub
+
 End Class
