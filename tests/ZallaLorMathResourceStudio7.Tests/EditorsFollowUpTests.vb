@@ -8,22 +8,6 @@ Imports ZallaLor.MathResourceStudio7.DocData
 Public Class EditorsFollowUpTests
     Inherits DialogAnsweringTests
 
-    ''' <summary>The epigraph editor as a new epigraph's grid row opens it, with the default set.</summary>
-    Private Sub EditNewEpigraph(ByVal inEditor As Action(Of DesignElements.FormEpigraphs))
-        Workspace.NewDocument()
-        Workspace.ActiveDocument.AddDesignElement("Epigraph")
-        Workspace.AppSettings.MyFilePaths.CurrentEpigraphsFilePath = String.Empty
-        Answer("FormEpigraphs", Sub(f)
-                                    inEditor(DirectCast(f, DesignElements.FormEpigraphs))
-                                    f.DialogResult = DialogResult.Cancel
-                                End Sub)
-        ActiveElement(Workspace.ActiveDocument).EditElement1()
-    End Sub
-
-    Private Shared Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
-        Return parent.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(AllControls(c)))
-    End Function
-
     <Fact>
     Public Sub OpeningAFileThatIsNotAnEpigraphCollectionAsksOnce_AndNoKeepsTheCollectionAndTitle()
         Dim notEpigraphs = IO.Path.GetTempFileName()

@@ -121,8 +121,4 @@ Public Class EnumerationsGridTests
         Assert.Null(held.GetValue(Nothing))
     End Sub
 
-    Private Shared Function AllControls(parent As Control) As IEnumerable(Of Control)
-        Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))
-    End Function
-
 End Class

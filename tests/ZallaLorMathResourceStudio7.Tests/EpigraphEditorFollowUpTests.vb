@@ -7,20 +7,6 @@ Imports ZallaLor.MathResourceStudio7
 Public Class EpigraphEditorFollowUpTests
     Inherits DialogAnsweringTests
 
-    ''' <summary>The editor as a new epigraph's grid row opens it; Cancel closes it.</summary>
-    Private Sub EditNewEpigraph(ByVal inEditor As Action(Of DesignElements.FormEpigraphs))
-        Workspace.NewDocument()
-        Workspace.ActiveDocument.AddDesignElement("Epigraph")
-        Workspace.AppSettings.MyFilePaths.CurrentEpigraphsFilePath = String.Empty
-        Answer("FormEpigraphs", Sub(f)
-                                    inEditor(DirectCast(f, DesignElements.FormEpigraphs))
-                                    f.DialogResult = DialogResult.Cancel
-                                End Sub)
-        ' "Spelling check is complete." and "save the changes?" No.
-        Answer("MessageBoxForm", DialogResult.No, True)
-        ActiveElement(Workspace.ActiveDocument).EditElement1()
-    End Sub
-
     ''' <summary>Types the text into the grid's new row and commits it.</summary>
     Private Shared Sub TypeIntoNewRow(ByVal grid As DataGridView, ByVal text As String)
         grid.CurrentCell = grid.Rows(grid.NewRowIndex).Cells(1)
@@ -36,6 +22,8 @@ Public Class EpigraphEditorFollowUpTests
         Dim texts As List(Of String) = Nothing
         ' As the main window's first showing loads it.
         SpellingUtilities.LoadSpellCheckDictionary()
+        ' "Spelling check is complete." and "save the changes?" No.
+        Answer("MessageBoxForm", DialogResult.No, True)
         EditNewEpigraph(Sub(editor)
                             Dim grid = editor.DataGridView1
                             editor.RadButtonElementNew.PerformClick()
@@ -56,6 +44,8 @@ Public Class EpigraphEditorFollowUpTests
     Public Sub ARowTypedIntoTheNewRowIsNumberedAtOnce_AndOneUndoTakesItBack()
         Dim numbers As List(Of Object) = Nothing
         Dim rowsAfterUndo As Integer
+        ' "save the changes?" No.
+        Answer("MessageBoxForm", DialogResult.No, True)
         EditNewEpigraph(Sub(editor)
                             Dim grid = editor.DataGridView1
                             ' The six default epigraphs, numbered 1 to 6.
@@ -69,9 +59,5 @@ Public Class EpigraphEditorFollowUpTests
         Assert.Equal(New Object() {1, 2, 3, 4, 5, 6, 7, 8}, numbers.ToArray())
         Assert.Equal(7, rowsAfterUndo)
     End Sub
-
-    Private Shared Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
-        Return parent.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(AllControls(c)))
-    End Function
 
 End Class

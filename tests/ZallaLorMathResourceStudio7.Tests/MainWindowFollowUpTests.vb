@@ -69,8 +69,4 @@ Public Class MainWindowFollowUpTests
         Assert.Equal(ChrW(&HF106) & ChrW(&HF106) & ChrW(&HF107), New String(shown.Where(Function(c) c >= ChrW(&HF000)).ToArray()))
     End Sub
 
-    Private Shared Function AllControls(parent As Control) As IEnumerable(Of Control)
-        Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))
-    End Function
-
 End Class

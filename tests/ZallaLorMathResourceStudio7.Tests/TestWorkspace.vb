@@ -64,6 +64,11 @@ Friend Module TestWorkspace
         Return Nothing
     End Function
 
+    ''' <summary>The control and all the controls it holds, at any depth.</summary>
+    Friend Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(AllControls(c)))
+    End Function
+
 End Module
 
 ''' <summary>
@@ -90,6 +95,18 @@ Public MustInherit Class DialogAnsweringTests
 
     Protected Sub Answer(ByVal typeName As String, ByVal result As DialogResult, Optional ByVal everyOne As Boolean = False)
         Answer(typeName, Sub(f) f.DialogResult = result, everyOne)
+    End Sub
+
+    ''' <summary>The epigraph editor as a new epigraph's grid row opens it, with the default set; Cancel closes it.</summary>
+    Protected Sub EditNewEpigraph(ByVal inEditor As Action(Of DesignElements.FormEpigraphs))
+        Workspace.NewDocument()
+        Workspace.ActiveDocument.AddDesignElement("Epigraph")
+        Workspace.AppSettings.MyFilePaths.CurrentEpigraphsFilePath = String.Empty
+        Answer("FormEpigraphs", Sub(f)
+                                    inEditor(DirectCast(f, DesignElements.FormEpigraphs))
+                                    f.DialogResult = DialogResult.Cancel
+                                End Sub)
+        ActiveElement(Workspace.ActiveDocument).EditElement1()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
