@@ -976,14 +976,14 @@ Namespace DesignElements
 
         Private Sub Undo()
             ' The selected row is captured before the grid is reloaded, then selected again
-            ' afterwards.
+            ' afterwards, or the last row where the reloaded grid holds fewer.
             Dim rowIndex As Integer = Me.GetFirstSelectedGridRowIndex()
 
             m_epigraphs = Me.UndoRedo.UndoPull()
             ' False replaces the grid contents instead of appending the snapshot to them.
             Me.CollectionToGrid(m_epigraphs, False)
 
-            Me.DataGridView1.Rows(rowIndex).Selected = True
+            Me.DataGridView1.Rows(Math.Min(rowIndex, Me.DataGridView1.Rows.Count - 1)).Selected = True
 
             Me.UpdateUndoButtons()
         End Sub
@@ -994,7 +994,7 @@ Namespace DesignElements
             m_epigraphs = Me.UndoRedo.RedoPull()
             Me.CollectionToGrid(m_epigraphs, False)
 
-            Me.DataGridView1.Rows(rowIndex).Selected = True
+            Me.DataGridView1.Rows(Math.Min(rowIndex, Me.DataGridView1.Rows.Count - 1)).Selected = True
 
             Me.UpdateUndoButtons()
         End Sub

@@ -60,4 +60,31 @@ Public Class EpigraphEditorFollowUpTests
         Assert.Equal(7, rowsAfterUndo)
     End Sub
 
+    <Fact>
+    Public Sub UndoAndRedoSelectARowTheReloadedGridHolds()
+        Dim rows As New List(Of Integer)
+        ' "delete the selected rows?" Yes, then "save the changes?" No.
+        Answer("MessageBoxForm", DialogResult.Yes, False)
+        EditNewEpigraph(Sub(editor)
+                            Dim grid = editor.DataGridView1
+                            ' As Enter leaves it: the row typed, the new row below it current.
+                            TypeIntoNewRow(grid, "Well begun is half done.")
+                            grid.CurrentCell = grid.Rows(grid.NewRowIndex).Cells(1)
+                            editor.RadButtonElementUndo.PerformClick()
+                            rows.Add(grid.Rows.Count - 1)
+                            editor.RadButtonElementRedo.PerformClick()
+                            rows.Add(grid.Rows.Count - 1)
+                            grid.CurrentCell = grid.Rows(grid.NewRowIndex - 1).Cells(1)
+                            grid.Rows(grid.NewRowIndex - 1).Selected = True
+                            editor.RadButtonElementDeleteRow.PerformClick()
+                            Answer("MessageBoxForm", DialogResult.No, True)
+                            rows.Add(grid.Rows.Count - 1)
+                            editor.RadButtonElementUndo.PerformClick()
+                            rows.Add(grid.Rows.Count - 1)
+                            editor.RadButtonElementRedo.PerformClick()
+                            rows.Add(grid.Rows.Count - 1)
+                        End Sub)
+        Assert.Equal({6, 7, 6, 7, 6}, rows)
+    End Sub
+
 End Class
