@@ -14,14 +14,7 @@ Public Class AnswerSpacingTests
         Dim document = NewDocumentWithBasicAddition()
         document.AddDesignElement("Answer Bank")
 
-        Dim answers As New List(Of Items.CumulativeAnswerBlockItem)
-        For Each segment As PageSectionSegment In document.DocumentPages.Pages(0).SectionSegments
-            For Each column As PageSectionColumn In segment.Columns
-                For Each elementSegment As PageElementSegment In column.ElementSegments
-                    answers.AddRange(elementSegment.Items.OfType(Of Items.CumulativeAnswerBlockItem)())
-                Next
-            Next
-        Next
+        Dim answers = ShownAnswers(document)
         Assert.NotEmpty(answers)
         For Each answer In answers
             Assert.True(answer.ValueLabel.Left >= answer.NumberLabel.Left + answer.NumberLabel.ExactWidth() + 2, answer.NumberLabel.Text & answer.ValueLabel.Text)

@@ -18,18 +18,7 @@ Public Class FollowUpTests
 
         document.AddDesignElement("Answer Bank")
 
-        Dim shown As New List(Of String)
-        For Each page As Page In document.DocumentPages.Pages
-            For Each segment As PageSectionSegment In page.SectionSegments
-                For Each column As PageSectionColumn In segment.Columns
-                    For Each elementSegment As PageElementSegment In column.ElementSegments
-                        For Each answer In elementSegment.Items.OfType(Of Items.CumulativeAnswerBlockItem)()
-                            shown.Add(answer.FormattedValue)
-                        Next
-                    Next
-                Next
-            Next
-        Next
+        Dim shown = ShownAnswers(document).Select(Function(answer) answer.FormattedValue).ToList()
         Assert.Equal(expected, shown)
     End Sub
 

@@ -64,6 +64,21 @@ Friend Module TestWorkspace
         Return Nothing
     End Function
 
+    ''' <summary>The answer block and answer bank items the document's pages show, page by page.</summary>
+    Friend Function ShownAnswers(document As UDocumentView) As List(Of Items.CumulativeAnswerBlockItem)
+        Dim answers As New List(Of Items.CumulativeAnswerBlockItem)
+        For Each page As Page In document.DocumentPages.Pages
+            For Each segment As PageSectionSegment In page.SectionSegments
+                For Each column As PageSectionColumn In segment.Columns
+                    For Each elementSegment As PageElementSegment In column.ElementSegments
+                        answers.AddRange(elementSegment.Items.OfType(Of Items.CumulativeAnswerBlockItem)())
+                    Next
+                Next
+            Next
+        Next
+        Return answers
+    End Function
+
     ''' <summary>The control and all the controls it holds, at any depth.</summary>
     Friend Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
         Return parent.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(AllControls(c)))
