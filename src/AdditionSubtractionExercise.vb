@@ -141,7 +141,7 @@ Public Class AdditionSubtractionExercise
     End Sub
 
     Public Overrides Function Edit() As Boolean
-        Dim editor As New AdditionSubtractionEditor
+        Using editor As New AdditionSubtractionEditor
         editor.GroupBox1.Text = ExerciseNumber.Text
         For i As Integer = 0 To NumberGroup.Numbers.Count - 1
             editor.TextBoxArray(i).Text = CStr(NumberGroup.Numbers(i).DecimalValue)
@@ -158,6 +158,7 @@ Public Class AdditionSubtractionExercise
         Next
         CalculateSolution()
         Return True
+        End Using
     End Function
 
     Public Overrides Function Clone() As Object

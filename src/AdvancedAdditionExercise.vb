@@ -316,7 +316,7 @@ Public Class AdvancedAdditionExercise
     ''' </summary>
     Public Overrides Function Edit() As Boolean
 
-        Dim editor = New AdvancedAdditionEditor()
+        Using editor = New AdvancedAdditionEditor()
 
         editor.GroupBox1.Text = ExerciseNumber.Text
 
@@ -365,6 +365,7 @@ Public Class AdvancedAdditionExercise
         Else
             Return False
         End If
+        End Using
     End Function
 
     Public Overrides Function Clone() As Object

@@ -127,7 +127,7 @@ Public Class AnglesExercise
     End Sub
 
     Public Overrides Function Edit() As Boolean
-        Dim editor As AnglesEditor = New AnglesEditor()
+        Using editor As AnglesEditor = New AnglesEditor()
         editor.GroupBox1.Text = Me.ExerciseNumber.Text
         ' Only the sweep can be edited; the base angle stays as generated.
         editor.TextBox1.Text = CStr(ValueSet.AngleSweep)
@@ -149,6 +149,7 @@ Public Class AnglesExercise
         Else
             Return False
         End If
+        End Using
     End Function
 
     Public Overrides Function AcquireStringSolution() As String

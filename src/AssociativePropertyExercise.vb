@@ -341,7 +341,7 @@ Public Class AssociativePropertyExercise
     ''' throws on empty or non-numeric text in any box.
     ''' </summary>
     Public Overrides Function Edit() As Boolean
-        Dim editDialog As New AssociativePropertyEditor
+        Using editDialog As New AssociativePropertyEditor
 
         'Copy existing values to display control
         editDialog.GroupBox1.Text = ExerciseNumber.Text
@@ -373,6 +373,7 @@ Public Class AssociativePropertyExercise
             End If
         End If
         Return False
+        End Using
     End Function
 
     Public Overrides Function WriteXml(writer As Xml.XmlWriter) As Xml.XmlWriter

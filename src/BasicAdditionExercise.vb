@@ -42,7 +42,7 @@ Public Class BasicAdditionExercise
         ' enabled here.
         Const DECIMAL_NUMBER As Boolean = True
 
-        Dim mye As New BasicAdditionEditor
+        Using mye As New BasicAdditionEditor
         mye.GroupBox1.Text = Me.ExerciseNumber.Text
 
         ' setup data to be edited
@@ -85,6 +85,7 @@ Public Class BasicAdditionExercise
             ' On Cancel, the numbers and the solution are left unchanged.
             Return False
         End If
+        End Using
     End Function
 
     Public Overrides Function Clone() As Object

@@ -320,7 +320,7 @@ Public Class CircleNumbersExercise
     End Sub
     '*****************************************************************************************
     Public Overrides Function Edit() As Boolean
-        Dim dlg As New CircleNumbersEditor
+        Using dlg As New CircleNumbersEditor
         dlg.GroupBox1.Text = ExerciseNumber.Text
 
         Dim numberToAddToList As Decimal
@@ -352,6 +352,7 @@ Public Class CircleNumbersExercise
         Else
             Return False
         End If
+        End Using
 
     End Function
     Public Overrides Sub AdjustLocationLeft(leftAdjustment As Integer)

@@ -232,7 +232,7 @@ Public Class CommutativePropertyExercise
 
     Public Overrides Function Edit() As Boolean
 
-        Dim dlg As New CommutativePropertyEditor
+        Using dlg As New CommutativePropertyEditor
         dlg.GroupBox1.Text = ExerciseNumber.Text
         dlg.TextBox1.Text = CStr(ValueSet.Value1)
         dlg.TextBox2.Text = CStr(ValueSet.Value2)
@@ -250,6 +250,7 @@ Public Class CommutativePropertyExercise
             End If
         End If
         Return False
+        End Using
     End Function
 
 #Region " IO "

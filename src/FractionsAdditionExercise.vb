@@ -71,7 +71,7 @@ Public Class FractionsAdditionExercise
     End Sub
 
     Public Overrides Function Edit() As Boolean
-        Dim editor As New FractionsAdditionEditor
+        Using editor As New FractionsAdditionEditor
         ' The dialog caption shows this exercise's number.
         editor.GroupBox1.Text = Me.ExerciseNumber.Text
         editor.Setup(FractionValueGroup)
@@ -92,6 +92,7 @@ Public Class FractionsAdditionExercise
             ' On cancel nothing is changed and the caller is told no edit took place.
             Return False
         End If
+        End Using
     End Function
 
     Public Overrides Function Clone() As Object

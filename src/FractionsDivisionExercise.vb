@@ -60,7 +60,7 @@ Public Class FractionsDivisionExercise : Inherits FractionExercise
     End Sub
 
     Public Overrides Function Edit() As Boolean
-        Dim editor As New FractionsDivisionEditor
+        Using editor As New FractionsDivisionEditor
         editor.GroupBox1.Text = Me.ExerciseNumber.Text
         editor.Setup(Me.FractionValueGroup)
         Dim result As System.Windows.Forms.DialogResult = editor.ShowDialog
@@ -74,6 +74,7 @@ Public Class FractionsDivisionExercise : Inherits FractionExercise
         Else
             Return False
         End If
+        End Using
     End Function
 
     Public Overrides Function Clone() As Object

@@ -43,7 +43,7 @@ Public Class FractionsSubtractionExercise
     End Sub
 
     Public Overrides Function Edit() As Boolean
-        Dim editor As New FractionsAdditionEditor
+        Using editor As New FractionsAdditionEditor
         editor.GroupBox1.Text = Me.ExerciseNumber.Text
         editor.Setup(FractionValueGroup)
         If editor.ShowDialog() = DialogResult.OK Then
@@ -53,6 +53,7 @@ Public Class FractionsSubtractionExercise
             Return True
         End If
         Return False
+        End Using
     End Function
 
     Public Overrides Function Clone() As Object

@@ -1030,7 +1030,7 @@ Public Class MetricMeasure
     End Function
     ''' <summary>Launches the selector of the units of measure.</summary>
     Public Overrides Function EditElement1() As Boolean
-        Dim selector As New MetricMeasuresSelector(Me.Measures)
+        Using selector As New MetricMeasuresSelector(Me.Measures)
         Dim result As DialogResult = selector.ShowDialog()
         If result = Windows.Forms.DialogResult.OK Then
             Dim node As TreeNode
@@ -1055,6 +1055,7 @@ Public Class MetricMeasure
             'Return negative value.
             Return False
         End If
+        End Using
     End Function
 #End Region
 #Region " Clone "

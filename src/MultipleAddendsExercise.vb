@@ -329,7 +329,7 @@ Public Class MultipleAddendsExercise
     End Sub
 
     Public Overrides Function Edit() As Boolean
-        Dim editor As New MultipleAddendsEditor()
+        Using editor As New MultipleAddendsEditor()
         editor.GroupBox1.Text = Me.ExerciseNumber.Text
 
         ' Set fields on form
@@ -389,6 +389,7 @@ Public Class MultipleAddendsExercise
         Else
             Return False
         End If
+        End Using
     End Function
 
 

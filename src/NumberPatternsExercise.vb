@@ -166,7 +166,7 @@ Public Class NumberPatternsExercise
 
   Public Overrides Function Edit() As Boolean
     ' Configure editor dialog
-    Dim myEditor As New NumberPatternsEditor
+    Using myEditor As New NumberPatternsEditor
 
     myEditor.GroupBox1.Text = ExerciseNumber.Text
     myEditor.TextBox1.Text = ValueSet.Pattern
@@ -187,6 +187,7 @@ Public Class NumberPatternsExercise
 
     Return False
 
+    End Using
   End Function
 
   Public Overrides Function AcquireStringSolution() As String

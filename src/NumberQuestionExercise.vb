@@ -93,7 +93,7 @@ Public Class NumberQuestionExercise
 
 	Public Overrides Function Edit() As Boolean
 		Dim compare As Boolean = ValueSet.Kind = NumberQuestionKind.Compare
-		Dim editor As New NumberQuestionEditor(compare)
+		Using editor As New NumberQuestionEditor(compare)
 		editor.GroupBox1.Text = ExerciseNumber.Text
 		editor.TextBox1.Text = CStr(ValueSet.Value1)
 		editor.TextBox2.Text = CStr(ValueSet.Value2)
@@ -104,6 +104,7 @@ Public Class NumberQuestionExercise
 			Return True
 		End If
 		Return False
+		End Using
 	End Function
 
 	Public Overrides Function WriteXml(ByVal writer As XmlWriter) As XmlWriter

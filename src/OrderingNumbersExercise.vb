@@ -419,7 +419,7 @@ Public Class OrderingNumbersExercise
 
     Public Overrides Function Edit() As Boolean
 
-        Dim editor As New OrderingNumbersEditor
+        Using editor As New OrderingNumbersEditor
         editor.GroupBox1.Text = Me.ExerciseNumber.Text
 
         'Numbers
@@ -458,6 +458,7 @@ Public Class OrderingNumbersExercise
             Return False
 
         End If
+        End Using
 
     End Function
 

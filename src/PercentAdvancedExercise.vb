@@ -206,7 +206,7 @@ Public Class PercentAdvancedExercise
 
     Public Overrides Function Edit() As Boolean
 
-        Dim myEditor As New PercentAdvancedEditor
+        Using myEditor As New PercentAdvancedEditor
 
         myEditor.GroupBox1.Text = ExerciseNumber.Text
         myEditor.TextBox1.Text = CStr(_valueSet.Percent)
@@ -229,6 +229,7 @@ Public Class PercentAdvancedExercise
         End If
 
         Return False
+        End Using
     End Function
 
     Public Overrides Function AcquireStringSolution() As String

@@ -224,7 +224,7 @@ Public Class PercentBasicExercise
     ''' </summary>
     ''' <returns></returns>
     Public Overrides Function Edit() As Boolean
-        Dim myEditor As New PercentBasicEditor
+        Using myEditor As New PercentBasicEditor
         myEditor.GroupBox1.Text = Me.ExerciseNumber.Text
         ' The Integer values are shown through implicit conversion to String.
         myEditor.TextBox1.Text = _valueSet.Percent
@@ -241,6 +241,7 @@ Public Class PercentBasicExercise
             End If
         End If
         Return False
+        End Using
     End Function
     ''' <summary>
     ''' Returns string representation of the solution.

@@ -312,7 +312,7 @@ Public Class PercentDecimalsExercise
     End Function
 
     Public Overrides Function Edit() As Boolean
-        Dim editor As New PercentDecimalsEditor
+        Using editor As New PercentDecimalsEditor
         editor.GroupBox1.Text = Me.ExerciseNumber.Text
         editor.Setup(ValueSet.Percent)
 
@@ -328,6 +328,7 @@ Public Class PercentDecimalsExercise
         Else
             Return False
         End If
+        End Using
     End Function
 
     Public Overrides Function Clone() As Object

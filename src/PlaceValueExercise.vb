@@ -101,7 +101,7 @@ Public Class PlaceValueExercise
 
 	''' <summary> A new value gets a new digit to name. </summary>
 	Public Overrides Function Edit() As Boolean
-		Dim editor As New PlaceValueEditor
+		Using editor As New PlaceValueEditor
 		editor.GroupBox1.Text = ExerciseNumber.Text
 		editor.TextBox1.Text = CStr(ValueSet.DecimalValue)
 		If editor.ShowDialog() = DialogResult.OK Then
@@ -113,6 +113,7 @@ Public Class PlaceValueExercise
 			Return True
 		End If
 		Return False
+		End Using
 	End Function
 
 	Public Overrides Function WriteXml(ByVal writer As XmlWriter) As XmlWriter

@@ -89,7 +89,7 @@ Public Class RomanNumeralsExercise
 	''' The editor takes the Arabic value; question and answer follow from it in the same direction.
 	''' </summary>
 	Public Overrides Function Edit() As Boolean
-		Dim editor As New RomanNumeralsEditor
+		Using editor As New RomanNumeralsEditor
 		editor.GroupBox1.Text = ExerciseNumber.Text
 		editor.TextBox1.Text = CStr(ValueSet.NumericValue)
 		If editor.ShowDialog() = DialogResult.OK AndAlso editor.TextBox1.Text <> String.Empty Then
@@ -98,6 +98,7 @@ Public Class RomanNumeralsExercise
 			Return True
 		End If
 		Return False
+		End Using
 	End Function
 
 	''' <summary> Attribute order is the one RomanNumerals.ReadElement reads. </summary>

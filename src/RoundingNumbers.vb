@@ -270,7 +270,7 @@ Public Class RoundingNumbersExercise
 
 	''' <summary> A new value keeps the place it is rounded to, when it has that place. </summary>
 	Public Overrides Function Edit() As Boolean
-		Dim editor As New PlaceValueEditor
+		Using editor As New PlaceValueEditor
 		editor.GroupBox1.Text = ExerciseNumber.Text
 		editor.TextBox1.Text = CStr(ValueSet.DecimalValue)
 		If editor.ShowDialog() = DialogResult.OK Then
@@ -282,6 +282,7 @@ Public Class RoundingNumbersExercise
 			Return True
 		End If
 		Return False
+		End Using
 	End Function
 
 	Public Overrides Function WriteXml(ByVal writer As XmlWriter) As XmlWriter

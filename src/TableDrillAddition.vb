@@ -290,7 +290,7 @@ Public Class TableDrillAdditionExercise
 #Region "Edit exercises and clone"
 
     Public Overrides Function Edit() As Boolean
-        Dim MyEditor As New TableDrillAdditionEditor(MyValuesTable)
+        Using MyEditor As New TableDrillAdditionEditor(MyValuesTable)
         MyEditor.GroupBox1.Text = ExerciseNumber.Text
         Dim dr As DialogResult = MyEditor.ShowDialog
         ' UpdateValuesTable runs only on OK, so Cancel leaves the values unchanged.
@@ -305,6 +305,7 @@ Public Class TableDrillAdditionExercise
         Else
             Return False
         End If
+        End Using
     End Function
 
     Public Overrides Function Clone() As Object

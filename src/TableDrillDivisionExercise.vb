@@ -87,7 +87,7 @@ Public Class TableDrillDivisionExercise
     ''' Override.
     ''' </summary>
     Public Overrides Function Edit() As Boolean
-        Dim edtr As New TableDrillDivisionEditor(MyValuesTable)
+        Using edtr As New TableDrillDivisionEditor(MyValuesTable)
         edtr.GroupBox1.Text = ExerciseNumber.Text
         Dim dr As DialogResult = edtr.ShowDialog()
 
@@ -104,6 +104,7 @@ Public Class TableDrillDivisionExercise
         End If
 
         Return False
+        End Using
     End Function
 
     ''' <summary>

@@ -154,12 +154,13 @@ Public Class TimeConversions
 
 	''' <summary>Opens the selector of unit pairs; OK makes a new set.</summary>
 	Public Overrides Function EditElement1() As Boolean
-		Dim selector As New TimeConversionSelector(ConversionPairs)
+		Using selector As New TimeConversionSelector(ConversionPairs)
 		If selector.ShowDialog() = Windows.Forms.DialogResult.OK Then
 			ExerciseSetGenerate()
 			Return True
 		End If
 		Return False
+		End Using
 	End Function
 
 	Public Overrides Function Clone() As Object

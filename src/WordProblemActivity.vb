@@ -277,7 +277,7 @@ Public MustInherit Class WordProblemActivity
         End If
         ' The editor works on a Clone, and the result is copied back only on OK, so cancelling
         ' leaves ProblemObjects1 as it was.
-        Dim editor As New WordProblems.ProblemObjects1Editor(CType(ProblemObjects1.Clone, MyCollections.TCollection(Of WordProblems.ProblemObject)), Objects1FilePath)
+        Using editor As New WordProblems.ProblemObjects1Editor(CType(ProblemObjects1.Clone, MyCollections.TCollection(Of WordProblems.ProblemObject)), Objects1FilePath)
         Dim result As DialogResult = editor.ShowDialog
         If result = Windows.Forms.DialogResult.OK Then
             ProblemObjects1 = CType(editor.ProblemObjects.Clone, MyCollections.TCollection(Of WordProblems.ProblemObject))
@@ -295,6 +295,7 @@ Public MustInherit Class WordProblemActivity
         Else
             Return False
         End If
+        End Using
     End Function
 
 
@@ -302,7 +303,7 @@ Public MustInherit Class WordProblemActivity
         If ProblemNames Is Nothing Then
             LoadProblemNames()
         End If
-        Dim editor As New WordProblems.ProblemNamesEditor(CType(ProblemNames.Clone, MyCollections.TCollection(Of WordProblems.ProblemName)), NamesFilePath)
+        Using editor As New WordProblems.ProblemNamesEditor(CType(ProblemNames.Clone, MyCollections.TCollection(Of WordProblems.ProblemName)), NamesFilePath)
         Dim result As DialogResult = editor.ShowDialog
         If result = Windows.Forms.DialogResult.OK Then
             ProblemNames = CType(editor.ProblemNames.Clone, MyCollections.TCollection(Of WordProblems.ProblemName))
@@ -318,13 +319,14 @@ Public MustInherit Class WordProblemActivity
         Else
             Return False
         End If
+        End Using
     End Function
 
     Public Overrides Function EditElement4() As Boolean
         If ProblemShoppingItems Is Nothing Then
             LoadProblemShoppingItems()
         End If
-        Dim editor As New ConsumerMath.ShoppingItemsEditor(CType(ProblemShoppingItems.Clone, MyCollections.TCollection(Of ConsumerMath.ShoppingItem)), ShoppingItemsFilePath)
+        Using editor As New ConsumerMath.ShoppingItemsEditor(CType(ProblemShoppingItems.Clone, MyCollections.TCollection(Of ConsumerMath.ShoppingItem)), ShoppingItemsFilePath)
         Dim result As DialogResult = editor.ShowDialog
         If result = Windows.Forms.DialogResult.OK Then
             ProblemShoppingItems = CType(editor.ShoppingItems.Clone, MyCollections.TCollection(Of ConsumerMath.ShoppingItem))
@@ -340,6 +342,7 @@ Public MustInherit Class WordProblemActivity
         Else
             Return False
         End If
+        End Using
     End Function
 
     Public Overrides Function EditElement5() As Boolean
@@ -348,7 +351,7 @@ Public MustInherit Class WordProblemActivity
         End If
         ' The second object list uses the same editor type as the first. The result is read from
         ' its ProblemObjects property.
-        Dim editor As New WordProblems.ProblemObjects1Editor(CType(ProblemObjects2.Clone, MyCollections.TCollection(Of WordProblems.ProblemObject)), Objects2FilePath)
+        Using editor As New WordProblems.ProblemObjects1Editor(CType(ProblemObjects2.Clone, MyCollections.TCollection(Of WordProblems.ProblemObject)), Objects2FilePath)
         Dim result As DialogResult = editor.ShowDialog
         If result = Windows.Forms.DialogResult.OK Then
             ProblemObjects2 = CType(editor.ProblemObjects.Clone, MyCollections.TCollection(Of WordProblems.ProblemObject))
@@ -364,5 +367,6 @@ Public MustInherit Class WordProblemActivity
         Else
             Return False
         End If
+        End Using
     End Function
 End Class

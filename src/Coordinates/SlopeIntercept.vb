@@ -561,7 +561,7 @@ CheckDone:
 
     Public Overrides Function EditElement1() As Boolean
 
-        Dim frm = New FormFontDialog
+        Using frm = New FormFontDialog
         frm.MyFont = GridFont
 
         ' Cancelling the dialog leaves GridFont unchanged.
@@ -571,6 +571,7 @@ CheckDone:
         Else
             Return False
         End If
+        End Using
 
     End Function
 

@@ -102,7 +102,7 @@ Public Class MeasuringLinesExercise
     End Sub
 
     Public Overrides Function Edit() As Boolean
-        Dim Editor As New MeasuringLinesEditor
+        Using Editor As New MeasuringLinesEditor
         Editor.GroupBox1.Text = Me.ExerciseNumber.Text
         Editor.TextBox1.Text = CStr(Me.CurrentValueSet.RawLineLength)
 
@@ -120,6 +120,7 @@ Public Class MeasuringLinesExercise
         End Select
 
         Return False
+        End Using
 
     End Function
 

@@ -639,7 +639,7 @@ Public Class Polygons
     
     Public Overrides Function EditElement1() As Boolean
 
-        Dim editor As New PolygonSelector(Me.PolygonItems)
+        Using editor As New PolygonSelector(Me.PolygonItems)
         Dim result As DialogResult = editor.ShowDialog()
 
         If result = DialogResult.OK Then
@@ -659,6 +659,7 @@ Public Class Polygons
         Else
             Return False
         End If
+        End Using
 
     End Function
 

@@ -728,7 +728,7 @@ Public Class BarGraphs
     ''' XValue matches the new names. Cancel leaves everything unchanged.
     ''' </summary>
     Public Overrides Function EditElement1() As Boolean
-        Dim f As New DataItemsEditor(DataLabels)
+        Using f As New DataItemsEditor(DataLabels)
         Dim result As DialogResult = f.ShowDialog()
         If result = DialogResult.OK Then
             _dataLabels = f.DataLabels
@@ -737,6 +737,7 @@ Public Class BarGraphs
         Else
             Return False
         End If
+        End Using
     End Function
 
 #End Region

@@ -652,7 +652,7 @@ Namespace MakeALineGraph
         ''' because every point's XValue holds a label name. On Cancel nothing changes.
         ''' </summary>
         Public Overrides Function EditElement1() As Boolean
-            Dim editor As DataItemsEditor = New DataItemsEditor(DataLabels)
+            Using editor As DataItemsEditor = New DataItemsEditor(DataLabels)
             Dim result As DialogResult = editor.ShowDialog
             If result = DialogResult.OK Then
                 _dataLabels = editor.DataLabels
@@ -660,6 +660,7 @@ Namespace MakeALineGraph
                 Return True
             End If
             Return False
+            End Using
         End Function
         ''' <summary>
         ''' In this method only _valueSets gets its own copy. MemberwiseClone leaves _dataLabels and

@@ -190,12 +190,13 @@ Public Class MetricConversion
 	End Sub
 
 	Public Overrides Function EditElement1() As Boolean
-		Dim selector As New MetricConversionSelector(Conversions)
+		Using selector As New MetricConversionSelector(Conversions)
 		If selector.ShowDialog() = Windows.Forms.DialogResult.OK Then
 			ExerciseSetGenerate()
 			Return True
 		End If
 		Return False
+		End Using
 	End Function
 
 	Public Overrides Function Clone() As Object

@@ -279,13 +279,14 @@ Public MustInherit Class NumberLinesActivity
     End Function
 
     Public Overrides Function EditElement1() As Boolean
-        Dim frm = New FormFontDialog
+        Using frm = New FormFontDialog
         frm.MyFont = LineFont
         If frm.ShowDialog = DialogResult.OK Then
             LineFont = frm.MyFont
             Return True
         End If
         Return False
+        End Using
     End Function
 
 #End Region

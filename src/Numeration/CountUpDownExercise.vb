@@ -58,7 +58,7 @@ Public Class CountUpDownExercise : Inherits Exercise
     ''' are stored.
     ''' </summary>
     Public Overrides Function Edit() As Boolean
-        Dim editor As New CountUpDownEditor
+        Using editor As New CountUpDownEditor
         editor.GroupBox1.Text = ExerciseNumber.Text
         editor.TextBox1.Text = _valueSet.CountFrom
         editor.TextBox2.Text = _valueSet.CountBy
@@ -74,6 +74,7 @@ Public Class CountUpDownExercise : Inherits Exercise
         End If
 
         Return False
+        End Using
     End Function
 
     ''' <param name="leftAdjustment">Left adjustment pixels</param>

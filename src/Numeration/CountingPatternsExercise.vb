@@ -63,7 +63,7 @@ Namespace Numeration
         End Sub
 
         Public Overrides Function Edit() As Boolean
-            Dim editCP As New CountingPatternsEditor
+            Using editCP As New CountingPatternsEditor
             editCP.GroupBox1.Text = ExerciseNumber.Text
             editCP.TextBox1.Text = CStr(m_valueSet.CountFrom)
             editCP.TextBox2.Text = CStr(m_valueSet.CountBy)
@@ -83,6 +83,7 @@ Namespace Numeration
                 End If
             End If
             Return False
+            End Using
         End Function
 
         Public Overrides Sub AdjustLocationLeft(ByVal leftAdjustment As Integer)

@@ -281,7 +281,7 @@ Public Class GreatestCommonFactorExercise
     ''' the next RefreshStructureFormat.
     ''' </summary>
     Public Overrides Function Edit() As Boolean
-        Dim form As New GreatestCommonFactorEditor
+        Using form As New GreatestCommonFactorEditor
         form.GroupBox1.Text = Me.ExerciseNumber.Text
         form.TextBox1.Text = CStr(Me.m_valueSet.Value1)
         form.TextBox2.Text = CStr(Me.m_valueSet.Value2)
@@ -302,6 +302,7 @@ Public Class GreatestCommonFactorExercise
         Else
             Return False
         End If
+        End Using
     End Function
 
     Public Overrides Function AcquireStringSolution() As String

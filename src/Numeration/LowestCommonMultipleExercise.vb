@@ -293,7 +293,7 @@ Namespace Numeration
         End Sub
 
         Public Overrides Function Edit() As Boolean
-            Dim myLowestCommonMultipleEditor As New LowestCommonMultipleEditor
+            Using myLowestCommonMultipleEditor As New LowestCommonMultipleEditor
 
             With myLowestCommonMultipleEditor
                 .GroupBox1.Text = ExerciseNumber.Text
@@ -324,6 +324,7 @@ Namespace Numeration
             Else
                 Return False
             End If
+            End Using
         End Function
 
         Public Overrides Function AcquireStringSolution() As String
