@@ -338,6 +338,7 @@ Public Class AdvancedAdditionExercise
                     ' CDec and the dialog's Decimal.TryParse both use the current culture, so text
                     ' that passed validation converts here.
                     valueTemp = CDec(editor.TextBoxArray(textboxCounter).Text)
+                    If tempNumber.Currency Then valueTemp = Math.Round(valueTemp, 2, MidpointRounding.AwayFromZero)
                     tempNumber.DecimalPlaces = Utilities.GetNumberOfDecimalPlaces(valueTemp)
                     If tempNumber.Currency = True Then
                         ' Currency values always end with two decimal places. Values with 0 or 1

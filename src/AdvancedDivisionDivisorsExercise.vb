@@ -145,6 +145,7 @@ Public Class AdvancedDivisionDivisorsExercise
         ' The extra 4 is the gap between the divisor and the dividend, the same gap
         ' SetLocationLeftVertical leaves.
         iW += Me.Labels.Item("divisor").Width + 4
+        If FormWorkspace.AppSettings.VerticalDivisionFormat <> 0 Then iW = Me.Labels.Item("dividend").Width + 2 + Math.Max(Me.Labels.Item("divisor").Width, Me.Labels.Item("answer").Width)
         Me.InnerWidth = iW
         Me.OuterWidth = iW + Me.ExerciseNumberingAreaWidth
     End Sub
@@ -325,6 +326,7 @@ Public Class AdvancedDivisionDivisorsExercise
             For Each n In Me.NumberGroup.Numbers
                 If f.TextBoxArray(i).Text <> String.Empty Then
                     x = CType(f.TextBoxArray(i).Text, Decimal)
+                    If n.Currency Then x = Math.Round(x, 2, MidpointRounding.AwayFromZero)
                     n.DecimalPlaces = MyMath.Utilities.GetNumberOfDecimalPlaces(x)
                     ' Currency amounts are scaled by 10 or 100 so that entries with fewer places
                     ' match the fixed 2 places set below; for example, 3 becomes 300.

@@ -414,6 +414,7 @@ Public Class AdvancedDivisionExercise
                     ' CDec uses the current culture, the same as the Decimal.TryParse check in the
                     ' editor.
                     Dim d As Decimal = CDec(editor.TextBoxArray(i).Text)
+                    If n.Currency Then d = Math.Round(d, 2, MidpointRounding.AwayFromZero)
                     n.DecimalPlaces = MyMath.Utilities.GetNumberOfDecimalPlaces(d)
                     If (n.Currency) Then
                         ' A currency value always ends up with two decimal places. A one-place

@@ -384,6 +384,7 @@ Public Class AdvancedDivisionNoRemaindersExercise
                 ' An empty box stores 0; an empty divisor then yields a solution of 0.
                 If editor.TextBoxArray(num).Text = String.Empty = False Then
                     tempdec = editor.TextBoxArray(num).Text
+                    If tempNum.Currency Then tempdec = Math.Round(tempdec, 2, MidpointRounding.AwayFromZero)
                     tempNum.DecimalPlaces = Utilities.GetNumberOfDecimalPlaces(tempdec)
                     ' Currency values are scaled to two implied decimal places: 3.5 becomes 35 and
                     ' 3 becomes 300.

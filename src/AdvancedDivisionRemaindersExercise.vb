@@ -598,6 +598,7 @@ Public Class AdvancedDivisionRemaindersExercise
                 If CStr(myEditor.TextBoxArray(index).Text) <> String.Empty Then
 
                     variableDecimal = CDec(myEditor.TextBoxArray(index).Text)
+                    If number.Currency Then variableDecimal = Math.Round(variableDecimal, 2, MidpointRounding.AwayFromZero)
 
                     number.DecimalPlaces = Utilities.GetNumberOfDecimalPlaces(variableDecimal)
 

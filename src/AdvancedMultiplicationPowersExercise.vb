@@ -375,6 +375,7 @@ Public Class AdvancedMultiplicationPowersExercise
                 ' throws if the text is not numeric.
                 If Not frm.TextBoxArray(i).Text = String.Empty Then
                     Dim tmpDec As Decimal = CDec(frm.TextBoxArray(i).Text)
+                    If tmpNum.Currency Then tmpDec = Math.Round(tmpDec, 2, MidpointRounding.AwayFromZero)
                     tmpNum.DecimalPlaces = Utilities.GetNumberOfDecimalPlaces(tmpDec)
                     ' Currency values are scaled so they always carry two decimal places: one
                     ' place is multiplied by 10, none by 100.

@@ -398,6 +398,7 @@ Public Class AdvancedSubtractionExercise
                 Dim decimalValue As Decimal
                 If editor.TextBoxArray(n).Text <> String.Empty Then
                     decimalValue = editor.TextBoxArray(n).Text
+                    If number.Currency Then decimalValue = Math.Round(decimalValue, 2, MidpointRounding.AwayFromZero)
                     number.DecimalPlaces = MyMath.Utilities.GetNumberOfDecimalPlaces(decimalValue)
                     If number.Currency = True Then
                         ' Currency values are kept with two decimal places, so an entry like 3.5
