@@ -391,7 +391,7 @@ Public Class AdvancedDivisionExercise
     End Sub
 
     Public Overrides Function [Edit]() As Boolean
-        Dim editor As New AdvancedDivisionEditor
+        Using editor As New AdvancedDivisionEditor
 
         editor.GroupBox1.Text = Me.ExerciseNumber.Text
 
@@ -443,6 +443,7 @@ Public Class AdvancedDivisionExercise
         Else
             Return False
         End If
+        End Using
 
     End Function
 
