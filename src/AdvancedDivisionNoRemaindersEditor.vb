@@ -58,8 +58,8 @@ Public Class AdvancedDivisionNoRemaindersEditor
             End If
         Next
 
-        ' This compares text, so it matches the literal "0" rather than the parsed value.
-        If TextBox2.Text = CStr(0) Then
+        ' This compares the parsed value, so any written form of zero is matched.
+        If Decimal.Parse(TextBox2.Text) = 0D Then
             MsgBox("Divisor cannot be 0.", MsgBoxStyle.Exclamation, Application.ProductName)
             TextBox2.SelectionStart = 0
             TextBox2.SelectionLength = 20
