@@ -189,6 +189,7 @@ Public Class AdvancedDivisionExercise
         End If
 
         w += (Me.Labels.Item("divisor").Width + verticalSpacing)
+        If FormWorkspace.AppSettings.VerticalDivisionFormat <> 0 Then w = Me.Labels.Item("dividend").Width + 2 + Math.Max(Me.Labels.Item("divisor").Width, Me.Labels.Item("answer").Width)
 
         Me.InnerWidth = w
         Me.OuterWidth = w + Me.ExerciseNumberingAreaWidth

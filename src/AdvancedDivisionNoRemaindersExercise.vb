@@ -174,6 +174,9 @@ Public Class AdvancedDivisionNoRemaindersExercise
             w = Labels("answer").Width
         End If
         w = w + Labels("divisor").Width + 4
+        If FormWorkspace.AppSettings.VerticalDivisionFormat <> 0 Then
+            w = Labels("dividend").Width + 2 + Math.Max(Labels("answer").Width, Labels("divisor").Width)
+        End If
         InnerWidth = w
         OuterWidth = w + ExerciseNumberingAreaWidth
     End Sub

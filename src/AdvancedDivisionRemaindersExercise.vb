@@ -283,6 +283,7 @@ Public Class AdvancedDivisionRemaindersExercise
 
         '' add in the width of the divisor
         i += Me.Labels("divisor").Width + 4I
+        If My.Forms.FormWorkspace.AppSettings.VerticalDivisionFormat <> Enumerations.VerticalDivisionFormatEnum.VerticalDivisionFormat_Standard Then i = Me.Labels("dividend").Width + 2I + Math.Max(Me.Labels("divisor").Width, Me.Labels("answer").Width)
 
         '' assign value
         Me.InnerWidth = i
