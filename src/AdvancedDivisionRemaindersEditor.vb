@@ -90,7 +90,7 @@ Public Class AdvancedDivisionRemaindersEditor
         Next
 
         '' check that divisor is not 0
-        If Me.TextBox2.Text = CStr(0) Then
+        If Decimal.Parse(Me.TextBox2.Text) = 0D Then
 
             MsgBox("Divisor cannot be 0.", vbExclamation, Application.ProductName)
 
