@@ -570,7 +570,7 @@ Public Class AdvancedDivisionRemaindersExercise
     ''' </summary>
     Public Overrides Function Edit() As Boolean
 
-        Dim myEditor As New AdvancedDivisionEditor
+        Using myEditor As New AdvancedDivisionEditor
         myEditor.GroupBox1.Text = MyBase.ExerciseNumber.Text
 
         '' set edit boxes
@@ -649,6 +649,7 @@ Public Class AdvancedDivisionRemaindersExercise
         Else
             Return False
         End If
+        End Using
     End Function
 
     ''' <summary>
