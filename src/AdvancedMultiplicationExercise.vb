@@ -388,7 +388,7 @@ Public Class AdvancedMultiplicationExercise
     ''' </summary>
     Public Overrides Function Edit() As Boolean
 
-        Dim Editor As New AdvancedMultiplicationEditor
+        Using Editor As New AdvancedMultiplicationEditor
 
         Editor.GroupBox1.Text = ExerciseNumber.Text
 
@@ -415,6 +415,10 @@ Public Class AdvancedMultiplicationExercise
 
                     If Number.Currency = True Then
                         ' scale decimal to proper currency place
+                        If Number.DecimalPlaces > 2 Then
+                            NewDecimal = Math.Round(NewDecimal, 2)
+                            Number.DecimalPlaces = Utilities.GetNumberOfDecimalPlaces(NewDecimal)
+                        End If
                         If Number.DecimalPlaces = 1 Then NewDecimal *= 10
                         If Number.DecimalPlaces = 0 Then NewDecimal *= 100
                         ' change DecimalPlaces to 2 for cents
@@ -439,6 +443,8 @@ Public Class AdvancedMultiplicationExercise
         Else
             Return False
         End If
+
+        End Using
 
     End Function
 
