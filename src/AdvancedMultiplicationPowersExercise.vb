@@ -355,7 +355,7 @@ Public Class AdvancedMultiplicationPowersExercise
     End Sub
 
     Public Overrides Function Edit() As Boolean
-        Dim frm As New AdvancedMultiplicationEditor
+        Using frm As New AdvancedMultiplicationEditor
         frm.GroupBox1.Text = ExerciseNumber.Text
 
         Dim tmpNum As Number
@@ -400,6 +400,7 @@ Public Class AdvancedMultiplicationPowersExercise
         Else
             Return False
         End If
+        End Using
 
     End Function
 
