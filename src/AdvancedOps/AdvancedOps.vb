@@ -188,9 +188,10 @@ Namespace AdvancedOps
         End Function
 
         Public Overrides Sub AcquireImageSolution(myGraphics As Graphics)
-            Dim myStringFormat As New StringFormat
-            ' Draws with the key shown, but without the exercise number or the answer lines.
-            DrawForAnswerBlock(myGraphics, 0, 0, 1, myStringFormat, True, False)
+            Using myStringFormat As New StringFormat
+                ' Draws with the key shown, but without the exercise number or the answer lines.
+                DrawForAnswerBlock(myGraphics, 0, 0, 1, myStringFormat, True, False)
+            End Using
         End Sub
 
         Public Sub DrawForAnswerBlock(graphics As Graphics, offsetLeft As Integer, offsetTop As Integer, zoom As Single, myStringFormat As StringFormat, drawKey As Boolean, toPrinter As Boolean)
@@ -228,7 +229,7 @@ Namespace AdvancedOps
         End Function
 
         Public Overrides Function Edit() As Boolean
-            Dim editor As New FindOperatorsEditor
+            Using editor As New FindOperatorsEditor
             With editor
                 .GroupBox1.Text = MyBase.ExerciseNumber.Text
                 ' Rebuilds the editable text from the stored components. Exponent values get a "^"
@@ -259,6 +260,7 @@ Namespace AdvancedOps
                     Return False
                 End If
             End With
+            End Using
         End Function
 
         Private Function GetModifiedParseComponents(parsecomponents As TCollection(Of ParseComponent)) As TCollection(Of ParseComponent)
@@ -465,7 +467,7 @@ Namespace AdvancedOps
         End Function
 
         Public Overrides Function Edit() As Boolean
-            Dim editor As New MultipleOperationsEditor
+            Using editor As New MultipleOperationsEditor
             With editor
                 .GroupBox1.Text = MyBase.ExerciseNumber.Text
                 For Each parsecomponent As ParseComponent In Expression.ParseComponents
@@ -489,6 +491,7 @@ Namespace AdvancedOps
                     Return False
                 End If
             End With
+            End Using
         End Function
 
         Public Overrides Function Clone() As Object
