@@ -82,6 +82,7 @@ Public Class DisplayComponent
 
         myBrush.Dispose()
         myFont.Dispose()
+        myDisplayStringFormat.Dispose()
     End Sub
 
     ''' <summary>
