@@ -487,6 +487,7 @@ Namespace AdvancedOps
                         ' list still holds NumberOfExercises expressions. DuplicateCount records
                         ' how many of these were kept.
                         If count = 1000 Then
+                            HideOperators(expression)
                             expression.Process()
                             DuplicateCount += 1
                         Else
