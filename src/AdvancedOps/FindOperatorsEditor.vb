@@ -179,11 +179,11 @@ Public Class FindOperatorsEditor
                     lastBracket = False
                     reserializedString &= c.Value
 
-                ' A parenthesis opens with "*" only after a number or ")", so "2(3)" becomes
-                ' "2*(3)". After "]" or "}" no "*" is added.
+                ' A parenthesis opens with "*" after a number, ")", "]" or "}", so "2(3)" becomes
+                ' "2*(3)".
                 Case AdvancedOpsComponentTypeEnumeration.LeftParenthesis
                     ''If C. add multiplication sign * between numbers preceding or following
-                    If lastParenthesis Or lastNumberInteger Then
+                    If lastParenthesis Or lastBracket Or lastCurlyBrace Or lastNumberInteger Then
                         reserializedString &= "*"
                         reserializedString &= c.Value
                     Else
@@ -221,7 +221,7 @@ Public Class FindOperatorsEditor
                     lastCurlyBrace = False
 
                 ' A number right after a closing parenthesis, bracket or brace gets a "*" in
-                ' front, so ")3" becomes ")*3". After that "*", lastNumberInteger stays False.
+                ' front, so ")3" becomes ")*3". After that "*", lastNumberInteger is set to True.
                 Case AdvancedOpsComponentTypeEnumeration.NumberInteger, _
                   AdvancedOpsComponentTypeEnumeration.NumberDecimal
 
@@ -229,7 +229,7 @@ Public Class FindOperatorsEditor
                     If lastNumberInteger Or lastParenthesis Or lastBracket Or lastCurlyBrace Then
                         reserializedString &= "*"
                         reserializedString &= c.Value
-                        lastNumberInteger = False
+                        lastNumberInteger = True
                     Else
                         reserializedString &= c.Value
                         lastNumberInteger = True

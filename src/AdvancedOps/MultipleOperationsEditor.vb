@@ -153,10 +153,9 @@ Public Class MultipleOperationsEditor
                     NewExpression &= oParseComponent.Value
 
                 Case AdvancedOpsComponentTypeEnumeration.LeftParenthesis
-                    ' An opening parenthesis gets "*" only after a number or a ")". Brackets and
-                    ' braces each pair only with their own kind. "2(3+1)" becomes "2*(3+1)" and
-                    ' "(1)(2)" becomes "(1)*(2)".
-                    If PrevCharRParenth = True Or PrevCharNum = True Then
+                    ' An opening parenthesis gets "*" after a number, ")", "]" or "}". "2(3+1)"
+                    ' becomes "2*(3+1)" and "(1)(2)" becomes "(1)*(2)".
+                    If PrevCharRParenth = True Or PrevCharRBracket = True Or PrevCharRCurlyBrace = True Or PrevCharNum = True Then
                         NewExpression &= "*"
                         NewExpression &= oParseComponent.Value
                     Else

@@ -102,10 +102,9 @@ Namespace AdvancedOps
                         lastComponentRightBracket = False
                         _ParseValue &= currentComponent.Value
                     Case AdvancedOpsComponentTypeEnumeration.LeftParenthesis
-                        ' An opening parenthesis gets '*' only after a closing parenthesis or a
-                        ' number not itself preceded by a closing mark, so "(2+3)(4)" becomes
-                        ' "(2+3)*(4)". A closing bracket or brace before it adds nothing.
-                        If lastComponentRightParen OrElse lastComponentExponent Then
+                        ' An opening parenthesis gets '*' after a closing mark or a number, so
+                        ' "(2+3)(4)" becomes "(2+3)*(4)".
+                        If lastComponentRightParen OrElse lastComponentRightBracket OrElse lastComponentRightBrace OrElse lastComponentExponent Then
                             _ParseValue &= "*"
                             _ParseValue &= currentComponent.Value
                         Else

@@ -291,7 +291,7 @@ Namespace AdvancedOps
                         isPreviousBracket = False
                         expressionString &= component.Value
                     Case AdvancedOpsComponentTypeEnumeration.LeftParenthesis
-                        If isPreviousParen Or isPreviousNumber Then
+                        If isPreviousParen Or isPreviousBracket Or isPreviousCBrace Or isPreviousNumber Then
                             expressionString &= "*"
                             expressionString &= component.Value
                         Else
