@@ -201,7 +201,7 @@ Public Class MultipleOperationsEditor
                                 NewExpression &= "*"
                                 ' For example, "(2)3" becomes "(2)*3".
                                 NewExpression &= oParseComponent.Value
-                                PrevCharNum = False
+                                PrevCharNum = True
                             Else
                                 NewExpression &= oParseComponent.Value
                                 PrevCharNum = True
