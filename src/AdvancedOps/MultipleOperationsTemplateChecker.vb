@@ -52,11 +52,15 @@ Public Class MultipleOperationsTemplateChecker
         mySize.Height = Me.PictureBox1.Height
         ' The bitmap matches the picture box's current size, so anything drawn beyond it is cut
         ' off.
+        Dim oldImage As Image = Me.PictureBox1.Image
         Me.PictureBox1.Image = New Bitmap(mySize.Width, mySize.Height)
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         Dim myGraphics As Graphics = Graphics.FromImage(Me.PictureBox1.Image)
         myGraphics.Clear(Color.White)
         Dim myStringFormat As New StringFormat()
         myExpression.Draw(myGraphics, 0, 0, 1.0F, myStringFormat, True, False)
+        myStringFormat.Dispose()
+        myGraphics.Dispose()
         Me.PictureBox1.Refresh()
     End Sub
 
