@@ -143,7 +143,7 @@ Namespace AdvancedOps
                         If lastComponentExponent OrElse lastComponentRightParen OrElse lastComponentRightBracket OrElse lastComponentRightBrace Then
                             _ParseValue &= "*"
                             _ParseValue &= currentComponent.Value
-                            lastComponentExponent = False
+                            lastComponentExponent = True
                         Else
                             _ParseValue &= currentComponent.Value
                             ' Here the flag records that the previous component was a plain

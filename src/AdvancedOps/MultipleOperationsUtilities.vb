@@ -327,8 +327,8 @@ Namespace AdvancedOps
                         If isPreviousNumber Or isPreviousParen Or isPreviousBracket Or isPreviousCBrace Then
                             expressionString &= "*"
                             expressionString &= component.Value
-                            ' The flag is cleared after an inserted "*", so "nn" becomes "3*3".
-                            isPreviousNumber = False
+                            ' The flag stays set after an inserted "*", so "nnn" becomes "3*3*3".
+                            isPreviousNumber = True
                         Else
                             expressionString &= component.Value
                             isPreviousNumber = True
@@ -447,6 +447,14 @@ Namespace AdvancedOps
 
                     Case "]"
                         component = New ParseComponent(AdvancedOpsComponentTypeEnumeration.RightBracket, myValue)
+                        myEquation.ParseComponents.Add(component)
+
+                    Case "{"
+                        component = New ParseComponent(AdvancedOpsComponentTypeEnumeration.LeftCurlyBrace, myValue)
+                        myEquation.ParseComponents.Add(component)
+
+                    Case "}"
+                        component = New ParseComponent(AdvancedOpsComponentTypeEnumeration.RightCurlyBrace, myValue)
                         myEquation.ParseComponents.Add(component)
 
                     Case "*"
