@@ -49,14 +49,17 @@ Public Class ProblemPatternChecker
         Dim mySize As New Size()
         mySize.Width = Me.PictureBox1.Width
         mySize.Height = Me.PictureBox1.Height
+        Dim oldImage As Image = Me.PictureBox1.Image
         Me.PictureBox1.Image = New Bitmap(mySize.Width, mySize.Height)
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         Dim myGraphics As Graphics = Graphics.FromImage(Me.PictureBox1.Image)
         myGraphics.Clear(Color.White)
         Dim myLabel As New XLabel()
         myLabel.Text = "Not a valid pattern."
         ' Takes its name and style from the form font, which the constructor set from the message
         ' box font.
-        myLabel.Font = New Font(Me.Font.Name, 10.5F, Me.Font.Style)
+        Dim labelFont As New Font(Me.Font.Name, 10.5F, Me.Font.Style)
+        myLabel.Font = labelFont
         myLabel.CalculateDimensions()
         myLabel.Left = 0
         myLabel.Top = 0
@@ -65,6 +68,9 @@ Public Class ProblemPatternChecker
         Dim myStringFormat As New StringFormat()
         ' Drawn at the origin, unscaled, with drawKey False.
         myLabel.Draw(myGraphics, 0, 0, 1.0F, myStringFormat, False, False)
+        myStringFormat.Dispose()
+        labelFont.Dispose()
+        myGraphics.Dispose()
         Me.PictureBox1.Refresh()
     End Sub
 End Class
