@@ -242,11 +242,11 @@ TypeConverter(GetType(ConverterGeneric))> _
                             If numberCheck - subtrahendNumber.GeneratedValue >= 0 Then
                                 Exit For
                             End If
-                            ' On the last miss the subtrahend copies the unrounded generated
-                            ' minuend instead of being drawn from its own range.
+                            ' On the last miss the subtrahend copies the minuend as it will look
+                            ' after rounding instead of being drawn from its own range.
                             If subtrahendCounter = 100 Then
                                 'just set the subtrahend equal to the minuend
-                                subtrahendNumber.GeneratedValue = number.GeneratedValue
+                                subtrahendNumber.GeneratedValue = numberCheck
                             End If
                         Next
                     Else
