@@ -378,7 +378,7 @@ Public Class AdvancedSubtractionExercise
 
     Public Overrides Function Edit() As Boolean
 
-        Dim editor As New AdvancedSubtractionEditor()
+        Using editor As New AdvancedSubtractionEditor()
         editor.GroupBox1.Text = Me.ExerciseNumber.Text
 
         Dim number As MyMath.Number
@@ -423,6 +423,7 @@ Public Class AdvancedSubtractionExercise
         Else
             Return False
         End If
+        End Using
 
     End Function
 
