@@ -207,6 +207,7 @@ Namespace Algebra
 
             myBrush.Dispose()
             myFont.Dispose()
+            myLocalStringFormat.Dispose()
         End Sub
 
         Public Function [Clone]() As Object Implements System.ICloneable.Clone
