@@ -231,7 +231,7 @@ Namespace Algebra
                         If HasNumerator = True Or HasDenominator = True Or HasExponent = True Or HasBracket = True Then
                             strConstVal += "*"
                             strConstVal += myPc.Value
-                            HasNumerator = False
+                            HasNumerator = True
                         Else
                             strConstVal += myPc.Value
                             HasNumerator = True

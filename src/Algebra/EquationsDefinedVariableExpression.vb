@@ -356,7 +356,7 @@ Namespace Algebra
                             ParseTrial &= "*"
                             ParseValue &= component.Value
                             ParseTrial &= component.Value
-                            numberingLast = False
+                            numberingLast = True
                         Else
                             ParseValue &= component.Value
                             ParseTrial &= component.Value
@@ -390,7 +390,7 @@ Namespace Algebra
                                 ParseValue &= component.Value
                                 ParseTrial &= "x"
                             End If
-                            numberingLast = False
+                            numberingLast = True
                         Else
                             If CType(component.Value, Decimal) < 0 Then
                                 ParseValue &= "(" & component.Value & ")"

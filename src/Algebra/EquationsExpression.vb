@@ -324,7 +324,7 @@ Namespace Algebra
                             ParseValue += "*" : ParseTrial += "*"
                             decimalValue = CDec(c.Value)
                             ParseValue += c.Value : ParseTrial += c.Value
-                            variableIsMissingMultiplicationPrefix = False
+                            variableIsMissingMultiplicationPrefix = True
                         Else
                             decimalValue = CDec(c.Value)
                             ParseValue += c.Value : ParseTrial += c.Value
@@ -348,7 +348,7 @@ Namespace Algebra
                             ' components 3, variable 4, +, 1 give ParseValue "3*4+1" and
                             ' ParseTrial "3*x+1".
                             ParseValue += c.Value : ParseTrial += "x"
-                            variableIsMissingMultiplicationPrefix = False
+                            variableIsMissingMultiplicationPrefix = True
                         Else
                             decimalValue = CDec(c.Value)
                             ParseValue += c.Value : ParseTrial += "x"
