@@ -559,7 +559,7 @@ Public Class EquationsDefinedVariable
                                         End If
                                     Loop
                                 Else
-                                    valueDecimalBase = My.Forms.FormWorkspace.MyRandom.Next(low, high)
+                                    valueDecimalBase = My.Forms.FormWorkspace.MyRandom.Next(low, high + 1)
                                 End If
 
                                 Dim dpc As Integer = arDecimalPlaces(Utilities.GetDecimalCounter)
