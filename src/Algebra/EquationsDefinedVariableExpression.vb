@@ -892,6 +892,10 @@ Namespace Algebra
 
             groupHeight = _solutionGroup.CalculateHeight()
 
+            If groupHeight > height Then
+                height = groupHeight
+            End If
+
             Return height
         End Function
 
