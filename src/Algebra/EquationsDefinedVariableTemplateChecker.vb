@@ -95,21 +95,22 @@ Public Class EquationsDefinedVariableTemplateChecker
             ' A zero is redrawn at most 11 times in total. If every draw is zero, zero is kept.
             Do
                 ' The variable value is drawn from RangeLow up to 70% of RangeHigh, inclusive. For
-                ' example, RangeHigh 9 gives CInt(6.3) = 6, so the value is 1 to 6. Random.Next
-                ' throws if RangeLow is greater than that bound plus one.
-                newVariableValue = FormWorkspace.MyRandom.Next(RangeLow, CInt(RangeHigh * .7) + 1)
+                ' example, RangeHigh 9 gives CInt(6.3) = 6, so the value is 1 to 6. If RangeLow
+                ' is greater than that bound, the value is RangeLow.
+                newVariableValue = FormWorkspace.MyRandom.Next(RangeLow, Math.Max(RangeLow, CInt(RangeHigh * .7) + 1))
                 If newVariableValue <> 0 Then Exit Do
                 maxAttempts += 1
             Loop While maxAttempts <= 10
 
-            Dim myStatement As String = "Evaluate each expression when " & VariableLetter & " = " & newVariableValue
+            'Get Expression 
+            Dim myEquationExpression As EquationsDefinedVariableExpression
+            myEquationExpression = GetEquationExpression(pattern, newVariableValue)
+
+            Dim myStatement As String = "Evaluate each expression when " & myEquationExpression.VariableLetter & " = " & newVariableValue
 
             If myStatement.Trim <> String.Empty Then
                 RadLabel2.Text = myStatement.Trim
             End If
-            'Get Expression 
-            Dim myEquationExpression As EquationsDefinedVariableExpression
-            myEquationExpression = GetEquationExpression(pattern, newVariableValue)
 
             'Draw the expression to the picture box
             DrawExpression(myEquationExpression)
@@ -274,7 +275,7 @@ Public Class EquationsDefinedVariableTemplateChecker
             If LimitFractionalSolutions Then
                 ' Make sure answer is a whole number
                 myValue = Decimal.Truncate(myExpression.SolutionValue)
-                If myExpression.SolutionValue - myValue > 0 Then Continue For
+                If myExpression.SolutionValue - myValue <> 0 Then Continue For
             End If
 
             Exit For
@@ -330,11 +331,15 @@ Public Class EquationsDefinedVariableTemplateChecker
         size.Width = PictureBox1.Width
         size.Height = PictureBox1.Height
         ' A new bitmap the size of the picture box replaces the previous image on every preview.
+        Dim oldImage As Image = PictureBox1.Image
         PictureBox1.Image = New Bitmap(size.Width, size.Height)
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         Dim graphic As Graphics = Graphics.FromImage(PictureBox1.Image)
         graphic.Clear(Color.White)
         Dim stringformat As New StringFormat
         myExpression.Draw(graphic, 0, 0, 1.0F, stringformat, True, False)
+        stringformat.Dispose()
+        graphic.Dispose()
 
         PictureBox1.Refresh()
     End Sub
@@ -343,19 +348,25 @@ Public Class EquationsDefinedVariableTemplateChecker
         Dim size As Size
         size.Width = PictureBox1.Width
         size.Height = PictureBox1.Height
+        Dim oldImage As Image = PictureBox1.Image
         PictureBox1.Image = New Bitmap(size.Width, size.Height)
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         Dim graphic As Graphics = Graphics.FromImage(PictureBox1.Image)
         graphic.Clear(Color.White)
 
         Dim labelQuestion As New Components.XLabel
         labelQuestion.Text = "Not a valid pattern."
-        labelQuestion.Font = New Font(Me.Font.Name, 10.5F, Me.Font.Style)
+        Dim labelFont As New Font(Me.Font.Name, 10.5F, Me.Font.Style)
+        labelQuestion.Font = labelFont
         labelQuestion.CalculateDimensions()
         labelQuestion.Left = 0
         labelQuestion.Top = 0
         labelQuestion.Color = Color.Red
         Dim stringFormat As New StringFormat
         labelQuestion.Draw(graphic, 0, 0, 1.0F, stringFormat, False, False)
+        stringFormat.Dispose()
+        labelFont.Dispose()
+        graphic.Dispose()
 
         PictureBox1.Refresh()
     End Sub
