@@ -653,6 +653,9 @@ Namespace Algebra
             Dim numeratorEnd As Integer
             Dim denominatorStart As Integer
             Dim denominatorEnd As Integer
+            Dim nonFractionalStart As Integer
+            Dim afterFraction As Boolean
+            Dim isLastFraction As Boolean = True
 
             For i As Integer = 0 To divisionIndex - 1
                 Select Case ParseComponents(i).ParseType
@@ -666,7 +669,7 @@ Namespace Algebra
                             End If
                         End If
                         numeratorStart = i + 1
-                    ' The first right brace not preceded by another right brace ends the numerator
+                    ' The last right brace not preceded by another right brace ends the numerator
                     ' at the component before it.
                     Case AlgebraComponentTypeEnumeration.RightCurlyBrace
                         If (i > 0) Then
@@ -675,7 +678,9 @@ Namespace Algebra
                             End If
                         End If
                         numeratorEnd = i - 1
-                        Exit For
+                        If afterFraction Then nonFractionalStart = i + 1 : afterFraction = False
+                    Case AlgebraComponentTypeEnumeration.SymbolDivision
+                        If i > 0 AndAlso ParseComponents(i - 1).ParseType = AlgebraComponentTypeEnumeration.RightCurlyBrace Then afterFraction = True
                 End Select
             Next
 
@@ -698,12 +703,15 @@ Namespace Algebra
                         Exit For
                 End Select
             Next
+            For j As Integer = denominatorEnd + 2 To ParseComponents.Count - 1
+                If ParseComponents(j).ParseType = AlgebraComponentTypeEnumeration.SymbolDivision AndAlso ParseComponents(j - 1).ParseType = AlgebraComponentTypeEnumeration.RightCurlyBrace Then isLastFraction = False
+            Next
 
             ' The leading group runs from index 0 to two before the numerator, leaving out the
             ' opening brace. Example: "3", "+", "{", "x", "}", "/", "{", "2", "}" gives a leading
             ' group 0..1, numerator 3..3 and denominator 7..7.
-            If numeratorStart >= 2 Then
-                Dim startIndex = 0
+            If numeratorStart - 2 >= nonFractionalStart Then
+                Dim startIndex = nonFractionalStart
                 Dim endIndex = numeratorStart - 2
                 groupComponents = New ComponentGroup()
                 AddComponents(startIndex, endIndex, groupComponents.NonFractionalComponents)
@@ -721,7 +729,7 @@ Namespace Algebra
 
             ' The trailing group starts two past the denominator end, skipping its closing brace.
             ' In the example above denominatorEnd is 7 and Count - 2 is 7, so nothing trails.
-            If denominatorEnd < ParseComponents.Count - 2 Then
+            If isLastFraction AndAlso denominatorEnd < ParseComponents.Count - 2 Then
                 Dim startIndex = denominatorEnd + 2
                 Dim endIndex = ParseComponents.Count - 1
                 groupComponents = New ComponentGroup()

@@ -585,7 +585,7 @@ Namespace Algebra
 
         ''' <summary>
         ''' Numerator bounds come from the braces before the division, denominator bounds from those
-        ''' after it. Where braces are doubled, the first "{" of "{{" is ignored and the scan stops
+        ''' after it. Where braces are doubled, the first "{" of "{{" is ignored and the end is taken
         ''' at the first "}" of "}}", so the innermost pair marks the bounds.
         ''' </summary>
         Private Sub ProcessFractionalComponents(divisionIndex As Integer)
@@ -596,6 +596,8 @@ Namespace Algebra
             Dim denominatorEnd As Integer
             Dim nonFractionalStart As Integer
             Dim nonFractionalEnd As Integer
+            Dim afterFraction As Boolean
+            Dim isLastFraction As Boolean = True
 
             For i As Integer = 0 To divisionIndex - 1
                 Select Case ParseComponents(i).ParseType
@@ -608,8 +610,10 @@ Namespace Algebra
                         If i > 0 AndAlso ParseComponents(i - 1).ParseType = AlgebraComponentTypeEnumeration.RightCurlyBrace Then
                         Else
                             numeratorEnd = i - 1
-                            Exit For
+                            If afterFraction Then nonFractionalStart = i + 1 : afterFraction = False
                         End If
+                    Case AlgebraComponentTypeEnumeration.SymbolDivision
+                        If i > 0 AndAlso ParseComponents(i - 1).ParseType = AlgebraComponentTypeEnumeration.RightCurlyBrace Then afterFraction = True
                 End Select
             Next
             For i As Integer = divisionIndex + 1 To ParseComponents.Count - 1
@@ -627,13 +631,16 @@ Namespace Algebra
                         End If
                 End Select
             Next
+            For i As Integer = denominatorEnd + 2 To ParseComponents.Count - 1
+                If ParseComponents(i).ParseType = AlgebraComponentTypeEnumeration.SymbolDivision AndAlso ParseComponents(i - 1).ParseType = AlgebraComponentTypeEnumeration.RightCurlyBrace Then isLastFraction = False
+            Next
 
             ' For 2 + { 3 x } / { 4 } - 5 (indices 0 to 11), the numerator is 3..4 and the
             ' denominator 8..8; the leading group takes 0..1, stopping at numeratorStart - 2 to
             ' leave out the "{", and the trailing group takes 10..11, starting at denominatorEnd +
             ' 2 to skip the "}".
-            If numeratorStart >= 2 Then
-                nonFractionalStart = 0 : nonFractionalEnd = numeratorStart - 2 'an operator sign is present at the beginning of the numerator, set the non-Fractional parses components
+            If numeratorStart - 2 >= nonFractionalStart Then
+                nonFractionalEnd = numeratorStart - 2 'an operator sign is present at the beginning of the numerator, set the non-Fractional parses components
                 d = New ComponentGroup
                 AddComponents(nonFractionalStart, nonFractionalEnd, d.NonFractionalComponents)
                 DisplayGroups.Add(d)
@@ -650,7 +657,7 @@ Namespace Algebra
 
             ' When nothing follows the closing "}", denominatorEnd equals Count - 2 and no
             ' trailing group is made.
-            If denominatorEnd < ParseComponents.Count - 2 Then
+            If isLastFraction AndAlso denominatorEnd < ParseComponents.Count - 2 Then
                 nonFractionalStart = denominatorEnd + 2 : nonFractionalEnd = ParseComponents.Count - 1 'an operator sign is present at the end of the denominator, set the non-Fractional parses components
                 d = New ComponentGroup
                 AddComponents(nonFractionalStart, nonFractionalEnd, d.NonFractionalComponents)
@@ -777,7 +784,9 @@ Namespace Algebra
             Next
 
             componentHeight = _solutionGroup.CalculateHeight
+            If componentHeight > height Then height = componentHeight
             componentHeight = _answerGroup.CalculateHeight
+            If componentHeight > height Then height = componentHeight
 
             Return height
         End Function

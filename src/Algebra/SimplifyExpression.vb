@@ -876,6 +876,9 @@ Public Class SimplifyExpression
     ''' </summary>
     Private Sub ProcessFractionalComponents(divisionIndex As Integer)
         Dim numeratorStartIndex, numeratorEndIndex, denominatorStartIndex, denominatorEndIndex As Integer
+        Dim nonFractionalStartIndex As Integer
+        Dim afterFraction As Boolean
+        Dim isLastFraction As Boolean = True
         For parseIndex As Integer = 0 To divisionIndex - 1
             Select Case ParseComponents(parseIndex).ParseType
                 Case AlgebraComponentTypeEnumeration.LeftCurlyBrace
@@ -896,12 +899,14 @@ Public Class SimplifyExpression
                             'do nothing
                         Else
                             numeratorEndIndex = parseIndex - 1
-                            Exit For
+                            If afterFraction Then nonFractionalStartIndex = parseIndex + 1 : afterFraction = False
                         End If
                     Else
                         numeratorEndIndex = parseIndex - 1
                         Exit For
                     End If
+                Case AlgebraComponentTypeEnumeration.SymbolDivision
+                    If parseIndex > 0 AndAlso ParseComponents(parseIndex - 1).ParseType = AlgebraComponentTypeEnumeration.RightCurlyBrace Then afterFraction = True
             End Select
         Next parseIndex
         For parseIndex As Integer = divisionIndex + 1 To ParseComponents.Count - 1
@@ -930,8 +935,11 @@ Public Class SimplifyExpression
                     End If
             End Select
         Next parseIndex
-        If numeratorStartIndex >= 2 Then
-            Dim whole_startIndex As Integer = 0
+        For parseIndex As Integer = denominatorEndIndex + 2 To ParseComponents.Count - 1
+            If ParseComponents(parseIndex).ParseType = AlgebraComponentTypeEnumeration.SymbolDivision AndAlso ParseComponents(parseIndex - 1).ParseType = AlgebraComponentTypeEnumeration.RightCurlyBrace Then isLastFraction = False
+        Next parseIndex
+        If numeratorStartIndex - 2 >= nonFractionalStartIndex Then
+            Dim whole_startIndex As Integer = nonFractionalStartIndex
             ' The -2 steps back over the single opening brace.
             Dim whole_endIndex As Integer = numeratorStartIndex - 2
             Dim nonFractionalGroup As New ComponentGroup
@@ -944,7 +952,7 @@ Public Class SimplifyExpression
             AddComponents(denominatorStartIndex, denominatorEndIndex, fractionalGroup.DenominatorComponents)
             DisplayGroups.Add(fractionalGroup)
         End If
-        If denominatorEndIndex < ParseComponents.Count - 2 Then
+        If isLastFraction AndAlso denominatorEndIndex < ParseComponents.Count - 2 Then
             ' The +2 steps over the denominator's closing brace.
             Dim remainderStartIndex As Integer = denominatorEndIndex + 2
             Dim remainderEndIndex As Integer = ParseComponents.Count - 1
