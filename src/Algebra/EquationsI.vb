@@ -732,7 +732,7 @@ Namespace Algebra
                         'EXCEPTION - If the solution is fractional where the property LimitFractionalSolutions is true...
                         If Me.LimitFractionalSolutions Then
                             Dim value As Decimal = Decimal.Truncate(expression.SolutionValue)
-                            If (expression.SolutionValue - value) > 0 Then Continue For
+                            If (expression.SolutionValue - value) <> 0 Then Continue For
                         End If
 
                         'Again, the point here is to relieve the problem of obtuse numbers.
