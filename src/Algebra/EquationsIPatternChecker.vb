@@ -42,7 +42,9 @@ Partial Public Class EquationsIPatternChecker
 
         ' The old image is cleared first so that an invalid pattern never leaves the previous
         ' equation on screen.
+        Dim oldImage As Image = PictureBox1.Image
         PictureBox1.Image = Nothing
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         PictureBox1.Refresh()
 
         If EquationDefinedVariableUtilities.IsValidPattern(pattern) Then
@@ -161,7 +163,6 @@ Partial Public Class EquationsIPatternChecker
                                             Exit For
                                         End If
                                     Next
-                                    randomExponent = FormWorkspace.MyRandom.Next(lowValue, highValue + 1)
                                 End If
                                 If randomExponent <> 0 Then
                                     Exit For
@@ -370,6 +371,8 @@ Partial Public Class EquationsIPatternChecker
 
         Dim fmt As New StringFormat
         myExpression.Draw(g1, 0, 0, 1.0F, fmt, True, False)
+        fmt.Dispose()
+        g1.Dispose()
         PictureBox1.Refresh()
 
     End Sub
