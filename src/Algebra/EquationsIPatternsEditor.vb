@@ -318,7 +318,7 @@ Public Class EquationsIPatternsEditor
 
     ''' <summary>
     ''' Rebuilds Patterns from the grid on every save. Rows whose template is empty, whitespace or
-    ''' Nothing are dropped, because CStr(Nothing) gives "". Kept text is stored untrimmed, and a
+    ''' Nothing are dropped, because Trim(Nothing) gives "". Kept text is stored untrimmed, and a
     ''' Nothing active cell becomes False.
     ''' </summary>
     Private Sub GridToCollection()
@@ -326,7 +326,7 @@ Public Class EquationsIPatternsEditor
         For counter = 0 To SuperGridControl1.PrimaryGrid.Rows.Count - 1
             Dim row As GridRow = _
                 CType(SuperGridControl1.PrimaryGrid.Rows(counter), GridRow)
-            If CStr(row.Cells("GridColumnTemplate").Value).Trim <> _
+            If Trim(CStr(row.Cells("GridColumnTemplate").Value)) <> _
             String.Empty Then
                 Dim item = New PatternItem
                 item.Active = CBool(row.Cells("GridColumnActive").Value)
@@ -508,6 +508,7 @@ Public Class EquationsIPatternsEditor
             filePath = dialog.FileName
             If filePath Is Nothing Then Exit Sub
         Else
+            dialog.Dispose()
             Exit Sub
         End If
         dialog.Dispose()
@@ -590,6 +591,7 @@ Public Class EquationsIPatternsEditor
             Exit Sub
         End If
         Patterns = EquationsIUtilities.GetDefaultPatterns
+        CollectionToGrid()
         Text = "default patterns"
         PatternsFilePath = String.Empty
     End Sub
@@ -677,6 +679,7 @@ Public Class EquationsIPatternsEditor
             If dialog.FileName Is Nothing Then Exit Function
             PatternsFilePath = dialog.FileName
         Else
+            dialog.Dispose()
             Exit Function
         End If
         dialog.Dispose()
@@ -698,6 +701,7 @@ Public Class EquationsIPatternsEditor
     Private Function SaveCollection(filePath As String) As Boolean
 
         ' add the grid data to the objects collection
+        If SuperGridControl1.ActiveCell IsNot Nothing Then SuperGridControl1.ActiveCell.EndEdit()
         Call GridToCollection()
 
         Dim stream As FileStream = Nothing
@@ -773,7 +777,7 @@ Public Class EquationsIPatternsEditor
         Else
             Dim hasData As Boolean
             For Each row As GridRow In SuperGridControl1.PrimaryGrid.Rows
-                If row.Cells("GridColumnTemplate").ToString <> String.Empty Then
+                If Trim(CStr(row.Cells("GridColumnTemplate").Value)) <> String.Empty Then
                     hasData = True
                     Exit For
                 End If
@@ -808,7 +812,7 @@ Public Class EquationsIPatternsEditor
         ' Template. Reordering the designer columns changes which click opens a preview.
         If e.GridCell.ColumnIndex = 1 Then
             Dim row As GridRow = CType(Me.SuperGridControl1.PrimaryGrid.Rows(e.GridCell.RowIndex), GridRow)
-            Dim pattern As String = CStr(row.Cells("GridColumnTemplate").Value)
+            Dim pattern As String = Convert.ToString(row.Cells("GridColumnTemplate").Value)
             Call Preview(pattern)
             Exit Sub
         End If
@@ -928,6 +932,7 @@ Public Class EquationsIPatternsEditor
         If e.KeyCode = Keys.Enter Then
             If EquationDefinedVariableUtilities.IsValidPattern(TextBoxPattern.Text.Trim) Then
                 Call AddToDataGridView(TextBoxPattern.Text.Trim)
+                Call DocumentIsChanged(True)
             End If
         End If
     End Sub
