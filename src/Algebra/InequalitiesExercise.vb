@@ -262,6 +262,7 @@ Public Class InequalitiesExercise
     ''' RefreshStructureFormat.
     ''' </summary>
     Public Overrides Sub ApplyKeyColorChange(ByVal keyColor As Color)
+        m_keyColor = keyColor
         For Each myLabel As Components.XLabel In m_answerLabels
             myLabel.Color = keyColor
         Next
