@@ -328,6 +328,11 @@ Namespace Algebra
          ' the property, so later calls and clones see it.
          If Me.AnswerInequalitySymbol.Trim = String.Empty Then
             Me.AnswerInequalitySymbol = Me.InequalitySymbol
+            ' Not saved: # - x, a negative factor or a negative divisor reverses it.
+            If (Me.Operation = NumericOperation.Subtraction AndAlso Me.ElementOrder = LinearInequalityElementOrder.ValueOperationVariable) _
+               OrElse (Me.Operation >= NumericOperation.Multiplication AndAlso MyMath.Utilities.IsNegative(Me.LeftSideValue)) Then
+               Me.AnswerInequalitySymbol = Me.ReversedInequalitySymbol
+            End If
          End If
 
          newElement = GetNewElement(Me.AnswerInequalitySymbol, "inequality")
@@ -455,7 +460,7 @@ Namespace Algebra
                FinalValueDenominator = CInt(propertyValue)
             Case "elementOrder".ToLowerInvariant
                ElementOrder = propertyValue
-            Case "answerBankSolution".ToLowerInvariant
+            Case "answerBankSolution".ToLowerInvariant, "answserBankSolution".ToLowerInvariant
                AnswerBankSolution = propertyValue
          End Select
       End Sub
