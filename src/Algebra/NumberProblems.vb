@@ -734,14 +734,15 @@ Namespace Algebra
         ''' </summary>
         Public Overrides Function EditElement1() As Boolean
 
-            Dim dialog As New ProblemSelector(Problems)
-            Dim result As DialogResult = dialog.ShowDialog
+            Using dialog As New ProblemSelector(Problems)
+                Dim result As DialogResult = dialog.ShowDialog
 
-            If result = DialogResult.OK Then
-                _problems = dialog.Problems
-                ExerciseSetGenerate()
-                Return True
-            End If
+                If result = DialogResult.OK Then
+                    _problems = dialog.Problems
+                    ExerciseSetGenerate()
+                    Return True
+                End If
+            End Using
 
             Return False
 
