@@ -74,11 +74,12 @@ Namespace Algebra
         ''' </summary>
         Public Sub ReadXml(ByVal iterator As System.Xml.XPath.XPathNodeIterator)
             If iterator IsNot Nothing Then
-                iterator.Current.MoveToFirstAttribute()
+                Dim nav As XPathNavigator = iterator.Current.Clone()
+                nav.MoveToFirstAttribute()
 
-                Value = iterator.Current.Value
-                iterator.Current.MoveToNextAttribute()
-                Active = CBool(iterator.Current.Value)
+                Value = nav.Value
+                nav.MoveToNextAttribute()
+                Active = CBool(nav.Value)
             End If
         End Sub
 
