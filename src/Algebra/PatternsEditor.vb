@@ -325,7 +325,7 @@ Public Class PatternsEditor
         ' Loop through the grid, adding the data to the collection.
         For r As Integer = 0 To SuperGridControl1.PrimaryGrid.Rows.Count - 1
             row = CType(SuperGridControl1.PrimaryGrid.Rows(r), DevComponents.DotNetBar.SuperGrid.GridRow)
-            If Not CStr(row.Cells("GridColumnTemplate").Value).Trim = String.Empty Then
+            If Not Convert.ToString(row.Cells("GridColumnTemplate").Value).Trim = String.Empty Then
                 item = New PatternItem
                 item.Active = CBool(row.Cells("GridColumnActive").Value)
                 item.Value = CStr(row.Cells("GridColumnTemplate").Value)
@@ -629,6 +629,7 @@ Public Class PatternsEditor
         If result = Windows.Forms.DialogResult.Yes Then
 
             Patterns = EquationsIUtilities.GetDefaultPatterns()
+            CollectionToGrid()
             Me.Text = "default patterns"
             Me.PatternsFilePath = String.Empty
 
@@ -748,6 +749,7 @@ Public Class PatternsEditor
     ''' </summary>
     Private Function SaveCollection(ByVal filePath As String) As Boolean
 
+        If SuperGridControl1.ActiveCell IsNot Nothing Then SuperGridControl1.ActiveCell.EndEdit()
         GridToCollection()
 
         Dim fs As System.IO.FileStream = Nothing
@@ -823,7 +825,7 @@ Public Class PatternsEditor
 
             ' Check for a value in the template column.
             For Each row As DevComponents.DotNetBar.SuperGrid.GridRow In SuperGridControl1.PrimaryGrid.Rows
-                If row.Cells("GridColumnTemplate").ToString <> String.Empty Then
+                If Convert.ToString(row.Cells("GridColumnTemplate").Value).Trim <> String.Empty Then
                     hasData = True
                     Exit For
                 End If
@@ -868,7 +870,7 @@ Handles TextBoxPattern.GotFocus
             ' Column index 1 is the Preview column only because the designer order is Active,
             ' Preview, Template. Reordering the columns changes which click opens a preview.
             Dim row As DevComponents.DotNetBar.SuperGrid.GridRow = CType(SuperGridControl1.PrimaryGrid.Rows(e.GridCell.RowIndex), DevComponents.DotNetBar.SuperGrid.GridRow)
-            Dim pattern As String = CStr(row.Cells("GridColumnTemplate").Value)
+            Dim pattern As String = Convert.ToString(row.Cells("GridColumnTemplate").Value)
             Preview(pattern)
         End If
 

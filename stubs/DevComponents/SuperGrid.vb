@@ -242,6 +242,11 @@ Namespace Global.DevComponents.DotNetBar.SuperGrid
             End Set
         End Property
 
+        ''' <summary>Commits the edit in progress in this cell to its value.</summary>
+        Public Sub EndEdit()
+            If Row.Grid IsNot Nothing Then Row.Grid.EndEdit(Me)
+        End Sub
+
         Public Overrides Function ToString() As String
             Return If(IsValueNull, "", m_value.ToString())
         End Function
@@ -442,6 +447,15 @@ Namespace Global.DevComponents.DotNetBar.SuperGrid
         Public Property LicenseKey As String
         Public Property TabSelection As TabSelection
 
+        ''' <summary>The cell of the view's current cell, or Nothing.</summary>
+        Public ReadOnly Property ActiveCell As GridCell
+            Get
+                Dim cell = m_view.CurrentCell
+                If cell Is Nothing OrElse Not IsModelCell(cell.RowIndex, cell.ColumnIndex) Then Return Nothing
+                Return CellAt(cell.RowIndex, cell.ColumnIndex)
+            End Get
+        End Property
+
         Public Sub New()
             PrimaryGrid = New GridPanel(Me)
             Controls.Add(m_view)
@@ -584,6 +598,10 @@ Namespace Global.DevComponents.DotNetBar.SuperGrid
             Next
             Return result
         End Function
+
+        Friend Sub EndEdit(cell As GridCell)
+            If m_view.IsCurrentCellInEditMode AndAlso ActiveCell Is cell Then m_view.EndEdit()
+        End Sub
 
         Private Function IsModelCell(row As Integer, column As Integer) As Boolean
             Return row >= 0 AndAlso column >= 0 AndAlso row < PrimaryGrid.Rows.Count AndAlso column < PrimaryGrid.Columns.Count
