@@ -174,6 +174,7 @@ Public Class PreAlgebraEquations2Sides
 
                 'create new value set
                 valueSet = New PreAlgebraEquations2SidesValueSet
+                maxNumber = RangeHigh
 
                 'create new random numbers
                 i = FormWorkspace.MyRandom.Next(0, complexityLevels.Count)
@@ -200,8 +201,8 @@ Public Class PreAlgebraEquations2Sides
                 If factor1 = -1 Then factor1 = -2
                 ' Mapping 0 or 1 to 2 can push factor1 above maxNumber. For example, the range 0
                 ' to 1 draws 0 and turns it into 2. Raising maxNumber keeps the lower bound of the
-                ' factor2 draw at or below its upper bound. The raised value also stays in effect
-                ' for the number draws of all later exercises.
+                ' factor2 draw at or below its upper bound. maxNumber is set back to RangeHigh
+                ' at the start of each draw.
                 If factor1 > maxNumber Then maxNumber = factor1
 
                 'to ensure that factor2 includes maxNumber, use maxValue + 1 
@@ -394,6 +395,11 @@ Public Class PreAlgebraEquations2Sides
         For Each exercise As Exercise In scrambledExercises
             Me.Items.Add(CType(exercise.Clone, Exercise))
         Next
+
+        'rebuild the exercises on the reordered value sets
+        CreateExercises()
+        CreateStructure()
+        RefreshStructure()
 
     End Sub
 
