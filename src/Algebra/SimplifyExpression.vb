@@ -476,6 +476,7 @@ Public Class SimplifyExpression
                     termsTreeNode.Nodes.Add(myNewTreeNode)
                     superTermsTreeNode.Text += termsTreeNode.Text
                     superTermsTreeNode.Nodes.Add(termsTreeNode)
+                    termsTreeNode = New TreeNode
                     parenthesesIndicator = False
                 Case AlgebraComponentTypeEnumeration.SymbolAddition,
                         AlgebraComponentTypeEnumeration.SymbolSubtraction
