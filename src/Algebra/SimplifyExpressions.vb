@@ -751,15 +751,16 @@ Namespace Algebra
         Public Overrides Function EditElement1() As Boolean
             ' The selector starts from the current patterns. Pressing OK replaces them and
             ' regenerates the whole set, which discards the current exercises.
-            Dim frm As New ExpressionSelector(Patterns)
-            Dim result As DialogResult = frm.ShowDialog()
-            If result = DialogResult.OK Then
-                Patterns = frm.Patterns
-                ExerciseSetGenerate()
-                Return True
-            Else
-                Return False
-            End If
+            Using frm As New ExpressionSelector(Patterns)
+                Dim result As DialogResult = frm.ShowDialog()
+                If result = DialogResult.OK Then
+                    Patterns = frm.Patterns
+                    ExerciseSetGenerate()
+                    Return True
+                Else
+                    Return False
+                End If
+            End Using
         End Function
 
         ''' <summary>
