@@ -183,7 +183,7 @@ Public Class SimplifyExpressionsPatternsEditor
         For index = 0 To SuperGridControl1.PrimaryGrid.Rows.Count - 1
             row = SuperGridControl1.PrimaryGrid.Rows(index)
             ' Rows whose template is blank or only spaces are not copied into the collection.
-            If CType(row.Cells("GridColumnTemplate").Value, String).Trim <> String.Empty Then
+            If Convert.ToString(row.Cells("GridColumnTemplate").Value).Trim <> String.Empty Then
                 patternItem = New PatternItem
                 patternItem.Active = CBool(row.Cells("GridColumnActive").Value)
                 patternItem.Value = CStr(row.Cells("GridColumnTemplate").Value)
@@ -346,9 +346,11 @@ Public Class SimplifyExpressionsPatternsEditor
         If result = Windows.Forms.DialogResult.OK Then
             filePath = openFile.FileName
             If filePath Is Nothing Then
+                openFile.Dispose()
                 Return
             End If
         Else
+            openFile.Dispose()
             Return
         End If
 
@@ -446,6 +448,7 @@ Public Class SimplifyExpressionsPatternsEditor
         If response = DialogResult.Yes Then
 
             Patterns = SimplifyExpressionsUtilities.GetDefaultPatterns()
+            CollectionToGrid()
 
             Me.Text = "default patterns"
             PatternsFilePath = String.Empty
@@ -548,11 +551,13 @@ Public Class SimplifyExpressionsPatternsEditor
         result = saveFile.ShowDialog()
         If result = Windows.Forms.DialogResult.OK Then
             If saveFile.FileName Is Nothing Then
+                saveFile.Dispose()
                 Return False
             Else
                 PatternsFilePath = saveFile.FileName
             End If
         Else
+            saveFile.Dispose()
             Return False
         End If
 
@@ -576,6 +581,7 @@ Public Class SimplifyExpressionsPatternsEditor
 
         ' Rebuilds Patterns from the grid first, so the file holds exactly what the grid shows,
         ' with blank rows left out.
+        If SuperGridControl1.ActiveCell IsNot Nothing Then SuperGridControl1.ActiveCell.EndEdit()
         GridToCollection()
 
         Dim fs As FileStream = Nothing
@@ -653,7 +659,7 @@ Public Class SimplifyExpressionsPatternsEditor
             Dim result As Boolean = False
             For Each Item In SuperGridControl1.PrimaryGrid.Rows
                 Dim row As GridRow = DirectCast(Item, GridRow)
-                If row.Cells("GridColumnTemplate").ToString <> String.Empty Then
+                If Convert.ToString(row.Cells("GridColumnTemplate").Value).Trim <> String.Empty Then
                     result = True
                     Exit For
                 End If
@@ -693,7 +699,7 @@ Public Class SimplifyExpressionsPatternsEditor
         ' Active, Preview, Template. Reordering the columns changes which click opens a preview.
         If e.GridCell.ColumnIndex = 1 Then
             Dim row As GridRow = DirectCast(SuperGridControl1.PrimaryGrid.Rows(e.GridCell.RowIndex), GridRow)
-            Dim pattern As String = CType(row.Cells("GridColumnTemplate").Value, String)
+            Dim pattern As String = Convert.ToString(row.Cells("GridColumnTemplate").Value)
             Preview(pattern)
         End If
     End Sub
