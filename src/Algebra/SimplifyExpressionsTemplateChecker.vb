@@ -326,7 +326,9 @@ Public Class SimplifyExpressionsTemplateChecker : Inherits AdvancedOps.ProblemPa
         Dim bufferSize As Size
         bufferSize.Width = PictureBox1.Width
         bufferSize.Height = PictureBox1.Height
+        Dim oldImage As Image = PictureBox1.Image
         PictureBox1.Image = New Bitmap(bufferSize.Width, bufferSize.Height)
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         Dim myGraphics As Graphics
         myGraphics = Graphics.FromImage(PictureBox1.Image)
         myGraphics.Clear(Color.White)
@@ -335,6 +337,7 @@ Public Class SimplifyExpressionsTemplateChecker : Inherits AdvancedOps.ProblemPa
         ' drawKey is True so the preview shows the answer. Zoom 1 and no offset draw it at actual
         ' size.
         myExpression.Draw(myGraphics, 0, 0, 1, sf, True, False)
+        myGraphics.Dispose()
         PictureBox1.Refresh()
     End Sub
 End Class
