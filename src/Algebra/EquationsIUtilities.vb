@@ -69,6 +69,9 @@ Namespace Algebra
             Catch ex As Xml.XmlException
                 fileStream.Close()
                 Return Nothing
+            Catch
+                fileStream.Close()
+                Throw
             End Try
 
             fileStream.Close()

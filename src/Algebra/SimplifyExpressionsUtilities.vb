@@ -66,6 +66,9 @@ Module SimplifyExpressionsUtilities
             ' the failed load.
             fstream.Close()
             Return Nothing
+        Catch
+            fstream.Close()
+            Throw
         End Try
 
         ' Load has read the whole stream into the document, so closing here releases the file

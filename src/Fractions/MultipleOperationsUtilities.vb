@@ -63,6 +63,9 @@ Namespace Fractions
 				' The stream is closed on this early return too.
 				fs.Close()
 				Return Nothing
+			Catch
+				fs.Close()
+				Throw
 			End Try
 
 			fs.Close()
