@@ -181,7 +181,7 @@ Public Class AnalogClock
         myWidth = CType(Utilities.GetStringWidth(AmPM, Font) * zoom, Integer)
         myHeight = CType(Utilities.GetStringHeight(AmPM, Font, myWidth) * zoom, Integer)
 
-        myLeft = CType(((Left) + (Diameter \ 2) - (myWidth \ 2)) * zoom - offsetLeft, Integer)
+        myLeft = CType(((Left) + (Diameter \ 2)) * zoom - (myWidth \ 2) - offsetLeft, Integer)
 
         ' The label is centred horizontally and starts 0.6 of the diameter down, just below the
         ' centre. At diameter 160 that is 96 px, 16 px under the centre.
@@ -191,6 +191,7 @@ Public Class AnalogClock
         graphics.DrawString(AmPM, zoomedFont, solidbrush, aRectangle, stringFormat)
         solidbrush.Dispose()
         zoomedFont.Dispose()
+        stringFormat.Dispose()
     End Sub
 
     ''' <summary>
