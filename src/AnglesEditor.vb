@@ -44,7 +44,7 @@ Public Class AnglesEditor
                     TextBox1.SelectionLength = 20
                     TextBox1.Focus()
                     Return False
-                Case Is = 0
+                Case Is < 1
                     MsgBox("Not a valid angle value.", vbOKOnly Or vbExclamation, Application.ProductName)
                     TextBox1.SelectionStart = 0
                     TextBox1.SelectionLength = 20
