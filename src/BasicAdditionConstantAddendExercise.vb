@@ -66,7 +66,7 @@ Public Class BasicAdditionConstantAddendExercise
     ''' </summary>
     Overrides Function Edit() As Boolean
 
-        Dim objEditor As New BasicAdditionConstantAddendEditor()
+        Using objEditor As New BasicAdditionConstantAddendEditor()
 
         objEditor.GroupBox1.Text = Me.ExerciseNumber.Text
 
@@ -155,6 +155,8 @@ Public Class BasicAdditionConstantAddendExercise
             Return False
 
         End If
+
+        End Using
 
     End Function
 
