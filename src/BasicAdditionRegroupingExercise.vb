@@ -61,8 +61,10 @@ Public Class BasicAdditionRegroupingExercise
             Next
             ' Recalculated so the solution matches the edited addends.
             CalculateSolution()
+            editor.Dispose()
             Return True
         Else
+            editor.Dispose()
             Return False
         End If
     End Function
