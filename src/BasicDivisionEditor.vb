@@ -69,7 +69,7 @@ Public Class BasicDivisionEditor
         Next
 
         'Make sure divisor is not zero
-        If TextBox2.Text = CStr(0) Then
+        If Decimal.Parse(TextBox2.Text) = 0D Then
             MsgBox("Divisor cannot be 0.", MsgBoxStyle.Exclamation, Application.ProductName)
             TextBox2.SelectionStart = 0
             TextBox2.SelectionLength = 20
