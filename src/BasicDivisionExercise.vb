@@ -60,10 +60,14 @@ Public Class BasicDivisionExercise
         If value1.DecimalValue = 0 Then
             NumberGroup.Solution.DecimalValue = 0
         Else
-            ' Convert.ToInt64 rounds each Decimal to the nearest whole number, with halves going
-            ' to even. The \ operator then drops the fraction toward zero. For example, 17 \ 5 is
-            ' 3 and -7 \ 2 is -3.
-            NumberGroup.Solution.DecimalValue = Convert.ToInt64(value2.DecimalValue) \ Convert.ToInt64(value1.DecimalValue)
+            ' A decimal remainder keeps the quotient, rounded to RoundAnswer places. Otherwise
+            ' Decimal.Truncate drops the fraction toward zero. For example, 17 / 5 gives 3 and -7 / 2
+            ' gives -3.
+            If Remainder = "Decimal" Then
+                NumberGroup.Solution.DecimalValue = Decimal.Round(value2.DecimalValue / value1.DecimalValue, CInt(Val(RoundAnswer)), MidpointRounding.AwayFromZero)
+            Else
+                NumberGroup.Solution.DecimalValue = Decimal.Truncate(value2.DecimalValue / value1.DecimalValue)
+            End If
         End If
 
         'Pass to solution
@@ -218,7 +222,7 @@ Public Class BasicDivisionExercise
     Public Overrides Function Edit() As Boolean
 
         'Create editor object
-        Dim Editor As New BasicDivisionEditor
+        Using Editor As New BasicDivisionEditor
         Editor.GroupBox1.Text = ExerciseNumber.Text
 
         'Populate textboxes
@@ -264,6 +268,7 @@ Public Class BasicDivisionExercise
         Else
             Return False
         End If
+        End Using
 
     End Function
 
