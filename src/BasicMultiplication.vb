@@ -31,7 +31,7 @@ Public Class BasicMultiplicationExercise
     End Sub
 
     Public Overrides Function Edit() As Boolean
-        Dim editorUI As New BasicMultiplicationEditor
+        Using editorUI As New BasicMultiplicationEditor
         editorUI.GroupBox1.Text = ExerciseNumber.Text
 
         Dim index As Integer
@@ -67,6 +67,7 @@ Public Class BasicMultiplicationExercise
             Me.CalculateSolution()
             Return True
         End If
+        End Using
 
         Return False
     End Function
