@@ -69,6 +69,7 @@ Public Class BasicMultiplicationConstantFactorExercise
         dr = editor.ShowDialog() 'Make editor modal on the calling form
 
         ' Cancel leaves the exercise untouched and reports False.
+        Try
         If dr = DialogResult.OK Then
             'Update all editable variables in the exercise with the values from the dialog on an individual basis.
             'HasBeenEdited is set to change from False to True when any change is complete.
@@ -92,6 +93,9 @@ Public Class BasicMultiplicationConstantFactorExercise
         Else
             Return False
         End If
+        Finally
+            editor.Dispose()
+        End Try
 
     End Function
 
