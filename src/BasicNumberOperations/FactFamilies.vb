@@ -351,19 +351,19 @@ Namespace BasicNumberOperations
             ' describes the same exercise.
             Dim order As MyCollections.TCollection(Of Integer) = Utilities.GetScrambledIntegers(ValueSets.Count)
             For index As Integer = 0 To ValueSets.Count - 1
-                tempValueSets.Add(CType(ValueSets(order(index)).Clone(), FactFamiliesValueSet))
-                tempItems.Add(CType(Me.Items(order(index)).Clone(), Exercise))
+                tempValueSets.Add(ValueSets(order(index)))
+                tempItems.Add(CType(Me.Items(order(index)), Exercise))
             Next
 
             ValueSets.Clear()
             Me.Items.Clear()
 
             For Each v As FactFamiliesValueSet In tempValueSets
-                ValueSets.Add(CType(v.Clone, FactFamiliesValueSet))
+                ValueSets.Add(v)
             Next
 
             For Each e As Exercise In tempItems
-                Me.Items.Add(CType(e.Clone, Exercise))
+                Me.Items.Add(e)
             Next
 
         End Sub
@@ -547,7 +547,7 @@ Namespace BasicNumberOperations
         End Sub
 
         Public Overrides Function Edit() As Boolean
-            Dim dlg As New FactFamiliesEditor()
+            Using dlg As New FactFamiliesEditor()
             dlg.GroupBox1.Text = Me.ExerciseNumber.Text
             dlg.TextBox1.Text = CType(m_ValueSet.Value1, String)
             dlg.TextBox2.Text = CType(m_ValueSet.Value2, String)
@@ -565,6 +565,7 @@ Namespace BasicNumberOperations
             Else
                 Return False
             End If
+            End Using
         End Function
 
         Public Overrides Sub AdjustLocationLeft(leftAdjustment As Integer)
