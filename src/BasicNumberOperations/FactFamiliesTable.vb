@@ -616,6 +616,7 @@ Namespace BasicNumberOperations
         If solidBrush IsNot Nothing Then solidBrush.Dispose()
         ' A new font is created and disposed on every draw.
         If zoomedFont IsNot Nothing Then zoomedFont.Dispose()
+        zoomedStringFormat.Dispose()
 
         If HasBorder Then
           DrawBorder(graphics, offsetLeft, offsetTop, zoom)
@@ -707,6 +708,7 @@ Namespace BasicNumberOperations
         zoomedStringFormat.LineAlignment = StringAlignment.Far
 
         graphics.DrawString(TriangleRight, zoomedFont, solidBrush, myRectangle, zoomedStringFormat)
+        zoomedStringFormat.Dispose()
 
         If solidBrush IsNot Nothing Then solidBrush.Dispose()
         If zoomedFont IsNot Nothing Then zoomedFont.Dispose()
