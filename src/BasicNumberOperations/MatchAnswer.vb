@@ -120,7 +120,9 @@ Public Class MatchAnswer
 
         Dim width As Integer
         For Each label As XLabel In Me._labels
-            width += label.Width
+            If Not (Me.MatchingOptions = MatchingEnumeration.Lines AndAlso (label.Key = "answerLetter" OrElse label.Key = "equals")) Then
+                width += label.Width
+            End If
         Next
 
         ' The extra 12 units leave room on the left for the connection dot, matching the 12-unit
