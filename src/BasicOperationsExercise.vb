@@ -220,9 +220,11 @@ Public MustInherit Class BasicOperationsExercise
         ' value, operand, value, equals, answer
 
         Dim i, totalWidth, width As Integer
-        ' Every label, answer included, adds its width plus a 2-unit gap, matching the spacing in
-        ' SetLocationLeftHorizontal; widths 20, 10, 20, 10 and 30 give 100.
+        ' Every label but the answer adds its width plus a 2-unit gap, matching the spacing in
+        ' SetLocationLeftHorizontal; the answer and its gap are added after, so widths 20, 10,
+        ' 20, 10 and 30 give 100.
         For i = 0 To Labels.Count - 1
+            If Labels(i).Key = "answer" Then Continue For
             width = Labels(i).Width
             totalWidth += width
             totalWidth += 2
@@ -231,7 +233,7 @@ Public MustInherit Class BasicOperationsExercise
         ' inner width
         InnerWidth = totalWidth + 2 + Labels("answer").Width
         ' outer width
-        OuterWidth = totalWidth + ExerciseNumberingAreaWidth
+        OuterWidth = InnerWidth + ExerciseNumberingAreaWidth
     End Sub
 
     Private Sub CalculateInnerHeightVertical()

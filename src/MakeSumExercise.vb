@@ -191,16 +191,17 @@ Public Class MakeSumExercise
 
     Private Sub CalculateInnerWidthHorizontal()
         Dim x, looseInnerWidth, addend As Integer
-        ' Every label, the answer included, adds its width plus a gap of 2. This matches the +2
-        ' steps in SetLocationLeftHorizontal.
+        ' Every label but the answer adds its width plus a gap of 2. This matches the +2 steps in
+        ' SetLocationLeftHorizontal; the answer and its gap are added after.
         For x = 0 To Me.Labels.Count - 1
+            If Me.Labels.Item(x).Key = "answer" Then Continue For
             addend = Me.Labels.Item(x).Width
             looseInnerWidth += addend
             looseInnerWidth += 2
         Next x
         Me.InnerWidthSansAnswer = looseInnerWidth
         MyBase.InnerWidth = looseInnerWidth + 2 + Me.Labels.Item("answer").Width
-        Me.OuterWidth = looseInnerWidth + MyBase.ExerciseNumberingAreaWidth
+        Me.OuterWidth = MyBase.InnerWidth + MyBase.ExerciseNumberingAreaWidth
 
     End Sub
 
