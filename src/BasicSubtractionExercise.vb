@@ -25,7 +25,7 @@ Public Class BasicSubtractionExercise
     End Sub
 
     Public Overrides Function Edit() As Boolean
-        Dim dlg As New BasicSubtractionEditor
+        Using dlg As New BasicSubtractionEditor
         dlg.GroupBox1.Text = Me.ExerciseNumber.Text
         ' Populate form with current data values.
         Dim i As Integer = 0
@@ -64,6 +64,7 @@ Public Class BasicSubtractionExercise
         Else
             Return False
         End If
+        End Using
     End Function
 
     Public Overrides Function Clone() As Object
