@@ -413,7 +413,7 @@ Public Class BasicSubtractionRegrouping
                     End If
                     If digit1 - digit2 < 1 Then
                         If (digit1 + 1) < 0 Then digit1 = 0
-                        digit2 = FormWorkspace.MyRandom.Next(0, digit1 + 1)
+                        digit2 = FormWorkspace.MyRandom.Next(0, digit1)
                     End If
                 Else
                     If digit1 - digit2 < 0 Then
