@@ -232,7 +232,7 @@ Public Class BeforeAfterBetweenExercise
 
     Public Overrides Function Edit() As Boolean
 
-        Dim editor As BeforeAfterBetweenEditor = New BeforeAfterBetweenEditor()
+        Using editor As BeforeAfterBetweenEditor = New BeforeAfterBetweenEditor()
         Dim result As DialogResult = Nothing
         ' create the exercise data
         editor.GroupBox1.Text = Me.ExerciseNumber.Text
@@ -249,6 +249,7 @@ Public Class BeforeAfterBetweenExercise
                 Return True
             End If
         End If
+        End Using
         Return False
 
     End Function
