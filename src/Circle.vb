@@ -166,7 +166,7 @@ Public Class Circle
         Dim stringMeasurementHeight1 As Integer = Utilities.GetStringHeight(Me.Value, circleFont, circleWidth)
         ' The box is as tall as the text in the zoomed font (under Mono taller than zoom times the
         ' font's), and its bottom edge is the line's y, so the text sits directly on top of the line.
-        Dim stringRect1 = New RectangleF(CSng(diameterX1), CSng(diameterY1 - stringMeasurementHeight1), CSng(stringMeasurementWidth1), CSng(stringMeasurementHeight1))
+        Dim stringRect1 = New RectangleF(CSng((diameterX1 + diameterX2) / 2 - stringMeasurementWidth1 / 2), CSng(diameterY1 - stringMeasurementHeight1), CSng(stringMeasurementWidth1), CSng(stringMeasurementHeight1))
 
         ' Cloned so changing the alignment here does not alter the caller's format.
         Dim stringFormatForCustomAlignments As StringFormat = CType(myStringFormat.Clone, StringFormat)
