@@ -304,7 +304,7 @@ Public Class CircleDrillExercise : Inherits Items.Exercise
     ''' </summary>
     Public Overrides Function Edit() As Boolean
 
-        Dim editor As New CircleDrillEditor
+        Using editor As New CircleDrillEditor
 
         editor.GroupBox1.Text = ExerciseNumber.Text
         editor.TextBox1.Text = m_valueSet.Target
@@ -317,6 +317,8 @@ Public Class CircleDrillExercise : Inherits Items.Exercise
                 Return True
             End If
         End If
+
+        End Using
 
         Return False
 
@@ -380,8 +382,9 @@ Public Class CircleDrillExercise : Inherits Items.Exercise
     End Function
 
     Public Overrides Sub AcquireImageSolution(myGraphics As Graphics)
-        Dim FormatStringAnswerBlock As New StringFormat
-        DrawForAnswerBlock(myGraphics, 0, 0, CSng(1.0), FormatStringAnswerBlock, True, False) 'True forces drawing of key colors
+        Using FormatStringAnswerBlock As New StringFormat
+            DrawForAnswerBlock(myGraphics, 0, 0, CSng(1.0), FormatStringAnswerBlock, True, False) 'True forces drawing of key colors
+        End Using
     End Sub
 
 
@@ -504,7 +507,7 @@ Public Class CircleDrillExercise : Inherits Items.Exercise
         Try
             If Not Me.disposedValue Then
                 If disposing Then
-                    Me._circleDrillImage.Dispose()
+                    If Me._circleDrillImage IsNot Nothing Then Me._circleDrillImage.Dispose()
                 End If
 
             End If
