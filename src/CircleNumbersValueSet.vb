@@ -244,9 +244,15 @@ Public Class CircleNumbersValueSet
     Public Function Clone() As Object Implements ICloneable.Clone
         Dim newValueSet As CircleNumbersValueSet
 
-        ' MemberwiseClone copies fields shallowly, so reference-type fields are shared with the
-        ' copy.
+        ' MemberwiseClone copies fields shallowly, so the collections are given their own copies
+        ' below.
         newValueSet = CType(Me.MemberwiseClone, CircleNumbersValueSet)
+        newValueSet._numbers = New TCollection(Of Decimal)
+        newValueSet.Copy(Me.Numbers)
+        newValueSet._selectedNumbers = New TCollection(Of Decimal)
+        For counter As Integer = 0 To Me.SelectedNumbers.Count - 1
+            newValueSet._selectedNumbers.Add(Me.SelectedNumbers(counter))
+        Next
  
         Return newValueSet
     End Function
