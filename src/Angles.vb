@@ -386,18 +386,18 @@ Public Class Angles
         ' i. Items must therefore hold at least as many entries as ValueSets.
         Dim myList As TCollection(Of Integer) = MyMath.Utilities.GetScrambledIntegers(Me.ValueSets.Count)
         For i As Integer = 0 To Me.ValueSets.Count - 1
-            tempValueSets.Add(CType(Me.ValueSets.Item(myList.Item(i)).Clone(), AnglesValueSet))
-            tempItems.Add(CType(Me.Items.Item(myList.Item(i)).Clone(), Exercise))
+            tempValueSets.Add(Me.ValueSets.Item(myList.Item(i)))
+            tempItems.Add(Me.Items.Item(myList.Item(i)))
         Next
         ' The copies are made before clearing because the current collections are the source of
         ' the new order.
         Me.ValueSets.Clear()
         Me.Items.Clear()
         For Each myValueSet As AnglesValueSet In tempValueSets
-            Me.ValueSets.Add(CType(myValueSet.Clone(), AnglesValueSet))
+            Me.ValueSets.Add(myValueSet)
         Next
         For Each myExercise As Exercise In tempItems
-            Me.Items.Add(CType(myExercise.Clone(), Exercise))
+            Me.Items.Add(myExercise)
         Next
     End Sub
 

@@ -415,16 +415,19 @@ Public Class Circles
         Dim rndIntegers As MyCollections.TCollection(Of Integer) = MyMath.Utilities.GetScrambledIntegers(ValueSets.Count)
         Dim i As Integer
         For i = 0 To ValueSets.Count - 1
-            tmpValueSets.Add(DirectCast(Me.ValueSets(rndIntegers(i)).Clone, CirclesValueSet))
-            tmpItems.Add(DirectCast(Me.Items(rndIntegers(i)).Clone, Items.Exercise))
+            tmpValueSets.Add(Me.ValueSets(rndIntegers(i)))
+            tmpItems.Add(Me.Items(rndIntegers(i)))
         Next
         ValueSets.Clear()
         Items.Clear()
         For Each valueSet As CirclesValueSet In tmpValueSets
-            ValueSets.Add(DirectCast(valueSet.Clone, CirclesValueSet))
+            ValueSets.Add(valueSet)
         Next
+        i = 0
         For Each item As Items.Exercise In tmpItems
-            Items.Add(DirectCast(item.Clone, Items.Exercise))
+            Items.Add(item)
+            DirectCast(item, CirclesExercise).ExerciseIndex = i
+            i += 1
         Next
     End Sub 'Shuffle
 

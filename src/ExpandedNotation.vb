@@ -520,19 +520,19 @@ Public Class ExpandedNotation
         For i = 0 To ValueSets.Count - 1
             ' The same scrambled index picks both the value set and the exercise, so each exercise
             ' stays paired with its value set after shuffling.
-            vSets.Add(CType(ValueSets(scrambledNumbers(i)).Clone(), ExpandedNotationValueSet))
-            shuffledItems.Add(CType(Items(scrambledNumbers(i)).Clone(), Exercise))
+            vSets.Add(ValueSets(scrambledNumbers(i)))
+            shuffledItems.Add(Items(scrambledNumbers(i)))
         Next
 
         ValueSets.Clear()
         Items.Clear()
 
         For Each valueSet In vSets
-            ValueSets.Add(CType(valueSet.Clone, ExpandedNotationValueSet))
+            ValueSets.Add(valueSet)
         Next
 
         For Each item In shuffledItems
-            Items.Add(CType(item.Clone, Exercise))
+            Items.Add(item)
         Next
 
     End Sub

@@ -648,16 +648,16 @@ Public Class MagicSquares
 		' set it was built from.
 		Dim mRandomIntegers As MyCollections.TCollection(Of Integer) = MyMath.Utilities.GetScrambledIntegers(ValueSets.Count)
 		For x As Integer = 0 To ValueSets.Count - 1
-			mValueSets.Add(ValueSets(mRandomIntegers(x)).Clone())
-			mExercises.Add(Items(mRandomIntegers(x)).Clone())
+			mValueSets.Add(ValueSets(mRandomIntegers(x)))
+			mExercises.Add(Items(mRandomIntegers(x)))
 		Next
 		ValueSets.Clear()
 		Items.Clear()
 		For Each mValueSet As MagicSquaresValueSet In mValueSets
-			ValueSets.Add(mValueSet.Clone())
+			ValueSets.Add(mValueSet)
 		Next
 		For Each mExercise As Exercise In mExercises
-			Items.Add(mExercise.Clone())
+			Items.Add(mExercise)
 		Next
 	End Sub
 

@@ -374,19 +374,19 @@ Public Class MeanMedianMode
         Dim scrambledIntegers As MyCollections.TCollection(Of Integer) = MyMath.Utilities.GetScrambledIntegers(ValueSets.Count)
 
         For i As Integer = 0 To ValueSets.Count - 1
-            shuffledValueSets.Add(CType(ValueSets(scrambledIntegers(i)).Clone, MeanMedianModeValueSet))
-            exercises.Add(CType(Me.Items(scrambledIntegers(i)).Clone, ZallaLor.MathResourceStudio7.Items.Exercise))
+            shuffledValueSets.Add(ValueSets(scrambledIntegers(i)))
+            exercises.Add(Me.Items(scrambledIntegers(i)))
         Next
 
         ValueSets.Clear()
         Items.Clear()
 
         For Each valueSet As MeanMedianModeValueSet In shuffledValueSets
-            ValueSets.Add(CType(valueSet.Clone, MeanMedianModeValueSet))
+            ValueSets.Add(valueSet)
         Next
 
         For Each ex As ZallaLor.MathResourceStudio7.Items.Exercise In exercises
-            Items.Add(CType(ex.Clone, ZallaLor.MathResourceStudio7.Items.Exercise))
+            Items.Add(ex)
         Next
     End Sub
 

@@ -892,15 +892,15 @@ Public Class MetricMeasure
     End Sub
     ''' <summary>Rearranges the exercise items.</summary>
     Public Overrides Sub Shuffle()
-        'Create cloned collections for temporary storage.
+        'Create collections for temporary storage.
         Dim cloneValueSets As New MyCollections.TCollection(Of MetricMeasureValueSet)
         Dim cloneItems As New ItemCollection
         'Set the shuffle order by acquiring unique random numbers.
         Dim shuffleOrder As MyCollections.TCollection(Of Integer) = Utilities.GetScrambledIntegers(Me.ValueSets.Count)
-        'Copy the original items to their new position within the cloned value set and item collections.
+        'Copy the original items to their new position within the temporary value set and item collections.
         For n As Integer = 0 To Me.ValueSets.Count - 1
-            cloneValueSets.Add(CType(Me.ValueSets.Item(shuffleOrder.Item(n)).Clone(), MetricMeasureValueSet))
-            cloneItems.Add(CType(Me.Items.Item(shuffleOrder.Item(n)).Clone(), Exercise))
+            cloneValueSets.Add(Me.ValueSets.Item(shuffleOrder.Item(n)))
+            cloneItems.Add(Me.Items.Item(shuffleOrder.Item(n)))
         Next
         'Clear the original value set and item collections.
         Me.ValueSets.Clear()
@@ -909,10 +909,10 @@ Public Class MetricMeasure
         Me.Items.Clear()
         'Add the exercises back to their respective collections.
         For Each value As MetricMeasureValueSet In cloneValueSets
-            Me.ValueSets.Add(CType(value.Clone(), MetricMeasureValueSet))
+            Me.ValueSets.Add(value)
         Next
         For Each item As Exercise In cloneItems
-            Me.Items.Add(CType(item.Clone(), Exercise))
+            Me.Items.Add(item)
         Next
     End Sub
 #End Region

@@ -717,19 +717,19 @@ Public Class NumberPatterns
     Dim scramble As TCollection(Of Integer) = MyMath.Utilities.GetScrambledIntegers(ValueSets.Count)
 
     For i As Integer = 0 To ValueSets.Count - 1
-      sets.Add(DirectCast(ValueSets.Item(scramble.Item(i)).Clone(), NumberPatternsValueSet))
-      shuffledItems.Add(DirectCast(Me.Items.Item(scramble.Item(i)).Clone, Exercise))
+      sets.Add(ValueSets.Item(scramble.Item(i)))
+      shuffledItems.Add(Me.Items.Item(scramble.Item(i)))
     Next
 
     ValueSets.Clear()
     Me.Items.Clear()
 
     For Each s As NumberPatternsValueSet In sets
-      ValueSets.Add(DirectCast(s.Clone, NumberPatternsValueSet))
+      ValueSets.Add(s)
     Next
 
     For Each exercise As Exercise In shuffledItems
-      Me.Items.Add(DirectCast(exercise.Clone, Exercise))
+      Me.Items.Add(exercise)
     Next
 
   End Sub

@@ -426,16 +426,16 @@ Public Class PercentAdvanced
         ' set i after the shuffle.
         Dim ris As TCollection(Of Integer) = Utilities.GetScrambledIntegers(ValueSets.Count)
         For i As Integer = 0 To ValueSets.Count - 1
-            pavcs.Add(CType(ValueSets(ris(i)).Clone(), PercentAdvancedValueSet))
-            exs.Add(CType(Me.Items(ris(i)).Clone(), Exercise))
+            pavcs.Add(ValueSets(ris(i)))
+            exs.Add(Me.Items(ris(i)))
         Next
         ValueSets.Clear()
         Me.Items.Clear()
         For Each pavc As PercentAdvancedValueSet In pavcs
-            ValueSets.Add(CType(pavc.Clone(), PercentAdvancedValueSet))
+            ValueSets.Add(pavc)
         Next
         For Each ex As Exercise In exs
-            Me.Items.Add(CType(ex.Clone(), Exercise))
+            Me.Items.Add(ex)
         Next
     End Sub
 

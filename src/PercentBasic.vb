@@ -349,18 +349,18 @@ Public Class PercentBasic : Inherits ExerciseSet
     newIndex = Utilities.GetScrambledIntegers(Me.ValueSets.Count)
 
     For i As Int32 = 0 To Me.ValueSets.Count - 1
-      newVS.Add(DirectCast(Me.ValueSets(newIndex(i)).Clone, PercentBasicValueSet))
-      newItems.Add(DirectCast(Me.Items(newIndex(i)).Clone, Exercise))
+      newVS.Add(Me.ValueSets(newIndex(i)))
+      newItems.Add(Me.Items(newIndex(i)))
     Next i
 
     Me.ValueSets.Clear()
     Me.Items.Clear()
 
     For Each vs As PercentBasicValueSet In newVS
-      Me.ValueSets.Add(DirectCast(vs.Clone, PercentBasicValueSet))
+      Me.ValueSets.Add(vs)
     Next
     For Each ex As Exercise In newItems
-      Me.Items.Add(DirectCast(ex.Clone, Exercise))
+      Me.Items.Add(ex)
     Next
 
   End Sub

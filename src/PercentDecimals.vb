@@ -297,21 +297,21 @@ Public Class PercentDecimals : Inherits ExerciseSet
         ' set.
         randomOrderedIndexes = Utilities.GetScrambledIntegers(Me.ValueSets.Count)
         For i As Integer = 0 To Me.ValueSets.Count - 1
-            newValueSets.Add(DirectCast(Me.ValueSets(randomOrderedIndexes(i)).Clone, PercentDecimalsValueSet))
-            newExercises.Add(DirectCast(Me.Items(randomOrderedIndexes(i)).Clone, Exercise))
+            newValueSets.Add(Me.ValueSets(randomOrderedIndexes(i)))
+            newExercises.Add(Me.Items(randomOrderedIndexes(i)))
         Next
 
         Me.ValueSets.Clear()
         Me.Items.Clear()
 
         For Each item As PercentDecimalsValueSet In newValueSets
-            ' The old lists are cleared before refilling, so the clones are copied back rather
+            ' The old lists are cleared before refilling, so the entries are copied back rather
             ' than the old entries being reordered in place.
-            Me.ValueSets.Add(DirectCast(item.Clone, PercentDecimalsValueSet))
+            Me.ValueSets.Add(item)
         Next item
 
         For Each item As Exercise In newExercises
-            Me.Items.Add(DirectCast(item.Clone, Exercise))
+            Me.Items.Add(item)
         Next item
 
     End Sub

@@ -370,7 +370,7 @@ Public Class TellingTime
 
     ''' <summary>
     ''' The same permutation is applied to ValueSets and Items so that they stay aligned by
-    ''' index. Clones are added, so the new collections hold their own copies.
+    ''' index.
     ''' </summary>
     Public Overrides Sub Shuffle()
         Dim shuffledValueSets As New MyCollections.TCollection(Of TellingTimeValueSet)
@@ -379,16 +379,16 @@ Public Class TellingTime
         scrambledInt = MyMath.Utilities.GetScrambledIntegers(Me.ValueSets.Count)
         Dim i As Integer
         For i = 0 To Me.ValueSets.Count - 1
-            shuffledValueSets.Add(DirectCast(Me.ValueSets(scrambledInt(i)).Clone, TellingTimeValueSet))
-            shuffledItems.Add(DirectCast(Me.Items(scrambledInt(i)).Clone, Items.Exercise))
+            shuffledValueSets.Add(Me.ValueSets(scrambledInt(i)))
+            shuffledItems.Add(Me.Items(scrambledInt(i)))
         Next
         Me.ValueSets.Clear()
         Me.Items.Clear()
         For Each shuffledValueSet As TellingTimeValueSet In shuffledValueSets
-            Me.ValueSets.Add(DirectCast(shuffledValueSet.Clone, TellingTimeValueSet))
+            Me.ValueSets.Add(shuffledValueSet)
         Next
         For Each item As Items.Exercise In shuffledItems
-            Me.Items.Add(DirectCast(item.Clone, Items.Exercise))
+            Me.Items.Add(item)
         Next
     End Sub
 

@@ -252,19 +252,19 @@ Public Class TimePassages
 
         Dim i As Integer
         For i = 0 To Me.ValueSets.Count - 1
-            tempValueSets.Add(DirectCast(Me.ValueSets(randomNumbers(i)).Clone, TimePassagesValueSet))
-            tempItems.Add(DirectCast(Me.Items(randomNumbers(i)).Clone, Items.Exercise))
+            tempValueSets.Add(Me.ValueSets(randomNumbers(i)))
+            tempItems.Add(Me.Items(randomNumbers(i)))
         Next
 
         Me.ValueSets.Clear()
         Me.Items.Clear()
 
         For Each valueSet As TimePassagesValueSet In tempValueSets
-            Me.ValueSets.Add(DirectCast(valueSet.Clone, TimePassagesValueSet))
+            Me.ValueSets.Add(valueSet)
         Next
 
         For Each exercise As Items.Exercise In tempItems
-            Me.Items.Add(DirectCast(exercise.Clone, Items.Exercise))
+            Me.Items.Add(exercise)
         Next
     End Sub
 

@@ -492,17 +492,17 @@ Namespace Algebra
             Dim vd As TCollection(Of Integer) = MyMath.Utilities.GetScrambledIntegers(ValueSets.Count)
             For i As Integer = 0 To ValueSets.Count - 1
                 'Add to second collection
-                vs.Add(CType(Me.ValueSets(vd(i)).Clone, NumberProblemsValueSet))
-                newItems.Add(CType(Me.Items(vd(i)).Clone, Exercise))
+                vs.Add(Me.ValueSets(vd(i)))
+                newItems.Add(Me.Items(vd(i)))
             Next
             ' The originals are cleared only after the reordered copies are taken from them.
             ValueSets.Clear()
             Me.Items.Clear()
             For Each newVS As NumberProblemsValueSet In vs
-                ValueSets.Add(CType(newVS.Clone, NumberProblemsValueSet))
+                ValueSets.Add(newVS)
             Next
             For Each newItem As Exercise In newItems
-                Me.Items.Add(CType(newItem.Clone, Exercise))
+                Me.Items.Add(newItem)
             Next
 
         End Sub

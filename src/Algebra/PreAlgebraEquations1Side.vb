@@ -526,7 +526,7 @@ Namespace Algebra
         ''' <summary>
         ''' Both lists are reordered with the same scrambled indexes, so exercise i still pairs with
         ''' value set i. The old entries are cleared only after the new order has been built from
-        ''' clones.
+        ''' them.
         ''' </summary>
         Public Overrides Sub Shuffle()
             Dim valueSets As New TCollection(Of PreAlgebraEquations1SideValueSet)
@@ -535,19 +535,19 @@ Namespace Algebra
             Dim indexes As TCollection(Of Integer) = MyMath.Utilities.GetScrambledIntegers(Me.ValueSets.Count)
 
             For i As Integer = 0 To Me.ValueSets.Count - 1
-                valueSets.Add(CType(Me.ValueSets(indexes(i)).Clone, PreAlgebraEquations1SideValueSet))
-                exercises.Add(CType(Me.Items(indexes(i)).Clone, Items.Exercise))
+                valueSets.Add(Me.ValueSets(indexes(i)))
+                exercises.Add(CType(Me.Items(indexes(i)), Items.Exercise))
             Next
 
             Me.ValueSets.Clear()
             Me.Items.Clear()
 
             For Each valueSet As PreAlgebraEquations1SideValueSet In valueSets
-                Me.ValueSets.Add(CType(valueSet.Clone, PreAlgebraEquations1SideValueSet))
+                Me.ValueSets.Add(valueSet)
             Next
 
             For Each exercise As Items.Exercise In exercises
-                Me.Items.Add(CType(exercise.Clone, Items.Exercise))
+                Me.Items.Add(exercise)
             Next
         End Sub
 

@@ -576,10 +576,10 @@ Namespace BasicNumberOperations
 
             For index As Integer = 0 To Me.ValueSets.Count - 1
 
-                ' Clones are taken into separate lists before the originals are cleared, because
+                ' The entries are taken into separate lists before the originals are cleared, because
                 ' clearing would remove the source being read from.
-                valSets.Add(CType(Me.ValueSets(intList(index)).Clone(), MatchUpValueSet))
-                exercises.Add(CType(Me.Items(intList(index)).Clone(), Exercise))
+                valSets.Add(Me.ValueSets(intList(index)))
+                exercises.Add(CType(Me.Items(intList(index)), Exercise))
 
             Next
 
@@ -588,13 +588,13 @@ Namespace BasicNumberOperations
 
             For Each valSet As MatchUpValueSet In valSets
 
-                Me.ValueSets.Add(CType(valSet.Clone(), MatchUpValueSet))
+                Me.ValueSets.Add(valSet)
 
             Next
 
             For Each currentExercise As Exercise In exercises
 
-                Me.Items.Add(CType(currentExercise.Clone(), Exercise))
+                Me.Items.Add(currentExercise)
 
             Next
 

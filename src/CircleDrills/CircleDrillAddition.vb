@@ -427,17 +427,17 @@ Public Class CircleDrillAddition
       scrambledItems = New ItemCollection
       scrambledIntegers = Utilities.GetScrambledIntegers(ValueSets.Count)
       For index As Integer = 0 To ValueSets.Count - 1
-         scrambledValueSets.Add(CType(ValueSets(scrambledIntegers(index)).Clone(), CircleDrillValueSet))
-         scrambledItems.Add(CType(Items(scrambledIntegers(index)).Clone(), Exercise))
+         scrambledValueSets.Add(ValueSets(scrambledIntegers(index)))
+         scrambledItems.Add(Items(scrambledIntegers(index)))
       Next
 
       ValueSets.Clear()
       Items.Clear()
       For Each valueSet As CircleDrillValueSet In scrambledValueSets
-         ValueSets.Add(CType(valueSet.Clone, CircleDrillValueSet))
+         ValueSets.Add(valueSet)
       Next
       For Each exercise As Exercise In scrambledItems
-         Items.Add(CType(exercise.Clone, Exercise))
+         Items.Add(exercise)
       Next
    End Sub
    Public Overrides Function WriteElement(writer As XmlWriter) As XmlWriter

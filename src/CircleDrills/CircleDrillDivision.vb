@@ -500,21 +500,21 @@ Namespace CircleDrills
 			Dim s As TCollection(Of Integer) = Utilities.GetScrambledIntegers(ValueSets.Count)
 
 			For loopVar As Integer = 0 To ValueSets.Count - 1
-				'clone info
-				v.Add(CType(ValueSets(s(loopVar)).Clone, CircleDrillValueSet))
-				exerciseSet.Add(CType(Items(s(loopVar)).Clone, Exercise))
+				'collect info
+				v.Add(ValueSets(s(loopVar)))
+				exerciseSet.Add(Items(s(loopVar)))
 			Next
 
 			'clear everything
 			ValueSets.Clear()
 			Items.Clear()
 
-			'copy cloned objects back in
+			'copy objects back in
 			For Each newV As CircleDrillValueSet In v
-				ValueSets.Add(CType(newV.Clone, CircleDrillValueSet))
+				ValueSets.Add(newV)
 			Next
 			For Each newItem As Exercise In exerciseSet
-				Items.Add(CType(newItem.Clone(), Exercise))
+				Items.Add(newItem)
 			Next
 		End Sub
 

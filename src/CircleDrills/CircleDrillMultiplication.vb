@@ -436,19 +436,19 @@ Namespace CircleDrills
             Dim integerList As MyCollections.TCollection(Of Integer) = Utilities.GetScrambledIntegers(ValueSets.Count)
             Dim counter As Integer
             For counter = 0 To ValueSets.Count - 1
-                vsl.Add(DirectCast(ValueSets(integerList(counter)).Clone(), CircleDrillValueSet))
-                il.Add(DirectCast(Items(integerList(counter)).Clone(), Items.Exercise))
+                vsl.Add(ValueSets(integerList(counter)))
+                il.Add(Items(integerList(counter)))
             Next counter
 
             ValueSets.Clear()
             Items.Clear()
 
             For Each vs As CircleDrillValueSet In vsl
-                ValueSets.Add(DirectCast(vs.Clone(), CircleDrillValueSet))
+                ValueSets.Add(vs)
             Next vs
 
             For Each exercise As Items.Exercise In il
-                Items.Add(DirectCast(exercise.Clone(), Items.Exercise))
+                Items.Add(exercise)
             Next exercise
 
         End Sub

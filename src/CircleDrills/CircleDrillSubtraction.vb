@@ -348,18 +348,18 @@ Namespace CircleDrills
             Dim indicies As TCollection(Of Integer) = Utilities.GetScrambledIntegers(ValueSets.Count)
             Dim vi As Integer
             For vi = 0 To ValueSets.Count - 1
-                newValueSets.Add(CType(ValueSets.Item(indicies.Item(vi)).Clone, CircleDrillValueSet))
-                newItems.Add(CType(Items.Item(indicies.Item(vi)).Clone, Exercise))
+                newValueSets.Add(ValueSets.Item(indicies.Item(vi)))
+                newItems.Add(Items.Item(indicies.Item(vi)))
             Next
             ' The originals are cleared only after all copies are taken, because the copies are
             ' read from the old positions.
             ValueSets.Clear()
             Items.Clear()
             For Each value As CircleDrillValueSet In newValueSets
-                ValueSets.Add(CType(value.Clone, CircleDrillValueSet))
+                ValueSets.Add(value)
             Next
             For Each value As Exercise In newItems
-                Items.Add(CType(value.Clone, Exercise))
+                Items.Add(value)
             Next
         End Sub
 

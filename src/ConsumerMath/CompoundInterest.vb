@@ -509,18 +509,18 @@ Public Class CompoundInterest
         ' paired with value set c. Both collections must have the same count.
         Dim sequence As TCollection(Of Integer) = Utilities.GetScrambledIntegers(ValueSets.Count)
         For c As Integer = 0 To ValueSets.Count - 1
-            safeValueSets.Add(CType(ValueSets(sequence(c)).Clone, CompoundInterestValueSet))
-            safeExercises.Add(CType(Items(sequence(c)).Clone, Exercise))
+            safeValueSets.Add(ValueSets(sequence(c)))
+            safeExercises.Add(Items(sequence(c)))
         Next
 
         ' Add items back to original collections in new sequence
         ValueSets.Clear()
         Items.Clear()
         For Each valueSet As CompoundInterestValueSet In safeValueSets
-            ValueSets.Add(CType(valueSet.Clone, CompoundInterestValueSet))
+            ValueSets.Add(valueSet)
         Next
         For Each exercise As Exercise In safeExercises
-            Items.Add(CType(exercise.Clone, Exercise))
+            Items.Add(exercise)
         Next
     End Sub
 #End Region

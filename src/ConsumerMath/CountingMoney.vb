@@ -557,8 +557,8 @@ Public Class CountingMoney
         scrambledIndexes = Utilities.GetScrambledIntegers(Me.ValueSets.Count)
         Dim i As Integer
         For i = 0 To (Me.ValueSets.Count - 1)
-            valueSetCollection.Add(CType(ValueSets.Item(scrambledIndexes.Item(i)).Clone, CountingMoneyValueSet))
-            exerciseCollection.Add(CType(Me.Items(scrambledIndexes.Item(i)).Clone, Exercise))
+            valueSetCollection.Add(ValueSets.Item(scrambledIndexes.Item(i)))
+            exerciseCollection.Add(Me.Items(scrambledIndexes.Item(i)))
         Next
 
         'Reload from the vault.
@@ -566,11 +566,11 @@ Public Class CountingMoney
         Me.Items.Clear()
         Dim valueSet As CountingMoneyValueSet
         For Each valueSet In valueSetCollection
-            Me.ValueSets.Add(CType(valueSet.Clone, CountingMoneyValueSet))
+            Me.ValueSets.Add(valueSet)
         Next
         Dim storedExercise As Exercise
         For Each storedExercise In exerciseCollection
-            Me.Items.Add(CType(storedExercise.Clone, Exercise))
+            Me.Items.Add(storedExercise)
         Next
     End Sub
 

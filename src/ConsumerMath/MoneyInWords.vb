@@ -422,8 +422,8 @@ Namespace ConsumerMath
             'Duplicate the value set and exercise collections
             'in the order determined by the orderInt collection.
             For i As Integer = 0 To ValueSets.Count - 1
-                newValueSets.Add(CType(ValueSets(orderInt(i)).Clone, MoneyInWordsValueSet))
-                exercises.Add(CType(Items(orderInt(i)).Clone, Exercise))
+                newValueSets.Add(ValueSets(orderInt(i)))
+                exercises.Add(Items(orderInt(i)))
             Next
 
             '1. Clear the existing collections
@@ -431,10 +431,10 @@ Namespace ConsumerMath
             ValueSets.Clear()
             Items.Clear()
             For Each valueSet As MoneyInWordsValueSet In newValueSets
-                ValueSets.Add(CType(valueSet.Clone, MoneyInWordsValueSet))
+                ValueSets.Add(valueSet)
             Next
             For Each e As Exercise In exercises
-                Items.Add(CType(e.Clone, Exercise))
+                Items.Add(e)
             Next
         End Sub
 

@@ -612,8 +612,8 @@ Public Class ShoppingProblems2
 
         For X = 0 To ValueSets.Count - 1
             tempIndex = tempScrambledIntegers(X)
-            tempValueSets.Add(CType(ValueSets(tempIndex).Clone, ShoppingProblems2ValueSet))
-            tempItems.Add(CType(Items(tempIndex).Clone, Items.Exercise))
+            tempValueSets.Add(ValueSets(tempIndex))
+            tempItems.Add(Items(tempIndex))
         Next
 
         ' The originals are cleared only after both reordered copies are complete.
@@ -621,11 +621,11 @@ Public Class ShoppingProblems2
         Items.Clear()
 
         For Each tempValueSet As ShoppingProblems2ValueSet In tempValueSets
-            ValueSets.Add(CType(tempValueSet.Clone, ShoppingProblems2ValueSet))
+            ValueSets.Add(tempValueSet)
         Next
 
         For Each tempExercise As Items.Exercise In tempItems
-            Items.Add(CType(tempExercise.Clone, Items.Exercise))
+            Items.Add(tempExercise)
         Next
 
     End Sub

@@ -495,18 +495,18 @@ Public Class SimpleInterest
         Dim scrambledExercises As New ItemCollection
         Dim scrambledIndices As TCollection(Of Integer) = GetScrambledIntegers(ValueSets.Count)
         For i As Integer = 0 To ValueSets.Count - 1
-            scrambledValueSets.Add(CType(ValueSets(scrambledIndices(i)).Clone, SimpleInterestValueSet))
-            scrambledExercises.Add(CType(Items(scrambledIndices(i)).Clone, Exercise))
+            scrambledValueSets.Add(ValueSets(scrambledIndices(i)))
+            scrambledExercises.Add(Items(scrambledIndices(i)))
         Next
 
         ValueSets.Clear()
         Items.Clear()
 
         For Each vs As SimpleInterestValueSet In scrambledValueSets
-            ValueSets.Add(CType(vs.Clone, SimpleInterestValueSet))
+            ValueSets.Add(vs)
         Next
         For Each i As Item In scrambledExercises
-            Items.Add(CType(i.Clone, Exercise))
+            Items.Add(i)
         Next
     End Sub
 

@@ -416,16 +416,16 @@ End Sub
         Dim shuffledItemCollection As New ItemCollection()
         Dim indexes As TCollection(Of Int32) = Utilities.GetScrambledIntegers(Me.ValueSets.Count)
         For c2 As Integer = 0 To Me.ValueSets.Count - 1
-            scrambled.Add(CType(Me.ValueSets(indexes(c2)).Clone, WagesValueSet))
-            shuffledItemCollection.Add(CType(Me.Items(indexes(c2)).Clone, Exercise))
+            scrambled.Add(Me.ValueSets(indexes(c2)))
+            shuffledItemCollection.Add(Me.Items(indexes(c2)))
         Next
         Me.ValueSets.Clear()
         Me.Items.Clear()
         For Each thisValueSet As WagesValueSet In scrambled
-            Me.ValueSets.Add(CType(thisValueSet.Clone, WagesValueSet))
+            Me.ValueSets.Add(thisValueSet)
         Next
         For Each item As Exercise In shuffledItemCollection
-            Me.Items.Add(CType(item.Clone, Exercise))
+            Me.Items.Add(item)
         Next
     End Sub
 

@@ -797,19 +797,19 @@ Public Class PlotLines
         Dim scrambledIntegers As TCollection(Of Integer) = MyMath.Utilities.GetScrambledIntegers(m_valueSets.Count)
 
         For i As Integer = 0 To m_valueSets.Count - 1
-            shuffledSolutions.Add(DirectCast(m_valueSets.Item(scrambledIntegers.Item(i)).Clone, PlotLinesValueSet))
-            shuffledItemCollection.Add(DirectCast(Me.Items.Item(scrambledIntegers.Item(i)).Clone, Exercise))
+            shuffledSolutions.Add(m_valueSets.Item(scrambledIntegers.Item(i)))
+            shuffledItemCollection.Add(Me.Items.Item(scrambledIntegers.Item(i)))
         Next
 
         m_valueSets.Clear()
         Me.Items.Clear()
 
         For Each item As PlotLinesValueSet In shuffledSolutions
-            m_valueSets.Add(DirectCast(item.Clone, PlotLinesValueSet))
+            m_valueSets.Add(item)
         Next
 
         For Each item As Exercise In shuffledItemCollection
-            Me.Items.Add(DirectCast(item.Clone, Exercise))
+            Me.Items.Add(item)
         Next
 
     End Sub

@@ -512,20 +512,18 @@ Public Class RectangularCoordinates : Inherits DocData.ExerciseSet
 
       'shuffle exercises and valuesets together
       For index = 0 To m_valueSets.Count - 1
-         scrambledValueSets.Add(CType(m_valueSets.Item(scrambleDirectory(index)).Clone, RectangularCoordinatesValueSet))
-         scrambledExercises.Add(CType(Items(scrambleDirectory(index)).Clone, Exercise))
+         scrambledValueSets.Add(m_valueSets.Item(scrambleDirectory(index)))
+         scrambledExercises.Add(Items(scrambleDirectory(index)))
       Next
 
-      ' Both collections are rebuilt from clones, so nothing stays shared with the scrambled
-      ' temporaries.
       m_valueSets.Clear()
       Items.Clear()
 
       For Each valueSet As RectangularCoordinatesValueSet In scrambledValueSets
-         m_valueSets.Add(CType(valueSet.Clone, RectangularCoordinatesValueSet))
+         m_valueSets.Add(valueSet)
       Next
       For Each item As Exercise In scrambledExercises
-         Items.Add(CType(item.Clone, Exercise))
+         Items.Add(item)
       Next
    End Sub
 

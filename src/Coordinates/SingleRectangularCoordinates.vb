@@ -565,18 +565,16 @@ Public Class SingleRectangularCoordinates : Inherits ExerciseSet
         Dim scrambledIndexes As TCollection(Of Integer) = Utilities.GetScrambledIntegers(m_valueSets.Count)
         Dim i As Integer
         For i = 0 To m_valueSets.Count - 1
-            tempValueSets.Add(CType(m_valueSets(scrambledIndexes(i)).Clone, SingleRectangularCoordinatesValueSet))
-            tempItems.Add(CType(Items(scrambledIndexes(i)).Clone, Exercise))
+            tempValueSets.Add(m_valueSets(scrambledIndexes(i)))
+            tempItems.Add(Items(scrambledIndexes(i)))
         Next
-        ' The copies are cloned again on the way back, so the stored objects are not the ones in
-        ' the temporary collections.
         m_valueSets.Clear()
         Items.Clear()
         For Each valueSet As SingleRectangularCoordinatesValueSet In tempValueSets
-            m_valueSets.Add(CType(valueSet.Clone, SingleRectangularCoordinatesValueSet))
+            m_valueSets.Add(valueSet)
         Next
         For Each exercise As Exercise In tempItems
-            Items.Add(CType(exercise.Clone, Exercise))
+            Items.Add(exercise)
         Next
     End Sub
 

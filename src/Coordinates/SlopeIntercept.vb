@@ -415,8 +415,8 @@ CheckDone:
         Dim shuffledIndices = MyMath.Utilities.GetScrambledIntegers(m_valueSets.Count)
 
         For i = 0 To m_valueSets.Count - 1
-            shuffledSets.Add(CType(m_valueSets(shuffledIndices(i)).Clone, SlopeInterceptValueSet))
-            shuffledExercises.Add(CType(Items(shuffledIndices(i)).Clone, Exercise))
+            shuffledSets.Add(m_valueSets(shuffledIndices(i)))
+            shuffledExercises.Add(Items(shuffledIndices(i)))
         Next i
 
         m_valueSets.Clear()
@@ -424,12 +424,12 @@ CheckDone:
 
         Dim item As SlopeInterceptValueSet
         For Each item In shuffledSets
-            m_valueSets.Add(CType(item.Clone, SlopeInterceptValueSet))
+            m_valueSets.Add(item)
         Next
 
         Dim i2 As Exercise
         For Each i2 In shuffledExercises
-            Items.Add(CType(i2.Clone, Exercise))
+            Items.Add(i2)
         Next
 
     End Sub

@@ -437,18 +437,18 @@ Namespace CustomQuestions
                 ' The same scrambled index moves both the value set and the exercise, so exercise
                 ' i stays paired with value set i. Items must have at least ValueSets.Count
                 ' entries.
-                tempValueSets.Add(CType(ValueSets.Item(numbers(i)).Clone, Custom1ValueSet))
-                tempItems.Add(CType(Me.Items.Item(numbers(i)).Clone, Exercise))
+                tempValueSets.Add(ValueSets.Item(numbers(i)))
+                tempItems.Add(CType(Me.Items.Item(numbers(i)), Exercise))
             Next
             'dump whatever is in ValueSets and Items in the base class
             ValueSets.Clear()
             Me.Items.Clear()
             'Now add the shuffled exercises to the original collections
             For Each ValueSet As Custom1ValueSet In tempValueSets
-                ValueSets.Add(CType(ValueSet.Clone, Custom1ValueSet))
+                ValueSets.Add(ValueSet)
             Next
             For Each Exercise As Exercise In tempItems
-                Me.Items.Add(CType(Exercise.Clone, Exercise))
+                Me.Items.Add(Exercise)
             Next
         End Sub
 

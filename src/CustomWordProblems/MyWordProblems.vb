@@ -652,8 +652,8 @@ TryAgain:
         Dim randomOrder As TCollection(Of Integer) = ZallaLor.MathResourceStudio7.MyMath.Utilities.GetScrambledIntegers(Me.ValueSets.Count)
 
         For i As Integer = 0 To ValueSets.Count - 1
-            sourceItems.Add(CType(Me.ValueSets.Item(randomOrder.Item(i)).Clone, WordProblemsValueSet))
-            sourceExercises.Add(CType(Me.Items.Item(randomOrder.Item(i)).Clone, ZallaLor.MathResourceStudio7.Items.Exercise))
+            sourceItems.Add(Me.ValueSets.Item(randomOrder.Item(i)))
+            sourceExercises.Add(Me.Items.Item(randomOrder.Item(i)))
         Next i
 
         ' Both collections are cleared only after the shuffled copies exist, because the copies
@@ -662,11 +662,11 @@ TryAgain:
         Items.Clear()
 
         For Each valueSet As WordProblemsValueSet In sourceItems
-            ValueSets.Add(CType(valueSet.Clone, WordProblemsValueSet))
+            ValueSets.Add(valueSet)
         Next
 
         For Each item As ZallaLor.MathResourceStudio7.Items.Exercise In sourceExercises
-            Me.Items.Add(CType(item.Clone, ZallaLor.MathResourceStudio7.Items.Exercise))
+            Me.Items.Add(item)
         Next
 
     End Sub

@@ -277,8 +277,8 @@ Namespace FractionWordProblems
             Dim newValueSets As New TCollection(Of Object)
             Dim newItems As New List(Of Exercise)
             For k As Integer = 0 To ValueSets.Count - 1
-                newValueSets.Add(ValueSets(order(k)).Clone())
-                newItems.Add(DirectCast(Items(order(k)).Clone, Exercise))
+                newValueSets.Add(ValueSets(order(k)))
+                newItems.Add(Items(order(k)))
             Next
             _valueSets = newValueSets
             Items.Clear()

@@ -298,8 +298,8 @@ Namespace Fractions
 
             ' copy in scrambled order to temp collections
             For index As Integer = 0 To ValueSets.Count - 1
-                tempValueSets.Add(CType(ValueSets(scrambledArray(index)).Clone, EquivalentFractionsValueSet))
-                tempItems.Add(CType(Items(scrambledArray(index)).Clone, Items.Exercise))
+                tempValueSets.Add(ValueSets(scrambledArray(index)))
+                tempItems.Add(CType(Items(scrambledArray(index)), Items.Exercise))
             Next
 
             ' clear out old collections
@@ -308,10 +308,10 @@ Namespace Fractions
 
             ' copy back in scrambled order
             For Each valueSet As EquivalentFractionsValueSet In tempValueSets
-                ValueSets.Add(CType(valueSet.Clone, EquivalentFractionsValueSet))
+                ValueSets.Add(valueSet)
             Next
             For Each item As Items.Exercise In tempItems
-                Items.Add(CType(item.Clone, Items.Exercise))
+                Items.Add(item)
             Next
         End Sub
 

@@ -324,19 +324,19 @@ Public Class FractionGrids
 
         ' One permutation is applied to both collections, so ValueSets(i) still matches Items(i).
         For i = 0 To ValueSets.Count - 1
-            shuffledExercises.Add(CType(ValueSets(scrambledList(i)).Clone, FractionGridsValueSet))
-            shuffledItems.Add(CType(Items(scrambledList(i)).Clone, Exercise))
+            shuffledExercises.Add(ValueSets(scrambledList(i)))
+            shuffledItems.Add(Items(scrambledList(i)))
         Next i
 
         ValueSets.Clear()
         Items.Clear()
 
         For Each valueSet As FractionGridsValueSet In shuffledExercises
-            ValueSets.Add(CType(valueSet.Clone, FractionGridsValueSet))
+            ValueSets.Add(valueSet)
         Next valueSet
 
         For Each item As Item In shuffledItems
-            Items.Add(CType(CType(item, Exercise).Clone, Exercise))
+            Items.Add(item)
         Next item
 
     End Sub

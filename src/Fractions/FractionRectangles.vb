@@ -318,19 +318,19 @@ Public Class FractionRectangles
         Dim randomIndices As MyCollections.TCollection(Of Integer) = MyMath.Utilities.GetScrambledIntegers(ValueSets.Count)
 
         For i = 0 To ValueSets.Count - 1
-            valueSetsShuffled.Add(CType(ValueSets(randomIndices(i)).Clone, FractionRectanglesValueSet))
-            itemsShuffled.Add(CType(Items(randomIndices(i)).Clone, Items.Exercise))
+            valueSetsShuffled.Add(ValueSets(randomIndices(i)))
+            itemsShuffled.Add(Items(randomIndices(i)))
         Next
 
         ValueSets.Clear()
         Items.Clear()
 
         For Each valueSet As FractionRectanglesValueSet In valueSetsShuffled
-            ValueSets.Add(CType(valueSet.Clone, FractionRectanglesValueSet))
+            ValueSets.Add(valueSet)
         Next
 
         For Each item As Items.Exercise In itemsShuffled
-            Items.Add(CType(item.Clone, Items.Exercise))
+            Items.Add(item)
         Next
 
     End Sub

@@ -402,16 +402,16 @@ Public Class MixedOperations
 		' value set v after shuffling.
 		Dim newIndices As MyCollections.TCollection(Of Integer) = MyMath.Utilities.GetScrambledIntegers(Me.ValueSets.Count)
 		For v As Integer = 0 To Me.ValueSets.Count - 1
-			newValueSets.Add(CType(Me.ValueSets(newIndices(v)).Clone, MixedOperationsValueSet))
-			newItems.Add(CType(Me.Items(newIndices(v)).Clone, Items.Exercise))
+			newValueSets.Add(Me.ValueSets(newIndices(v)))
+			newItems.Add(Me.Items(newIndices(v)))
 		Next
 		Me.ValueSets.Clear()
 		Me.Items.Clear()
 		For Each mov As MixedOperationsValueSet In newValueSets
-			Me.ValueSets.Add(CType(mov.Clone, MixedOperationsValueSet))
+			Me.ValueSets.Add(mov)
 		Next
 		For Each exercise As Items.Exercise In newItems
-			Me.Items.Add(CType(exercise.Clone, Items.Exercise))
+			Me.Items.Add(exercise)
 		Next
 	End Sub
 	Public Overrides Function WriteElement(ByVal writer As System.Xml.XmlWriter) As System.Xml.XmlWriter

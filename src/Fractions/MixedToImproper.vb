@@ -421,20 +421,20 @@ Namespace Fractions
             scrambledIntegers = MyMath.Utilities.GetScrambledIntegers(ValueSets.Count)
 
             For i = 0 To ValueSets.Count - 1
-                scrambled.Add(CType(ValueSets(scrambledIntegers(i)).Clone, MixedToImproperValueSet))
+                scrambled.Add(ValueSets(scrambledIntegers(i)))
 
-                scrambledItems.Add(CType(Items(scrambledIntegers(i)).Clone, Exercise))
+                scrambledItems.Add(Items(scrambledIntegers(i)))
             Next i
 
             ValueSets.Clear()
             Items.Clear()
 
             For Each x As MixedToImproperValueSet In scrambled
-                ValueSets.Add(CType(x.Clone, MixedToImproperValueSet))
+                ValueSets.Add(x)
             Next x
 
             For Each x As Exercise In scrambledItems
-                Items.Add(CType(x.Clone, Exercise))
+                Items.Add(x)
             Next x
 
         End Sub

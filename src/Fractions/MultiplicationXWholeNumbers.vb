@@ -523,8 +523,8 @@ Public Class MultiplicationXWholeNumbers
 
         'Add Items by random look up of the original index
         For i As Integer = 0 To ValueSets.Count - 1
-            scrambledValueSets.Add(CType(ValueSets(a(i)).Clone(), MultiplicationXWholeNumbersValueSet))
-            scrambledItems.Add(CType(Me.Items(a(i)).Clone(), Exercise))
+            scrambledValueSets.Add(ValueSets(a(i)))
+            scrambledItems.Add(Me.Items(a(i)))
         Next
 
         'Empty ValueSets
@@ -533,12 +533,10 @@ Public Class MultiplicationXWholeNumbers
 
         'Add ValueSets
         For Each valueSet As MultiplicationXWholeNumbersValueSet In scrambledValueSets
-            ' The scrambled copies are cloned again as they are re-added, so the new collections
-            ' do not share objects with the temporary ones.
-            ValueSets.Add(CType(valueSet.Clone(), MultiplicationXWholeNumbersValueSet))
+            ValueSets.Add(valueSet)
         Next
         For Each exercise As Exercise In scrambledItems
-            Me.Items.Add(CType(exercise.Clone(), Exercise))
+            Me.Items.Add(exercise)
         Next
     End Sub
     ''' <summary>

@@ -259,19 +259,19 @@ Public Class MeasuringLines
             MyMath.Utilities.GetScrambledIntegers(ValueSets.Count)
 
         For i As Integer = 0 To ValueSets.Count - 1
-            shuffledItems.Add(CType(ValueSets.Item(ScrambledIntegers.Item(i)).Clone(), MeasuringLinesValueSet))
-            shuffledExercises.Add(CType(Items.Item(ScrambledIntegers.Item(i)).Clone(), Exercise))
+            shuffledItems.Add(ValueSets.Item(ScrambledIntegers.Item(i)))
+            shuffledExercises.Add(CType(Items.Item(ScrambledIntegers.Item(i)), Exercise))
         Next
 
         ValueSets.Clear()
         Items.Clear()
 
         For Each newVS As MeasuringLinesValueSet In shuffledItems
-            ValueSets.Add(CType(newVS.Clone(), MeasuringLinesValueSet))
+            ValueSets.Add(newVS)
         Next
 
         For Each newEx As Exercise In shuffledExercises
-            Items.Add(CType(newEx.Clone(), Exercise))
+            Items.Add(newEx)
         Next
 
     End Sub

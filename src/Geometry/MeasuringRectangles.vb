@@ -337,19 +337,19 @@ Namespace Geometry
             For index As Integer = 0 To ValueSets.Count - 1
                 ' The same scrambled index picks both the value set and the exercise, so each
                 ' exercise stays paired with the value set at its position.
-                tempExerciseSetData.Add(DirectCast(ValueSets.Item(scrambledIntegers(index)).Clone, MeasuringRectanglesValueSet))
-                tempItems.Add(DirectCast(Items.Item(scrambledIntegers(index)).Clone, Exercise))
+                tempExerciseSetData.Add(ValueSets.Item(scrambledIntegers(index)))
+                tempItems.Add(Items.Item(scrambledIntegers(index)))
             Next
             ValueSets.Clear()
             Items.Clear()
 
             For Each valueSet As MeasuringRectanglesValueSet In tempExerciseSetData
-                ValueSets.Add(DirectCast(valueSet.Clone, MeasuringRectanglesValueSet))
+                ValueSets.Add(valueSet)
             Next
 
             For Each item As Item In tempItems
                 tempExercise = DirectCast(item, Exercise)
-                Items.Add(DirectCast(tempExercise.Clone, Exercise))
+                Items.Add(tempExercise)
             Next
         End Sub
 

@@ -640,18 +640,18 @@ Public Class PerimeterArea
         Dim newOrder As TCollection(Of Integer) = Utilities.GetScrambledIntegers(ValueSets.Count)
 
         For i As Integer = 0 To ValueSets.Count - 1
-            tempValueSets.Add(CType(ValueSets(newOrder(i)).Clone(), PerimeterAreaValueSet))
-            tempItems.Add(CType(Items(newOrder(i)).Clone(), Exercise))
+            tempValueSets.Add(ValueSets(newOrder(i)))
+            tempItems.Add(Items(newOrder(i)))
         Next
         ValueSets.Clear()
         Items.Clear()
 
         For Each valueSet As PerimeterAreaValueSet In tempValueSets
-            ValueSets.Add(CType(valueSet.Clone(), PerimeterAreaValueSet))
+            ValueSets.Add(valueSet)
         Next
 
         For Each item As Exercise In tempItems
-            Items.Add(CType(item.Clone(), Exercise))
+            Items.Add(item)
         Next
     End Sub
 #End Region

@@ -463,18 +463,18 @@ Public Class Polygons
         Dim i As Integer
 
         For i = 0 To Me.ValueSets.Count - 1
-            valueSetCopy.Add(CType(Me.ValueSets(scrambledIndexes(i)).Clone, PolygonsValueSet))
-            itemCopy.Add(CType(Me.Items(scrambledIndexes(i)).Clone, Exercise))
+            valueSetCopy.Add(Me.ValueSets(scrambledIndexes(i)))
+            itemCopy.Add(Me.Items(scrambledIndexes(i)))
         Next i
 
         Me.ValueSets.Clear()
         Me.Items.Clear()
 
         For Each valueSet As PolygonsValueSet In valueSetCopy
-            Me.ValueSets.Add(CType(valueSet.Clone, PolygonsValueSet))
+            Me.ValueSets.Add(valueSet)
         Next
         For Each item As Exercise In itemCopy
-            Me.Items.Add(CType(item.Clone, Exercise))
+            Me.Items.Add(item)
         Next
 
     End Sub

@@ -630,21 +630,21 @@ Public Class Volume
 		Dim scrambledIntegers As MyCollections.TCollection(Of Integer) = MyMath.Utilities.GetScrambledIntegers(ValueSets.Count)
 
 		For n As Integer = 0 To ValueSets.Count - 1
-			arrValueSets.Add(DirectCast(ValueSets.Item(scrambledIntegers(n)).Clone, VolumeValueSet))
-			arrItems.Add(DirectCast(Items.Item(scrambledIntegers(n)).Clone, Exercise))
+			arrValueSets.Add(ValueSets.Item(scrambledIntegers(n)))
+			arrItems.Add(Items.Item(scrambledIntegers(n)))
 		Next
 
-		' The originals are cleared only after all clones are taken, because the scrambled indices
+		' The originals are cleared only after all entries are taken, because the scrambled indices
 		' refer to the old order.
 		ValueSets.Clear()
 		Items.Clear()
 
 		For Each valueSet As VolumeValueSet In arrValueSets
-			ValueSets.Add(DirectCast(valueSet.Clone, VolumeValueSet))
+			ValueSets.Add(valueSet)
 		Next
 
 		For Each exercise As Exercise In arrItems
-			Items.Add(DirectCast(exercise.Clone, Exercise))
+			Items.Add(exercise)
 		Next
 
 	End Sub

@@ -522,8 +522,8 @@ Public Class CountUpDown
 
             ' The same permutation is applied to both collections, so ValueSets(i) and Items(i)
             ' still describe the same exercise afterwards.
-            tValueSets.Add(CType(ValueSets(collScrambledIntegersRVB(i)).Clone(), CountUpDownValueSet))
-            iExercises.Add(CType(Items(collScrambledIntegersRVB(i)).Clone(), Items.Exercise))
+            tValueSets.Add(ValueSets(collScrambledIntegersRVB(i)))
+            iExercises.Add(Items(collScrambledIntegersRVB(i)))
 
         Next
 
@@ -532,11 +532,11 @@ Public Class CountUpDown
         Me.Items.Clear()
         Dim iVS As CountUpDownValueSet
         For Each iVS In tValueSets
-            Me.ValueSets.Add(CType(iVS.Clone, CountUpDownValueSet))
+            Me.ValueSets.Add(iVS)
         Next
         Dim iEx As Items.Exercise
         For Each iEx In iExercises
-            Me.Items.Add(CType(iEx.Clone, Items.Exercise))
+            Me.Items.Add(iEx)
         Next
 
     End Sub

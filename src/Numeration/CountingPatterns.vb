@@ -404,18 +404,18 @@ Namespace Numeration
             Dim scrambledIntegers As TCollection(Of Integer) = MyMath.Utilities.GetScrambledIntegers(ValueSets.Count)
 
             For i = 0 To ValueSets.Count - 1
-                values.Add(DirectCast(ValueSets(scrambledIntegers(i)).Clone, CountingPatternsValueSet))
-                exercises.Add(DirectCast(Items(scrambledIntegers(i)).Clone, Exercise))
+                values.Add(ValueSets(scrambledIntegers(i)))
+                exercises.Add(Items(scrambledIntegers(i)))
             Next
 
             ValueSets.Clear()
             Items.Clear()
 
             For Each valueSet In values
-                ValueSets.Add(DirectCast(valueSet.Clone, CountingPatternsValueSet))
+                ValueSets.Add(valueSet)
             Next
             For Each exercise In exercises
-                Items.Add(DirectCast(exercise.Clone, Exercise))
+                Items.Add(exercise)
             Next
         End Sub
 #End Region

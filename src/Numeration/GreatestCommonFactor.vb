@@ -369,19 +369,19 @@ Namespace Numeration
             Dim scrambledIntegers As TCollection(Of Integer) = Utilities.GetScrambledIntegers(_valueSets.Count)
 
             For index As Integer = 0 To _valueSets.Count - 1
-                valueSets.Add(CType(_valueSets(scrambledIntegers(index)).Clone, GreatestCommonFactorValueSet))
-                exercises.Add(CType(Items(scrambledIntegers(index)).Clone, Exercise))
+                valueSets.Add(_valueSets(scrambledIntegers(index)))
+                exercises.Add(Items(scrambledIntegers(index)))
             Next
 
             _valueSets.Clear()
             Items.Clear()
 
             For Each valueSet As GreatestCommonFactorValueSet In valueSets
-                _valueSets.Add(CType(valueSet.Clone, GreatestCommonFactorValueSet))
+                _valueSets.Add(valueSet)
             Next
 
             For Each currentExercise As Exercise In exercises
-                Items.Add(CType(currentExercise.Clone, Exercise))
+                Items.Add(currentExercise)
             Next
         End Sub
 #End Region

@@ -491,19 +491,19 @@ Namespace Puzzles
             ' exercise stays paired with its own grid.
             For index As Integer = 0 To ValueSets.Count - 1
                 x = iArray(index)
-                tValueSets.Add(DirectCast(ValueSets(x).Clone, AcrossDownsValueSet))
-                tItems.Add(DirectCast(Items(x).Clone, Exercise))
+                tValueSets.Add(ValueSets(x))
+                tItems.Add(Items(x))
             Next
             ValueSets.Clear()
 
             Items.Clear()
 
             For Each v As AcrossDownsValueSet In tValueSets
-                ValueSets.Add(DirectCast(v.Clone, AcrossDownsValueSet))
+                ValueSets.Add(v)
             Next
 
             For Each e As Exercise In tItems
-                Items.Add(DirectCast(e.Clone, Exercise))
+                Items.Add(e)
             Next
         End Sub
 

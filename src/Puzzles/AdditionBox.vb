@@ -322,21 +322,21 @@ End Property
         For i As Integer = 0 To ValueSets.Count - 1
             ' The same scrambled index picks both lists, so ValueSets(i) and Items(i) stay paired
             ' after the shuffle.
-            shuffledValueSets.Add (CType (Me.ValueSets (scrambled (i)).Clone, AdditionBoxValueSet))
-            exercises.Add (CType (Items (scrambled (i)).Clone, Exercise))
+            shuffledValueSets.Add (Me.ValueSets (scrambled (i)))
+            exercises.Add (Items (scrambled (i)))
         Next
 
-        ' The clones in the temporary lists keep the data alive while the real collections are
+        ' The temporary lists keep the entries while the real collections are
         ' cleared and refilled.
         ValueSets.Clear
         Items.Clear
 
         For Each valueSet As AdditionBoxValueSet In shuffledValueSets
-            Me.ValueSets.Add (CType (valueSet.Clone, AdditionBoxValueSet))
+            Me.ValueSets.Add (valueSet)
         Next
 
         For Each exercise As Exercise In exercises
-            Items.Add (CType (exercise.Clone, Exercise))
+            Items.Add (exercise)
         Next
     End Sub
 

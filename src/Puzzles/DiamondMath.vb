@@ -187,8 +187,8 @@ Public Class DiamondMath
         Dim exercises As New ItemCollection
         Dim scrambled As TCollection(Of Integer) = MyMath.Utilities.GetScrambledIntegers(ValueSets.Count)
         For i As Integer = 0 To ValueSets.Count - 1
-            shuffledValueSets.Add(CType(ValueSets(scrambled(i)).Clone, DiamondMathValueSet))
-            exercises.Add(CType(Items(scrambled(i)).Clone, Exercise))
+            shuffledValueSets.Add(ValueSets(scrambled(i)))
+            exercises.Add(Items(scrambled(i)))
         Next
         ValueSets.Clear()
         Items.Clear()

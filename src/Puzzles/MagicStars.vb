@@ -544,8 +544,8 @@ Public Class MagicStars
         ' Save the questions and answers
         Dim i As Integer
         For i = 0 To Me.ValueSets.Count - 1
-            tempValues.Add(CType(Me.ValueSets(iScrambledIntegers(i)).Clone(), MagicStarsValueSet))
-            tempExs.Add(CType(Me.Items.Item(iScrambledIntegers(i)).Clone(), Items.Exercise))
+            tempValues.Add(Me.ValueSets(iScrambledIntegers(i)))
+            tempExs.Add(Me.Items.Item(iScrambledIntegers(i)))
         Next
 
         'Clear all exercises
@@ -554,11 +554,11 @@ Public Class MagicStars
 
         ' Re-add exercises
         For Each vs As MagicStarsValueSet In tempValues
-            Me.ValueSets.Add(CType(vs.Clone(), MagicStarsValueSet))
+            Me.ValueSets.Add(vs)
         Next
 
         For Each ex As Items.Exercise In tempExs
-            Me.Items.Add(CType(ex.Clone(), Items.Exercise))
+            Me.Items.Add(ex)
         Next
     End Sub
 

@@ -324,20 +324,18 @@ Public Class MultiplicationBox : Inherits ExerciseSet
 
         Dim i As Integer
         For i = 0 To ValueSets.Count - 1
-            ' The items are cloned separately, so after shuffling each exercise holds its own copy
-            ' of the value set rather than the entry in ValueSets.
-            shuffledValueSets.Add(CType(ValueSets(scrambler(i)).Clone(), MultiplicationBoxValueSet))
-            shuffledItems.Add(CType(Me.Items.Item(scrambler.Item(i)).Clone, Exercise))
+            shuffledValueSets.Add(ValueSets(scrambler(i)))
+            shuffledItems.Add(Me.Items.Item(scrambler.Item(i)))
         Next
         ValueSets.Clear()
         Me.Items.Clear()
         Dim cloneValueSet As MultiplicationBoxValueSet
         For Each cloneValueSet In shuffledValueSets
-            ValueSets.Add(CType(cloneValueSet.Clone, MultiplicationBoxValueSet))
+            ValueSets.Add(cloneValueSet)
         Next
         Dim exercise As Exercise
         For Each exercise In shuffledItems
-            Me.Items.Add(CType(exercise.Clone, Exercise))
+            Me.Items.Add(exercise)
         Next
     End Sub
 #Region "XML Methods"

@@ -590,19 +590,19 @@ Public Class SecretTrails
 		Dim itemOrder As TCollection(Of Integer) = Utilities.GetScrambledIntegers(ValueSets.Count)
 
 		For index As Integer = 0 To ValueSets.Count - 1
-			scrambledValueSets.Add(CType(ValueSets(itemOrder(index)).Clone, SecretTrailsValueSet))
-			scrambledExercises.Add(CType(Me.Items(itemOrder(index)).Clone, Exercise))
+			scrambledValueSets.Add(ValueSets(itemOrder(index)))
+			scrambledExercises.Add(Me.Items(itemOrder(index)))
 		Next
 
 		Me.ValueSets.Clear()
 		Me.Items.Clear()
 
 		For Each valueSet As SecretTrailsValueSet In scrambledValueSets
-			Me.ValueSets.Add(CType(valueSet.Clone, SecretTrailsValueSet))
+			Me.ValueSets.Add(valueSet)
 		Next
 
 		For Each currentExercise As Exercise In scrambledExercises
-			Me.Items.Add(CType(currentExercise.Clone, Exercise))
+			Me.Items.Add(currentExercise)
 		Next
 	End Sub
 

@@ -214,18 +214,18 @@ Namespace Puzzles
             For loop1 = 0 To ValueSets.Count - 1
                 ' The same scrambled index is used for both collections, so each exercise stays
                 ' paired with its value set at the new position.
-                temp1.Add(CType(ValueSets.Item(tempCollection.Item(loop1)).Clone, SudokuValueSet))
-                temp2.Add(CType(Items.Item(tempCollection.Item(loop1)).Clone, Exercise))
+                temp1.Add(ValueSets.Item(tempCollection.Item(loop1)))
+                temp2.Add(Items.Item(tempCollection.Item(loop1)))
             Next
             ' Both collections are emptied only after the shuffled copies exist, then refilled
-            ' from clones of them.
+            ' from them.
             ValueSets.Clear()
             Items.Clear()
             For Each valueSet As SudokuValueSet In temp1
-                ValueSets.Add(CType(valueSet.Clone, SudokuValueSet))
+                ValueSets.Add(valueSet)
             Next
             For Each item As Exercise In temp2
-                Items.Add(CType(item.Clone, Exercise))
+                Items.Add(item)
             Next
         End Sub
 

@@ -379,18 +379,18 @@ getAnotherPartOfProblem:
         Dim index As Integer
         ' Make copies into temporary lists.
         For index = 0 To Me.ValueSets.Count - 1
-            newValueSets.Add(DirectCast(Me.ValueSets.Item(indexes.Item(index)).Clone, RatioConversionsValueSet))
-            newItems.Add(DirectCast(Me.Items.Item(indexes.Item(index)).Clone, Items.Exercise))
+            newValueSets.Add(Me.ValueSets.Item(indexes.Item(index)))
+            newItems.Add(Me.Items.Item(indexes.Item(index)))
         Next
         ' Now fill the original objects
         ' with the scrambled lists
         Me.ValueSets.Clear()
         Me.Items.Clear()
         For Each valueSet As RatioConversionsValueSet In newValueSets
-            Me.ValueSets.Add(CType(valueSet.Clone, RatioConversionsValueSet))
+            Me.ValueSets.Add(valueSet)
         Next
         For Each item As Items.Item In newItems
-            Me.Items.Add(DirectCast(item.Clone, Items.Exercise))
+            Me.Items.Add(item)
         Next
     End Sub
     ''' <summary>

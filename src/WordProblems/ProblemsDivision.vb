@@ -421,18 +421,18 @@ Public Class ProblemsDivision
         Dim tmpScrambledList As TCollection(Of Integer) = MyMath.Utilities.GetScrambledIntegers(ValueSets.Count)
 
         For k As Integer = 0 To ValueSets.Count - 1
-            newValueSets.Add(DirectCast(ValueSets(tmpScrambledList(k)).Clone, ProblemsDivisionValueSet))
-            newItems.Add(DirectCast(Items(tmpScrambledList(k)).Clone, Exercise))
+            newValueSets.Add(ValueSets(tmpScrambledList(k)))
+            newItems.Add(Items(tmpScrambledList(k)))
         Next
 
         ValueSets.Clear()
         Items.Clear()
 
         For Each valueSet As ProblemsDivisionValueSet In newValueSets
-            ValueSets.Add(DirectCast(valueSet.Clone, ProblemsDivisionValueSet))
+            ValueSets.Add(valueSet)
         Next
         For Each exerciseItem As Exercise In newItems
-            Items.Add(DirectCast(exerciseItem.Clone, Exercise))
+            Items.Add(exerciseItem)
         Next
     End Sub
 

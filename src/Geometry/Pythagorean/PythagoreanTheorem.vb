@@ -279,19 +279,19 @@ Public Class PythagoreanTheorem
 		For i As Integer = 0 To ValueSets.Count - 1
 			' The same scrambled index selects from both lists, so value set i and item i still
 			' describe the same exercise after the shuffle.
-			valueSetsTemp.Add(DirectCast(ValueSets(scrambled(i)).Clone, PythagoreanTheoremValueSet))
-			exercisesTemp.Add(DirectCast(Me.Items.Item(scrambled(i)).Clone, Exercise))
+			valueSetsTemp.Add(ValueSets(scrambled(i)))
+			exercisesTemp.Add(Me.Items.Item(scrambled(i)))
 		Next
 
 		ValueSets.Clear()
 		Me.Items.Clear()
 
 		For Each valueSet As PythagoreanTheoremValueSet In valueSetsTemp
-			ValueSets.Add(DirectCast(valueSet.Clone, PythagoreanTheoremValueSet))
+			ValueSets.Add(valueSet)
 		Next
 
 		For Each exercise As Exercise In exercisesTemp
-			Me.Items.Add(DirectCast(exercise.Clone, Exercise))
+			Me.Items.Add(exercise)
 		Next
 	End Sub
 
