@@ -206,7 +206,7 @@ Public Class CirclesExercise
     ''' until that runs again.
     ''' </summary>
     Public Overrides Function Edit() As Boolean
-        Dim editor As New CirclesEditor
+        Using editor As New CirclesEditor
         editor.GroupBox1.Text = ExerciseNumber.Text
         editor.TextBox1.Text = CStr(m_valueSet.Radius)
 
@@ -220,6 +220,7 @@ Public Class CirclesExercise
                 Return True
             End If
         End If
+        End Using
         Return False
     End Function
 
