@@ -213,6 +213,7 @@ Public Class HqPicture
     Protected Overridable Sub Dispose(disposing As Boolean)
         If Not Me.disposedValue Then
             If disposing Then
+                If _objImage IsNot Nothing Then _objImage.Dispose()
             End If
         End If
         Me.disposedValue = True
