@@ -410,6 +410,7 @@ Namespace Components
             myBrush.Dispose()
             myBrushForKey.Dispose()
             myFont.Dispose()
+            centeredStringFormat.Dispose()
         End Sub
 
         ''' <summary>
