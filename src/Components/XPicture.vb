@@ -61,6 +61,10 @@ Public Class XPicture
             Throw New ArgumentNullException("graphics")
         End If
 
+        If Image Is Nothing Then
+            Return
+        End If
+
         Dim rect As RectangleF
         Try
             rect = New RectangleF(0, 0, Image.Width, Image.Height)
@@ -106,7 +110,7 @@ Public Class XPicture
 
             ' The rectangle is one pixel smaller so that the 1-pixel pen stays inside Width by
             ' Height.
-            myGraphics.DrawRectangle(borderPen, Left, Top, Width - 1, Height - 1)
+            myGraphics.DrawRectangle(borderPen, (Left * zoom) - offsetLeft, (Top * zoom) - offsetTop, (Width * zoom) - 1, (Height * zoom) - 1)
         Finally
             If borderPen IsNot Nothing Then
                 borderPen.Dispose()
