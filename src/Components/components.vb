@@ -33,7 +33,7 @@ Namespace Components
 
         Public Sub CreateRichTextLines(ByVal myWidth As Int32, ByVal hasUnderline As Boolean, ByVal isAnswerKey As Boolean, ByVal hasFractions As Boolean, ByVal lineSpacing As Integer)
             Me.Width = myWidth
-            Me.RichTextLines.Clear()
+            Me._richTextLines = New RichTextLineCollection
             ' The Rtf is brought in line with the current Font before the lines are built, so line
             ' breaks and heights use that font.
             Me.Rtf = RichTextUtilities.UpdateFont(Me.Rtf, Me.Text, Me.Font)
@@ -130,9 +130,10 @@ Namespace Components
         Public Function Clone() As Object Implements System.ICloneable.Clone
 
             Dim clonedCopy As XRichLabel
-            ' MemberwiseClone is a shallow copy. The clone holds the same Font and RichTextLines
-            ' instances as this label.
+            ' MemberwiseClone is a shallow copy. The clone holds the same RichTextLines
+            ' instance as this label, and gets its own copy of the Font.
             clonedCopy = CType(Me.MemberwiseClone, XRichLabel)
+            If Me._font IsNot Nothing Then clonedCopy._font = CType(Me._font.Clone, Font)
 
             Return clonedCopy
 
