@@ -347,10 +347,9 @@ Public Class CompoundInterest
         ' Setup array list of selected compounding rates
         Dim selectedCompoundRates As New ArrayList
         selectedCompoundRates = CompoundInterestUtilities.GetSelectedCompoundingRatesArray(CompoundingRates)
-        ' With no compounding rate selected this returns before ValueSets is cleared. The value
-        ' sets and DuplicateCount from the previous run are then left as they were.
+        ' With no compounding rate selected, the exercises default to an annual compounding rate.
         If selectedCompoundRates.Count = 0 Then
-            Exit Sub
+            selectedCompoundRates = CompoundInterestUtilities.GetSelectedCompoundingRatesArray(CompoundingRatesEnumerations.Annually)
         End If
 
         Dim valueSet As CompoundInterestValueSet = Nothing
