@@ -502,7 +502,7 @@ Public Class CompoundInterestTemplateEditor
             row = CType(Me.SuperGridControl1.PrimaryGrid.Rows(counter), DevComponents.DotNetBar.SuperGrid.GridRow)
             ' Rows whose template text is blank after trimming are dropped, so they vanish from
             ' both the file and ProblemTemplates.
-            If CStr(row.Cells("GridColumnTemplate").Value).Trim <> String.Empty Then
+            If Convert.ToString(row.Cells("GridColumnTemplate").Value).Trim <> String.Empty Then
                 template = New WordProblems.WordProblemTemplate
                 template.Active = CBool(row.Cells("GridColumnActive").Value)
                 template.SolveFor = CompoundInterestUtilities.GetSolveForInteger(CStr(row.Cells("GridColumnSolveFor").Value))
@@ -529,7 +529,7 @@ Public Class CompoundInterestTemplateEditor
         If e.GridCell.ColumnIndex = 1 Then
             Dim row As DevComponents.DotNetBar.SuperGrid.GridRow
             row = CType(Me.SuperGridControl1.PrimaryGrid.Rows(e.GridCell.RowIndex), DevComponents.DotNetBar.SuperGrid.GridRow)
-            Dim template As String = CStr(row.Cells("GridColumnTemplate").Value)
+            Dim template As String = Convert.ToString(row.Cells("GridColumnTemplate").Value)
             Dim solveFor As Integer = CompoundInterestUtilities.GetSolveForInteger(CStr(row.Cells("GridColumnSolveFor").Value))
             CheckTemplate(template, solveFor)
         End If
@@ -615,7 +615,7 @@ Public Class CompoundInterestTemplateEditor
 
         Dim selectedPath As String = String.Empty
 
-        Dim dialog As New OpenFileDialog
+        Using dialog As New OpenFileDialog
         dialog.ValidateNames = True
         dialog.InitialDirectory = FileUtilities.AcquireDataDirectory
         dialog.Filter = "Compound Interest Template Collection (*.xml)|*.xml"
@@ -627,7 +627,7 @@ Public Class CompoundInterestTemplateEditor
         Else
             Exit Sub
         End If
-        dialog.Dispose()
+        End Using
 
 
         Utilities.PauseForEvents(100)
@@ -813,7 +813,7 @@ Public Class CompoundInterestTemplateEditor
         End If
 
         ' grab the file name
-        Dim dialog As New SaveFileDialog
+        Using dialog As New SaveFileDialog
         dialog.AddExtension = True
         dialog.ValidateNames = True
         dialog.OverwritePrompt = True
@@ -829,7 +829,7 @@ Public Class CompoundInterestTemplateEditor
         Else
             Return False
         End If
-        dialog.Dispose()
+        End Using
 
         ' Let pending events finish.
         Utilities.PauseForEvents(100)
@@ -849,6 +849,7 @@ Public Class CompoundInterestTemplateEditor
     ''' </summary>
     Private Function SaveCollection(filePath As String) As Boolean
         ' write the data to the collection XML file
+        If Me.SuperGridControl1.ActiveCell IsNot Nothing Then Me.SuperGridControl1.ActiveCell.EndEdit()
         GridToCollection()
 
         Dim fileStrm As FileStream = Nothing
