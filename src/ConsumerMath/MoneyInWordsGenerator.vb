@@ -352,7 +352,7 @@ Namespace ConsumerMath
       Public Overrides Function Edit() As Boolean
 
           ' The editor shows the exercise number and the current amount.
-          Dim myDialog As New MoneyInWordsEditor
+          Using myDialog As New MoneyInWordsEditor
           myDialog.GroupBox1.Text = ExerciseNumber.Text
           myDialog.TextBox1.Text = CStr(ValueSet.Number)
 
@@ -370,6 +370,8 @@ Namespace ConsumerMath
                   Return True
               End If
           End If
+
+          End Using
 
           'No change was made to the exercise
           Return False
