@@ -207,7 +207,7 @@ Public Class ShoppingItem
     highLimit = Convert.ToInt32(Me.HighPrice * 100)
 
     ' An inverted range collapses to the high price.
-    If lowLimit > highLimit + 1 Then lowLimit = highLimit
+    If lowLimit > highLimit Then lowLimit = highLimit
     index = MyMath.Utilities.GetRandomInteger(lowLimit, highLimit + 1)
     ' Integer division floors, so the result can land below LowPrice when LowPrice is not itself a
     ' multiple of the step.
