@@ -403,18 +403,18 @@ Public Class ShoppingProblems2
 
         Dim tempItems As TCollection(Of ShoppingItem) = ProblemUtilities.GetActiveShoppingItems(ProblemShoppingItems, RoundPrices)
         Dim tempItemIndices As New List(Of Integer)
-        ' Item and quantity draws are sized at three per exercise because a template can use
-        ' Item1, Item2 and Item3.
-        tempItemIndices = MyMath.Utilities.ShuffleListOfIntegers(tempItems.Count, NumberOfExercises * 3)
+        ' Item and quantity draws are sized at three per attempt, for up to five attempts per
+        ' exercise, because a template can use Item1, Item2 and Item3.
+        tempItemIndices = MyMath.Utilities.ShuffleListOfIntegers(tempItems.Count, NumberOfExercises * 3 * 5)
 
-        Dim tempQuantities() As Integer = MyMath.Utilities.AcquireGeneratedValueArray(QuantityLow, QuantityHigh, DistributionEnumeration.Normal, NumberOfExercises * 3)
+        Dim tempQuantities() As Integer = MyMath.Utilities.AcquireGeneratedValueArray(QuantityLow, QuantityHigh, DistributionEnumeration.Normal, NumberOfExercises * 3 * 5)
 
         ' Sales tax and discount draws are one per attempt, read in step through their counters.
-        Dim tempSalesTaxes() As Integer = MyMath.Utilities.AcquireGeneratedValueArray(SalesTaxLow, SalesTaxHigh, DistributionEnumeration.Normal, NumberOfExercises)
-        Dim tempSalesTaxMultipliers() As Decimal = MyMath.Utilities.AcquireDecimalMultipliers(SalesTaxDecimals, NumberOfExercises)
+        Dim tempSalesTaxes() As Integer = MyMath.Utilities.AcquireGeneratedValueArray(SalesTaxLow, SalesTaxHigh, DistributionEnumeration.Normal, NumberOfExercises * 5)
+        Dim tempSalesTaxMultipliers() As Decimal = MyMath.Utilities.AcquireDecimalMultipliers(SalesTaxDecimals, NumberOfExercises * 5)
 
-        Dim tempDiscounts() As Integer = MyMath.Utilities.AcquireGeneratedValueArray(DiscountLow, DiscountHigh, DistributionEnumeration.Normal, NumberOfExercises)
-        Dim tempDiscountMultipliers() As Decimal = MyMath.Utilities.AcquireDecimalMultipliers(DiscountDecimals, NumberOfExercises)
+        Dim tempDiscounts() As Integer = MyMath.Utilities.AcquireGeneratedValueArray(DiscountLow, DiscountHigh, DistributionEnumeration.Normal, NumberOfExercises * 5)
+        Dim tempDiscountMultipliers() As Decimal = MyMath.Utilities.AcquireDecimalMultipliers(DiscountDecimals, NumberOfExercises * 5)
 
         Dim tempItemIndex As Integer
         Dim tempItemIndexCount, tempQuantityCount, tempSalesTaxCount, tempDiscountCount As Integer
