@@ -462,7 +462,7 @@ Public Class ShoppingProblemsValueSet
         Dim discountRateString = ToPercentString(DiscountRate)
 
         Dim pronounString As String = String.Empty
-        Select Case MyMath.Utilities.GetRandomInteger(0, 2)
+        Select Case MyMath.Utilities.GetRandomInteger(0, 3)
             Case 0 : pronounString = ", how much would it cost " & ProblemName.ObjectivePronoun & " if there was a " & discountRateString & " discount as well as a " & salesTaxRateString & " sales tax?"
             Case 1 : pronounString = ", how much would " & ProblemName.SubjectivePronoun & " have to pay if the items were on sale for " & discountRateString & " off the regular price and there was a sales tax of " & salesTaxRateString & "?"
             Case 2 : pronounString = ", how much money would " & ProblemName.SubjectivePronoun & " need if the items were reduced by " & discountRateString & " and there was also a " & salesTaxRateString & " sales tax?"
@@ -487,7 +487,7 @@ Public Class ShoppingProblemsValueSet
         Dim discountRateString = ToPercentString(DiscountRate)
 
         Dim pronounString As String = String.Empty
-        Select Case MyMath.Utilities.GetRandomInteger(0, 2)
+        Select Case MyMath.Utilities.GetRandomInteger(0, 3)
             Case 0 : pronounString = ". How much would it cost " & ProblemName.ObjectivePronoun & " if there was a " & discountRateString & " discount as well as a " & salesTaxRateString & " sales tax?"
             Case 1 : pronounString = ". How much would " & ProblemName.SubjectivePronoun & " have to pay if the items were on sale for " & discountRateString & " off the regular price and there was a sales tax of " & salesTaxRateString & "?"
             Case 2 : pronounString = ". How much money would " & ProblemName.SubjectivePronoun & " need if the items were reduced by " & discountRateString & " and there was also a " & salesTaxRateString & " sales tax?"
