@@ -230,17 +230,16 @@ Module CompoundInterestUtilities
         Dim problem As String = String.Empty
 
         problem = template
-        ' Each value goes through regex substitution syntax, so "$$" or "$" followed by a digit
-        ' inside a value is interpreted rather than copied. For example, "$0.50" would insert the
-        ' matched "<p>" in place of "$0".
-        problem = Text.RegularExpressions.Regex.Replace(problem, "<p>", principal)
+        ' Each "$" in a money value is doubled so the value is copied literally rather than read
+        ' as a substitution (a bare "$0.50" would insert the matched "<p>" in place of "$0").
+        problem = Text.RegularExpressions.Regex.Replace(problem, "<p>", principal.Replace("$", "$$"))
         problem = Text.RegularExpressions.Regex.Replace(problem, "<r>", rate)
         problem = Text.RegularExpressions.Regex.Replace(problem, "<t>", time)
         ' Substitutions run in order, so a value that contains a placeholder still to be processed
         ' is replaced again by a later step. "<p>" cannot match inside "<cp>", so handling <cp>
         ' last has no effect on the others.
-        problem = Text.RegularExpressions.Regex.Replace(problem, "<i>", interest)
-        problem = Text.RegularExpressions.Regex.Replace(problem, "<b>", balance)
+        problem = Text.RegularExpressions.Regex.Replace(problem, "<i>", interest.Replace("$", "$$"))
+        problem = Text.RegularExpressions.Regex.Replace(problem, "<b>", balance.Replace("$", "$$"))
         problem = Text.RegularExpressions.Regex.Replace(problem, "<cp>", compounding)
         ' Runs after substitution so it sees the final text, including templates that open with a
         ' value, such as "<i> is earned...".

@@ -136,7 +136,7 @@ Module SimpleInterestUtilities
         result.Add(t)
 
         t = New WordProblemTemplate
-        t.Text = "If an investment over <t> at a rate of <i> results in a final balance of <b>, what was the original investment?"
+        t.Text = "If an investment over <t> at a rate of <r> results in a final balance of <b>, what was the original investment?"
         t.Active = True
         t.SolveFor = 1
         result.Add(t)
@@ -276,22 +276,21 @@ Module SimpleInterestUtilities
     ''' <summary>
     ''' Every occurrence of each placeholder is replaced, so a placeholder used twice (the &lt;t&gt;
     ''' in some balance templates) gets the same value both times. Placeholders absent from the
-    ''' template are left alone and their values go unused. A null value makes Regex.Replace throw.
+    ''' template are left alone and their values go unused. A null value throws.
     ''' </summary>
     Public Function GetProblemText(principal As String, rate As String, time As String, interest As String, balance As String, template As String) As String
         Dim result As String = String.Empty
 
         result = template
 
-        ' The values are passed as regex replacement patterns, so a "$" followed by digits,
-        ' braces, "&", "`", "'" or "_" is read as a substitution rather than copied literally. The
-        ' order matters too: a value containing a placeholder replaced later (such as "<t>" inside
-        ' the interest text) is itself substituted.
-        result = Regex.Replace(result, "<i>", interest)
-        result = Regex.Replace(result, "<p>", principal)
-        result = Regex.Replace(result, "<r>", rate)
-        result = Regex.Replace(result, "<t>", time)
-        result = Regex.Replace(result, "<b>", balance)
+        ' Each "$" in a value is doubled so the value is copied literally rather than read as a
+        ' substitution. The order matters: a value containing a placeholder replaced later (such
+        ' as "<t>" inside the interest text) is itself substituted.
+        result = Regex.Replace(result, "<i>", interest.Replace("$", "$$"))
+        result = Regex.Replace(result, "<p>", principal.Replace("$", "$$"))
+        result = Regex.Replace(result, "<r>", rate.Replace("$", "$$"))
+        result = Regex.Replace(result, "<t>", time.Replace("$", "$$"))
+        result = Regex.Replace(result, "<b>", balance.Replace("$", "$$"))
 
         ' Capitalization runs after substitution so it sees the final text, including templates
         ' that open with a placeholder, such as the one beginning "<i> is earned".

@@ -89,12 +89,12 @@ Module WagesUtilities
         ' Tags match case-sensitively and every occurrence is replaced. "<d>" does not match
         ' "<dp>", and "<n>" does not match "<nm>" or "<nf>", so tag order does not matter here.
         ' Each pattern also runs over values already substituted.
-        returnValue = Regex.Replace(returnValue, "<gp>", grossPay)
-        returnValue = Regex.Replace(returnValue, "<np>", netPay)
-        returnValue = Regex.Replace(returnValue, "<hr>", hourlyRate)
+        returnValue = Regex.Replace(returnValue, "<gp>", grossPay.Replace("$", "$$"))
+        returnValue = Regex.Replace(returnValue, "<np>", netPay.Replace("$", "$$"))
+        returnValue = Regex.Replace(returnValue, "<hr>", hourlyRate.Replace("$", "$$"))
         returnValue = Regex.Replace(returnValue, "<hw>", hoursWorked)
         returnValue = Regex.Replace(returnValue, "<dp>", deductionsPercent)
-        returnValue = Regex.Replace(returnValue, "<d>", deductions)
+        returnValue = Regex.Replace(returnValue, "<d>", deductions.Replace("$", "$$"))
         returnValue = Regex.Replace(returnValue, "<n>", name1)
         returnValue = Regex.Replace(returnValue, "<nm>", nameMale1)
         returnValue = Regex.Replace(returnValue, "<nf>", nameFemale1)
