@@ -156,9 +156,9 @@ Public Class WagesValueSet
 
         ' With rate 12.50, 8 hours and a 15 rate: gp = 100.00, dv = 15.00, np = 85.00.
         Dim gp As Decimal = Decimal.Multiply(Me.HourlyRate, Me.HoursWorked)
-        Dim dv As Decimal = gp * (Me.DeductionRate * 0.01)
-        ' Neither dv nor np is rounded before this subtraction; rounding to cents happens only
-        ' when they are formatted.
+        Dim dv As Decimal = Math.Round(gp * (Me.DeductionRate * 0.01D), 2, MidpointRounding.AwayFromZero)
+        ' dv is rounded to cents before this subtraction, so the shown deduction and net pay
+        ' add up to the gross.
         Dim np As Decimal = Decimal.Subtract(gp, dv)
 
         ' FormatCurrency uses the current culture's currency format.
