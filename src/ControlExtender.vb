@@ -143,11 +143,17 @@ Public Class MySuperTooltip
 
     End Sub
 
+    Private _tooltipFont As Drawing.Font
+
     Private Sub MySuperTooltip_BeforeTooltipDisplay(sender As Object, e As DevComponents.DotNetBar.SuperTooltipEventArgs) Handles MyBase.BeforeTooltipDisplay
         ' The font keeps the system message box font's family and style but is fixed at 9.75
         ' points, reapplied before every display.
-        Dim font = SystemFonts.MessageBoxFont
-        CType(Me.SuperTooltipControl, Control).Font = New Drawing.Font(font.Name, 9.75F, font.Style)
+        If _tooltipFont Is Nothing Then
+            Using font = SystemFonts.MessageBoxFont
+                _tooltipFont = New Drawing.Font(font.Name, 9.75F, font.Style)
+            End Using
+        End If
+        CType(Me.SuperTooltipControl, Control).Font = _tooltipFont
     End Sub
 
 End Class
