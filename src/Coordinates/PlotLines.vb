@@ -728,13 +728,8 @@ Public Class PlotLines
     Private Function IsDuplicate(ByVal valueSet As PlotLinesValueSet) As Boolean
 
         For Each v As PlotLinesValueSet In m_valueSets
-            If v.Coordinates.Count = valueSet.Coordinates.Count Then
-                For i As Integer = 0 To v.Coordinates.Count - 1
-                    If v.Coordinates(i).CoordinateX = valueSet.Coordinates(i).CoordinateX AndAlso _
-                        v.Coordinates(i).CoordinateY = valueSet.Coordinates(i).CoordinateY Then
-                        Return True 'rows 0 & 1 might be duplicates, but maybe not row 3 & 4, this will catch the duplicates
-                    End If
-                Next
+            If v.Slope = valueSet.Slope AndAlso v.Intercept = valueSet.Intercept Then
+                Return True 'same line, whatever order its points were picked in
             End If
         Next
 
