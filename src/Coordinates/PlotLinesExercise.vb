@@ -164,9 +164,10 @@ Public Class PlotLinesExercise
 
 #Region " AcquireImageSolution "
     Public Overrides Sub AcquireImageSolution(ByVal myGraphics As System.Drawing.Graphics)
-        Dim myStringFormat As New System.Drawing.StringFormat
-        ' Draws at zoom 1 with the key shown, giving the answer-key image.
-        DrawForAnswerBlock(myGraphics, 0, 0, 1.0F, myStringFormat, True, False)
+        Using myStringFormat As New System.Drawing.StringFormat
+            ' Draws at zoom 1 with the key shown, giving the answer-key image.
+            DrawForAnswerBlock(myGraphics, 0, 0, 1.0F, myStringFormat, True, False)
+        End Using
     End Sub
 #End Region
 
