@@ -494,7 +494,7 @@ Namespace Coordinates
       ' respacing. Positions must already have been set by SetLocationLeft.
       Me.Left = Me.Left + leftAdjustment
       Me.m_innerLeft += leftAdjustment
-      Me.m_centerY += leftAdjustment
+      Me.m_centerX += leftAdjustment
 
       For Each row As Row In Me.m_rows : row.AdjustLocationLeft(leftAdjustment) : Next row
       For Each column As Column In Me.m_columns : column.AdjustLocationLeft(leftAdjustment) : Next column
@@ -638,11 +638,13 @@ Namespace Coordinates
         ' colour. For other tasks they appear only on the key, in the key colour.
         If m_task = TaskType.PlotLines_PlotPoints Then
 
+          If brush IsNot Nothing Then brush.Dispose()
           brush = New SolidBrush(Me.m_color)
           graphics.FillEllipse(brush, myRectangle1)
 
         Else
           If drawKey = True Then
+            If brush IsNot Nothing Then brush.Dispose()
             brush = New SolidBrush(Me.m_keyColor)
             graphics.FillEllipse(brush, myRectangle1)
           End If
@@ -688,11 +690,13 @@ Namespace Coordinates
 
         If m_task = TaskType.PlotLines_PlotPoints Then
 
+          If brush IsNot Nothing Then brush.Dispose()
           brush = New SolidBrush(Me.m_color)
           graphics.DrawString(coordinate.Label, myFont, brush, left, top, myStringFormat2)
 
         Else
           If drawKey = True Then
+            If brush IsNot Nothing Then brush.Dispose()
             brush = New SolidBrush(Me.m_keyColor)
             graphics.DrawString(coordinate.Label, myFont, brush, left, top, myStringFormat2)
           End If
@@ -701,6 +705,8 @@ Namespace Coordinates
       Next coordinate
 
       If brush IsNot Nothing Then brush.Dispose()
+      myFont.Dispose()
+      myStringFormat2.Dispose()
 
     End Sub
 
@@ -729,12 +735,13 @@ Namespace Coordinates
         '----------------------------------------
         ' Left edge of the grid
         Dim i As Integer = (m_columns.Count \ 2)
+        Dim j As Integer = (m_rows.Count \ 2)
         ' i = xMax + 1, so the box reaches one cell past the last numbered line, out to the grid's
-        ' outer edge. The same half-size is used for both x and y.
+        ' outer edge. The y half-size j is taken from the row count in the same way.
         Dim leftx As Single = (-i * m_gridSpacing)
         Dim rightx As Single = (i * m_gridSpacing)
-        Dim bottomy As Single = (i * m_gridSpacing)
-        Dim topy As Single = (-i * m_gridSpacing)
+        Dim bottomy As Single = (j * m_gridSpacing)
+        Dim topy As Single = (-j * m_gridSpacing)
         ' Only the intercept is scaled to pixels. The slope is a ratio and keeps its value because
         ' columns and rows share the same spacing.
         Dim bc As Single = (m_gridSpacing * b)
@@ -1011,6 +1018,8 @@ Namespace Coordinates
           ' The same cap is used at both ends, so an axis gets an arrow at each end. GDI+ scales
           ' custom caps by pen width, so a wider axis pen gives larger arrowheads.
           pen.CustomEndCap = custLineCap
+          custLineCap.Dispose()
+          path.Dispose()
 
         End If
 
@@ -1180,6 +1189,8 @@ Namespace Coordinates
           Dim custLineCap As New System.Drawing.Drawing2D.CustomLineCap(Nothing, path)
           pen.CustomStartCap = custLineCap
           pen.CustomEndCap = custLineCap
+          custLineCap.Dispose()
+          path.Dispose()
 
         End If
 
