@@ -628,17 +628,19 @@ Public Class RectangularCoordinates : Inherits DocData.ExerciseSet
    ''' </summary>
    Public Overrides Function EditElement1() As Boolean
       'show the font selector for the exercise set
-      Dim selector As New FormFontDialog
-      selector.MyFont = GridFont
-      If selector.ShowDialog = Windows.Forms.DialogResult.OK Then
-         GridFont = (selector.MyFont)
-         Return True
-      End If
+      Using selector As New FormFontDialog
+         selector.MyFont = GridFont
+         If selector.ShowDialog = Windows.Forms.DialogResult.OK Then
+            GridFont = (selector.MyFont)
+            Return True
+         End If
+      End Using
       Return False
    End Function
 
    Public Overrides Function Clone() As Object
       Dim exerciseSet As RectangularCoordinates = CType(MemberwiseClone(), RectangularCoordinates)
+      exerciseSet.m_valueSets = CType(m_valueSets.Clone, TCollection(Of RectangularCoordinatesValueSet))
       exerciseSet = CType(Clone(exerciseSet), RectangularCoordinates)
       Return exerciseSet
    End Function
