@@ -502,10 +502,12 @@ Namespace Coordinates
         If coordinate.Task = 0 Then
           brush = New SolidBrush(m_color)
           graphics.FillEllipse(brush, r)
+          brush.Dispose()
         Else
           If drawKey Then
             brush = New SolidBrush(m_keyColor)
             graphics.FillEllipse(brush, r)
+            brush.Dispose()
           End If
         End If
       Next
@@ -541,16 +543,20 @@ Namespace Coordinates
         If coordinate.Task = 0 Then
           brush = New SolidBrush(m_color)
           graphics.DrawString(coordinate.Label, font, brush, x, y, mySF)
+          brush.Dispose()
         Else
           If drawKey Then
             brush = New SolidBrush(m_keyColor)
             graphics.DrawString(coordinate.Label, font, brush, x, y, mySF)
+            brush.Dispose()
           End If
         End If
       Next
       If brush IsNot Nothing Then
         brush.Dispose()
       End If
+      font.Dispose()
+      mySF.Dispose()
     End Sub
 
 #End Region
@@ -702,6 +708,8 @@ Namespace Coordinates
           ' Both caps are set, so the axis gets an arrow at each end.
           pen.CustomStartCap = arrowCap
           pen.CustomEndCap = arrowCap
+          arrowCap.Dispose()
+          myPath.Dispose()
         End If
         Dim x1 As Single = Left * zoom - offsetLeft
         Dim x2 As Single = Left * zoom - offsetLeft
@@ -811,6 +819,8 @@ Namespace Coordinates
           Dim arrowCap As New CustomLineCap(Nothing, myPath)
           pen.CustomStartCap = arrowCap
           pen.CustomEndCap = arrowCap
+          arrowCap.Dispose()
+          myPath.Dispose()
         End If
         Dim x1 As Single = Left * zoom - offsetLeft
         Dim x2 As Single = (Left + Width) * zoom - offsetLeft
@@ -1084,6 +1094,7 @@ Namespace Coordinates
         brush.Dispose()
         keyBrush.Dispose()
         font.Dispose()
+        mySF.Dispose()
 
       End Sub
 
