@@ -723,14 +723,15 @@ Public Class SingleRectangularCoordinates : Inherits ExerciseSet
     ''' EditGridFont in step.
     ''' </summary>
     Public Overrides Function EditElement1() As Boolean
-        Dim form As New FormFontDialog
-        form.MyFont = GridFont
-        If form.ShowDialog = DialogResult.OK Then
-            GridFont = form.MyFont
-            Return True
-        Else
-            Return False
-        End If
+        Using form As New FormFontDialog
+            form.MyFont = GridFont
+            If form.ShowDialog = DialogResult.OK Then
+                GridFont = form.MyFont
+                Return True
+            Else
+                Return False
+            End If
+        End Using
     End Function
 
 #End Region
