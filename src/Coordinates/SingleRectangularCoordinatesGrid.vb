@@ -82,8 +82,8 @@ Namespace Coordinates
             ' 1 to column 11.
             m_coordinates.Item( ctr ).Column = m_coordinates.Item( ctr ).CoordinateX + 1
             ' Rows are numbered downward, so y = 0 maps to the last row, whose top edge is the
-            ' x-axis line. With 12 rows, y = 3 gives row 8. Only y values 0 to 9 set Row; any
-            ' other value leaves Row as it was.
+            ' x-axis line. With 12 rows, y = 3 gives row 8. Only y values of 0 or more set Row; a
+            ' negative value leaves Row as it was.
             Select Case m_coordinates.Item( ctr ).CoordinateY
                Case 0 : m_coordinates.Item( ctr ).Row = m_rows.Count - 1
                Case 1 : m_coordinates.Item( ctr ).Row = m_rows.Count - 2
@@ -95,6 +95,7 @@ Namespace Coordinates
                Case 7 : m_coordinates.Item( ctr ).Row = m_rows.Count - 8
                Case 8 : m_coordinates.Item( ctr ).Row = m_rows.Count - 9
                Case 9 : m_coordinates.Item( ctr ).Row = m_rows.Count - 10
+               Case Is > 9 : m_coordinates.Item( ctr ).Row = m_rows.Count - 1 - m_coordinates.Item( ctr ).CoordinateY
             End Select
          Next
 
@@ -378,10 +379,12 @@ Namespace Coordinates
             If ( coordinate.Task = 0 ) Then
                brush = New SolidBrush( m_color )
                graphics.FillEllipse( brush, layoutRectangle )
+               brush.Dispose()
             Else
                If drawKey Then
                   brush = New SolidBrush( m_keyColor )
                   graphics.FillEllipse( brush, layoutRectangle )
+                  brush.Dispose()
                End If
             End If
 
@@ -412,16 +415,20 @@ Namespace Coordinates
             If coordinate.Task = 0 Then
                brush = New SolidBrush( m_color )
                graphics.DrawString( coordinate.Label, font, brush, left, top, sf )
+               brush.Dispose()
             Else
                If drawKey Then
                   brush = New SolidBrush( m_keyColor )
                   graphics.DrawString( coordinate.Label, font, brush, left, top, sf )
+                  brush.Dispose()
                End If
             End If
          Next
          If brush IsNot Nothing Then
             brush.Dispose()
          End If
+         font.Dispose()
+         sf.Dispose()
       End Sub
       Public Sub DrawXYLabels( graphics As Graphics, offsetLeft As Integer, offsetTop As Integer, zoom As Single, myStringFormat As StringFormat, drawKey As Boolean, toPrinter As Boolean )
          If graphics Is Nothing Then Throw New ArgumentNullException("graphics")
