@@ -148,8 +148,8 @@ Public Class SlopeInterceptExercise
         MyBase.InnerWidth = m_coordinatesGrid.Width
         MyBase.OuterWidth = m_coordinatesGrid.Width + ExerciseNumberingAreaWidth
         ' Width comes from the grid alone, so the equation row never widens the exercise; height
-        ' is the Y label, a 10-pixel gap and the grid.
-        MyBase.InnerHeight = m_slopeInterceptEquationLabelY.Height + 10 + m_coordinatesGrid.Height
+        ' is the tallest label of the equation row, a 10-pixel gap and the grid.
+        MyBase.InnerHeight = Math.Max(m_slopeInterceptEquationLabelY.Height, Math.Max(m_slopeFractionLabel.Height, m_slopeInterceptEquationLabelIntercept.Height)) + 10 + m_coordinatesGrid.Height
     End Sub
 
     ''' <summary>
@@ -209,9 +209,9 @@ Public Class SlopeInterceptExercise
         m_slopeInterceptEquationLabelIntercept.Top = equationCenterTop - (m_slopeInterceptEquationLabelIntercept.Height \ 2)
         m_slopeFractionLabel.SetLocationTop(equationCenterTop - (m_slopeFractionLabel.Height \ 2))
 
-        ' This 10-pixel gap below the Y label must match the one in CalculateDimensions, or the
+        ' This 10-pixel gap below the equation row must match the one in CalculateDimensions, or the
         ' grid will overrun the reserved height.
-        myTop = top + m_slopeInterceptEquationLabelY.Height + 10
+        myTop = top + Math.Max(m_slopeInterceptEquationLabelY.Height, Math.Max(m_slopeFractionLabel.Height, m_slopeInterceptEquationLabelIntercept.Height)) + 10
         m_coordinatesGrid.SetLocationTop(myTop)
     End Sub
 
@@ -269,8 +269,9 @@ Public Class SlopeInterceptExercise
     ''' graphed line.
     ''' </summary>
     Public Overrides Sub AcquireImageSolution(ByVal myGraphics As System.Drawing.Graphics)
-        Dim sf As New StringFormat
-        DrawForAnswerBlock(myGraphics, 0, 0, 1.0F, sf, True, False)
+        Using sf As New StringFormat
+            DrawForAnswerBlock(myGraphics, 0, 0, 1.0F, sf, True, False)
+        End Using
     End Sub
 
     Public Overrides Function Clone() As Object
