@@ -86,7 +86,7 @@ Public Class CountingTableExercise
 	''' Edit the components of this exercise.
 	''' </summary>
 	Public Overrides Function Edit() As Boolean
-		Dim tableEditor As New CountingTableEditor
+		Using tableEditor As New CountingTableEditor
 		tableEditor.GroupBox1.Text = ExerciseNumber.Text
 		tableEditor.TextBox1.Text = CStr(MyValuesTable.CountFrom)
 		tableEditor.TextBox2.Text = CStr(MyValuesTable.CountBy)
@@ -103,6 +103,7 @@ Public Class CountingTableExercise
 				Return True
 			End If
 		End If
+		End Using
 		Return False
 	End Function
 
