@@ -203,7 +203,7 @@ Public Class CustomGuiView
 
     Private Sub queryWordPane_KeyDown(sender As Object, e As KeyEventArgs) Handles queryWordPane.KeyDown
         ' Backspace at the start of the word would delete the last character of the locked head.
-        If e.KeyCode = Keys.Back AndAlso queryWordPane.SelectionStart = Me.editableStart Then
+        If e.KeyCode = Keys.Back AndAlso queryWordPane.SelectionStart = Me.editableStart AndAlso queryWordPane.SelectionLength = 0 Then
             e.SuppressKeyPress = True
         End If
         ' Delete at the end of the word would delete the first character of the locked tail.
@@ -396,9 +396,8 @@ Public Class CustomGuiView
     End Sub
 
     Public Sub SuggestionsListClear() Implements IDialogView.SuggestionsListClear
-        ' Sets SelectedItem rather than SelectedIndex, so this does not behave the same as
-        ' SuggestionsListDeselect.
-        suggestionsList.SelectedItem = -1
+        ' Clears the current selection, the same as SuggestionsListDeselect.
+        suggestionsList.SelectedIndex = -1
     End Sub
 
     Public ReadOnly Property SuggestionsListSelectedItem As String Implements IDialogView.SuggestionsListSelectedItem
