@@ -349,12 +349,14 @@ Namespace CustomQuestions
                     'Update questions and valueSets...questions here will always be enabled
                     For i As Integer = 0 To CustomQuestions.Count - 1
                         CustomQuestions(i).UpdateFont(newFont)
-                        ' Value sets are updated by position i, and only for positions that exist
-                        ' in ValueSets, since there can be fewer value sets than questions.
-                        If (i < ValueSets.Count) Then
-                            ValueSets(i).QuestionRtf = CustomQuestions(i).QuestionRtf
-                            ValueSets(i).AnswerRtf = CustomQuestions(i).AnswerRtf
-                        End If
+                        ' Value sets are updated when their question and answer text match this
+                        ' question, since value sets can be reordered or filtered.
+                        For Each valueSet As Custom1ValueSet In ValueSets
+                            If (valueSet.QuestionText = CustomQuestions(i).QuestionText) AndAlso (valueSet.AnswerText = CustomQuestions(i).AnswerText) Then
+                                valueSet.QuestionRtf = CustomQuestions(i).QuestionRtf
+                                valueSet.AnswerRtf = CustomQuestions(i).AnswerRtf
+                            End If
+                        Next
                     Next
             End Select
         End Sub
@@ -366,10 +368,12 @@ Namespace CustomQuestions
                     'update questions and valueSets...questions here will always be enabled
                     For i As Integer = 0 To CustomQuestions.Count - 1
                         CustomQuestions(i).UpdateColor(newColor)
-                        If (i < ValueSets.Count) Then
-                            ValueSets(i).QuestionRtf = CustomQuestions(i).QuestionRtf
-                            ValueSets(i).AnswerRtf = CustomQuestions(i).AnswerRtf
-                        End If
+                        For Each valueSet As Custom1ValueSet In ValueSets
+                            If (valueSet.QuestionText = CustomQuestions(i).QuestionText) AndAlso (valueSet.AnswerText = CustomQuestions(i).AnswerText) Then
+                                valueSet.QuestionRtf = CustomQuestions(i).QuestionRtf
+                                valueSet.AnswerRtf = CustomQuestions(i).AnswerRtf
+                            End If
+                        Next
                     Next
             End Select
         End Sub
