@@ -454,10 +454,10 @@ Public Class MyWordProblems
                         ' 6 entries, so only the first NumberOfExercises are read here.
                         Case TagTypeEnumeration.ProblemObject1
                             template.TemplateTags.Item(p).Value = objects1.Item(i).Plural
-                            problemObject1Singular = objects1.Item(i).Plural
+                            problemObject1Singular = objects1.Item(i).Singular
                         Case TagTypeEnumeration.ProblemObject2
                             template.TemplateTags.Item(p).Value = objects2.Item(i).Plural
-                            problemObject1Singular = objects2.Item(i).Plural
+                            problemObject1Singular = objects2.Item(i).Singular
                     End Select
                 Next
 
