@@ -477,7 +477,7 @@ Partial Public Class WordProblemsTemplateEditor
         m_arrayFormulaPanel.Remove(m_panelFormula)
 
         Dim m_richTextBoxAnswer = m_arrayAnswerTextBox(itemIndex)
-        RemoveHandler m_richTextBoxFormula.Enter, AddressOf Me.RichTextBoxEnter
+        RemoveHandler m_richTextBoxAnswer.Enter, AddressOf Me.RichTextBoxEnter
         Dim m_panelAnswer = m_arrayAnswerPanel(itemIndex)
         m_arrayAnswerTextBox.Remove(m_richTextBoxAnswer)
         m_panelAnswer.Controls.Remove(m_richTextBoxAnswer)
@@ -503,6 +503,7 @@ Partial Public Class WordProblemsTemplateEditor
         m_richTextBoxAnswer.Dispose()
         m_panelNumber.Dispose()
         m_panelTemplate.Dispose()
+        m_panelFormula.Dispose()
         m_panelAnswer.Dispose()
         PanelItems.Height -= 112
         m_currentItemTop -= 112
