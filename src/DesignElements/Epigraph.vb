@@ -103,11 +103,11 @@ Public Class EpigraphsUndoRedo
 
     Public Function UndoPull() As MyCollections.TCollection(Of Epigraph)
 
-        RedoStack.Add(CurrentData)
-
         If UndoStack.Count = 0 Then
             Return Nothing
         End If
+
+        RedoStack.Add(CurrentData)
 
         Dim takeback As MyCollections.TCollection(Of Epigraph) = CType(UndoStack.Item(UndoStack.Count - 1),
                                                                        MyCollections.TCollection(Of Epigraph))
@@ -121,6 +121,10 @@ Public Class EpigraphsUndoRedo
     End Function
 
     Public Function RedoPull() As MyCollections.TCollection(Of Epigraph)
+
+        If RedoStack.Count = 0 Then
+            Return Nothing
+        End If
 
         UndoStack.Add(CurrentData)
 
