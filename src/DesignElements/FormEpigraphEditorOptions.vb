@@ -101,6 +101,10 @@ Public Class FormEpigraphEditorOptions
         FormWorkspace.AppSettings.AutoSpellCheckerEpigraphsTextEntry = Me.CheckBoxAutoCheckTextEntry.Checked
         FormWorkspace.AppSettings.AutoSpellCheckerEpigraphsDataGrid = Me.CheckBoxAutoCheckGrid.Checked
         FormWorkspace.AppSettings.SpellingDictionaryName = Me.ComboBoxDictionaries.Text
+        Dim minChars As Integer
+        If Integer.TryParse(Me.ComboBoxMinChars.Text, Globalization.NumberStyles.Integer, Globalization.CultureInfo.CurrentCulture, minChars) Then
+            FormWorkspace.AppSettings.MagicDistillerMinChars = minChars
+        End If
         SpellingUtilities.LoadSpellCheckDictionary()
     End Sub
 End Class
