@@ -144,7 +144,11 @@ Partial Public Class FormEpigraphs
 		' Only the first matching container is read. Each of its child elements becomes one
 		' epigraph holding that element's full text content. A container with no children gives an
 		' empty collection.
-		myMetaNav.MoveNext()
+		If Not myMetaNav.MoveNext() Then
+			Dim defaultCollection As MyCollections.TCollection(Of Epigraph) = Nothing
+			If FileCannotBeOpened() = Windows.Forms.DialogResult.Yes Then defaultCollection = GetDefaultEpigraphs()
+			Return defaultCollection
+		End If
 		logIterator = myMetaNav.Current.SelectChildren(Xml.XPath.XPathNodeType.Element)
 		returnCollection = New MyCollections.TCollection(Of Epigraph)
 		Do While logIterator.MoveNext()
