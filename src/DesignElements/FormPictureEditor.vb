@@ -1132,10 +1132,16 @@ Public Class FormPictureEditor
 
             Using tempStream As New System.IO.FileStream(filePath, IO.FileMode.Open, IO.FileAccess.Read)
 
+                ' The image reads from this in-memory copy for its whole lifetime, so the file
+                ' itself can be closed.
+                Dim imageStream As New System.IO.MemoryStream()
+                tempStream.CopyTo(imageStream)
+                imageStream.Position = 0
+
                 Try
                     ' Every failure listed in these handlers is swallowed and produces Nothing, so
                     ' callers must check the result.
-                    bitmap = System.Drawing.Image.FromStream(tempStream, True)
+                    bitmap = System.Drawing.Image.FromStream(imageStream, True)
 
                 Catch ex As ArgumentException
                 Catch ex As OutOfMemoryException
@@ -1739,6 +1745,7 @@ Public Class FormPictureEditor
 
     Private Sub ProcessImage(ByVal myImage As System.Drawing.Image)
 
+        Dim sourceImage As System.Drawing.Image = myImage
         'Validate the image and replace with the error image if necessary
         If Not ImageUtilities.IsImageValid(myImage) Then
             myImage = My.Resources.ImageError
@@ -1751,17 +1758,22 @@ Public Class FormPictureEditor
         ' Resolution is first raised to at least 96 DPI and then lowered to the default
         ' resolution. Only after both steps is the size cap measured.
         If myImage.HorizontalResolution < minHorizontal OrElse myImage.VerticalResolution < minVertical Then
-            myImage = ImageUtilities.IncreaseResolution(myImage)
+            Dim increasedImage As System.Drawing.Image = ImageUtilities.IncreaseResolution(myImage)
+            If myImage IsNot sourceImage AndAlso myImage IsNot increasedImage Then myImage.Dispose()
+            myImage = increasedImage
         End If
 
         Dim defaultRes As Integer = ImageUtilities.GetDefaultResolution()
 
         If (myImage.HorizontalResolution > defaultRes) OrElse (myImage.VerticalResolution > defaultRes) Then
-            myImage = ImageUtilities.DecreaseResolution(myImage, defaultRes)
+            Dim decreasedImage As System.Drawing.Image = ImageUtilities.DecreaseResolution(myImage, defaultRes)
+            If myImage IsNot sourceImage AndAlso myImage IsNot decreasedImage Then myImage.Dispose()
+            myImage = decreasedImage
         End If
 
 
         Dim tempImage As System.Drawing.Image = ImageUtilities.GetClonedImage(myImage)
+        If myImage IsNot sourceImage Then myImage.Dispose()
 
         'Check and correct the image size if necessary.
         Dim tempImageWidth As Integer = ImageUtilities.GetImageWidthWithResolution(tempImage)
@@ -1783,13 +1795,14 @@ Public Class FormPictureEditor
                 tempImageWidth = CInt((m_defaultImageSize / tempImageHeight) * tempImageWidth)
                 tempImageHeight = m_defaultImageSize
             End If
-            Dim resizedWidth As Integer = ImageUtilities.GetResizedImageHeightWithoutResolution(tempImage, tempImageWidth)
+            Dim resizedWidth As Integer = CInt(tempImage.Width * (tempImageWidth / ImageUtilities.GetImageWidthWithResolution(tempImage)))
             Dim resizedHeight As Integer = ImageUtilities.GetResizedImageHeightWithoutResolution(tempImage, tempImageHeight)
             Me.ModifiedOriginalImage = ImageUtilities.ScaleImage(tempImage, resizedWidth, resizedHeight, True)
 
         Else
             Me.ModifiedOriginalImage = ImageUtilities.GetClonedImage(tempImage)
         End If
+        tempImage.Dispose()
 
         ' Each import loads as a fresh pair of editors. The shadow gets ModifiedOriginalImage, so
         ' the cap above limits the full-resolution copy as well.
@@ -1827,9 +1840,10 @@ Public Class FormPictureEditor
 
     Private Sub DeleteImage()
 
-        ' Only the preview editor is cleared. ModifiedOriginalImage becomes Nothing, so OK after a
-        ' delete returns the shadow's current bitmap.
+        ' Both editors are cleared. ModifiedOriginalImage becomes Nothing, so OK after a delete
+        ' returns Nothing.
         Me.RadImageEditor1.CurrentBitmap = Nothing
+        Me.ShadowImageEditor.CurrentBitmap = Nothing
         Me.RadImageEditor1.Refresh()
         Me.ModifiedOriginalImage = Nothing
         Me.EnableDisableButtonElements()
