@@ -245,6 +245,7 @@ Public Class DigitalClock
         brush.Dispose()
         pen.Dispose()
         font.Dispose()
+        StringFormat.Dispose()
     End Sub
 
 #End Region
