@@ -384,6 +384,9 @@ Public Class DistributivePropertyExercise
     ''' </summary>
     Public Overrides Function Clone() As Object
         Dim clone1 As DistributivePropertyExercise = CType(MemberwiseClone(), DistributivePropertyExercise)
+        If Me.ValueSet IsNot Nothing Then
+            clone1.ValueSet = CType(Me.ValueSet.Clone(), DistributivePropertyValueSet)
+        End If
         clone1 = CType(MyBase.Clone(clone1), DistributivePropertyExercise)
         Return clone1
     End Function
