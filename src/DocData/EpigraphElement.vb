@@ -59,7 +59,9 @@ Namespace DocData
                 ' cannot be parsed.
                 If newFont IsNot Nothing Then
                     _editMyFont = value
+                    Dim oldFont As Font = _myFont
                     _myFont = newFont
+                    If oldFont IsNot Nothing Then oldFont.Dispose()
                 Else
                     If _myFont IsNot Nothing Then
                         _editMyFont = _myFont.Name & ", " & _myFont.Size & ", " & _myFont.Style.ToString
@@ -79,12 +81,16 @@ Namespace DocData
             Set(value As Font)
                 ' Setting the font also rebuilds EditMyFont. If that description differs from the
                 ' stored one and parses, _myFont is replaced by the font parsed from it.
-                _myFont = value
+                ' The element keeps its own copy, so it can dispose it without touching a font the
+                ' caller still uses or hands to other elements.
+                Dim previousFont As Font = _myFont
+                _myFont = If(value Is Nothing, Nothing, DirectCast(value.Clone(), Font))
                 If _myFont IsNot Nothing Then
                     EditMyFont = _myFont.Name & ", " & _myFont.Size & ", " & _myFont.Style.ToString()
                 Else
                     EditMyFont = String.Empty
                 End If
+                If previousFont IsNot Nothing AndAlso previousFont IsNot value Then previousFont.Dispose()
             End Set
         End Property
         Private _myFont As Font
@@ -360,15 +366,16 @@ Namespace DocData
         End Function
 
         Private Function EditFont() As Boolean
-            Dim fontDialog As New FormFontDialog
-            fontDialog.MyFont = MyFont
-            Dim response As DialogResult = fontDialog.ShowDialog()
-            If response = DialogResult.OK Then
-                MyFont = fontDialog.MyFont
-                Return True
-            Else
-                Return False
-            End If
+            Using fontDialog As New FormFontDialog
+                fontDialog.MyFont = MyFont
+                Dim response As DialogResult = fontDialog.ShowDialog()
+                If response = DialogResult.OK Then
+                    MyFont = fontDialog.MyFont
+                    Return True
+                Else
+                    Return False
+                End If
+            End Using
         End Function
 
 #End Region
@@ -380,7 +387,8 @@ Namespace DocData
             ' replaced by a copy before the base classes copy their own members.
             Dim clonedQ As EpigraphElement = DirectCast(MemberwiseClone(), EpigraphElement)
             ' Assigning through MyFont also rebuilds the clone's EditMyFont.
-            clonedQ.MyFont = DirectCast(MyFont.Clone(), Font)
+            clonedQ._myFont = Nothing
+            clonedQ.MyFont = MyFont
             clonedQ.Border = DirectCast(Border.Clone(), BorderProperties)
             clonedQ.Padding = DirectCast(Padding.Clone(), PaddingProperties)
 
