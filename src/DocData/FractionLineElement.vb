@@ -296,7 +296,9 @@ Public Class FractionLineElement
         ' NumberLineElement answers the same font request, so one change updates the labels of
         ' both line kinds. Any other request is ignored.
         If applyChangeTo = FontChangeEnumeration.DesignElements_NumberFractionLines Then
+            Dim oldFont As Font = _lineLabelsFont
             LineLabelsFont = FontUtilities.GetFontClone(newFont)
+            If oldFont IsNot Nothing AndAlso oldFont IsNot _lineLabelsFont Then oldFont.Dispose()
         End If
     End Sub
 
@@ -417,14 +419,15 @@ Public Class FractionLineElement
     ''' Cancelling leaves the font as it was. On OK the dialog's font replaces the current one.
     ''' </summary>
     Private Function EditFont() As Boolean
-        Dim form As New FormFontDialog
-        form.MyFont = LineLabelsFont
-        If form.ShowDialog() = DialogResult.OK Then
-            LineLabelsFont = form.MyFont
-            Return True
-        Else
-            Return False
-        End If
+        Using form As New FormFontDialog
+            form.MyFont = LineLabelsFont
+            If form.ShowDialog() = DialogResult.OK Then
+                LineLabelsFont = form.MyFont
+                Return True
+            Else
+                Return False
+            End If
+        End Using
     End Function
 
 #End Region 'Methods
