@@ -40,7 +40,7 @@ Namespace DocData
         ''' height in AddToDisplayColumn, so it sets both the line thickness and the vertical space
         ''' the line takes up.
         ''' </summary>
-        Private _lineWidth As Int32
+        Private _lineWidth As Int32 = 1
         <Browsable(True)> _
         <PropertyValidator(GetType(PropertyValidatorMinMax), 1, 10)> _
         Public Property LineWidth() As Int32
