@@ -417,14 +417,15 @@ Public Class NumberLineElement
     ''' Cancelling leaves the font as it was. On OK the dialog's font replaces the current one.
     ''' </summary>
     Private Function EditFont() As Boolean
-        Dim form As New FormFontDialog
-        form.MyFont = LineLabelsFont
-        If form.ShowDialog() = DialogResult.OK Then
-            LineLabelsFont = form.MyFont
-            Return True
-        Else
-            Return False
-        End If
+        Using form As New FormFontDialog
+            form.MyFont = LineLabelsFont
+            If form.ShowDialog() = DialogResult.OK Then
+                LineLabelsFont = form.MyFont
+                Return True
+            Else
+                Return False
+            End If
+        End Using
     End Function
 
 #End Region 'Methods
