@@ -592,9 +592,9 @@ Namespace DocData
                 ' The caller's numbering font is cloned for the hidden case. When instructions are
                 ' shown, the number is drawn in the instruction font instead, so it matches the
                 ' text beside it.
-                oNumberingFont = CType(numberingFont.Clone(), Font)
-                If Visible = True Then
-                    oNumberingFont = Me.MyFont
+                oNumberingFont = Me.MyFont
+                If Visible = False AndAlso Not Me.NumberingLetter = String.Empty Then
+                    oNumberingFont = CType(numberingFont.Clone(), Font)
                 End If
                 If Not Me.NumberingLetter = String.Empty Then
                     Dim numbering As New TextItem(NumberingLetter, oNumberingFont, numberingColor)
