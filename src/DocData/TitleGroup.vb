@@ -479,11 +479,11 @@ Public Class SetTitle : Implements ICloneable
         If displayRow Is Nothing Then Exit Sub
         Dim leftIndent As Integer
         If showNumbering Then
-            Dim numFont As Font = DirectCast(numberingFont.Clone, Font)
             ' A visible title lends its own font to the numbering letter, so the letter matches
             ' the first title line. A hidden title leaves the letter in a copy of numberingFont.
-            If Visible = True Then numFont = MyFont
             If NumberingLetter <> String.Empty Then
+                Dim numFont As Font = MyFont
+                If Visible = False Then numFont = DirectCast(numberingFont.Clone, Font)
                 Dim numberItem As New TextItem(NumberingLetter, numFont, numberingColor) With {
                     .ElementIndex = elementIndex,
                     .SectionIndex = displayRow.SectionIndex}
