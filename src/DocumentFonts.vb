@@ -278,8 +278,9 @@ Public Class DocumentFonts 'document font settings
     ''' </summary>
     Sub New()
         'editor font
-        Dim editorFont As Font = Drawing.SystemFonts.MessageBoxFont()
-        DefaultEditorFont = New Font(editorFont.Name, 9.75F, editorFont.Style)
+        Using editorFont As Font = Drawing.SystemFonts.MessageBoxFont()
+            DefaultEditorFont = New Font(editorFont.Name, 9.75F, editorFont.Style)
+        End Using
 
         DefaultFont = FontUtilities.GetFullStyleSansSerifFont(12.0F)
 
