@@ -347,7 +347,7 @@ Public Class LineProperties
         myProperties = myIterator.Current.SelectDescendants(prefix, "http://www.zallalor.com", False)
 
         ' Move to the cell
-        myProperties.MoveNext()
+        If Not myProperties.MoveNext() Then Return True
 
         ' Recurse through the properties
         myProperties = myProperties.Current.SelectChildren(XPathNodeType.Element)
@@ -515,6 +515,7 @@ Public Class PictureProperties
         ' Image and PictureVisible are reset before reading, so a file without these entries
         ' leaves the picture hidden and set to DefaultPicture rather than keeping earlier values.
         ' The constructor instead loads Coloring1 and leaves PictureVisible False.
+        If Image IsNot Nothing Then Image.Dispose()
         Image = ImageUtilities.GetClonedImage(My.Resources.DefaultPicture)
         PictureVisible = False
         XmlUtilities.ReadProperties(myIterator, Me, prefix, False)
@@ -549,6 +550,7 @@ Public Class PictureProperties
     Protected Overridable Sub Dispose(disposing As Boolean)
         If Not Me.disposedValue Then
             If disposing Then
+                If Image IsNot Nothing Then Image.Dispose()
             End If
         End If
         Me.disposedValue = True
