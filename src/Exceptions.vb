@@ -118,8 +118,8 @@ Public Module Exceptions
     End Sub
 
     ''' <summary>
-    ''' Returns one block per inner exception, up to 10 levels. The stripped trace is built once
-    ''' from the first inner exception and appears in every level's STACK line.
+    ''' Returns one block per inner exception, up to 10 levels. Each level's STACK line shows the
+    ''' stripped trace of that level's own exception.
     ''' </summary>
     Private Function GetInnerException(ex As Exception) As String
 
@@ -177,7 +177,7 @@ Public Module Exceptions
             result += String.Format(CultureInfo.InvariantCulture, "INNER EXCEPTION {0}: {1}{2}", CStr(idx), innerException.GetType, vbCrLf)
             result += String.Format(CultureInfo.InvariantCulture, "INNER EXCEPTION MESSAGE: {0}{1}", innerException.Message, vbCrLf)
             result += String.Format(CultureInfo.InvariantCulture, "INNER EXCEPTION SOURCE: {0}{1}", innerException.Source, vbCrLf)
-            result += String.Format(CultureInfo.InvariantCulture, "INNER EXCEPTION STACK: {0}{1}{1}", exceptionInfo, vbCrLf)
+            result += String.Format(CultureInfo.InvariantCulture, "INNER EXCEPTION STACK: {0}{1}{1}", If(idx = 1, exceptionInfo.ToString, StripStackTrace(innerException.StackTrace)), vbCrLf)
             innerException = innerException.InnerException
 
             ' Stops after 10 levels, so a longer chain is cut off.
@@ -188,5 +188,45 @@ Public Module Exceptions
         Loop
 
         Return result
+    End Function
+
+    ' Strips file paths from a stack trace in the same way as for the first inner exception.
+    Private Function StripStackTrace(trace As String) As String
+
+        Dim info As New StringBuilder()
+
+        If trace <> String.Empty Then
+            Dim text As String = trace
+            Try
+                Dim count As Integer = 0
+
+                Do
+                    Dim index1 As Integer = text.IndexOf("\", StringComparison.OrdinalIgnoreCase)
+                    If index1 <> -1 Then
+                        info.Append(text.Substring(0, index1 - 2))
+                        text = text.Substring(index1, text.Length - index1)
+                    End If
+                    Dim index2 As Integer = text.IndexOf(":", StringComparison.OrdinalIgnoreCase)
+                    If index1 <> -1 AndAlso index2 <> -1 Then
+                        text = text.Substring(index2, text.Length - index2)
+                    End If
+                    If text.IndexOfAny("\".ToCharArray) = -1 Then
+                        info.Append(text)
+                    End If
+                    count += 1
+                    If count = 100 Then
+                        Exit Do
+                    End If
+                Loop While text.IndexOfAny("\".ToCharArray) > 0
+            Catch ex3 As ArgumentNullException
+                info.Length = 0
+                info.Append(trace)
+            Catch ex4 As ArgumentOutOfRangeException
+                info.Length = 0
+                info.Append(trace)
+            End Try
+        End If
+
+        Return info.ToString
     End Function
 End Module
