@@ -125,7 +125,7 @@ Public Class ExpandedNotation
 
         prop.Property.Feel = propGrid.GetRegisteredFeel("checkbox")
         prop.Property.Value.Look = New VisualHint.SmartPropertyGrid.PropertyCheckboxLook
-        prop.Property.Tag = PropertyTagEnumeration.Refresh
+        prop.Property.Tag = PropertyTagEnumeration.ExerciseSetUpdateSecondary
 
         prop.Property.Comment = "Sets whether the default instructions are used in place of any custom instructions."
 
