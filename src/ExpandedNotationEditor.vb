@@ -51,7 +51,7 @@ Public Class ExpandedNotationEditor
     End If
 
     ' This runs only after a successful parse, so the text has at least one character.
-    If TextBox1.Text.Substring(0, 1) = "-" Then
+    If TextBox1.Text.Trim.Substring(0, 1) = "-" Then
       MsgBox("Value cannot be negative.", MsgBoxStyle.Exclamation, Application.ProductName)
       TextBox1.SelectionStart = 0
       TextBox1.SelectionLength = 0
