@@ -218,7 +218,7 @@ Public Class ExpandedNotationExercise
   ''' unchanged.
   ''' </summary>
   Public Overrides Function Edit() As Boolean
-    Dim myEditor As New ExpandedNotationEditor
+    Using myEditor As New ExpandedNotationEditor
     myEditor.GroupBox1.Text = Me.ExerciseNumber.Text
     myEditor.TextBox1.Text = CStr(Me.ValueSet.Number)
     Dim myResult As DialogResult = myEditor.ShowDialog()
@@ -232,6 +232,7 @@ Public Class ExpandedNotationExercise
         Return True
       End If
     End If
+    End Using
     Return False
   End Function
   Public Overrides Function AcquireStringSolution() As String
