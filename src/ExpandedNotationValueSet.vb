@@ -186,7 +186,7 @@ Public Class ExpandedNotationValueSet
                 Case 5
                     'thousandths
                     fractionWords += IntegerValueToWords(Convert.ToInt64(fraction * 1000))
-                    If (fractionWords.Substring(0, 3) = "one") Then
+                    If (fractionWords = "one ") Then
                         fractionWords += "thousandth"
                     Else
                         fractionWords += "thousandths"
@@ -327,9 +327,9 @@ Public Class ExpandedNotationValueSet
                     tempValue = number * 1000
                     coefficient = Fix(tempValue)
                     expandedValue = Convert.ToDouble(coefficient) * 0.001
-                ' A remainder of zero adds no term, and the remaining passes run without appending
-                ' anything.
-                Case 0
+                ' A remainder of zero, or one below the thousandths place, adds no term, and the
+                ' remaining passes run without appending anything.
+                Case Else
                     expandedValue = 0
             End Select
             'remove leading zeros
@@ -376,7 +376,7 @@ Public Class ExpandedNotationValueSet
                 Case >= 1000000000000
                     coefficient = Convert.ToInt32(Fix(number / 1000000000000))
                     ' Here expandedValue holds the place value itself rather than the product, so
-                    ' it is zero only in the Case 0 branch.
+                    ' it is zero only in the Case Else branch.
                     expandedValue = 1000000000000
                 Case >= 100000000000
                     coefficient = Convert.ToInt32(Fix(number / 100000000000))
@@ -426,7 +426,7 @@ Public Class ExpandedNotationValueSet
                     tempValue = number * 1000
                     coefficient = Fix(tempValue)
                     expandedValue = 0.001D
-                Case 0
+                Case Else
                     expandedValue = 0
             End Select
             'remove leading zeros
@@ -523,6 +523,8 @@ Public Class ExpandedNotationValueSet
                     tempValue = number * 1000
                     coefficient = Fix(tempValue)
                     exponent = -3
+                Case Else
+                    coefficient = 0
             End Select
             'remove leading zeros
             If coefficient <> 0 Then
@@ -698,10 +700,10 @@ Public Class ExpandedNotationValueSet
                     Else
                         showValue = "thousandths"
                     End If
-                Case 0
+                Case Else
                     multiple = 0
             End Select
-            ' multiple is zero only through Case 0, so zero places add nothing and a zero input
+            ' multiple is zero only through Case Else, so zero places add nothing and a zero input
             ' gives an empty string.
             If multiple <> 0 Then
                 placeVal += " + " & CStr(multiple) & " " & showValue
