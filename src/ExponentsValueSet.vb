@@ -105,7 +105,7 @@ Public Class ExponentsValueSet
                 End If
                 ' The answer is 1/w. For base 2 and exponent -3, the numerator is 1 and the
                 ' denominator 8.
-                Me.Denominator = CStr(w)
+                Me.Denominator = w.ToString("F0", System.Globalization.CultureInfo.InvariantCulture)
                 ' A denominator of 1 (base 1) is shown as the whole number 1 instead of 1/1.
                 If Me.Denominator = CStr(1) Then
                     Me.WholeNumber = CStr(1)
