@@ -101,6 +101,7 @@ Public Class FieldProperties
             ' font's description, or to empty when there is no font.
             If myfont Is Nothing = False Then
                 _editFieldFont = value
+                If _fieldFont Is Nothing = False Then _fieldFont.Dispose()
                 _fieldFont = myfont
             Else
                 If _fieldFont Is Nothing = False Then
