@@ -157,7 +157,11 @@ Friend Module FileUtilities
     ''' <returns></returns>
     Public Function AcquireTemplatesFolder() As String
         Dim templatesFolder As String = FormWorkspace.AppSettings.MyDefaultFolders.Templates
-        If templatesFolder = String.Empty Then templatesFolder = AcquireMathResourceStudioDocumentsFolder() + "\Templates"
+        If templatesFolder = String.Empty Then
+            templatesFolder = AcquireMathResourceStudioDocumentsFolder()
+            If templatesFolder = String.Empty Then Return String.Empty
+            templatesFolder += "\Templates"
+        End If
         Dim errMsg As String = DirectoryExists(templatesFolder)
         If errMsg <> String.Empty Then
             Utilities.ShowWarningMessage("Failed to create the Templates folder in Math Resource Studio folder. Reason: " + errMsg)
@@ -174,7 +178,11 @@ Friend Module FileUtilities
     ''' <returns></returns>
     Public Function AcquireCurrencyCollectionsFolder() As String
         Dim currencyFolder As String = FormWorkspace.AppSettings.MyDefaultFolders.Currency
-        If currencyFolder = String.Empty Then currencyFolder = AcquireMathResourceStudioDocumentsFolder() + "\Currency Collections"
+        If currencyFolder = String.Empty Then
+            currencyFolder = AcquireMathResourceStudioDocumentsFolder()
+            If currencyFolder = String.Empty Then Return String.Empty
+            currencyFolder += "\Currency Collections"
+        End If
         Dim errMsg As String = DirectoryExists(currencyFolder)
         If errMsg <> String.Empty Then
             Utilities.ShowWarningMessage("Failed to create the Currency Collections folder in Math Resource Studio folder. Reason: " + errMsg)
@@ -191,7 +199,11 @@ Friend Module FileUtilities
     ''' <returns></returns>
     Public Function AcquireSmallImageCollectionsFolder() As String
         Dim imageFolder As String = FormWorkspace.AppSettings.MyDefaultFolders.SmallImages
-        If imageFolder = String.Empty Then imageFolder = AcquireMathResourceStudioDocumentsFolder() + "\Small Image Collections"
+        If imageFolder = String.Empty Then
+            imageFolder = AcquireMathResourceStudioDocumentsFolder()
+            If imageFolder = String.Empty Then Return String.Empty
+            imageFolder += "\Small Image Collections"
+        End If
         Dim errMsg As String = DirectoryExists(imageFolder)
         If errMsg <> String.Empty Then
             Utilities.ShowWarningMessage("Failed to create the Small Image Collections folder in Math Resource Studio folder. Reason: " + errMsg)
@@ -209,7 +221,11 @@ Friend Module FileUtilities
         Dim numberFolder As String = FormWorkspace.AppSettings.MyDefaultFolders.NumberWords
         ' Number Words lives under the Data folder, not directly under the product folder.
         ' Acquiring it can also create the Data folder and save it.
-        If numberFolder = String.Empty Then numberFolder = AcquireDataDirectory() + "\Number Words"
+        If numberFolder = String.Empty Then
+            numberFolder = AcquireDataDirectory()
+            If numberFolder = String.Empty Then Return String.Empty
+            numberFolder += "\Number Words"
+        End If
         Dim errMsg As String = DirectoryExists(numberFolder)
         If errMsg <> String.Empty Then
             Utilities.ShowWarningMessage("Failed to create the Number Words folder in Math Resource Studio data folder. Reason: " + errMsg)
@@ -235,7 +251,11 @@ Friend Module FileUtilities
     ''' <returns></returns>
     Public Function AcquireDataDirectory() As String
         Dim dataFolder As String = FormWorkspace.AppSettings.MyDefaultFolders.Data
-        If dataFolder = String.Empty Then dataFolder = AcquireMathResourceStudioDocumentsFolder() + "\Data"
+        If dataFolder = String.Empty Then
+            dataFolder = AcquireMathResourceStudioDocumentsFolder()
+            If dataFolder = String.Empty Then Return String.Empty
+            dataFolder += "\Data"
+        End If
 
         Dim errMsg As String = DirectoryExists(dataFolder)
         If errMsg <> String.Empty Then
@@ -252,7 +272,11 @@ Friend Module FileUtilities
     ''' <returns>String - the Epigraphs folder under the user's Documents folder.</returns>
     Public Function AcquireEpigraphsFolder() As String
         Dim epigraphsFolder As String = FormWorkspace.AppSettings.MyDefaultFolders.Epigraphs
-        If epigraphsFolder = String.Empty Then epigraphsFolder = AcquireMathResourceStudioDocumentsFolder() + "\Epigraphs"
+        If epigraphsFolder = String.Empty Then
+            epigraphsFolder = AcquireMathResourceStudioDocumentsFolder()
+            If epigraphsFolder = String.Empty Then Return String.Empty
+            epigraphsFolder += "\Epigraphs"
+        End If
         Dim errMsg As String = DirectoryExists(epigraphsFolder)
         If errMsg <> String.Empty Then
             Utilities.ShowWarningMessage("Failed to create the Epigraphs folder in Math Resource Studio folder. Reason: " + errMsg)
@@ -567,8 +591,8 @@ Friend Module FileUtilities
                     Case "application"
                         myFileVersionInfo.ApplicationName = docInfoIterator.Current.Value
                     Case "versionmajor"
-                        ' CType throws on non-numeric text. That exception is not caught here, but
-                        ' the Finally block still disposes the stream.
+                        ' CType throws on non-numeric text. That exception maps to Nothing below,
+                        ' and the Finally block still disposes the stream.
                         myFileVersionInfo.MajorVersion = CType(docInfoIterator.Current.Value, Integer)
                     Case "versionminor"
                         myFileVersionInfo.MinorVersion = CType(docInfoIterator.Current.Value, Integer)
@@ -581,6 +605,8 @@ Friend Module FileUtilities
                 End Select
             End While
             Return myFileVersionInfo
+        Catch ex As InvalidCastException
+            Return Nothing
         Finally
             If nav IsNot Nothing Then nav = Nothing
             If xd IsNot Nothing Then xd = Nothing
@@ -900,7 +926,7 @@ Friend Module FileUtilities
                     End If
 
                 Catch ex As IOException
-
+                    Exit Do
                 Catch ex As OutOfMemoryException
 
                 End Try
