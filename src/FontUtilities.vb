@@ -217,7 +217,7 @@ Friend Module FontUtilities
     ''' </summary>
     Public Function FontHasItalic(ByVal fontName As String) As Boolean
 
-        Dim fam As New FontFamily(fontName)
+        Using fam As New FontFamily(fontName)
         Dim CouldItalic As Boolean
         Dim CouldBoldItalic As Boolean
 
@@ -230,6 +230,7 @@ Friend Module FontUtilities
         End If
 
         If CouldItalic And CouldBoldItalic Then Return True Else Return False
+        End Using
 
     End Function
 
@@ -239,7 +240,7 @@ Friend Module FontUtilities
     ''' </summary>
     Public Function IsFontFullStyle(ByVal fontName As String) As Boolean
 
-        Dim fam As New FontFamily(fontName)
+        Using fam As New FontFamily(fontName)
         Dim CouldBold As Boolean
         Dim CouldItalic As Boolean
         Dim CouldRegular As Boolean
@@ -262,6 +263,7 @@ Friend Module FontUtilities
         End If
 
         If CouldRegular And CouldBold And CouldItalic And CouldBoldItalic Then Return True Else Return False
+        End Using
 
     End Function
 
@@ -321,7 +323,7 @@ Friend Module FontUtilities
                 fontName = FontFamily.GenericSansSerif.Name
             End If
 
-            If Not Single.TryParse(words(1), Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, fontSize) Then
+            If words.Length < 2 OrElse Not Single.TryParse(words(1), Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, fontSize) Then
                 fontSize = 12.0F
             End If
 
@@ -412,7 +414,7 @@ Friend Module FontUtilities
                 Return Nothing
             End If
 
-            If Not Single.TryParse(words(1).Trim, Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, fontSize) Then
+            If words.Length < 2 OrElse Not Single.TryParse(words(1).Trim, Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, fontSize) Then
                 Return Nothing
             End If
 
