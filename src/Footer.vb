@@ -105,6 +105,8 @@ Public Class Footer
                         m_picture.Left = innerPageLeft + innerPageWidth \ 2 - thisPictureWidth \ 2
                 End Select
 
+            Else
+                m_picture.Visible = False
             End If
         Else
             m_picture.Visible = False

@@ -113,6 +113,8 @@ Public Class Header
                         ' gives 100 + 300 - 75 = 325.
                         m_picture.Left = innerPageLeft + innerPageWidth \ 2 - pictureWidth \ 2
                 End Select
+            Else
+                m_picture.Visible = False
             End If
         Else
             m_picture.Visible = False
