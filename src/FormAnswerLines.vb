@@ -55,15 +55,15 @@ Public Class FormAnswerLines
         ' -------- Line style --------
         Select Case FormWorkspace.AppSettings.DefaultAnswerLineDashStyle
             Case Drawing2D.DashStyle.Solid
-                ComboBoxStyle.SelectedText = "Solid"
+                ComboBoxStyle.Text = "Solid"
                 m_lineDashStyle = Drawing2D.DashStyle.Solid
             ' A stored style other than these three leaves m_lineDashStyle at its default of
             ' Solid, which is what OK then saves.
             Case Drawing2D.DashStyle.Dash
-                ComboBoxStyle.SelectedText = "Dash"
+                ComboBoxStyle.Text = "Dash"
                 m_lineDashStyle = Drawing2D.DashStyle.Dash
             Case Drawing2D.DashStyle.Dot
-                ComboBoxStyle.SelectedText = "Dot"
+                ComboBoxStyle.Text = "Dot"
                 m_lineDashStyle = Drawing2D.DashStyle.Dot
         End Select
 
@@ -92,6 +92,18 @@ Public Class FormAnswerLines
 
             ' -------- Line style --------
             FormWorkspace.AppSettings.DefaultAnswerLineDashStyle = m_lineDashStyle
+        End If
+    End Sub
+
+    Private Sub FormAnswerLines_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        If m_graphics IsNot Nothing Then
+            m_graphics.Dispose()
+            m_graphics = Nothing
+        End If
+        Dim img As Image = PictureBox1.Image
+        PictureBox1.Image = Nothing
+        If img IsNot Nothing Then
+            img.Dispose()
         End If
     End Sub
 
