@@ -122,6 +122,7 @@ Public Class FormBackground
     Private Sub ButtonClear_Click(ByVal sender As System.Object,
                                   ByVal e As System.EventArgs) Handles ButtonClear.Click
         PictureBox1.Image = Nothing
+        OriginalBackgroundImage = Nothing
     End Sub
 
     Private Sub ButtonSelect_Click(ByVal sender As System.Object,
@@ -147,9 +148,8 @@ Public Class FormBackground
                         backgroundImage = GetImageFromFile(openFileDialog.FileName)
 
                         If backgroundImage IsNot Nothing Then
-                            ' Image.FromStream needs its stream for the image's whole life, and
-                            ' GetImageFromFile has already closed it. This Bitmap copy is
-                            ' independent of the stream, so the stream-backed image can be
+                            ' GetImageFromFile returns a copy made before its stream closed.
+                            ' This Bitmap copy is independent of it, so the returned image can be
                             ' disposed in Finally below.
                             OriginalBackgroundImage = New Bitmap(backgroundImage)
                             PictureBox1.Image = OriginalBackgroundImage
@@ -200,10 +200,14 @@ Public Class FormBackground
                 Catch ex As OutOfMemoryException
                 End Try
 
-                ' Orientation is fixed while the stream is still open, because the image reads
-                ' from it.
+                ' Orientation is fixed, and an independent copy made, while the stream is still
+                ' open, because the image reads from it.
                 If img IsNot Nothing Then
                     NormalizeOrientation(img)
+                    Using streamImage As Image = img
+                        img = Nothing
+                        img = New Bitmap(streamImage)
+                    End Using
                 End If
             End Using
 
@@ -383,6 +387,7 @@ Public Class FormBackground
                     gr.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
                     gr.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
                     gr.DrawImage(metafile, destRect, srcRect, GraphicsUnit.Pixel)
+                    gr.Dispose()
                     ' Rendered at the metafile's own bounds and then scaled by integer division by
                     ' 6. For example, a 1234 x 618 crop becomes 205 x 103.
                     bmp.SetResolution(1200, 1200)
@@ -391,10 +396,13 @@ Public Class FormBackground
                     croppedImg = ImageUtilities.CropImageWhiteSpace(bmp)
                     scaledImg = ImageUtilities.ScaleImage(croppedImg, croppedImg.Size.Width \ 6,
                                 croppedImg.Size.Height \ 6, False)
+                Else
+                    NativeMethods.CloseClipboard()
                 End If
             End If
 
             ' A clone is returned because Finally disposes scaledImg.
+            If scaledImg Is Nothing Then Return Nothing
             Return CType(scaledImg.Clone, Image)
 
         Finally
