@@ -5,6 +5,7 @@ Public Class FormFontDialog
 #Region "Variables"
     Private m_blockOnFormLoad As Boolean
     Private _myFont As Font
+    Private m_previewFont As Font
 #End Region
 #Region "Properties"
     Public Property MyFont() As Font
@@ -103,6 +104,8 @@ Public Class FormFontDialog
             myRadItem.Font = FontUtilities.GetFontWithSafeStyle(myFontFamily.Name, 12, FontStyle.Regular)
             Me.DropDownListFont.Items.Add(myRadItem)
         Next
+        ffc.Dispose()
+        g.Dispose()
 
         ' If the caller set no font before showing the dialog, it starts from a sans-serif default
         ' at 12 points.
@@ -230,10 +233,12 @@ Public Class FormFontDialog
         End If
         Dim fn As String = Me.DropDownListFont.Text
         Dim f As Font = Nothing
+        Dim ownsFont As Boolean
         Try
             ' The Font constructor throws ArgumentException when the family does not support the
             ' requested style.
             f = New Font(fn, System.Convert.ToSingle(ds), fs)
+            ownsFont = True
         Catch ex As System.ArgumentException
             f = FontUtilities.GetFontWithSafeStyle(fn, System.Convert.ToSingle(ds), fs)
         End Try
@@ -241,6 +246,10 @@ Public Class FormFontDialog
         ' MyFont follows every preview, so after OK the caller reads the font last shown in the
         ' sample.
         Me.MyFont = f
+        If m_previewFont IsNot Nothing Then
+            m_previewFont.Dispose()
+        End If
+        m_previewFont = If(ownsFont, f, Nothing)
     End Sub
 
     ''' <summary>
