@@ -14,6 +14,7 @@ Public Class FormNumbering
 #Region "Private objectives"
 
     Private m_blockEvents As Boolean
+    Private m_sampleFont As Font
 
 #End Region
 
@@ -248,14 +249,20 @@ Public Class FormNumbering
         Dim fontSize As Single = CSng(ComboBoxExSizes.Text)
         Dim fontName As String = ComboBoxExFont.Text
         Dim fontOfChoice As Font = Nothing
+        Dim previousFont As Font = m_sampleFont
         Try
             ' Some families refuse some style and size combinations with ArgumentException. The
             ' fallback keeps the chosen size.
             fontOfChoice = New Font(fontName, fontSize, fontStyle)
+            m_sampleFont = fontOfChoice
         Catch ex As System.ArgumentException
             fontOfChoice = FontUtilities.GetFullStyleSansSerifFont(fontSize)
+            m_sampleFont = Nothing
         End Try
         LabelSampleText.Font = fontOfChoice
+        If previousFont IsNot Nothing AndAlso previousFont IsNot FontNumbering Then
+            previousFont.Dispose()
+        End If
 
     End Sub
 
