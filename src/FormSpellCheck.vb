@@ -64,7 +64,7 @@ Public Class FormSpellCheck
                     Me.ChangeSelectionColor(Color.Black)
 
                     TextBoxCheck.SelectedText = newbadword.NewWord
-                    m_StartPosition = Spellchecker.CurrentBadWord.StartPosition + m_NewWord.Length - 1
+                    m_StartPosition = Spellchecker.CurrentBadWord.StartPosition + newbadword.NewWord.Length - 1
 
                     CheckString()
                     ' This stops the outer pass from going on with a bad word whose text has just
