@@ -236,7 +236,7 @@ Public Class FieldProperties
 
         ' Only the first element named prefix in this namespace is read.
         Dim myNodeIter As XPathNodeIterator = myIterator.Current.SelectDescendants(prefix, "http://www.zallalor.com", False)
-        myNodeIter.MoveNext()
+        If Not myNodeIter.MoveNext() Then Return False
 
         Dim myChildrenNodeIter As XPathNodeIterator = myNodeIter.Current.SelectChildren(XPathNodeType.Element)
         If myChildrenNodeIter.Count > 0 Then

@@ -80,7 +80,7 @@ Public Class FractionsDivisionProperties
   ''' </summary>
   Public Function ReadProperties(iterator As XPathNodeIterator, prefix As String) As Boolean
     Dim general As XPathNodeIterator = iterator.Current.SelectDescendants(prefix, "http://www.zallalor.com", True)
-    general.MoveNext()
+    If Not general.MoveNext() Then Return True
 
     general = general.Current.SelectChildren(XPathNodeType.Element)
     If general.Count > 0 Then

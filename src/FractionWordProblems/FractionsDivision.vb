@@ -228,7 +228,7 @@ Public Class FractionsDivision
         ' Searches the current node and its descendants for an element with the local name prefix
         ' in the module namespace.
         subIterator = iterator.Current.SelectDescendants(prefix, "http://www.zallalor.com", True)
-        subIterator.MoveNext()
+        If Not subIterator.MoveNext() Then Return False
         ' Only the direct child elements of the module element are read.
         subIterator = subIterator.Current.SelectChildren(System.Xml.XPath.XPathNodeType.Element)
 
@@ -242,7 +242,7 @@ Public Class FractionsDivision
             Me.CardinalNumbers.ReadProperties(subIterator)
         End If
 
-        ' Always True, whether or not any element was read.
+        ' True once the module element is found, whether or not any child element was read.
         Return True
 
     End Function
