@@ -84,7 +84,7 @@ Public Class FractionsAdditionAddend
     ''' </summary>
     Public Function ReadProperties(ByVal iterator As System.Xml.XPath.XPathNodeIterator, ByVal prefix As String) As Boolean
         Dim prefixIterator As System.Xml.XPath.XPathNodeIterator = iterator.Current.SelectDescendants(prefix, "http://www.zallalor.com", True)
-        prefixIterator.MoveNext()
+        If Not prefixIterator.MoveNext() Then Return True
         prefixIterator = prefixIterator.Current.SelectChildren(System.Xml.XPath.XPathNodeType.Element)
         ' When there are no child elements, every setting keeps its current value.
         If prefixIterator.Count > 0 Then

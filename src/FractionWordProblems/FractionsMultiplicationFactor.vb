@@ -119,7 +119,7 @@ Namespace FractionWordProblems
 			' Reads the first descendant named prefix in this namespace. When it has no child
 			' elements, the current values are kept. The result is always True.
 			Dim descendantIterator As XPathNodeIterator = iterator.Current.SelectDescendants(prefix, "http://www.zallalor.com", True)
-			descendantIterator.MoveNext()
+			If Not descendantIterator.MoveNext() Then Return True
 			Dim childIterator As XPathNodeIterator = descendantIterator.Current.SelectChildren(XPathNodeType.Element)
 			If childIterator.Count > 0 Then
 				XmlUtilities.ReadProperties(childIterator, Me, "General", False)
