@@ -116,7 +116,7 @@ Namespace FractionWordProblems
             ' This matches the prefix element in the given namespace, including the current node
             ' itself, and uses the first match found.
             Dim iterRoot As XPathNodeIterator = iterator.Current.SelectDescendants(prefix, "http://www.zallalor.com", True)
-            iterRoot.MoveNext()
+            If Not iterRoot.MoveNext() Then Return False
             Dim iterator2 As XPathNodeIterator = iterRoot.Current.SelectChildren(XPathNodeType.Element)
             ' If the element has no child elements, all properties keep their current values. The
             ' method returns True either way.
