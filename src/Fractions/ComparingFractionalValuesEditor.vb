@@ -31,7 +31,7 @@ Public Class ComparingFractionalValuesEditor
         txtNum.Text = value.Fractions(0).Numerator
         txtDen.Text = value.Fractions(0).Denominator
 
-        txtDecimal.Text = value.Fractions(1).ToDecimal.ToString("N2", Globalization.CultureInfo.CurrentCulture)
+        txtDecimal.Text = value.Fractions(1).ToDecimal.ToString("N3", Globalization.CultureInfo.CurrentCulture)
         txtPercent.Text = value.Fractions(2).ToPercent.ToString("N1", Globalization.CultureInfo.CurrentCulture)
     End Sub
 
@@ -67,11 +67,11 @@ Public Class ComparingFractionalValuesEditor
     End Sub
 
     Private Function IsValidEdit() As Boolean
-        If txtNum.Text = "" Or txtNum.Text = "0" Then
+        If txtNum.Text = "" Or Val(txtNum.Text) = 0 Then
             InvalidMessage(txtNum)
             Return False
         End If
-        If txtDen.Text = "" Or txtDen.Text = "0" Then
+        If txtDen.Text = "" Or Val(txtDen.Text) = 0 Then
             InvalidMessage(txtDen)
             Return False
         End If
@@ -81,7 +81,7 @@ Public Class ComparingFractionalValuesEditor
         End If
         Dim value As Decimal
         ' Parsing uses the current culture, the same culture Setup formats with.
-        If Not Decimal.TryParse(txtDecimal.Text.Trim(), value) Then
+        If Not Decimal.TryParse(txtDecimal.Text.Trim(), value) OrElse value <= 0 Then
             InvalidMessage(txtDecimal)
             Return False
         End If
@@ -89,7 +89,7 @@ Public Class ComparingFractionalValuesEditor
             InvalidMessage(txtPercent)
             Return False
         End If
-        If Not Decimal.TryParse(txtPercent.Text.Trim(), value) Then
+        If Not Decimal.TryParse(txtPercent.Text.Trim(), value) OrElse value <= 0 Then
             InvalidMessage(txtPercent)
             Return False
         End If
