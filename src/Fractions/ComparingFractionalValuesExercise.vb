@@ -544,9 +544,9 @@ Public Class ComparingFractionalValuesExercise
 
     Public Overrides Sub ApplyKeyColorChange(keyColor As Color)
 
-        For Each myLabel As XLabel In Me.m_chevronLabels
-            myLabel.Color = keyColor
-        Next
+        Me.DecimalAnswerLabel.Color = keyColor
+        Me.PercentAnswerLabel.Color = keyColor
+        Me.FractionAnswerLabel.KeyColor = keyColor
 
     End Sub
 
@@ -633,7 +633,7 @@ Public Class ComparingFractionalValuesExercise
 
     Public Overrides Function Edit() As Boolean
 
-        Dim myDialog As ComparingFractionalValuesEditor = New ComparingFractionalValuesEditor()
+        Using myDialog As ComparingFractionalValuesEditor = New ComparingFractionalValuesEditor()
 
         myDialog.GroupBox1.Text = Me.ExerciseNumber.Text
         myDialog.Setup(Me.FractionValueGroup)
@@ -656,6 +656,7 @@ Public Class ComparingFractionalValuesExercise
         Else
             Return False
         End If
+        End Using
 
     End Function
 
