@@ -69,7 +69,7 @@ Public Class ComparingFractionsEditor
             InvalidMessage(txtNum1)
             Return False
 
-        ElseIf txtDen1.Text = "" Or txtDen1.Text = CStr(0) Then
+        ElseIf txtDen1.Text = "" Or txtDen1.Text.TrimStart("0"c) = "" Then
             InvalidMessage(txtDen1)
             Return False
 
@@ -77,7 +77,7 @@ Public Class ComparingFractionsEditor
             InvalidMessage(txtNum2)
             Return False
 
-        ElseIf txtDen2.Text = "" Or txtDen2.Text = CStr(0) Then
+        ElseIf txtDen2.Text = "" Or txtDen2.Text.TrimStart("0"c) = "" Then
             InvalidMessage(txtDen2)
             Return False
         Else
