@@ -324,7 +324,7 @@ Namespace Fractions
         ''' are not recalculated here.
         ''' </summary>
         Public Overrides Function Edit() As Boolean
-            Dim dialog = New ComparingFractionsEditor
+            Using dialog = New ComparingFractionsEditor
             dialog.GroupBox1.Text = ExerciseNumber.Text
             dialog.Setup(FractionValueGroup)
 
@@ -337,6 +337,7 @@ Namespace Fractions
             Else
                 Return False
             End If
+            End Using
         End Function
 
         ''' <summary>

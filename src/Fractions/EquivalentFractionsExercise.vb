@@ -250,7 +250,7 @@ Namespace Fractions
         End Function
 
         Public Overrides Function Edit() As Boolean
-            Dim editor As New EquivalentFractionsEditor
+            Using editor As New EquivalentFractionsEditor
             editor.GroupBox1.Text = ExerciseNumber.Text
 
             editor.Setup(ValueSet.BaseFraction)
@@ -268,6 +268,7 @@ Namespace Fractions
             Else
                 Return False
             End If
+            End Using
         End Function
 
         Public Overrides Function Clone() As Object

@@ -296,7 +296,7 @@ Public Class MixedOperationsExercise : Inherits Items.Exercise
     ''' </summary>
     Public Overrides Function Edit() As Boolean
         'show editor
-        Dim nEditor As New MixedOperationsEditor
+        Using nEditor As New MixedOperationsEditor
         nEditor.GroupBox1.Text = Me.ExerciseNumber.Text
         nEditor.Setup(Me.ValueSet.Fraction1, Me.ValueSet.Fraction2)
         Dim iResult As DialogResult = nEditor.ShowDialog()
@@ -314,6 +314,7 @@ Public Class MixedOperationsExercise : Inherits Items.Exercise
 
             Return True
         End If
+        End Using
         Return False
     End Function
 

@@ -305,7 +305,7 @@ Public Class MultiplicationXWholeNumbersExercise
 
     Public Overrides Function Edit() As Boolean
 
-        Dim editor As New MultiplicationXWholeNumbersEditor
+        Using editor As New MultiplicationXWholeNumbersEditor
         editor.GroupBox1.Text = Me.ExerciseNumber.Text
 
         ' Task 0 edits Fraction1 with Fraction2's whole number. Any other task edits Fraction2
@@ -338,6 +338,8 @@ Public Class MultiplicationXWholeNumbersExercise
             Return True
 
         End If
+
+        End Using
 
         Return False
 

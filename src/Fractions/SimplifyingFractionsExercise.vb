@@ -327,7 +327,7 @@ Namespace Fractions
 
         Public Overrides Function Edit() As Boolean
 
-            Dim myEditor As New SimplifyingFractionsEditor
+            Using myEditor As New SimplifyingFractionsEditor
 
             myEditor.GroupBox1.Text = ExerciseNumber.Text
             myEditor.Setup(Fraction)
@@ -348,6 +348,7 @@ Namespace Fractions
             Else
                 Return False
             End If
+            End Using
         End Function
 
 #End Region
