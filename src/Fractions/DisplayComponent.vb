@@ -103,10 +103,10 @@ Namespace Fractions
             If myStringFormat Is Nothing = True Then Throw New ArgumentNullException("stringFormat")
 
             ' create brush and font
-            Dim brush As New System.Drawing.SolidBrush(Color)
+            Using brush As New System.Drawing.SolidBrush(Color)
             ' Font must have been set by Refresh before drawing. The size is scaled by zoom, so 12
             ' pt at zoom 1.5 becomes 18 pt.
-            Dim myFont As New System.Drawing.Font(Font.Name, (Font.Size * zoom), Font.Style)
+            Using myFont As New System.Drawing.Font(Font.Name, (Font.Size * zoom), Font.Style)
 
             ' define rectangle
             Dim rect As System.Drawing.RectangleF
@@ -119,7 +119,7 @@ Namespace Fractions
             rect = New System.Drawing.RectangleF(left, top, width, height)
 
             ' create clone of string format
-            Dim stringFormat As System.Drawing.StringFormat = DirectCast(myStringFormat.Clone, System.Drawing.StringFormat)
+            Using stringFormat As System.Drawing.StringFormat = DirectCast(myStringFormat.Clone, System.Drawing.StringFormat)
             ' The alignment is changed on a clone, so the caller's StringFormat keeps its own
             ' settings.
             stringFormat.Alignment = Drawing.StringAlignment.Near
@@ -132,6 +132,9 @@ Namespace Fractions
             brush.Dispose()
             ' The brush and scaled font are created on every call, so they are released here.
             myFont.Dispose()
+            End Using
+            End Using
+            End Using
 
         End Sub
 
