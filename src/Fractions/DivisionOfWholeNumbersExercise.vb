@@ -73,11 +73,11 @@ Public Class DivisionWholeNumbersEditor
     ''' non-empty, so 0 is accepted there.
     ''' </summary>
     Private Function IsValidEdit() As Boolean
-        If txtNum.Text.Trim = "" Or txtNum.Text.Trim = CStr(0) Then
+        If txtNum.Text.Trim = "" Or Val(txtNum.Text.Trim) = 0 Then
             InvalidMessage(txtNum)
             Return False
         End If
-        If txtDen.Text.Trim = "" Or txtDen.Text.Trim = CStr(0) Then
+        If txtDen.Text.Trim = "" OrElse Val(txtDen.Text.Trim) = 0 Then
             InvalidMessage(txtDen)
             Return False
         End If
@@ -361,8 +361,21 @@ Public Class DivisionWholeNumbersExercise
     End Function
 
     Public Overrides Function Edit() As Boolean
-        Dim editor As New DivisionWholeNumbersEditor
+        Using editor As New DivisionWholeNumbersEditor
         editor.GroupBox1.Text = ExerciseNumber.Text
+        ' For any Task other than 0 the whole number is the divisor, so it must not be zero.
+        If _valueSet.Task <> 0 Then
+            AddHandler editor.FormClosing,
+                Sub(s As Object, args As FormClosingEventArgs)
+                    If editor.DialogResult = DialogResult.OK AndAlso Not args.Cancel AndAlso Val(editor.txtWhl.Text.Trim) = 0 Then
+                        MsgBox("Not a valid number. Must be greater than zero.", MsgBoxStyle.Exclamation, Application.ProductName)
+                        editor.txtWhl.SelectionStart = 0
+                        editor.txtWhl.SelectionLength = 20
+                        editor.txtWhl.Focus()
+                        args.Cancel = True
+                    End If
+                End Sub
+        End If
         ' Task 0 stores the whole number as Fraction1 (the dividend) and the fraction as Fraction2
         ' (the divisor); any other Task stores them the other way round. The editor always shows
         ' the fraction in txtNum/txtDen and the whole number in txtWhl, so the value set is mapped
@@ -390,12 +403,13 @@ Public Class DivisionWholeNumbersExercise
             UpdateValues(_valueSet)
             Return True
         End If
+        End Using
         Return False
     End Function
 
     ''' <summary>
     ''' MemberwiseClone shares references. The displays, collections and ExerciseNumber are replaced
-    ''' so that moving the copy does not move the original. _valueSet stays shared.
+    ''' so that moving the copy does not move the original. _valueSet is cloned as well.
     ''' </summary>
     Public Overrides Function Clone() As Object
         Dim myExercise As DivisionWholeNumbersExercise
@@ -403,6 +417,7 @@ Public Class DivisionWholeNumbersExercise
         myExercise._fraction1Display = CType(_fraction1Display.Clone, XFractionLabel)
         myExercise._fraction2Display = CType(_fraction2Display.Clone, XFractionLabel)
         myExercise._solutionDisplay = CType(_solutionDisplay.Clone, XFractionLabel)
+        myExercise._valueSet = CType(_valueSet.Clone(), DivisionWholeNumbersValueSet)
 
         myExercise._labels = CType(_labels.Clone(), XLabelCollection)
         myExercise._lines = CType(_lines.Clone(), XLineCollection)
