@@ -203,7 +203,8 @@ Public Class DivisionWholeNumbers
                 ' ends True only when a match hit Exit For. For exercise 0 the loop is empty and
                 ' the previous value stands.
                 For i As Integer = 0 To exercise - 1
-                    If fraction1 = ValueSets(i).Fraction1 And fraction2 = ValueSets(i).Fraction2 Then
+                    If (taskIndex = 0 AndAlso fraction1 = ValueSets(i).Fraction1 AndAlso fraction2 = ValueSets(i).Fraction2) OrElse
+                       (taskIndex <> 0 AndAlso fraction2 = ValueSets(i).Fraction1 AndAlso fraction1 = ValueSets(i).Fraction2) Then
                         duplicate = True
                         Exit For
                     End If
@@ -325,18 +326,20 @@ Public Class DivisionWholeNumbers
         Dim randomIntegers As TCollection(Of Integer) = Utilities.GetScrambledIntegers(ValueSets.Count)
 
         For index As Integer = 0 To ValueSets.Count - 1
-            shuffledValueSets.Add(CType(ValueSets(randomIntegers(index)).Clone, DivisionWholeNumbersValueSet))
-            exercises.Add(CType(Items(randomIntegers(index)).Clone, Exercise))
+            shuffledValueSets.Add(ValueSets(randomIntegers(index)))
+            exercises.Add(CType(Items(randomIntegers(index)), Exercise))
         Next
 
         ValueSets.Clear()
         Items.Clear()
         For Each valueSet As DivisionWholeNumbersValueSet In shuffledValueSets
-            ValueSets.Add(CType(valueSet.Clone, DivisionWholeNumbersValueSet))
+            ValueSets.Add(valueSet)
         Next
 
         For Each exercise As Exercise In exercises
-            Items.Add(CType(exercise.Clone, Exercise))
+            Dim copy As DivisionWholeNumbersExercise = CType(exercise, DivisionWholeNumbersExercise)
+            copy.ExerciseIndex = Items.Count
+            Items.Add(copy)
         Next
     End Sub
 
