@@ -55,13 +55,13 @@ Public Class EquivalentFractionsEditor
 	End Sub
 
     ''' <summary>
-    ''' Empty or "0" is refused; with MaxLength 2 and digit-only keys the largest value is 99.
+    ''' Empty or a zero value is refused; with MaxLength 2 and digit-only keys the largest value is 99.
     ''' </summary>
     Private Function IsValidEdit() As Boolean
-        If txtNum1.Text = "" Or txtNum1.Text = CStr(0) Then
+        If txtNum1.Text = "" Or Val(txtNum1.Text) = 0 Then
             InvalidMessage(txtNum1)
             Return False
-        ElseIf txtDen1.Text = "" Or txtDen1.Text = CStr(0) Then
+        ElseIf txtDen1.Text = "" Or Val(txtDen1.Text) = 0 Then
             InvalidMessage(txtDen1)
             Return False
         Else
