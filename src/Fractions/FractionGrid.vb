@@ -292,6 +292,7 @@ Public Class FractionGrid
         y1 = (Me.Top) * zoom - topOffset
         y2 = (Me.Top + Me.Height) * zoom - topOffset
         myGraphics.DrawLine(myPen, x1, y1, x2, y2)
+        myPen.Dispose()
 
     End Sub
 
@@ -452,6 +453,7 @@ Public Class FractionGrid
             Dim y1 As Single = (Me.Top) * zoom - topOffset
             Dim y2 As Single = (Me.Top + Me.Height) * zoom - topOffset
             myGraphics.DrawLine(myPen, x1, y1, x2, y2)
+            myPen.Dispose()
 
         End Sub
 
@@ -675,6 +677,7 @@ Public Class FractionGrid
             Dim y1 As Single = (Me.Top) * zoom - topOffset
             Dim y2 As Single = (Me.Top) * zoom - topOffset
             myGraphics.DrawLine(myPen, x1, y1, x2, y2)
+            myPen.Dispose()
 
 
         End Sub
@@ -863,6 +866,7 @@ Public Class FractionGrid
 
             'draw the rectangle
             myGraphics.FillRectangle(brush1, x, y, width, height)
+            brush1.Dispose()
 
         End Sub
 
