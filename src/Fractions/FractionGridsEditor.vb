@@ -37,12 +37,12 @@ Public Class FractionGridsEditor
 
 
     Private Function IsValidEdit() As Boolean
-        ' Rejects an empty box or exactly "0".
+        ' Rejects an empty box, a numerator of exactly "0", or a denominator of zero.
         If txtNum1.Text = "" Or txtNum1.Text = CStr(0) Then
             InvalidMessage(txtNum1)
             Return False
         End If
-        If txtDen1.Text = "" Or txtDen1.Text = CStr(0) Then
+        If txtDen1.Text = "" OrElse Val(txtDen1.Text) = 0 Then
             InvalidMessage(txtDen1)
             Return False
         End If
