@@ -304,7 +304,7 @@ Public Class FractionGridsExercise
 
     Public Overrides Function Edit() As Boolean
 
-        Dim editor As New FractionGridsEditor
+        Using editor As New FractionGridsEditor
         editor.GroupBox1.Text = ExerciseNumber.Text
 
         editor.Setup(ValueSet.Fraction)
@@ -319,6 +319,7 @@ Public Class FractionGridsExercise
             Return True
         Else : Return False
         End If
+        End Using
 
     End Function
 
