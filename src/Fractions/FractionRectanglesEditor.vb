@@ -60,11 +60,11 @@ Public Class FractionRectanglesEditor
 
         ' Empty text and zero are rejected so that the CInt conversions in AcquireEditedValues
         ' have a positive value to work with.
-        If txtNum1.Text = "" Or txtNum1.Text = CStr(0) Then
+        If txtNum1.Text = "" Or Val(txtNum1.Text) = 0 Then
             'Alert user of invalid entry
             InvalidMessage(txtNum1)
             Return False
-        ElseIf txtDen1.Text = "" Or txtDen1.Text = CStr(0) Then
+        ElseIf txtDen1.Text = "" Or Val(txtDen1.Text) = 0 Then
             'Alert user of invalid entry
             InvalidMessage(txtDen1)
             Return False
