@@ -435,7 +435,7 @@ Public Class FractionRectanglesExercise
     Public Overrides Function Edit() As Boolean
 
         'Create an object variable for the editor dialog.
-        Dim editor As New FractionRectanglesEditor
+        Using editor As New FractionRectanglesEditor
 
         'Give the editor the name and text
         'of the exercise.
@@ -464,6 +464,8 @@ Public Class FractionRectanglesExercise
             Return False
 
         End If
+
+        End Using
 
     End Function
 
