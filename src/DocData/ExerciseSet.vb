@@ -195,13 +195,16 @@ Namespace DocData
 #Region " Answers "
 
         ''' <summary>
-        ''' Fills the answer bank with every exercise's solution, in exercise order.
+        ''' Fills the answer bank with every exercise's solution, in exercise order; each exercise takes
+        ''' its entry's index, so that an edit after a shuffle changes its own entry.
         ''' </summary>
         Public Sub UpdateAnswerBank()
             AnswerBank.Answers.Clear()
             For Each item As Item In Items
                 Dim exercise As Exercise = TryCast(item, Exercise)
-                If exercise IsNot Nothing Then AnswerBank.Answers.Add(exercise.AcquireStringSolution())
+                If exercise Is Nothing Then Continue For
+                exercise.ExerciseIndex = AnswerBank.Answers.Count
+                AnswerBank.Answers.Add(exercise.AcquireStringSolution())
             Next
             AnswerBank.Scramble(HasOrderableAnswerBank)
         End Sub

@@ -397,19 +397,23 @@ Namespace Fractions
 			Dim tmpNumbers As TCollection(Of Integer) = Utilities.GetScrambledIntegers(ValueSets.Count)
 
 			For i As Integer = 0 To ValueSets.Count - 1
-				tmpList.Add(CType(ValueSets(tmpNumbers.Item(i)).Clone, FractionsDecimalsValueSet))
-				tmpItems.Add(CType(Items(tmpNumbers(i)).Clone, Exercise))
+				tmpList.Add(ValueSets(tmpNumbers.Item(i)))
+				tmpItems.Add(Items(tmpNumbers(i)))
 			Next
 
 			ValueSets.Clear()
 			Items.Clear()
 
 			For Each VS As FractionsDecimalsValueSet In tmpList
-				ValueSets.Add(CType(VS.Clone, FractionsDecimalsValueSet))
+				ValueSets.Add(VS)
 			Next
 
+			Dim newIndex As Integer = 0
 			For Each item As Exercise In tmpItems
-				Items.Add(CType(item.Clone, Exercise))
+				Dim tmpEx As FractionsDecimalsExercise = CType(item, FractionsDecimalsExercise)
+				tmpEx.ExerciseIndex = newIndex
+				newIndex += 1
+				Items.Add(tmpEx)
 			Next
 		End Sub
 
