@@ -59,13 +59,13 @@ Public Class FractionsDecimalsEditor
     ' Determine if the student input is valid.
     Private Function IsValidEdit() As Boolean
         ' See if the value entered is blank or zero.
-        If txtNum1.Text = "" Or txtNum1.Text = CStr(0) Then
+        If txtNum1.Text = "" Or Val(txtNum1.Text) = 0 Then
             ' Only the numerator and denominator are checked. The whole-number box may be left
             ' blank.
             InvalidMessage(txtNum1)
             Return False
         End If
-        If txtDen1.Text = "" Or txtDen1.Text = CStr(0) Then
+        If txtDen1.Text = "" Or Val(txtDen1.Text) = 0 Then
             InvalidMessage(txtDen1)
             Return False
         End If
