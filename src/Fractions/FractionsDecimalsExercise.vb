@@ -206,9 +206,9 @@ Public Class FractionsDecimalsExercise
     ''' </summary>
     Public Overrides Sub ApplyKeyColorChange(keyColor As Color)
         If ValueSet.FractionToDecimal Then
-            FractionDisplay.SetColor(keyColor)
-        Else
             _labels("decimal").Color = keyColor
+        Else
+            FractionDisplay.SetColor(keyColor)
         End If
     End Sub
 
@@ -239,7 +239,7 @@ Public Class FractionsDecimalsExercise
 
     Public Overrides Function Edit() As Boolean
 
-        Dim editor As New FractionsDecimalsEditor()
+        Using editor As New FractionsDecimalsEditor()
         editor.GroupBox1.Text = ExerciseNumber.Text
         editor.Setup(ValueSet.Fraction)
         Dim dr As DialogResult = editor.ShowDialog()
@@ -254,6 +254,7 @@ Public Class FractionsDecimalsExercise
         Else
             Return False
         End If
+        End Using
 
     End Function
 
