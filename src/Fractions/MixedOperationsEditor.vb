@@ -59,19 +59,19 @@ Public Class MixedOperationsEditor
 
     Private Function IsValidEdit() As Boolean
         ' The whole parts are not checked, so an empty whole part is allowed and means 0.
-        If (txtNum1.Text = "" Or txtNum1.Text = CStr(0)) Then
+        If (txtNum1.Text = "" Or Val(txtNum1.Text) = 0) Then
             InvalidMessage(txtNum1)
             Return False
         End If
-        If (txtDen1.Text = "" Or txtDen1.Text = CStr(0)) Then
+        If (txtDen1.Text = "" Or Val(txtDen1.Text) = 0) Then
             InvalidMessage(txtDen1)
             Return False
         End If
-        If (txtNum2.Text = "" Or txtNum2.Text = CStr(0)) Then
+        If (txtNum2.Text = "" Or Val(txtNum2.Text) = 0) Then
             InvalidMessage(txtNum2)
             Return False
         End If
-        If (txtDen2.Text = "" Or txtDen2.Text = CStr(0)) Then
+        If (txtDen2.Text = "" Or Val(txtDen2.Text) = 0) Then
             InvalidMessage(txtDen2)
             Return False
         End If
