@@ -326,8 +326,9 @@ Public Class MixedOperationsExercise : Inherits Items.Exercise
         'produces a thorough copy the object.
         Dim myClone As MixedOperationsExercise = MyBase.MemberwiseClone
 
-        ' MemberwiseClone copies references. The displays, labels, lines and number are replaced
-        ' with clones, so moving the copy leaves the original in place.
+        ' MemberwiseClone copies references. The value set, displays, labels, lines and number are
+        ' replaced with clones, so moving or editing the copy leaves the original in place.
+        myClone._valueSet = DirectCast(_valueSet.Clone, MixedOperationsValueSet)
         myClone.Fraction1Display = Fraction1Display.Clone
         myClone.Fraction2Display = Fraction2Display.Clone
         myClone.SolutionDisplay = SolutionDisplay.Clone
