@@ -75,14 +75,22 @@ Public Class MixedToImproperEditor
 
     Private Function IsValidEdit() As Boolean
 
+        Dim value As Integer
+
+        'Check for valid whole number. An empty box is allowed...
+        If txtWhl1.Text <> "" AndAlso Not Integer.TryParse(txtWhl1.Text, value) Then
+            InvalidMessage(txtWhl1)
+            Return False
+        End If
+
         'Check for valid numerator. If invalid, display error message...
-        If txtNum1.Text = "" Or txtNum1.Text = CStr(0) Then
+        If Not Integer.TryParse(txtNum1.Text, value) OrElse value <= 0 Then
             InvalidMessage(txtNum1)
             Return False
         End If
 
         'Check for valid denominator. If invalid, display error message...
-        If txtDen1.Text = "" Or txtDen1.Text = CStr(0) Then
+        If Not Integer.TryParse(txtDen1.Text, value) OrElse value <= 0 Then
             InvalidMessage(txtDen1)
             Return False
         End If
@@ -113,8 +121,9 @@ Public Class MixedToImproperEditor
     End Function
 
     Private Sub MyEditor_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles MyBase.FormClosing
-        ' OK is cancelled while the numerator or denominator is empty or "0", so the dialog stays
-        ' open. Cancel and the close box skip validation.
+        ' OK is cancelled while the numerator or denominator is not a number greater than zero, or
+        ' the whole number is not a number, so the dialog stays open. Cancel and the close box skip
+        ' validation.
         If ((Me.DialogResult = DialogResult.OK) AndAlso (Not IsValidEdit())) Then e.Cancel = True
     End Sub
 
