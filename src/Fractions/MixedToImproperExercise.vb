@@ -139,6 +139,11 @@ Public Class MixedToImproperExercise : Inherits Items.Exercise
 
         Dim numerator As Long = mixedNumber.Numerator
         Dim denominator As Long = mixedNumber.Denominator
+        If Not m_valueSet.MixedToImproper AndAlso m_answersInLowestTerms Then
+            Dim divisor As Long = GCD(numerator, denominator)
+            numerator \= divisor
+            denominator \= divisor
+        End If
         MixedNumberDisplay.SetValues(numerator, denominator, mixedNumber.CardinalNumber)
     End Sub
 
@@ -290,7 +295,11 @@ Public Class MixedToImproperExercise : Inherits Items.Exercise
     End Sub
 
     Public Overrides Sub ApplyKeyColorChange(keyColor As Color)
-        ImproperFractionDisplay.SetColor(keyColor)
+        If m_valueSet.MixedToImproper Then
+            ImproperFractionDisplay.SetColor(keyColor)
+        Else
+            MixedNumberDisplay.SetColor(keyColor)
+        End If
     End Sub
 
     Public Overrides Sub Draw(graphics As Graphics, offsetLeft As Integer, offsetTop As Integer,
@@ -341,7 +350,7 @@ Public Class MixedToImproperExercise : Inherits Items.Exercise
     End Function
 
     Public Overrides Function Edit() As Boolean
-        Dim editor As New MixedToImproperEditor()
+        Using editor As New MixedToImproperEditor()
         editor.GroupBox1.Text = ExerciseNumber.Text
         editor.Setup(MixedNumber)
 
@@ -357,6 +366,7 @@ Public Class MixedToImproperExercise : Inherits Items.Exercise
         Else
             Return False
         End If
+        End Using
     End Function
 
     Public Overrides Function Clone() As Object
