@@ -712,7 +712,7 @@ Namespace Fractions
 #Region "Edit"
         Public Overrides Function Edit() As Boolean
             'Create an editor
-            Dim ed As New FractionsOperationsEditor
+            Using ed As New FractionsOperationsEditor
             ed.GroupBox1.Text = ExerciseNumber.Text
 
             'Display Current Values in Editor
@@ -742,6 +742,7 @@ Namespace Fractions
             Else
                 Return False
             End If
+            End Using
         End Function
 
 #End Region
