@@ -83,7 +83,7 @@ Public Class MultipleOperationsTemplateChecker
         'denominator random array
         Dim randomArray1() As Integer = Utilities.GetRandomIntegerArray(FractionProperties1.Denominators, 200)
         'denominator 2 random array 
-        Dim randomArray2() As Integer = Utilities.GetRandomIntegerArray(FractionProperties1.Denominators, 200)
+        Dim randomArray2() As Integer = Utilities.GetRandomIntegerArray(FractionProperties2.Denominators, 200)
 
         'get new multipleOperationsExpression object
         Dim myExpression As New MultipleOperationsExpression
@@ -139,12 +139,16 @@ Public Class MultipleOperationsTemplateChecker
         mySize.Width = PictureBox1.Width
         mySize.Height = PictureBox1.Height
 
+        Dim oldImage As System.Drawing.Image = PictureBox1.Image
         PictureBox1.Image = New Bitmap(mySize.Width, mySize.Height)
-        Dim g As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(PictureBox1.Image)
+        If oldImage IsNot Nothing Then oldImage.Dispose()
+        Using g As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(PictureBox1.Image)
 
-        g.Clear(System.Drawing.Color.White)
-        Dim myStringFormat As New StringFormat
-        myExpression.Draw(g, 0, 0, 1.0F, myStringFormat, True, False)
+            g.Clear(System.Drawing.Color.White)
+            Using myStringFormat As New StringFormat
+                myExpression.Draw(g, 0, 0, 1.0F, myStringFormat, True, False)
+            End Using
+        End Using
 
         PictureBox1.Refresh()
     End Sub
