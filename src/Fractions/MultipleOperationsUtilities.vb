@@ -435,7 +435,7 @@ Namespace Fractions
 						If hasDigit OrElse hasCloseParenthesis Then
 							value &= "*"
 							value &= component.Value
-							hasDigit = False
+							hasDigit = True
 						Else
 							value &= component.Value
 							hasDigit = True
@@ -445,7 +445,7 @@ Namespace Fractions
 						If hasDigit OrElse hasCloseParenthesis Then
 							value &= "*"
 							value &= component.Value
-							hasDigit = False
+							hasDigit = True
 						Else
 							value &= component.Value
 							hasDigit = True
