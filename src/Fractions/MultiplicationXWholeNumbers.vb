@@ -320,7 +320,7 @@ Public Class MultiplicationXWholeNumbers
 
                 'check for dupes
                 For k As Integer = 0 To i - 1
-                    If fraction1 = ValueSets(k).Fraction1 And fraction2 = ValueSets(k).Fraction2 Then
+                    If (r1 = 0 And fraction1 = ValueSets(k).Fraction1 And fraction2 = ValueSets(k).Fraction2) Or (r1 <> 0 And fraction2 = ValueSets(k).Fraction1 And fraction1 = ValueSets(k).Fraction2) Then
                         dupe = True
                         Exit For
                     Else
