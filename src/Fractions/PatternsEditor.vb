@@ -190,7 +190,7 @@ Public Class PatternsEditor
         Dim myCollection As New TCollection(Of PatternItem)
         For i As Integer = 0 To SuperGridControl1.PrimaryGrid.Rows.Count - 1
             Dim r As GridRow = CType(SuperGridControl1.PrimaryGrid.Rows(i), GridRow)
-            If CStr(r.Cells("GridColumnTemplate").Value).Trim <> String.Empty Then
+            If Convert.ToString(r.Cells("GridColumnTemplate").Value).Trim <> String.Empty Then
                 Dim p As New PatternItem
                 p.Active = CBool(r.Cells("GridColumnActive").Value)
                 p.Value = CStr(r.Cells("GridColumnTemplate").Value)
@@ -360,6 +360,7 @@ Public Class PatternsEditor
             templateDataFile = fileDialog.FileName
             If templateDataFile Is Nothing Then Return
         Else
+            fileDialog.Dispose()
             Return
         End If
         fileDialog.Dispose()
@@ -442,6 +443,7 @@ Public Class PatternsEditor
         ' changed state stay as they were.
         If result = Windows.Forms.DialogResult.Yes Then
             _patterns = MultipleOperationsUtilities.GetDefaultPatterns()
+            CollectionToGrid()
         End If
     End Sub
 #End Region
@@ -538,6 +540,7 @@ Public Class PatternsEditor
 #Region "Save Collection To File"
     Private Function SaveCollection(ByVal filePath As String) As Boolean
         ' Put items from grid into Patterns collection
+        If SuperGridControl1.ActiveCell IsNot Nothing Then SuperGridControl1.ActiveCell.EndEdit()
         GridToCollection()
         Dim datafile As FileStream = Nothing
         Dim writer As XmlWriter = Nothing
@@ -604,7 +607,7 @@ Public Class PatternsEditor
         End If
         Dim dataPresent As Boolean
         For Each row As GridRow In SuperGridControl1.PrimaryGrid.Rows
-            If row.Cells("GridColumnTemplate").ToString <> String.Empty Then
+            If Convert.ToString(row.Cells("GridColumnTemplate").Value).Trim <> String.Empty Then
                 dataPresent = True
                 Exit For
             End If
@@ -633,7 +636,7 @@ Public Class PatternsEditor
         ' Preview and 2 is Template.
         If e.GridCell.ColumnIndex = 1 Then
             Dim row As GridRow = CType(SuperGridControl1.PrimaryGrid.Rows(e.GridCell.RowIndex), GridRow)
-            Dim templateText As String = CStr(row.Cells("GridColumnTemplate").Value)
+            Dim templateText As String = Convert.ToString(row.Cells("GridColumnTemplate").Value)
             Preview(templateText)
         End If
     End Sub
