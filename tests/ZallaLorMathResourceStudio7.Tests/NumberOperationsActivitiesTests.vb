@@ -132,4 +132,25 @@ Public Class NumberOperationsActivitiesTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub AProductImpliedAfterAGroupAlsoMultipliesTheNextGroup()
+        Dim expression As New AdvancedOps.MultipleOperationsExpression
+        expression.AddParseComponents(AdvancedOps.FindOperatorsEditor.LoadParseComponents("(2)3(4)"))
+        expression.Process()
+        Assert.Equal("24", expression.Solution)
+    End Sub
+
+    <Fact>
+    Public Sub AdvancedSubtractionWithARoundedMinuendNeverGoesBelowZero()
+        ' 538 rounds down to 500, below every subtrahend, so each pair ends on the last try.
+        Dim subtraction = AddSet(Of AdvancedSubtraction)("AdvancedSubtraction",
+            Sub(s)
+                s.Minuend.RangeLow = 538 : s.Minuend.RangeHigh = 538 : s.Minuend.Round = True
+                s.Subtrahend.RangeLow = 520 : s.Subtrahend.RangeHigh = 520
+            End Sub)
+        For Each exercise As AdvancedSubtractionExercise In subtraction.Items
+            Assert.True(exercise.NumberGroup.Solution.DecimalValue >= 0)
+        Next
+    End Sub
+
 End Class
