@@ -100,4 +100,19 @@ Public Class FractionsAlgebraActivitiesTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub AVariableAfterANumberIsAlsoMultipliedByTheNextGroup()
+        Dim expression As New Algebra.EquationsDefinedVariableExpression
+        For Each component In {New Algebra.ParseComponent(Algebra.AlgebraComponentTypeEnumeration.NumberInteger, "3"),
+                               New Algebra.ParseComponent(Algebra.AlgebraComponentTypeEnumeration.Variable, "4"),
+                               New Algebra.ParseComponent(Algebra.AlgebraComponentTypeEnumeration.LeftParenthesis, "("),
+                               New Algebra.ParseComponent(Algebra.AlgebraComponentTypeEnumeration.NumberInteger, "5"),
+                               New Algebra.ParseComponent(Algebra.AlgebraComponentTypeEnumeration.RightParenthesis, ")")}
+            expression.ParseComponents.Add(component)
+        Next
+        expression.SetParseValue()
+        Assert.True(expression.CalculateSolution())
+        Assert.Equal(60D, expression.SolutionValue)
+    End Sub
+
 End Class
