@@ -115,4 +115,28 @@ Public Class FractionsAlgebraActivitiesTests
         Assert.Equal(60D, expression.SolutionValue)
     End Sub
 
+    <Theory>
+    <InlineData(GetType(Algebra.EquationsExpression))>
+    <InlineData(GetType(Algebra.EquationsDefinedVariableExpression))>
+    Public Sub TwoFractionsShowEachTheirOwnNumeratorOnce(expressionType As Type)
+        Dim expression As Object = Activator.CreateInstance(expressionType)
+        For Each part In "{3}/{4}+{5}/{6}"
+            Dim type = Algebra.AlgebraComponentTypeEnumeration.NumberInteger
+            Select Case part
+                Case "{"c : type = Algebra.AlgebraComponentTypeEnumeration.LeftCurlyBrace
+                Case "}"c : type = Algebra.AlgebraComponentTypeEnumeration.RightCurlyBrace
+                Case "/"c : type = Algebra.AlgebraComponentTypeEnumeration.SymbolDivision
+                Case "+"c : type = Algebra.AlgebraComponentTypeEnumeration.SymbolAddition
+            End Select
+            expression.ParseComponents.Add(New Algebra.ParseComponent(type, part))
+        Next
+        expression.SetDisplayValue()
+        Dim shown As New List(Of String)
+        For Each group As Algebra.ComponentGroup In expression.DisplayGroups
+            Dim text = Function(components As IEnumerable(Of Algebra.DisplayComponent)) String.Concat(components.Select(Function(c) c.Value))
+            shown.Add(text(group.NonFractionalComponents) & text(group.NumeratorComponents) & "|" & text(group.DenominatorComponents))
+        Next
+        Assert.Equal({"3|4", "+|", "5|6"}, shown)
+    End Sub
+
 End Class
