@@ -82,4 +82,17 @@ Public Class ActivityAnswersFollowUpTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub ACurrencyAmountEditedWithThreePlacesKeepsItsSize()
+        Dim activity = NewSet(Of AdvancedMultiplication)("Advanced Multiplication")
+        Dim exercise = DirectCast(activity.Items(0), AdvancedMultiplicationExercise)
+        exercise.NumberGroup.Numbers(0).Currency = True
+        Answer("AdvancedMultiplicationEditor", Sub(f)
+                                                   DirectCast(f, AdvancedMultiplicationEditor).TextBoxArray(0).Text = "1.234"
+                                                   f.DialogResult = DialogResult.OK
+                                               End Sub)
+        Assert.True(exercise.Edit())
+        Assert.Equal(1.23D, exercise.NumberGroup.Numbers(0).DecimalValue)
+    End Sub
+
 End Class
