@@ -117,4 +117,24 @@ Public Class WordProblemActivitiesTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub InterestProblemsGiveTheRateAndTheAmountsAsWritten()
+        For Each template In ConsumerMath.SimpleInterestUtilities.GetDefaultTemplates().Where(Function(t) t.SolveFor = 1)
+            Assert.Contains("<r>", template.Text)
+        Next
+        Assert.Equal("$0.40 is earned at a rate of 4% over one year.",
+                     ConsumerMath.SimpleInterestUtilities.GetProblemText("$10.00", "4%", "one year", "$0.40", "$10.40", "<i> is earned at a rate of <r> over <t>."))
+    End Sub
+
+    <Fact>
+    Public Sub WageDeductionsAndNetPayAddUpToTheGrossPay()
+        Dim wages As New ConsumerMath.WagesValueSet With {.HourlyRate = 10.1D, .HoursWorked = 1, .DeductionRate = 15, .ProblemTemplate = "<gp>"}
+        Dim shown = Function(solveFor As ConsumerMath.WagesValueSet.SolveForOption)
+                        wages.SolveFor = solveFor
+                        wages.CreateQuestion()
+                        Return Decimal.Parse(wages.Solution, Globalization.NumberStyles.Currency)
+                    End Function
+        Assert.Equal(shown(ConsumerMath.WagesValueSet.SolveForOption.GrossPay), shown(ConsumerMath.WagesValueSet.SolveForOption.Deductions) + shown(ConsumerMath.WagesValueSet.SolveForOption.NetPay))
+    End Sub
+
 End Class
