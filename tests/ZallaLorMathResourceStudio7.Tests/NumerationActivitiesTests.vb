@@ -62,4 +62,13 @@ Public Class NumerationActivitiesTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub ExpandedNotationWordsGiveThousandthsInThePlural()
+        Dim expanded = ActiveSet(Of ExpandedNotation)(AddSet("Expanded Notation"))
+        expanded.Task = "Standard to Words"
+        expanded.ValueSets(0).Number = 0.125D
+        expanded.ExerciseSetUpdateSecondary()
+        Assert.Equal("one hundred twenty-five thousandths", expanded.ValueSets(0).Solution)
+    End Sub
+
 End Class
