@@ -53,4 +53,13 @@ Public Class FractionsMultipleOperationsTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub ThePatternF1NF2MultipliesAllThree()
+        Dim components As New MyCollections.TCollection(Of Fractions.ParseComponent)
+        components.Add(New Fractions.ParseComponent(Fractions.MultipleOpsComponentTypeEnumeration.Fraction, "0.5"))
+        components.Add(New Fractions.ParseComponent(Fractions.MultipleOpsComponentTypeEnumeration.NumberInteger, "3"))
+        components.Add(New Fractions.ParseComponent(Fractions.MultipleOpsComponentTypeEnumeration.Fraction, "0.5"))
+        Assert.Equal("0.5*3*0.5", Fractions.MultipleOperationsUtilities.GetParseValue(components))
+    End Sub
+
 End Class
