@@ -95,4 +95,24 @@ Public Class ActivityAnswersFollowUpTests
         Assert.Equal(1.23D, exercise.NumberGroup.Numbers(0).DecimalValue)
     End Sub
 
+    <Fact>
+    Public Sub AnExerciseEditedAfterAShuffleChangesItsOwnKey()
+        Dim document = NewDocumentWith("Fractions and Decimals")
+        Dim activity = DirectCast(ActiveElement(document), Fractions.FractionsDecimals)
+        Dim first = DirectCast(activity.Items(0), Items.Exercise).AcquireStringSolution()
+        Do
+            document.ShuffleSet()
+        Loop While DirectCast(activity.Items(0), Items.Exercise).AcquireStringSolution() = first
+        Dim exercise = DirectCast(activity.Items(0), Fractions.FractionsDecimalsExercise)
+        Answer("FractionsDecimalsEditor", Sub(f)
+                                              Dim editor = DirectCast(f, Fractions.FractionsDecimalsEditor)
+                                              editor.txtWhl1.Text = ""
+                                              editor.txtNum1.Text = "1"
+                                              editor.txtDen1.Text = "64"
+                                              editor.ButtonOk.PerformClick()
+                                          End Sub)
+        Assert.True(activity.EditItem(exercise))
+        Assert.Equal(exercise.AcquireStringSolution(), activity.AnswerBank.Answers(0))
+    End Sub
+
 End Class
