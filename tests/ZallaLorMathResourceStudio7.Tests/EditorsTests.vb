@@ -219,4 +219,27 @@ Public Class EditorsTests
         forms.FormWorkspace = Nothing
     End Sub
 
+    ''' <summary>Defined Variable's patterns editor: a row unticked, then Save pressed while a pattern is still being typed into the grid.</summary>
+    <Fact>
+    Public Sub APatternStillBeingTypedIntoThePatternsGridIsSaved()
+        Dim activity = DirectCast(AddToNewDocument("Equations: Defined Variable", True), Algebra.EquationsDefinedVariable)
+        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xml")
+        Try
+            Using editor As New Algebra.PatternsEditor(activity.Patterns, String.Empty) With {.PatternsFilePath = path}
+                editor.Show()
+                CType(editor.SuperGridControl1.PrimaryGrid.Rows(1), DevComponents.DotNetBar.SuperGrid.GridRow).Cells("GridColumnActive").Value = False
+                Dim view = DirectCast(editor.SuperGridControl1.Controls(0), DataGridView)
+                view.CurrentCell = view.Rows(0).Cells("GridColumnTemplate")
+                view.BeginEdit(True)
+                view.EditingControl.Text = "v + 3 = 8"
+                view.NotifyCurrentCellDirty(True)
+                editor.RadButtonElementSave.PerformClick()
+                editor.Close()
+            End Using
+            Assert.Contains("value=""v + 3 = 8""", IO.File.ReadAllText(path))
+        Finally
+            IO.File.Delete(path)
+        End Try
+    End Sub
+
 End Class
