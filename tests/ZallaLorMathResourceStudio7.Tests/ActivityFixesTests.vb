@@ -170,4 +170,13 @@ Public Class ActivityFixesTests
         Assert.All(activity.ValueSets, Sub(v) Assert.InRange(v.NextHours, 2, 3))
     End Sub
 
+    <Fact>
+    Public Sub ReopenedInequalitiesKeepTheReversedSymbolsOfTheirAnswers()
+        Dim activity = NewSet(Of Algebra.Inequalities)("Inequalities")
+        activity.Operation = Algebra.InequalitiesOperationsEnumeration.Subtraction
+        activity.ExerciseSetGenerate()
+        Dim answers = Solutions(activity)
+        Assert.Equal(answers, Solutions(Reopen(Of Algebra.Inequalities)()))
+    End Sub
+
 End Class
