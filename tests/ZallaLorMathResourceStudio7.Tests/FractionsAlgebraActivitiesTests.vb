@@ -118,6 +118,7 @@ Public Class FractionsAlgebraActivitiesTests
     <Theory>
     <InlineData(GetType(Algebra.EquationsExpression))>
     <InlineData(GetType(Algebra.EquationsDefinedVariableExpression))>
+    <InlineData(GetType(Algebra.SimplifyExpression))>
     Public Sub TwoFractionsShowEachTheirOwnNumeratorOnce(expressionType As Type)
         Dim expression As Object = Activator.CreateInstance(expressionType)
         For Each part In "{3}/{4}+{5}/{6}"
