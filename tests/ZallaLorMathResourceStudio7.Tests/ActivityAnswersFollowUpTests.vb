@@ -115,4 +115,15 @@ Public Class ActivityAnswersFollowUpTests
         Assert.Equal(exercise.AcquireStringSolution(), activity.AnswerBank.Answers(0))
     End Sub
 
+    <Fact>
+    Public Sub ShuffledExercisesKeepTheValueSetsTheActivitySaves()
+        Dim document = NewDocumentWith("Angles")
+        Dim activity = DirectCast(ActiveElement(document), Angles)
+        document.ShuffleSet()
+        Dim valueSet = GetType(AnglesExercise).GetField("ValueSet", BindingFlags.NonPublic Or BindingFlags.Instance)
+        For Each exercise In activity.Items
+            Assert.True(activity.ValueSets.Any(Function(v) v Is valueSet.GetValue(exercise)))
+        Next
+    End Sub
+
 End Class
