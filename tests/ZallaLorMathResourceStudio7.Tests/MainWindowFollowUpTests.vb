@@ -18,13 +18,19 @@ Public Class MainWindowFollowUpTests
         Workspace.Show()
         Dim document = NewDocumentWithBasicAddition()
         Application.DoEvents()
+        Dim zoom = Workspace.SliderItemZoom.Value
         Workspace.SliderItemZoom.Value = 400
+        Try
+            Workspace.CtrlIsDown = True
+            Raise(document.PanelDocumentViewDocumentBase, "OnMouseWheel", New MouseEventArgs(MouseButtons.None, 0, 0, 0, 120))
 
-        Workspace.CtrlIsDown = True
-        Raise(document.PanelDocumentViewDocumentBase, "OnMouseWheel", New MouseEventArgs(MouseButtons.None, 0, 0, 0, 120))
-
-        Assert.Equal(400, document.Zoom)
-        Assert.Equal(400, Workspace.AppSettings.DocumentZoom)
+            Assert.Equal(400, document.Zoom)
+            Assert.Equal(400, Workspace.AppSettings.DocumentZoom)
+        Finally
+            ' The next tests' documents open at the setting's zoom: 400% pages would fill the memory.
+            Workspace.CtrlIsDown = False
+            Workspace.SliderItemZoom.Value = zoom
+        End Try
     End Sub
 
     <Fact>
