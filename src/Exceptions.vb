@@ -135,39 +135,6 @@ Public Module Exceptions
             Return String.Empty
         End Try
 
-        Dim exceptionInfo As New StringBuilder()
-
-        If source <> String.Empty Then
-            Try
-                Dim count As Integer = 0
-
-                Do
-                    Dim index1 As Integer = source.IndexOf("\", StringComparison.OrdinalIgnoreCase)
-                    If index1 <> -1 Then
-                        exceptionInfo.Append(source.Substring(0, index1 - 2))
-                        source = source.Substring(index1, source.Length - index1)
-                    End If
-                    Dim index2 As Integer = source.IndexOf(":", StringComparison.OrdinalIgnoreCase)
-                    If index1 <> -1 AndAlso index2 <> -1 Then
-                        source = source.Substring(index2, source.Length - index2)
-                    End If
-                    If source.IndexOfAny("\".ToCharArray) = -1 Then
-                        exceptionInfo.Append(source)
-                    End If
-                    count += 1
-                    If count = 100 Then
-                        Exit Do
-                    End If
-                Loop While source.IndexOfAny("\".ToCharArray) > 0
-            Catch ex3 As ArgumentNullException
-                exceptionInfo.Length = 0
-                exceptionInfo.Append(ex.InnerException.StackTrace)
-            Catch ex4 As ArgumentOutOfRangeException
-                exceptionInfo.Length = 0
-                exceptionInfo.Append(ex.InnerException.StackTrace)
-            End Try
-        End If
-
         Dim innerException As Exception = ex.InnerException
         Dim result As String = String.Empty
         Dim idx As Integer
@@ -177,7 +144,7 @@ Public Module Exceptions
             result += String.Format(CultureInfo.InvariantCulture, "INNER EXCEPTION {0}: {1}{2}", CStr(idx), innerException.GetType, vbCrLf)
             result += String.Format(CultureInfo.InvariantCulture, "INNER EXCEPTION MESSAGE: {0}{1}", innerException.Message, vbCrLf)
             result += String.Format(CultureInfo.InvariantCulture, "INNER EXCEPTION SOURCE: {0}{1}", innerException.Source, vbCrLf)
-            result += String.Format(CultureInfo.InvariantCulture, "INNER EXCEPTION STACK: {0}{1}{1}", If(idx = 1, exceptionInfo.ToString, StripStackTrace(innerException.StackTrace)), vbCrLf)
+            result += String.Format(CultureInfo.InvariantCulture, "INNER EXCEPTION STACK: {0}{1}{1}", StripStackTrace(innerException.StackTrace), vbCrLf)
             innerException = innerException.InnerException
 
             ' Stops after 10 levels, so a longer chain is cut off.
@@ -190,7 +157,7 @@ Public Module Exceptions
         Return result
     End Function
 
-    ' Strips file paths from a stack trace in the same way as for the first inner exception.
+    ' Strips file paths from a stack trace; a trace that cannot be taken apart is kept whole.
     Private Function StripStackTrace(trace As String) As String
 
         Dim info As New StringBuilder()
