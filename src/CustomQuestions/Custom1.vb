@@ -349,14 +349,7 @@ Namespace CustomQuestions
                     'Update questions and valueSets...questions here will always be enabled
                     For i As Integer = 0 To CustomQuestions.Count - 1
                         CustomQuestions(i).UpdateFont(newFont)
-                        ' Value sets are updated when their question and answer text match this
-                        ' question, since value sets can be reordered or filtered.
-                        For Each valueSet As Custom1ValueSet In ValueSets
-                            If (valueSet.QuestionText = CustomQuestions(i).QuestionText) AndAlso (valueSet.AnswerText = CustomQuestions(i).AnswerText) Then
-                                valueSet.QuestionRtf = CustomQuestions(i).QuestionRtf
-                                valueSet.AnswerRtf = CustomQuestions(i).AnswerRtf
-                            End If
-                        Next
+                        UpdateValueSetsRtf(CustomQuestions(i))
                     Next
             End Select
         End Sub
@@ -368,12 +361,7 @@ Namespace CustomQuestions
                     'update questions and valueSets...questions here will always be enabled
                     For i As Integer = 0 To CustomQuestions.Count - 1
                         CustomQuestions(i).UpdateColor(newColor)
-                        For Each valueSet As Custom1ValueSet In ValueSets
-                            If (valueSet.QuestionText = CustomQuestions(i).QuestionText) AndAlso (valueSet.AnswerText = CustomQuestions(i).AnswerText) Then
-                                valueSet.QuestionRtf = CustomQuestions(i).QuestionRtf
-                                valueSet.AnswerRtf = CustomQuestions(i).AnswerRtf
-                            End If
-                        Next
+                        UpdateValueSetsRtf(CustomQuestions(i))
                     Next
             End Select
         End Sub
@@ -384,13 +372,22 @@ Namespace CustomQuestions
             Appearance.MyKeyColor = keyColor
             For i As Integer = 0 To CustomQuestions.Count - 1
                 CustomQuestions(i).UpdateKeyColor(keyColor)
-
-                If (i < ValueSets.Count) Then
-                    ValueSets(i).QuestionRtf = CustomQuestions(i).QuestionRtf
-                    ValueSets(i).AnswerRtf = CustomQuestions(i).AnswerRtf
-                End If
+                UpdateValueSetsRtf(CustomQuestions(i))
             Next
             RefreshStructure()
+        End Sub
+
+        ''' <summary>
+        ''' Value sets are updated when their question and answer text match the question, not by
+        ''' position, since value sets are drawn at random from the active questions.
+        ''' </summary>
+        Private Sub UpdateValueSetsRtf(question As CustomQuestion)
+            For Each valueSet As Custom1ValueSet In ValueSets
+                If (valueSet.QuestionText = question.QuestionText) AndAlso (valueSet.AnswerText = question.AnswerText) Then
+                    valueSet.QuestionRtf = question.QuestionRtf
+                    valueSet.AnswerRtf = question.AnswerRtf
+                End If
+            Next
         End Sub
         Public Sub RefreshStructure()
             For Each exercise As Custom1Exercise In Items
