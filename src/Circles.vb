@@ -423,11 +423,8 @@ Public Class Circles
         For Each valueSet As CirclesValueSet In tmpValueSets
             ValueSets.Add(valueSet)
         Next
-        i = 0
         For Each item As Items.Exercise In tmpItems
             Items.Add(item)
-            DirectCast(item, CirclesExercise).ExerciseIndex = i
-            i += 1
         Next
     End Sub 'Shuffle
 

@@ -337,9 +337,7 @@ Public Class DivisionWholeNumbers
         Next
 
         For Each exercise As Exercise In exercises
-            Dim copy As DivisionWholeNumbersExercise = CType(exercise, DivisionWholeNumbersExercise)
-            copy.ExerciseIndex = Items.Count
-            Items.Add(copy)
+            Items.Add(exercise)
         Next
     End Sub
 

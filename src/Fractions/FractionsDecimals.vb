@@ -408,12 +408,8 @@ Namespace Fractions
 				ValueSets.Add(VS)
 			Next
 
-			Dim newIndex As Integer = 0
 			For Each item As Exercise In tmpItems
-				Dim tmpEx As FractionsDecimalsExercise = CType(item, FractionsDecimalsExercise)
-				tmpEx.ExerciseIndex = newIndex
-				newIndex += 1
-				Items.Add(tmpEx)
+				Items.Add(item)
 			Next
 		End Sub
 
