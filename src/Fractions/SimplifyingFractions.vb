@@ -244,9 +244,9 @@ Inherits DocData.ExerciseSet
                 num = My.Forms.FormWorkspace.MyRandom.Next(1, den)
 
                 If EquivalentFractions Then 'generate equivalent fractions if true
-                    ' count keeps the low bound from before the clamp below. The clamp persists
+                    ' count is the low bound raised to at least 2, as the clamp below does. The clamp persists
                     ' for later attempts, later exercises and the whole-number draws.
-                    count = lowValue
+                    count = Math.Max(lowValue, 2)
                     If lowValue < 2 Then
                         lowValue = 2
                     End If
