@@ -48,15 +48,15 @@ Public Class MultiplicationXWholeNumbersEditor
     End Sub
 
     ''' <summary>
-    ''' Numerator and denominator must be non-empty and not "0"; the whole number only has to be
+    ''' Numerator and denominator must be non-empty and not zero; the whole number only has to be
     ''' non-empty. MaxLength limits them to 2 and 5 digits, so CInt cannot overflow.
     ''' </summary>
     Private Function IsValidEdit() As Boolean
-        If (((txtNum.Text.Trim = "") Or (txtNum.Text.Trim = CStr(0)))) Then
+        If txtNum.Text.Trim.TrimStart("0"c) = "" Then
             InvalidMessage(txtNum)
             Return False
         End If
-        If (((txtDen.Text.Trim = "") Or (txtDen.Text.Trim = CStr(0)))) Then
+        If txtDen.Text.Trim.TrimStart("0"c) = "" Then
             InvalidMessage(txtDen)
             Return False
         End If

@@ -53,11 +53,11 @@ Public Class SimplifyingFractionsEditor
     Private Function IsValidEdit() As Boolean
 
         ' The whole part may be empty, but the numerator and denominator may not be empty or 0.
-        If txtNum1.Text = "" Or txtNum1.Text = CStr(0) Then
+        If txtNum1.Text.TrimStart("0"c) = "" Then
             Call InvalidMessage(txtNum1)
             Return False
         End If
-        If txtDen1.Text = "" Or txtDen1.Text = CStr(0) Then
+        If txtDen1.Text.TrimStart("0"c) = "" Then
             Call InvalidMessage(txtDen1)
             Return False
         End If
