@@ -63,31 +63,49 @@ Public Class FractionsAdditionEditor
 	End Sub
 
 	''' <summary>
-	''' Checks only numerators and denominators, and stops at the first failure so only one message
-	''' appears. Whole numbers may be left blank.
+	''' Checks numerators, denominators and whole numbers, and stops at the first failure so only one
+	''' message appears. Whole numbers may be left blank.
 	''' </summary>
 	Private Function IsValidEdit() As Boolean
 
-		If (txtNum1.Text = "") Or (txtNum1.Text = CStr(0)) Then
+		If Not IsBlankOrWholeNumber(txtWhl1.Text) Then
+			InvalidMessage(Me.txtWhl1)
+			Return False
+		End If
+		If Not IsPositiveWholeNumber(txtNum1.Text) Then
 			InvalidMessage(Me.txtNum1)
 			Return False
 		End If
-		If (txtDen1.Text = "") Or (txtDen1.Text = CStr(0)) Then
+		If Not IsPositiveWholeNumber(txtDen1.Text) Then
 			InvalidMessage(Me.txtDen1)
 			Return False
 		End If
 
-		If (txtNum2.Text = "") Or (txtNum2.Text = CStr(0)) Then
+		If Not IsBlankOrWholeNumber(txtWhl2.Text) Then
+			InvalidMessage(Me.txtWhl2)
+			Return False
+		End If
+		If Not IsPositiveWholeNumber(txtNum2.Text) Then
 			InvalidMessage(Me.txtNum2)
 			Return False
 		End If
-		If (txtDen2.Text = "") Or (txtDen2.Text = CStr(0)) Then
+		If Not IsPositiveWholeNumber(txtDen2.Text) Then
 			InvalidMessage(Me.txtDen2)
 			Return False
 		End If
 
 		Return True
 
+	End Function
+
+	Private Shared Function IsPositiveWholeNumber(text As String) As Boolean
+		Dim value As Integer
+		Return Integer.TryParse(text, System.Globalization.NumberStyles.None, System.Globalization.CultureInfo.InvariantCulture, value) AndAlso value > 0
+	End Function
+
+	Private Shared Function IsBlankOrWholeNumber(text As String) As Boolean
+		Dim value As Integer
+		Return text = "" OrElse Integer.TryParse(text, System.Globalization.NumberStyles.None, System.Globalization.CultureInfo.InvariantCulture, value)
 	End Function
 
 	Private Shared Sub InvalidMessage(txtBox As TextBox)
