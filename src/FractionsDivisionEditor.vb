@@ -68,16 +68,16 @@ Public Class FractionsDivisionEditor
     ''' are never checked because blank means 0.
     ''' </summary>
     Private Function IsValidEdit() As Boolean
-        If txtNum1.Text = "" Or txtNum1.Text = CStr(0) Then
+        If txtNum1.Text = "" Or Val(txtNum1.Text) = 0 Then
             InvalidMessage(txtNum1)
             Return False
-        ElseIf txtDen1.Text = "" Or txtDen1.Text = CStr(0) Then
+        ElseIf txtDen1.Text = "" Or Val(txtDen1.Text) = 0 Then
             InvalidMessage(txtDen1)
             Return False
-        ElseIf txtNum2.Text = "" Or txtNum2.Text = CStr(0) Then
+        ElseIf txtNum2.Text = "" Or Val(txtNum2.Text) = 0 Then
             InvalidMessage(txtNum2)
             Return False
-        ElseIf txtDen2.Text = "" Or txtDen2.Text = CStr(0) Then
+        ElseIf txtDen2.Text = "" Or Val(txtDen2.Text) = 0 Then
             InvalidMessage(txtDen2)
             Return False
         Else
