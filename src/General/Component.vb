@@ -100,6 +100,7 @@ Public Class Component
         ' The brush and font are created on every call, so both are released before returning.
         CurrentBrush.Dispose()
         AdjustedFont.Dispose()
+        CurrentStringFormat.Dispose()
     End Sub
 
     ''' <summary>
