@@ -88,13 +88,13 @@ Namespace Geometry
 
         ''' <summary>
         ''' Area is the number of "|"-separated entries in VisibleCells, so each entry counts as one
-        ''' unit square. For example, "3|4|8" gives "3". An empty VisibleCells still gives "1",
-        ''' because Split returns one empty element.
+        ''' unit square. For example, "3|4|8" gives "3". An empty VisibleCells gives "0",
+        ''' because empty entries are not counted.
         ''' </summary>
         Public Sub CalculateArea()
             Dim cellArray() As String
             Dim cellDelimiterChar As Char = "|"c
-            cellArray = VisibleCells.Split(New Char() {cellDelimiterChar})
+            cellArray = VisibleCells.Split(New Char() {cellDelimiterChar}, StringSplitOptions.RemoveEmptyEntries)
             Area = CStr(cellArray.Length())
         End Sub
 
