@@ -334,8 +334,8 @@ Public Class Cone
         ' --
         Dim transformationMatrix As System.Drawing.Drawing2D.Matrix
         Dim xRotationCenter, yRotationCenter As Single
-        Dim xRotationTopAdjustment As Single = 0
-        Dim yRotationTopAdjustment As Single = 0
+        Dim xRotationTopAdjustment As Single = -offsetLeft
+        Dim yRotationTopAdjustment As Single = -offsetTop
 
         ' Adjust top if drawing to printer.
         If toPrinter Then
