@@ -706,6 +706,7 @@ Public Class CubeStack
                 End If
             End If
 
+            myPen.Dispose()
         End Sub
 
         Public Function Clone() As Object Implements System.ICloneable.Clone
