@@ -308,7 +308,7 @@ Public Class Cone
         myPen.DashPattern = dashArray1
         ' The dashed line runs from the apex to the centre of the base.
         myGraphics.DrawLine(myPen, offsetX + r, offsetY, offsetX + r, offsetY + h)
-        myPen.DashPattern = dashArray2
+        myPen.DashStyle = Drawing2D.DashStyle.Solid
 
         ' Draw triangle.
         myGraphics.DrawLine(myPen, offsetX + r, offsetY, offsetX, offsetY + h)
@@ -316,7 +316,7 @@ Public Class Cone
         ' The base diameter is dashed, like the height line, and the sides are plain.
         myPen.DashPattern = dashArray1
         myGraphics.DrawLine(myPen, offsetX, offsetY + h, offsetX + w, offsetY + h)
-        myPen.DashPattern = dashArray2
+        myPen.DashStyle = Drawing2D.DashStyle.Solid
 
         ' Draw front contour.
         ' --

@@ -342,7 +342,7 @@ Namespace Geometry
       stopY = startY
       '
       myGraphics.DrawLine(myPen, startX, startY, stopX, stopY)
-      myPen.DashPattern = dashEllipse
+      myPen.DashStyle = DashStyle.Solid
 
       ' draw top ellipse
       '------------------
@@ -380,6 +380,9 @@ Namespace Geometry
       If toPrinter Then
         offsetX = myGraphics.Transform.OffsetX - offsetLeft
         offsetY = myGraphics.Transform.OffsetY - offsetTop
+      Else
+        offsetX = -offsetLeft
+        offsetY = -offsetTop
       End If
 
       ' Saving the state lets the diameter label be drawn with the untouched transform.
@@ -395,6 +398,7 @@ Namespace Geometry
 
       m_fractionHeight.Draw(myGraphics, 0, 0, zoom, myStringFormat, drawKey, toPrinter)
       myGraphics.Restore(gs)
+      m1.Dispose()
 
       ' draw diameter fraction
       '-------------------------

@@ -245,7 +245,7 @@ Public Class RectangularPrism
         y1 = inputY - inputDepth
         y2 = inputY + inputHeight - inputDepth
         myGraphics.DrawLine(myPen, x1, y1, x2, y2)
-        myPen.DashPattern = linePattern
+        myPen.DashStyle = Drawing2D.DashStyle.Solid
 
         x1 = inputX
         x2 = inputX + inputDepth

@@ -277,10 +277,9 @@ Public Class Sphere
         ' Draw horizontal diameter.
         ' --
         myPen.DashPattern = dashArray1
-        ' dashArray1 marks the dashed diameter; dashArray2 is the pattern used for the outline
-        ' strokes.
+        ' dashArray1 marks the dashed diameter; the outline strokes are drawn solid.
         myGraphics.DrawLine(myPen, offsetX, offsetY + r, offsetX + w, offsetY + r)
-        myPen.DashPattern = dashArray2
+        myPen.DashStyle = Drawing2D.DashStyle.Solid
 
         ' Draw sphere.
         ' --
