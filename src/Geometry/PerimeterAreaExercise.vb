@@ -83,7 +83,7 @@ Public Class PerimeterAreaExercise
         ByVal keyColor As Color, ByVal lineColor As Color, ByVal showHeight As Boolean)
 
         If myFont Is Nothing Then
-            Font = FontUtilities.GetSafeFont("Arial", 12, FontStyle.Regular)
+            myFont = FontUtilities.GetSafeFont("Arial", 12, FontStyle.Regular)
         End If
 
         mShape.ShowHeightForArea = showHeight
