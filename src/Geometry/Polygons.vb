@@ -608,6 +608,7 @@ Public Class Polygons
 
             element = PolygonsIterator.Current.SelectChildren(XPathNodeType.Element)
             If element.Count > 0 Then
+                Me.PolygonItems.Clear()
                 Dim pi As PolygonItem
                 Do While element.MoveNext
                     pi = New PolygonItem
@@ -669,10 +670,14 @@ Public Class Polygons
 
     Public Overrides Function Clone() As Object
         
-        ' MemberwiseClone shares reference fields. ValueSets is replaced next, so the copy gets
-        ' its own list of value sets.
+        ' MemberwiseClone shares reference fields. ValueSets and PolygonItems are replaced next, so
+        ' the copy gets its own lists of value sets and shapes.
         Dim copy As Polygons = CType(Me.MemberwiseClone, Polygons)
         copy._valueSets = CType(Me.ValueSets.Clone, TCollection(Of PolygonsValueSet))
+        copy._polygonItems = New TCollection(Of PolygonItem)
+        For Each pi As PolygonItem In Me.PolygonItems
+            copy._polygonItems.Add(CType(pi.Clone, PolygonItem))
+        Next
         copy = CType(CType(Me, ExerciseSet).Clone(copy), Polygons)
         Return copy
 
