@@ -277,6 +277,9 @@ Public Class RectangularPrism
             ' this eliminates the extraneous values gathered in Preview mode
             printerOriginX = myGraphics.Transform.OffsetX - offsetLeft
             printerOriginY = myGraphics.Transform.OffsetY - offsetTop
+        Else
+            printerOriginX = -offsetLeft
+            printerOriginY = -offsetTop
         End If
 
         ' The following logic draws the height fraction so that its
@@ -298,6 +301,7 @@ Public Class RectangularPrism
         myGraphics.Transform = fracMatrix
         m_fractionHeight.Draw(myGraphics, 0, 0, zoom, myStringFormat, drawKey, toPrinter)
         myGraphics.Restore(fracState)
+        fracMatrix.Dispose()
 
         ' The following logic draws the depth fraction so that its
         ' "A-over-B" position lies towards the front of the shape
@@ -312,6 +316,7 @@ Public Class RectangularPrism
         myGraphics.Transform = fracMatrix
         m_fractionDepth.Draw(myGraphics, 0, 0, zoom, myStringFormat, drawKey, toPrinter)
         myGraphics.Restore(fracState)
+        fracMatrix.Dispose()
         ' this label is not rotated, so it takes the scroll offsets directly instead of going
         ' through a replaced transform.
         m_fractionWidth.Draw(myGraphics, offsetLeft, offsetTop, zoom,
