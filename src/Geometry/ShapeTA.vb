@@ -444,7 +444,7 @@ Public Class ShapeTA
         Me.Labels("width").SetLocationTop(top)
 
         'topHeight
-        Me.Labels("topHeight").SetLocationTop(top + CInt(m_topHeight \ 2) - CInt(Me.Labels("stemHeight").Height \ 2))
+        Me.Labels("topHeight").SetLocationTop(top + CInt(m_topHeight \ 2) - CInt(Me.Labels("topHeight").Height \ 2))
 
         'stemWidth
         Me.Labels("stemWidth").SetLocationTop(top + Me.Height - Me.Labels("stemWidth").Height)
