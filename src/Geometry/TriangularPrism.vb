@@ -510,10 +510,15 @@ Public Class TriangularPrism
 
         ' Assigning Transform below replaces the whole matrix, so on the printer the current page
         ' offsets are captured here and re-applied by each label's Translate. On screen groupLeft
-        ' and groupTop stay 0.
+        ' and groupTop carry only the scroll offsets.
         If toPrinter Then
-            groupLeft = myGraphics.Transform.OffsetX - offsetLeft
-            groupTop = myGraphics.Transform.OffsetY - offsetTop
+            Using currentTransform As Drawing2D.Matrix = myGraphics.Transform
+                groupLeft = currentTransform.OffsetX - offsetLeft
+                groupTop = currentTransform.OffsetY - offsetTop
+            End Using
+        Else
+            groupLeft = -offsetLeft
+            groupTop = -offsetTop
         End If
 
         'base height
@@ -529,6 +534,7 @@ Public Class TriangularPrism
         ' altitude.
         myMatrix.RotateAt(270, New PointF(groupRotationPointLeft, groupRotationPointTop))
         myGraphics.Transform = myMatrix
+        myMatrix.Dispose()
         ' The offset is already in the matrix, so the label is drawn with zero offsets.
         m_fractionBaseHeight.Draw(myGraphics, 0, 0, zoom, myStringFormat, drawKey, toPrinter)
         ' Restoring here lets the base label draw unrotated with the original transform.
@@ -556,6 +562,7 @@ Public Class TriangularPrism
             groupRotationPointTop = (m_fractionHypotenuseLeft.Top + CSng(m_fractionHypotenuseLeft.Height / 2)) * zoom
             myMatrix.RotateAt(groupRotationAngle, New PointF(groupRotationPointLeft, groupRotationPointTop))
             myGraphics.Transform = myMatrix
+            myMatrix.Dispose()
             m_fractionHypotenuseLeft.Draw(myGraphics, 0, 0, zoom, myStringFormat, drawKey, toPrinter)
             myGraphics.Restore(savedGraphicsState)
         End If
@@ -576,6 +583,7 @@ Public Class TriangularPrism
             groupRotationPointTop = (m_fractionHypotenuseRight.Top + CSng(m_fractionHypotenuseRight.Height / 2)) * zoom
             myMatrix.RotateAt(groupRotationAngle, New PointF(groupRotationPointLeft, groupRotationPointTop))
             myGraphics.Transform = myMatrix
+            myMatrix.Dispose()
             m_fractionHypotenuseRight.Draw(myGraphics, 0, 0, zoom, myStringFormat, drawKey, toPrinter)
             myGraphics.Restore(savedGraphicsState)
         End If
@@ -590,8 +598,12 @@ Public Class TriangularPrism
         ' anticlockwise) tilts the label roughly along it.
         myMatrix.RotateAt(345, New PointF(groupRotationPointLeft, groupRotationPointTop))
         myGraphics.Transform = myMatrix
+        myMatrix.Dispose()
         m_fractionDepth.Draw(myGraphics, 0, 0, zoom, myStringFormat, drawKey, toPrinter)
         myGraphics.Restore(savedGraphicsState)
+        myPen.Dispose()
+        myPenDashed.Dispose()
+        myPenDotted.Dispose()
     End Sub
     Public Overrides Function Clone() As Object
         ' MemberwiseClone shares the label objects, so each one is cloned to let the copy move and
