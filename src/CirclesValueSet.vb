@@ -116,8 +116,8 @@ Public Class CirclesValueSet
         Dim strArea As String = Utilities.NumberToCurrentCultureFormat(area)
 
         SolutionCircumference = "C=" & strCircumference & " " & MeasurementUnit
-        ' Chr(178) is the superscript two in Latin-1 code pages and marks square units.
-        SolutionArea = "A=" & strArea & " " & MeasurementUnit & Chr(178)
+        ' ChrW(&HB2) is the superscript two and marks square units.
+        SolutionArea = "A=" & strArea & " " & MeasurementUnit & ChrW(&HB2)
     End Sub
 
     Public Sub SetDisplayValue()

@@ -37,8 +37,8 @@ Namespace Geometry
         Public Sub RefreshStructureFormat(myFont As Font, cellColor As Color, borderColor As Color, keyColor As Color, ByVal cellSize As Integer)
             Dim backgroundCellColor As String = String.Empty
             m_areaTable.Refresh(myFont, cellColor, borderColor, keyColor, cellSize, backgroundCellColor)
-            ' Chr(178) appends a superscript 2, so area reads in square units.
-            m_labelArea.Text = "A = " & m_valueSet.Area & " " & m_valueSet.MeasurementUnit & Chr(178)
+            ' ChrW(&HB2) appends a superscript 2, so area reads in square units.
+            m_labelArea.Text = "A = " & m_valueSet.Area & " " & m_valueSet.MeasurementUnit & ChrW(&HB2)
             m_labelArea.Font = New Font(myFont.Name, myFont.Size, myFont.Style)
             m_labelArea.Color = keyColor
             m_labelArea.CalculateDimensions()

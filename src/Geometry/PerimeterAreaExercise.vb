@@ -104,8 +104,8 @@ Public Class PerimeterAreaExercise
         mFractionPerimeter.Update(myFont, reducedFont, keyColor, keyColor)
         mFractionArea.Update(myFont, reducedFont, keyColor, keyColor)
         mFractionPerimeter.Unit.Text = mValueSet.MeasurementUnit
-        ' Chr(178) is the superscript two, so a unit such as "cm" becomes "cm²" for the area.
-        mFractionArea.Unit.Text = mValueSet.MeasurementUnit + Chr(178)
+        ' ChrW(&HB2) is the superscript two, so a unit such as "cm" becomes "cm²" for the area.
+        mFractionArea.Unit.Text = mValueSet.MeasurementUnit + ChrW(&HB2)
 
         mLabelPerimeter.Text = My.Resources.LabelPerimeter
         mLabelPerimeter.Font = myFont

@@ -75,10 +75,10 @@ Public Class VolumeExercise
 
         m_fractionVolume.Update(font, reducedFont, keyColor, keyColor)
         m_fractionSurfaceArea.Update(font, reducedFont, keyColor, keyColor)
-        ' Chr(179) and Chr(178) are superscript three and two in the Windows-1252 code page,
+        ' ChrW(&HB3) and ChrW(&HB2) are superscript three and two,
         ' giving units like "cm³" and "cm²".
-        m_fractionVolume.Unit.Text = m_valueSet.MeasurementUnit & Chr(179)
-        m_fractionSurfaceArea.Unit.Text = m_valueSet.MeasurementUnit & Chr(178)
+        m_fractionVolume.Unit.Text = m_valueSet.MeasurementUnit & ChrW(&HB3)
+        m_fractionSurfaceArea.Unit.Text = m_valueSet.MeasurementUnit & ChrW(&HB2)
 
         m_labelVolume.Text = "V ="
         m_labelVolume.Font = font
@@ -134,9 +134,9 @@ Public Class VolumeExercise
     End Sub
 
     Private Sub CalculateInnerHeight()
-        ' Shape height, then the volume answer row, then the answer line thickness, plus the same
+        ' Shape height, then the taller answer row, then the answer line thickness, plus the same
         ' 2-pixel gap SetLocationTop uses.
-        InnerHeight = m_3dShape.OuterHeight + m_fractionVolume.Height + m_answerLine.Width + 2
+        InnerHeight = m_3dShape.OuterHeight + Math.Max(m_fractionVolume.Height, m_fractionSurfaceArea.Height) + m_answerLine.Width + 2
     End Sub
 
     Public Overrides Sub SetLocationLeft(ByVal left As Integer, ByVal columnWidth As Integer)
@@ -219,11 +219,11 @@ Public Class VolumeExercise
         Dim s As String = String.Empty
         Select Case m_valueSet.Task
             Case VolumeTaskEnumeration.Volume
-                s = "V=" & m_fractionVolume.ToString & " " & m_valueSet.MeasurementUnit & Chr(179)
+                s = "V=" & m_fractionVolume.ToString & " " & m_valueSet.MeasurementUnit & ChrW(&HB3)
             Case VolumeTaskEnumeration.SurfaceArea
-                s = "SA=" & m_fractionSurfaceArea.ToString & " " & m_valueSet.MeasurementUnit & Chr(178)
+                s = "SA=" & m_fractionSurfaceArea.ToString & " " & m_valueSet.MeasurementUnit & ChrW(&HB2)
             Case VolumeTaskEnumeration.Both
-                s = "V=" & m_fractionVolume.ToString & " " & m_valueSet.MeasurementUnit & Chr(179) & "  SA=" & m_fractionSurfaceArea.ToString & " " & m_valueSet.MeasurementUnit & Chr(178)
+                s = "V=" & m_fractionVolume.ToString & " " & m_valueSet.MeasurementUnit & ChrW(&HB3) & "  SA=" & m_fractionSurfaceArea.ToString & " " & m_valueSet.MeasurementUnit & ChrW(&HB2)
         End Select
         Return s
     End Function
