@@ -122,10 +122,11 @@ Public Class InputOutputExercise : Inherits Items.Exercise
     ''' </summary>
     ''' <param name="myGraphics">Graphics used when drawing the answer block</param>
     Public Overrides Sub AcquireImageSolution(ByVal myGraphics As Graphics)
-        Dim tempStringFormat As New StringFormat
-        ' This relies on AcquireImageSolutionSize having placed the table at 0,0. It always
-        ' draws at zoom 1 with the key shown.
-        m_table.Draw(myGraphics, 0, 0, 1, tempStringFormat, True, False)
+        Using tempStringFormat As New StringFormat
+            ' This relies on AcquireImageSolutionSize having placed the table at 0,0. It always
+            ' draws at zoom 1 with the key shown.
+            m_table.Draw(myGraphics, 0, 0, 1, tempStringFormat, True, False)
+        End Using
     End Sub
 
 #End Region
