@@ -101,9 +101,13 @@ Public Class InputOutputValueSet
 #Region "ICloneable"
 
   Public Function Clone() As Object Implements ICloneable.Clone
-    ' MemberwiseClone copies only the field reference, so the clone and the original share one
-    ' value collection, and adding to either shows in both.
+    ' MemberwiseClone copies only the field reference, so the clone is given its own value
+    ' collection holding the same values.
     Dim cloned As InputOutputValueSet = CType(Me.MemberwiseClone(), InputOutputValueSet)
+    cloned._inputOutputValues = New TCollection(Of InputOutputValue)
+    For Each iovalue In Me.InputOutputValues
+      cloned._inputOutputValues.Add(iovalue)
+    Next
 
     Return cloned
 
