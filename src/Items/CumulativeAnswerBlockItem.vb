@@ -180,6 +180,7 @@ Public Class CumulativeAnswerBlockItem
 
             ' Draw to the image object
             exercise.AcquireImageSolution(myImageGraphics)
+            myImageGraphics.Dispose()
 
             intImageWidth = myOriginalImage.Width
             intImageHeight = myOriginalImage.Height
@@ -212,6 +213,9 @@ ProcReduceHeight:
 
         ' The picture gets its own clone of the image, separate from myOriginalImage.
         myOriginalPicture.Image = CType(myOriginalImage.Clone(), Drawing.Image)
+        If Not myImageSizingInfo.IsOriginalImage Then
+            myOriginalImage.Dispose()
+        End If
         myOriginalPicture.Width = intReducedWidth
         myOriginalPicture.Height = intReducedHeight
         Return myOriginalPicture
