@@ -100,6 +100,12 @@ Namespace Items
 
       Dim myItem As Item
       Dim myItems As New ItemCollection
+      myItems._height = _height
+      myItems._pageNumber = _pageNumber
+      myItems._setName = _setName
+      myItems._setTitle = _setTitle
+      myItems._setLetter = _setLetter
+      myItems._noAnswers = _noAnswers
 
       For counter As Integer = 0 To Me.Count - 1
 
