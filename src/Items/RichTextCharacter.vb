@@ -236,11 +236,14 @@ Namespace Items
 #End Region
 
         ''' <summary>
-        ''' This is a shallow copy: the clone and the original share one Font, so disposing either
-        ''' one disposes the font the other still uses.
+        ''' This is a shallow copy, except that the clone gets its own copy of the Font, so disposing
+        ''' either one leaves the font of the other usable.
         ''' </summary>
         Public Function Clone() As Object Implements System.ICloneable.Clone
             Dim myCharacter As RichTextCharacter = Me.MemberwiseClone
+            If Not Me._font Is Nothing Then
+                myCharacter._font = CType(Me._font.Clone(), Font)
+            End If
             Return myCharacter
         End Function
 
