@@ -364,6 +364,7 @@ Namespace Items
                     myWidth = MyCharacter.Width * zoom
                     myHeight = MyCharacter.Height * zoom
 
+                    If Not drawFont Is Nothing Then drawFont.Dispose()
                     drawFont = New Font(MyCharacter.Font.Name, MyCharacter.Font.Size * zoom, MyCharacter.Font.Style)
 
                     myRect = New RectangleF(myX, myy, myWidth, myHeight)
@@ -501,6 +502,7 @@ Namespace Items
                                 myWidth = MyCharacter.Width * zoom
                                 myHeight = MyCharacter.Height * zoom
 
+                                If Not drawFont Is Nothing Then drawFont.Dispose()
                                 drawFont = New Font(MyCharacter.Font.Name, MyCharacter.Font.Size * zoom, MyCharacter.Font.Style)
 
                                 myRect = New RectangleF(myX, myy, myWidth, myHeight)
