@@ -211,6 +211,7 @@ Namespace Items
 
       myBrush.Dispose()
       myFont.Dispose()
+      myLocalStringFormat.Dispose()
 
     End Sub
 
