@@ -174,9 +174,10 @@ Public Class MagicSquaresExercise
     End Function
 
     Public Overrides Sub AcquireImageSolution(myGraphics As System.Drawing.Graphics)
-        Dim myStringFormat As New StringFormat
-        ' Zoom 1 and the key on, so the sum is drawn.
-        DrawForAnswerBlock(myGraphics, 0, 0, 1, myStringFormat, True, False)
+        Using myStringFormat As New StringFormat
+            ' Zoom 1 and the key on, so the sum is drawn.
+            DrawForAnswerBlock(myGraphics, 0, 0, 1, myStringFormat, True, False)
+        End Using
     End Sub
 
     ''' <summary>
