@@ -7,7 +7,12 @@ Public Class MagicSquaresValueSet
     Implements ICloneable
 
     Public Property SquareSize As MagicSquaresSizeEnumeration
-    Public ReadOnly Property Numbers As New TCollection(Of MagicSquaresNumber)
+    Private _Numbers As New TCollection(Of MagicSquaresNumber)
+    Public ReadOnly Property Numbers As TCollection(Of MagicSquaresNumber)
+        Get
+            Return _Numbers
+        End Get
+    End Property
     Public Property MagicNumber As Integer
 
     Public Sub AddNumbers(numbers As TCollection(Of MagicSquaresNumber))
