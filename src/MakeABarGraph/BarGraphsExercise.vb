@@ -151,10 +151,11 @@ Namespace MakeABarGraph
 
 
         Public Overrides Sub AcquireImageSolution(myGraphics As Graphics)
-            Dim myStringFormat As StringFormat = New StringFormat
+            Using myStringFormat As StringFormat = New StringFormat
 
-            ' The key is drawn at zoom 1, without the exercise number.
-            DrawForAnswerBlock(myGraphics, 0, 0, 1, myStringFormat, True, False)
+                ' The key is drawn at zoom 1, without the exercise number.
+                DrawForAnswerBlock(myGraphics, 0, 0, 1, myStringFormat, True, False)
+            End Using
         End Sub
 
 
