@@ -110,8 +110,9 @@ Public Class LineGraphsExercise
     End Function
 
     Public Overrides Sub AcquireImageSolution(ByVal myGraphics As System.Drawing.Graphics)
-        Dim myStringFormat As New System.Drawing.StringFormat
-        DrawForAnswerBlock(myGraphics, 0, 0, 1, myStringFormat, True, False)
+        Using myStringFormat As New System.Drawing.StringFormat
+            DrawForAnswerBlock(myGraphics, 0, 0, 1, myStringFormat, True, False)
+        End Using
     End Sub
 
     Public Overrides Function Clone() As Object
