@@ -395,8 +395,10 @@ Public Class MakeSumExercise
             Next
             ' Recomputes the sum so value2 matches the edited addends.
             Me.CalculateSolution()
+            myEditor.Dispose()
             Return True
         Else
+            myEditor.Dispose()
             Return False
         End If
     End Function
