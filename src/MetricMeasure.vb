@@ -1063,11 +1063,22 @@ Public Class MetricMeasure
     ''' <returns>Object</returns>
     Public Overrides Function Clone() As Object
         ' MemberwiseClone copies field references. The value-set collection is then replaced
-        ' by its own clone, so the copy does not share that list. The base Clone sets the
-        ' remaining references.
+        ' by its own clone, and the unit tree is rebuilt with the same selection and symbols,
+        ' so the copy shares neither list. The base Clone sets the remaining references.
         Dim member As MetricMeasure = CType(Me.MemberwiseClone(), MetricMeasure)
         'Create properties.
         member._valueSets = CType(Me.ValueSets.Clone, MyCollections.TCollection(Of MetricMeasureValueSet))
+        member._measures = New MyCollections.TCollection(Of MetricMeasuresCategory)
+        member.LoadMeasures()
+        For t As Integer = 0 To Me.Measures.Count - 1
+            member.Measures.Item(t).Checked = Me.Measures.Item(t).Checked
+            member.Measures.Item(t).IsExpanded = Me.Measures.Item(t).IsExpanded
+            For c As Integer = 0 To Me.Measures.Item(t).Units.Count - 1
+                member.Measures.Item(t).Units.Item(c).Checked = Me.Measures.Item(t).Units.Item(c).Checked
+                member.Measures.Item(t).Units.Item(c).Abbreviation = Me.Measures.Item(t).Units.Item(c).Abbreviation
+                member.Measures.Item(t).Units.Item(c).Name = Me.Measures.Item(t).Units.Item(c).Name
+            Next
+        Next
         'Set the cloned references.
         member = CType(MyBase.Clone(member), MetricMeasure)
         Return member
