@@ -766,6 +766,9 @@ Public Class MixedAdvancedOps
         Dim decimals1Dividend() As Integer = GetDecimalPlaces(Dividend.Decimals, 100)
         Dim decimals2Divisor() As Integer = GetDecimalPlaces(Divisor.Decimals, 100)
 
+        ' The subtraction check below compares the ModifiedValue that SetRounding assigns.
+        Me.SetRounding()
+
         ' Under Currency, addition and subtraction numbers and the first number of
         ' multiplication and division always take 2 places, which is why the Decimals rows are
         ' disabled in the grid. The multiplier and divisor keep their configured decimals,
@@ -833,7 +836,7 @@ Public Class MixedAdvancedOps
                                 Dim subtractFactor As Decimal = CDec(0.1 ^ myGroup.Numbers(0).DecimalPlaces)
                                 Dim compareDifference As Decimal = myGroup.Numbers(0).ModifiedValue * subtractFactor
                                 Dim checkDifference As Decimal
-                                Dim loopCount As Integer
+                                Dim loopCount As Integer = 0
 
                                 'Limit loop to prevent possible infinite loop.
                                 Do
