@@ -638,6 +638,8 @@ Public Class MyApplicationSettings
         Dim myFileStream As FileStream = FileUtilities.OpenFileStreamReadOnly(strXmlFilePath, False)
         If myFileStream Is Nothing Then Exit Sub
 
+        Try
+
         ' Load Document:
 
         Dim myDocument As New XmlDocument
@@ -682,9 +684,11 @@ Public Class MyApplicationSettings
         Me.MyInfoPops.ReadProperties(myIterator)
         Me.MyPictureEditorSettings.ReadProperties(myIterator)
 
-        ' The stream is closed only on this path; every earlier Exit Sub after it was opened
-        ' returns without closing it.
-        myFileStream.Close()
+        Finally
+            ' The stream is closed on every path once it has been opened, including early exits
+            ' and exceptions.
+            myFileStream.Close()
+        End Try
 
     End Sub
 
