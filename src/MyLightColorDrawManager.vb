@@ -263,7 +263,7 @@ Public Class MyLightColorDrawManager
             DT_SINGLELINE Or DT_VCENTER Or DT_NOPREFIX Or If((Grid.EllipsisMode And VisualHint.SmartPropertyGrid.PropertyGrid.EllipsisModes.EllipsisOnLabels) <> 0, DT_WORD_ELLIPSIS, 0) _
              Or If(Grid.RightToLeft = Windows.Forms.RightToLeft.Yes, DT_RIGHT Or DT_RTLREADING, DT_LEFT))
 
-        If _useBoldFontForCategories Then
+        If myFont IsNot Nothing Then
             myFont.Dispose()
         End If
 
