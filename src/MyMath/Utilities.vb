@@ -22,7 +22,7 @@ Module Utilities
   ' Provide a single Random object for use throughout
   Private m_myRandom As New Random(CInt(DateTime.Now.Ticks Mod Integer.MaxValue))
 
-  Private Pi As Double = 3.14
+  Private Pi As Double = Math.PI
 
   ' Provide Random Integer generator, returns numbers from min up to but not including max
   Public Function GetRandomInteger(ByVal min As Integer, ByVal max As Integer) As Integer
@@ -102,10 +102,12 @@ Module Utilities
     End If
 
     ' Takes the root of both bounds, draws a whole root between them and raises it back, so the
-    ' result is always a perfect power. CInt rounds to nearest: 10..100 with root 2 gives roots
-    ' 3..10 and results from 9 to 100.
+    ' result is always a perfect power. CInt rounds to nearest, so a root whose power falls outside
+    ' the range is moved one step inward: 10..99 with root 2 gives roots 4..9 and results 16 to 81.
     Dim bottomDouble As Integer = CInt((bottomRange ^ (1 / root)))
     Dim topDouble As Integer = CInt((topRange ^ (1 / root)))
+    If bottomDouble ^ root < bottomRange Then bottomDouble += 1
+    If topDouble ^ root > topRange Then topDouble -= 1
     Dim mySquare As Integer = GetRandomInteger(bottomDouble, topDouble + 1)
     Return CInt((mySquare ^ root))
 
@@ -426,6 +428,7 @@ Module Utilities
       If result <= maxValue Then
         thisList.Add(result)
         x += 1
+        If value = 0 Then Exit Do
       Else
         Exit Do
       End If
@@ -779,7 +782,7 @@ Module Utilities
     Else
       Dim groupSymbol As Char = GetCurrentCurrencyGroupSeparator()
       Dim number As String = value.ToString("C", CultureInfo.CurrentCulture)
-      myReturn = Regex.Replace(number, CStr(groupSymbol), "")
+      myReturn = Regex.Replace(number, Regex.Escape(CStr(groupSymbol)), "")
     End If
     Return myReturn
   End Function
@@ -1145,8 +1148,8 @@ Module Utilities
     Next
 
     Dim index As Integer
-    ' Runs numberOfValues + 1 times: value 3 with numberOfValues 4 gives 0, 1, 2, 0, 1.
-    For c As Integer = 0 To numberOfValues
+    ' Runs numberOfValues times: value 3 with numberOfValues 4 gives 0, 1, 2, 0.
+    For c As Integer = 0 To numberOfValues - 1
       returnArray.Add(baseArray(index))
 
       index += 1
@@ -1620,9 +1623,9 @@ Module Utilities
 
       ' The For limit is read once, so the loop runs the original count even as work shrinks.
       For i As Integer = 0 To work.Count - 1
-        ' Each search starts from 9,999,999, so only values at or below it can be picked. The
-        ' descending search starts from -9,999,999 and picks only values above it.
-        carrier = New Decimal(9999999)
+        ' Each search starts from the largest Decimal, so any value can be picked. The
+        ' descending search starts from the smallest Decimal.
+        carrier = Decimal.MaxValue
         For p As Integer = 0 To work.Count - 1
           value = work(p)
 
@@ -1644,7 +1647,7 @@ Module Utilities
     Else
 
       For i As Integer = 0 To numbers.Count - 1
-        carrier2 = New Decimal(-9999999)
+        carrier2 = Decimal.MinValue
         For p As Integer = 0 To work.Count - 1
           value = work(p)
 
@@ -1678,8 +1681,8 @@ Module Utilities
   Public Function AcquireGeneratedValueArray(ByVal rangeLow As Integer, ByVal rangeHigh As Integer, ByVal distribution As DistributionEnumeration, ByVal count As Integer) As Integer()
     Dim rangeLo As Integer = rangeLow
     Dim rangeHi As Integer = rangeHigh
-    ' answers(count) holds count + 1 entries; the loop fills the first count, so the last stays 0.
-    Dim answers(count) As Integer
+    ' answers(count - 1) holds count entries, all filled by the loop.
+    Dim answers(count - 1) As Integer
 
     rangeLo = CheckMinValue(rangeLo, rangeHi)
     Dim ranges As TCollection(Of DigitRange) = SetRanges(rangeLo, rangeHi)
