@@ -130,6 +130,7 @@ Public Class MyPropertyGrid
             If Not CurrentObject Is Nothing Then
                 SavePropertyExpansion(CurrentObject.ElementPropertyExpansion)
             End If
+            CurrentObject = Nothing
             Clear()
             Refresh()
         Else
