@@ -130,9 +130,9 @@ Namespace NumberLines
                 increment = Decimal.Round(CDec(1 / Me.Denominator), 9)
             Else
                 ' 1 / Denominator is Double division, so a zero denominator gives infinity and
-                ' CDec throws an OverflowException. Other denominators keep 3 places: 1/8 is
-                ' exactly 0.125, but 1/7 becomes 0.143, so seven steps reach 1.001.
-                increment = Decimal.Round(CDec(1 / Me.Denominator), 3)
+                ' CDec throws an OverflowException. Other denominators also keep 9 places, so
+                ' the running sum stays close enough that rounding to 3 places gives the true value.
+                increment = Decimal.Round(CDec(1 / Me.Denominator), 9)
             End If
 
             Dim dDenominator As Decimal = New Decimal(Me.Denominator)
@@ -174,8 +174,8 @@ Namespace NumberLines
                 ' + 1, ...).
                 If counter = displayedValueIterator Then
                     pointCollection(counter).IsDisplayedPoint = True
-                    ' This rounds whole-number ticks to 0 places, which clears any drift from a
-                    ' 3-place increment (1.001 becomes 1).
+                    ' This rounds whole-number ticks to 0 places, which clears any drift from the
+                    ' rounded increment (1.000 becomes 1).
                     pointCollection(counter).Value = Decimal.Round(pointCollection(counter).Value, 0)
                     displayedValueIterator = Decimal.Add(displayedValueIterator, dDenominator)
                 End If
@@ -273,7 +273,7 @@ Namespace NumberLines
             If Me.Denominator = 3 Then
                 increment = Decimal.Round(CDec(1 / Me.Denominator), 9)
             Else
-                increment = Decimal.Round(CDec(1 / Me.Denominator), 3)
+                increment = Decimal.Round(CDec(1 / Me.Denominator), 9)
             End If
 
             Dim dDenominator As Decimal = New Decimal(Me.Denominator)
@@ -302,7 +302,7 @@ Namespace NumberLines
             Next
 
             ' Only the three flags are copied from the saved points. Value comes from the rebuilt
-            ' line, and here whole-number ticks are not rounded to 0 places. Saved points whose
+            ' line, and whole-number ticks are rounded to 0 places. Saved points whose
             ' Position has no matching tick are ignored. PlacementPointIndexes is kept as read and
             ' is not regenerated.
             Dim counterUpper1 As Integer = Me.SetPoints.Count - 1
@@ -314,6 +314,9 @@ Namespace NumberLines
                         pointCollection(counter2).IsAnswerPoint = Me.SetPoints(counter).IsAnswerPoint
                         pointCollection(counter2).IsDisplayedPoint = Me.SetPoints(counter).IsDisplayedPoint
                         pointCollection(counter2).IsDisplayedPointLabel = Me.SetPoints(counter).IsDisplayedPointLabel
+                        If pointCollection(counter2).IsDisplayedPoint Then
+                            pointCollection(counter2).Value = Decimal.Round(pointCollection(counter2).Value, 0)
+                        End If
                         Exit For
                     End If
                 Next
