@@ -184,9 +184,11 @@ Public Class NumberLinesDecimalsExercise : Inherits Items.Exercise
 
     Public Overrides Sub AcquireImageSolution(ByVal myGraphics As Graphics)
 
-        Dim stringFormat As StringFormat = New StringFormat()
+        Using stringFormat As StringFormat = New StringFormat()
 
-        m_numberLine.Draw(myGraphics, 0, 0, 1.0F, stringFormat, True, False)
+            m_numberLine.Draw(myGraphics, 0, 0, 1.0F, stringFormat, True, False)
+
+        End Using
 
     End Sub
 
