@@ -415,9 +415,13 @@ Namespace NumberLines
 #Region "ICloneable Implementation"
 
         Public Function Clone() As Object Implements ICloneable.Clone
-            ' MemberwiseClone is shallow, so the clone shares the Points and SetPoints collections
-            ' with this instance.
+            ' MemberwiseClone is shallow, so the clone shares the Points collection with this
+            ' instance; SetPoints is given its own copy of each point.
             Dim cloneCopy As NumberLinesDecimalsValueSet = CType(Me.MemberwiseClone(), NumberLinesDecimalsValueSet)
+            cloneCopy.SetPoints = New TCollection(Of NumberLinePoint)
+            For i As Integer = 0 To Me.SetPoints.Count - 1
+                cloneCopy.SetPoints.Add(Me.SetPoints(i).Clone())
+            Next
             Return cloneCopy
         End Function
 
