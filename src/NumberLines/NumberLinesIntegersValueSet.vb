@@ -361,7 +361,7 @@ Public Class NumberLinesIntegersValueSet
                 Case Is = "numberOfPlacementPoints".ToLowerInvariant
                     NumberOfPlacementPoints = CType(myIterator.Current.Value, Integer)
                 Case Is = "startPoint".ToLowerInvariant
-                    StartPoint = CType(myIterator.Current.Value, Integer)
+                    StartPoint = CType(myIterator.Current.Value, Long)
                 Case Is = "displayedPointIncrement".ToLowerInvariant
                     DisplayedPointIncrement = CType(myIterator.Current.Value, Integer)
                 Case Is = "displayedPointValues".ToLowerInvariant
@@ -376,7 +376,7 @@ Public Class NumberLinesIntegersValueSet
                     Case Is = "numberOfPlacementPoints".ToLowerInvariant
                         NumberOfPlacementPoints = CType(myIterator.Current.Value, Integer)
                     Case Is = "startPoint".ToLowerInvariant
-                        StartPoint = CType(myIterator.Current.Value, Integer)
+                        StartPoint = CType(myIterator.Current.Value, Long)
                     Case Is = "displayedPointIncrement".ToLowerInvariant
                         DisplayedPointIncrement = CType(myIterator.Current.Value, Integer)
                     Case Is = "displayedPointValues".ToLowerInvariant
@@ -397,12 +397,17 @@ Public Class NumberLinesIntegersValueSet
 #Region "Cloneable"
 
     ''' <summary>
-    ''' Shallow copy: the copy shares the Points and SetPoints collections. Assigning Points
-    ''' replaces the collection in one object only, but SetPoints.Clear and Add in CreatePoints act
-    ''' on the shared collection.
+    ''' Shallow copy: the copy shares the Points collection, but gets its own SetPoints collection
+    ''' of cloned points. Assigning Points replaces the collection in one object only, and
+    ''' SetPoints.Clear and Add in CreatePoints act on the copy's own collection.
     ''' </summary>
     Public Function Clone() As Object Implements ICloneable.Clone
-        Return CType(MemberwiseClone(), NumberLinesIntegersValueSet)
+        Dim copy As NumberLinesIntegersValueSet = CType(MemberwiseClone(), NumberLinesIntegersValueSet)
+        copy.SetPoints = New TCollection(Of NumberLinePoint)
+        For i As Integer = 0 To SetPoints.Count - 1
+            copy.SetPoints.Add(CType(SetPoints(i).Clone, NumberLinePoint))
+        Next
+        Return copy
     End Function
 
 #End Region
