@@ -181,9 +181,14 @@ Namespace Numeration
         End Sub
 
         Public Function Clone() As Object Implements System.ICloneable.Clone
-            ' Only Hints is replaced after the shallow copy. The clone and the original share one
-            ' Values collection.
+            ' Hints and Values are replaced after the shallow copy. The clone and the original each
+            ' have their own Values collection.
             Dim valueSet As CountUpDownValueSet = MemberwiseClone()
+
+            valueSet._values = New TCollection(Of Integer)
+            For Each currentValue As Integer In Values
+                valueSet._values.Add(currentValue)
+            Next
 
             valueSet.Hints = CType(Hints.Clone, Hints)
 
