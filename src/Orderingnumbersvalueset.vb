@@ -69,7 +69,7 @@ Public Class OrderingNumbersValueSet
         Select Case Order
             Case OrderingNumbersOrderEnumeration.GreatestToLeast
                 For j As Integer = 0 To Numbers.Count - 1
-                    greatestValue = CDec(-9999999)
+                    greatestValue = Decimal.MinValue
                     For k As Integer = 0 To tempNumbers.Count - 1
                         tempValue = tempNumbers(k)
                         If tempValue > greatestValue Then
@@ -92,7 +92,7 @@ Public Class OrderingNumbersValueSet
 
             Case OrderingNumbersOrderEnumeration.LeastToGreatest
                 For m As Integer = 0 To Numbers.Count - 1
-                    leastValue = CDec(9999999)
+                    leastValue = Decimal.MaxValue
                     For n As Integer = 0 To tempNumbers.Count - 1
                         tempValue = tempNumbers(n)
                         If tempValue <= leastValue Then
@@ -187,9 +187,15 @@ Public Class OrderingNumbersValueSet
 
     Public Function Clone() As Object Implements ICloneable.Clone
         Dim orderingNumbersValueSet As OrderingNumbersValueSet
-        ' MemberwiseClone is shallow, so the clone shares the same Numbers and OrderedNumbers
-        ' collections as this set, and adding to one shows up in both.
+        ' MemberwiseClone is shallow, so the clone gets its own copies of the Numbers and
+        ' OrderedNumbers collections, and adding to one does not show up in the other.
         orderingNumbersValueSet = CType(MemberwiseClone(), OrderingNumbersValueSet)
+        orderingNumbersValueSet._numbers = New TCollection(Of Decimal)
+        orderingNumbersValueSet._orderedNumbers = New TCollection(Of Decimal)
+        orderingNumbersValueSet.Copy(Numbers)
+        For i As Integer = 0 To OrderedNumbers.Count - 1
+            orderingNumbersValueSet._orderedNumbers.Add(OrderedNumbers(i))
+        Next
         Return orderingNumbersValueSet
     End Function
 
