@@ -196,7 +196,7 @@ Public Class PercentBasicValueSet
             iterator.Current.MoveToNextAttribute()
             Me.Percent = IntegerStringToInvariantInteger(iterator.Current.Value)
             iterator.Current.MoveToNextAttribute()
-            Me.Solution = IntegerStringToInvariantInteger(iterator.Current.Value)
+            Me.Solution = Double.Parse(iterator.Current.Value, Globalization.CultureInfo.InvariantCulture)
             iterator.Current.MoveToNextAttribute()
             Me.Currency = iterator.Current.Value
             iterator.Current.MoveToNextAttribute()
