@@ -52,7 +52,7 @@ Public Class PercentDecimalsEditor
         Const allow As Boolean = True
         ' Only digits and control keys such as Backspace get through, so there is no way to type a
         ' minus sign or decimal point.
-        If allow = Char.IsNumber(e.KeyChar) Then
+        If allow = (e.KeyChar >= "0"c And e.KeyChar <= "9"c) Then
             e.Handled = False
         ElseIf allow = Char.IsControl(e.KeyChar) Then
             e.Handled = False
@@ -62,18 +62,26 @@ Public Class PercentDecimalsEditor
     End Sub
 
     ''' <summary>
-    ''' The whole-number box is not checked here because an empty box becomes 0 when read.
+    ''' An empty whole-number box is allowed because an empty box becomes 0 when read.
     ''' </summary>
     Private Function IsValidEdit() As Boolean
-        If txtNum1.Text = "" Or txtNum1.Text = CStr(0) Then
+        If Not IsWholeNumber(txtNum1.Text, 1) Then
             InvalidMessage(txtNum1)
             Return False
-        ElseIf txtDen1.Text = "" Or txtDen1.Text = CStr(0) Then
+        ElseIf Not IsWholeNumber(txtDen1.Text, 1) Then
             InvalidMessage(txtDen1)
+            Return False
+        ElseIf txtWhl1.Text <> "" AndAlso Not IsWholeNumber(txtWhl1.Text, 0) Then
+            InvalidMessage(txtWhl1)
             Return False
         End If
 
         Return True
+    End Function
+
+    Private Shared Function IsWholeNumber(ByVal text As String, ByVal minimum As Integer) As Boolean
+        Dim value As Integer
+        Return Integer.TryParse(text, System.Globalization.NumberStyles.None, System.Globalization.CultureInfo.InvariantCulture, value) AndAlso value >= minimum
     End Function
 
     Private Shared Sub InvalidMessage(ByVal txtBox As TextBox)
