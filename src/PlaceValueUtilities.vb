@@ -82,19 +82,21 @@ Friend Module PlaceValueUtilities
         ' Only the first PlaceValueNames element in that namespace is read. Its child elements are
         ' the names in place-value order.
         Dim iterator As XPathNodeIterator = navigator.SelectDescendants("PlaceValueNames", "http://www.zallalor.com", True)
-        iterator.MoveNext()
-        iterator = iterator.Current.SelectChildren(XPathNodeType.Element)
+        If iterator.MoveNext() Then
+            iterator = iterator.Current.SelectChildren(XPathNodeType.Element)
+        End If
 
         If iterator.Count > 0 Then
             Do While iterator.MoveNext
-                ' An entry that fails with InvalidCastException is dropped, so every later name
-                ' moves down one place value.
+                ' An entry that fails with InvalidCastException is kept as a blank name, so every
+                ' later name stays at its place value.
                 Try
                     valueName = New PlaceValueName()
                     valueName.ReadXml(iterator)
                     placeValueNames.Add(valueName)
                 Catch ex As InvalidCastException
                     'eat the error.
+                    placeValueNames.Add(New PlaceValueName())
                 End Try    'try to read the xml.
             Loop
         End If
