@@ -117,9 +117,10 @@ Public Class PlaceValueValueSet
             Dim form As String = "N" & CStr(DecimalPlaces)
             Return DecimalValue.ToString(form, CultureInfo.CurrentCulture)
         Else
-            ' Without grouping, CStr still uses the current culture but shows the value's own
-            ' scale rather than DecimalPlaces.
-            Return CStr(DecimalValue)
+            ' Without grouping, the F format still uses the current culture and takes the
+            ' place count from DecimalPlaces.
+            Dim form As String = "F" & CStr(DecimalPlaces)
+            Return DecimalValue.ToString(form, CultureInfo.CurrentCulture)
         End If
     End Function
 
