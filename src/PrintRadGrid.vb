@@ -61,6 +61,7 @@ Public Class PrintRadGrid
     ''' than once.
     ''' </summary>
     Public Sub PrintDocument1_BeginPrint(sender As Object, e As System.Drawing.Printing.PrintEventArgs) Handles PrintDocument1.BeginPrint
+        If m_StringFormat IsNot Nothing Then m_StringFormat.Dispose()
         m_StringFormat = New StringFormat()
         m_StringFormat.Alignment = StringAlignment.Near
         m_StringFormat.LineAlignment = StringAlignment.Near
@@ -131,14 +132,16 @@ Public Class PrintRadGrid
                 Dim minHeight As Integer = StringUtilities.GetSingleLineStringHeight("M", m_gridFont) + 4
 
                 'Find the height of the text in this row
+                Dim iVisible As Integer = -1
                 For iColumn As Integer = 0 To row.Cells.Count - 1
+                    If row.Cells(iColumn).ColumnInfo.IsVisible Then iVisible += 1
                     If row.Cells(iColumn).Value Is Nothing = False Then
                         If row.Cells(iColumn).ColumnInfo.IsVisible = False Then Continue For
                         Dim columnType As Type = DirectCast(row.Cells(iColumn), Object).[GetType]()
-                        strColumnToPrint = CStr(row.Cells(iColumn).Value)
+                        strColumnToPrint = Convert.ToString(row.Cells(iColumn).Value)
                         ' Text is wrapped at the printed column width, and the tallest cell sets
                         ' the row height.
-                        columnHeight = StringUtilities.GetStringHeight(strColumnToPrint, m_gridFont, CInt(arrColumnWidths(iColumn))) + 4
+                        columnHeight = StringUtilities.GetStringHeight(strColumnToPrint, m_gridFont, CInt(arrColumnWidths(iVisible))) + 4
 
                         If columnHeight > cellHeight Then cellHeight = columnHeight
                     End If
@@ -153,8 +156,9 @@ Public Class PrintRadGrid
                     Dim cellRect As New Rectangle
 
                     ' The fit test runs before anything is drawn, so the row that would overflow
-                    ' is not advanced and prints first on the next page.
-                    If top + cellHeight >= e.MarginBounds.Height + e.MarginBounds.Top Then
+                    ' is not advanced and prints first on the next page. The first row on a page
+                    ' is always printed.
+                    If iRowsPrinted > 0 AndAlso top + cellHeight >= e.MarginBounds.Height + e.MarginBounds.Top Then
                         DrawFooter(e)
 
                         m_IsNewPage = True
@@ -226,9 +230,9 @@ Public Class PrintRadGrid
                     intCount = 0
                     For Each cellInfo As GridViewCellInfo In row.Cells
                         Try
-                            ' The "columnIsFiltered" column is never printed and does not advance
-                            ' intCount.
-                            If cellInfo.ColumnInfo.Name <> "columnIsFiltered" Then
+                            ' The "columnIsFiltered" column and hidden columns are never printed
+                            ' and do not advance intCount.
+                            If cellInfo.ColumnInfo.Name <> "columnIsFiltered" AndAlso cellInfo.ColumnInfo.IsVisible Then
                                 ' An empty cell is left blank with no border, but intCount still
                                 ' advances, so later cells stay under their own headers.
                                 If cellInfo.Value Is Nothing = False Then
@@ -294,7 +298,7 @@ Public Class PrintRadGrid
         e.Graphics.DrawString(My.Application.Info.ProductName,
                               m_gridFont,
                               Brushes.Black,
-                              (e.MarginBounds.Left - 10) + (e.MarginBounds.Width - e.Graphics.MeasureString(My.Application.Info.ProductName, m_dataGrid.Font, e.MarginBounds.Width).Width),
+                              (e.MarginBounds.Left - 10) + (e.MarginBounds.Width - e.Graphics.MeasureString(My.Application.Info.ProductName, m_gridFont, e.MarginBounds.Width).Width),
                               e.MarginBounds.Top + e.MarginBounds.Height + 7)
 
         ' Now is read on each page, so each page shows the time it was drawn.
