@@ -346,8 +346,9 @@ Namespace Probability
         Public Function Clone() As Object Implements ICloneable.Clone
             Dim myClone As SpinnerValueSet = CType(MemberwiseClone(), SpinnerValueSet)
             ' deep-copy the members that are objects (as opposed to value types)
-            myClone.HitValues = Me.HitValues
+            myClone.HitValues = New List(Of Integer)(Me.HitValues)
             myClone.WaysToHitValue = CType(Me.WaysToHitValue.Clone(), TCollection(Of SpinnerWayToHit))
+            myClone.WaysToHitOddEven = CType(Me.WaysToHitOddEven.Clone(), TCollection(Of SpinnerWayToHit))
             myClone.Questions = CType(Me.Questions.Clone(), TCollection(Of SpinnerQuestion))
             Return myClone
         End Function
