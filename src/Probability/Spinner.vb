@@ -100,12 +100,16 @@ Public Sub Build(ByVal numberOfSectors As Integer, ByVal hitValues As List(Of In
 End Sub
 
 Public Sub Refresh(ByVal myFont As Font, ByVal myColor As Color, ByVal spinnerSize As Integer)
+    Dim oldFont As Font = _font
     Try
         ' The spinner keeps its own copy, so the caller may dispose the font it passed in.
         Font = myFont.Clone()
     Catch ex As ArgumentException
-        FontUtilities.GetSafeFont(myFont.Name, myFont.Size, myFont.Style)
+        Font = FontUtilities.GetSafeFont(myFont.Name, myFont.Size, myFont.Style)
     End Try
+    If oldFont IsNot Nothing AndAlso oldFont IsNot _font Then
+        oldFont.Dispose()
+    End If
     TextColor = myColor
     Height = spinnerSize
     Width = spinnerSize
@@ -132,6 +136,7 @@ Public Sub Draw(myGraphics As System.Drawing.Graphics, zoom As System.Single, of
     ' 28.8.
     Dim myFontSize As Single = CSng(Font.Size * 1.2 * zoom)
     Dim myFontZoomed As New Font(Font.Name, myFontSize, Font.Style)
+    Dim myCenteredStringFormat As StringFormat = Nothing
 
     Try
         Dim sectorAngle As Single
@@ -163,7 +168,7 @@ Public Sub Draw(myGraphics As System.Drawing.Graphics, zoom As System.Single, of
         Next
 
         ' Draw the Text
-        Dim myCenteredStringFormat As StringFormat = CType(myStringFormat.Clone(), StringFormat)
+        myCenteredStringFormat = CType(myStringFormat.Clone(), StringFormat)
         myCenteredStringFormat.Alignment = StringAlignment.Center
         myCenteredStringFormat.LineAlignment = StringAlignment.Center
 
@@ -248,6 +253,9 @@ Public Sub Draw(myGraphics As System.Drawing.Graphics, zoom As System.Single, of
         End If
         If myFontZoomed IsNot Nothing Then
             myFontZoomed.Dispose()
+        End If
+        If myCenteredStringFormat IsNot Nothing Then
+            myCenteredStringFormat.Dispose()
         End If
     End Try
 End Sub
