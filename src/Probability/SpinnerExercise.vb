@@ -41,6 +41,7 @@ Public Class SpinnerExercise
     ''' </summary>
     Public Overrides Sub CreateStructure()
         m_questionLabels.Clear()
+        m_answerLabels.Clear()
         m_lines.Clear()
 
         MySpinner = New Spinner
@@ -162,12 +163,8 @@ Public Class SpinnerExercise
     ' Return the answer label width to assist in AlignAnswers during the build process.
     Public Overrides Function AcquireAnswerLabelWidth() As Integer
         ' The width of the answers may differ depending on the amount typed in.
-        ' Return the wider of the first and third answers.
-        If m_answerLabels("answer1").Width > m_answerLabels("answer3").Width Then
-            Return m_answerLabels("answer1").Width
-        Else
-            Return m_answerLabels("answer3").Width
-        End If
+        ' Return the widest of the three answers.
+        Return Math.Max(Math.Max(m_answerLabels("answer1").Width, m_answerLabels("answer2").Width), m_answerLabels("answer3").Width)
     End Function
 
 #End Region
