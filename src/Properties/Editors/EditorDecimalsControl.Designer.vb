@@ -56,12 +56,12 @@ Partial Class EditorDecimalsControl
         Me.TableLayoutPanel.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 16.66667!))
         Me.TableLayoutPanel.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 16.66667!))
         Me.TableLayoutPanel.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 16.66667!))
-        Me.TableLayoutPanel.Controls.Add(Me.chk3, 0, 0)
-        Me.TableLayoutPanel.Controls.Add(Me.chk4, 0, 0)
-        Me.TableLayoutPanel.Controls.Add(Me.chk5, 0, 0)
+        Me.TableLayoutPanel.Controls.Add(Me.chk3, 3, 0)
+        Me.TableLayoutPanel.Controls.Add(Me.chk4, 4, 0)
+        Me.TableLayoutPanel.Controls.Add(Me.chk5, 5, 0)
         Me.TableLayoutPanel.Controls.Add(Me.chk0, 0, 0)
-        Me.TableLayoutPanel.Controls.Add(Me.chk1, 0, 0)
-        Me.TableLayoutPanel.Controls.Add(Me.chk2, 0, 0)
+        Me.TableLayoutPanel.Controls.Add(Me.chk1, 1, 0)
+        Me.TableLayoutPanel.Controls.Add(Me.chk2, 2, 0)
         Me.TableLayoutPanel.Dock = System.Windows.Forms.DockStyle.Fill
         Me.TableLayoutPanel.Location = New System.Drawing.Point(3, 3)
         Me.TableLayoutPanel.Name = "TableLayoutPanel"
