@@ -76,17 +76,21 @@ Public Class EditorDenominatorsReducedControl
 	Private Sub ButtonSelectAll_KeyUp(sender As Object, e As EventArgs) Handles ButtonSelectAll.KeyUp
 		Dim i As Integer = 0
 
+		If DirectCast(e, KeyEventArgs).KeyCode = Keys.Enter Then
 		For i = 0 To arrChkBoxes.Length - 1 Step 1
 			arrChkBoxes(i).Checked = true
 		next
+		End If
 	End Sub
 
 	Private Sub ButtonClearAll_KeyUp(sender As Object, e As EventArgs) Handles ButtonClearAll.KeyUp
 		Dim i As Integer = 0
 
+		If DirectCast(e, KeyEventArgs).KeyCode = Keys.Enter Then
 		For i = 0 To arrChkBoxes.Length - 1 Step 1
 			arrChkBoxes(i).Checked = False
 		next
+		End If
 	End Sub
 
 	Dim arrChkBoxes() As CheckBox
