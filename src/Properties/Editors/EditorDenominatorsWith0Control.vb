@@ -83,11 +83,13 @@ Public Class EditorDenominatorsWith0Control
         Next
     End Sub
     Private Sub ButtonSelectAll_KeyUp(sender As Object, e As EventArgs) Handles ButtonSelectAll.KeyUp
+        If DirectCast(e, KeyEventArgs).KeyCode <> Keys.Enter Then Exit Sub
         For x As Integer = 0 To arrChkBoxes.Length - 1
             arrChkBoxes(x).Checked = True
         Next
     End Sub
     Private Sub ButtonClearAll_KeyUp(sender As Object, e As EventArgs) Handles ButtonClearAll.KeyUp
+        If DirectCast(e, KeyEventArgs).KeyCode <> Keys.Enter Then Exit Sub
         For x As Integer = 0 To arrChkBoxes.Length - 1
             arrChkBoxes(x).Checked = False
         Next
