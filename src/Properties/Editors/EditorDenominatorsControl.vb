@@ -98,12 +98,14 @@ Public Class EditorDenominatorsControl
     End Sub
 
     Private Sub ButtonSelectAll_KeyUp(sender As Object, e As EventArgs) Handles ButtonSelectAll.KeyUp
+        If DirectCast(e, KeyEventArgs).KeyCode <> Keys.Enter Then Exit Sub
         For i As Integer = 0 To arrChkBoxes.Length - 1
             arrChkBoxes(i).Checked = True
         Next
     End Sub
 
     Private Sub ButtonClearAll_KeyUp(sender As Object, e As EventArgs) Handles ButtonClearAll.KeyUp
+        If DirectCast(e, KeyEventArgs).KeyCode <> Keys.Enter Then Exit Sub
         For i As Integer = 0 To arrChkBoxes.Length - 1
             arrChkBoxes(i).Checked = False
         Next

@@ -91,12 +91,14 @@ Public Class EditorMoneyUnitsControl
     End Sub
 
     Private Sub ButtonSelectAll_KeyUp(sender As Object, e As EventArgs) Handles ButtonSelectAll.KeyUp
+        If DirectCast(e, KeyEventArgs).KeyCode <> Keys.Enter Then Return
         For intC1 As Integer = 0 To arrChkBoxes.Length - 1
             arrChkBoxes(intC1).Checked = True
         Next
     End Sub
 
     Private Sub ButtonClear_KeyUp(sender As Object, e As EventArgs) Handles ButtonClear.KeyUp
+        If DirectCast(e, KeyEventArgs).KeyCode <> Keys.Enter Then Return
         For intC1 As Integer = 0 To arrChkBoxes.Length - 1
             arrChkBoxes(intC1).Checked = False
         Next
