@@ -59,7 +59,9 @@ Public Class EditorNumbersControl
             ' Each number maps to its box by subtracting 6, so "9" sets index 3 (CheckBox4). This
             ' relies on ctls listing the boxes in order 6 to 12.
             J = Integer.Parse(Numbers(i), CultureInfo.InvariantCulture) - 6
-            ctls(J).Checked = True
+            If J >= 0 AndAlso J < ctls.Length Then
+                ctls(J).Checked = True
+            End If
         Next
         m_blnBlockEvents = False
     End Sub
