@@ -79,14 +79,14 @@ Public Class EditorQuickFactsControl
     End Sub
 
     Private Sub ButtonClear_Click(sender As Object, e As EventArgs) Handles ButtonClear.Click
-        For i As Integer = 1 To arrChkBoxes.Length - 1 Step 1
+        For i As Integer = 0 To arrChkBoxes.Length - 1 Step 1
             arrChkBoxes(i).Checked = False
         Next
     End Sub
 
     Private Sub ButtonClear_KeyUp(sender As Object, e As KeyEventArgs) Handles ButtonClear.KeyUp
         If e.KeyCode = Keys.Enter Then
-            For i As Integer = 1 To arrChkBoxes.Length - 1 Step 1
+            For i As Integer = 0 To arrChkBoxes.Length - 1 Step 1
                 arrChkBoxes(i).Checked = False
             Next
         End If
