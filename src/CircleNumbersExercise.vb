@@ -404,10 +404,11 @@ Public Class CircleNumbersExercise
 
     End Function
     Public Overrides Sub AcquireImageSolution(myGraphics As Graphics)
-        Dim myStringFormat As New StringFormat
-        ' Draws at zoom 1 from the origin with the key shown, matching the positions set by
-        ' AcquireImageSolutionSize.
-        DrawForAnswerBlock(myGraphics, 0, 0, 1, myStringFormat, True, False)
+        Using myStringFormat As New StringFormat
+            ' Draws at zoom 1 from the origin with the key shown, matching the positions set by
+            ' AcquireImageSolutionSize.
+            DrawForAnswerBlock(myGraphics, 0, 0, 1, myStringFormat, True, False)
+        End Using
     End Sub
     Public Overrides Function Clone() As Object
         Dim newExercise As CircleNumbersExercise

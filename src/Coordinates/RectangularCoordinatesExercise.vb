@@ -109,9 +109,10 @@ Public Class RectangularCoordinatesExercise
     End Function
 
     Public Overloads Overrides Sub AcquireImageSolution(ByVal myGraphics As Graphics)
-        Dim myStringFormat As New StringFormat
-        ' The answer image always draws the key and is never treated as printer output.
-        DrawForAnswerBlock(myGraphics, 0, 0, 1.0!, myStringFormat, True, False)
+        Using myStringFormat As New StringFormat
+            ' The answer image always draws the key and is never treated as printer output.
+            DrawForAnswerBlock(myGraphics, 0, 0, 1.0!, myStringFormat, True, False)
+        End Using
     End Sub
 
     Public Overloads Overrides Function Clone() As Object

@@ -334,7 +334,6 @@ Namespace CustomQuestions
         End Function
 
         Public Overrides Sub AcquireImageSolution(ByVal myGraphics As Graphics)
-            Dim myStringFormat As New StringFormat
             ' The solution image is drawn at the origin at zoom 1, whatever the worksheet zoom.
             m_answerPicture.Draw(myGraphics, 1.0!, 0, 0)
         End Sub

@@ -156,10 +156,11 @@ Public Class NumberLinesFractionsExercise
     End Function
 
     Public Overrides Sub AcquireImageSolution(ByVal myGraphics As System.Drawing.Graphics)
-        Dim myStringFormat As New StringFormat
-        ' The line is drawn unzoomed at the origin with the key shown, matching the location set
-        ' in AcquireImageSolutionSize.
-        Me.m_numberLine.Draw(myGraphics, 0, 0, 1, myStringFormat, True, False)
+        Using myStringFormat As New StringFormat
+            ' The line is drawn unzoomed at the origin with the key shown, matching the location set
+            ' in AcquireImageSolutionSize.
+            Me.m_numberLine.Draw(myGraphics, 0, 0, 1, myStringFormat, True, False)
+        End Using
     End Sub
 
 #End Region

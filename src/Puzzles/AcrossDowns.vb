@@ -679,9 +679,10 @@ Namespace Puzzles
         End Function
 
         Public Overrides Sub AcquireImageSolution(ByVal myGraphics As Graphics)
-            Dim stringFormat As New StringFormat
-            ' Draws at offset 0, zoom 1, with the key, so the image shows the answers.
-            m_table.Draw(myGraphics, 0, 0, 1, stringFormat, True, False)
+            Using stringFormat As New StringFormat
+                ' Draws at offset 0, zoom 1, with the key, so the image shows the answers.
+                m_table.Draw(myGraphics, 0, 0, 1, stringFormat, True, False)
+            End Using
         End Sub
 
         ''' <summary>

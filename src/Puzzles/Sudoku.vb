@@ -388,10 +388,11 @@ Namespace Puzzles
         End Function
 
         Public Overrides Sub AcquireImageSolution(myGraphics As Graphics)
-            Dim stringFormat As New StringFormat()
-            Dim drawKey As Boolean = True
-            ' drawKey is always True, so the answer block shows the full solution.
-            m_table.Draw(myGraphics, 0, 0, 1.0F, stringFormat, drawKey, False)
+            Using stringFormat As New StringFormat()
+                Dim drawKey As Boolean = True
+                ' drawKey is always True, so the answer block shows the full solution.
+                m_table.Draw(myGraphics, 0, 0, 1.0F, stringFormat, drawKey, False)
+            End Using
         End Sub
 
         Public Overrides Function Clone() As Object
