@@ -517,9 +517,10 @@ Public Class AdditionBoxExercise
     End Function
 
     Public Overrides Sub AcquireImageSolution (ByVal myGraphics As Graphics)
-        Dim stringFormat As New StringFormat
-        ' The answer image is always drawn at zoom 1 with the key shown.
-        m_table.Draw (myGraphics, 0, 0, 1.0F, stringFormat, True, False)
+        Using stringFormat As New StringFormat
+            ' The answer image is always drawn at zoom 1 with the key shown.
+            m_table.Draw (myGraphics, 0, 0, 1.0F, stringFormat, True, False)
+        End Using
     End Sub
 
     Public Overrides Function Clone() As Object
