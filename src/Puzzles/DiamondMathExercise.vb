@@ -131,10 +131,11 @@ Public Class DiamondMathExercise
 
     ''' <summary>Draws the answer block on the image bitpap provided by the CumulativeAnswerBlockSizingInfo class..</summary>
     Public Overrides Sub AcquireImageSolution(myGraphics As Graphics)
-        Dim myStringFormat As New StringFormat()
-        ' This draws at zero offset and zoom 1 with the key shown, so it relies on
-        ' AcquireImageSolutionSize having put the table at the origin first.
-        m_table.Draw(myGraphics, 0, 0, 1, myStringFormat, True, False)
+        Using myStringFormat As New StringFormat()
+            ' This draws at zero offset and zoom 1 with the key shown, so it relies on
+            ' AcquireImageSolutionSize having put the table at the origin first.
+            m_table.Draw(myGraphics, 0, 0, 1, myStringFormat, True, False)
+        End Using
     End Sub
 
     ''' <summary>Draws the puzzle, solved or not, to the display.</summary>
