@@ -97,7 +97,7 @@ Namespace Puzzles
 
         Public Overrides Sub ApplyKeyColorChange(ByVal keyColor As Color)
             MyMagicStar.RefreshKeyColor(keyColor)
-            AnswerLabel.Color = keyColor
+            If Not m_showMagicNumber Then AnswerLabel.Color = keyColor
         End Sub
 
         Public Overrides Function Edit() As Boolean
@@ -138,11 +138,12 @@ Namespace Puzzles
         End Function
 
         Public Overrides Sub AcquireImageSolution(myGraphics As Graphics)
-            Dim stringFormat As New StringFormat()
+            Using stringFormat As New StringFormat()
             Dim drawKey As Boolean = True
             ' drawKey is always True here, so the answer label is drawn whether or not the magic
             ' number is shown.
             DrawForAnswerBlock(myGraphics, 0, 0, 1.0F, stringFormat, drawKey, False)
+            End Using
         End Sub
 
         Public Overrides Function Clone() As Object
