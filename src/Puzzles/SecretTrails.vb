@@ -457,7 +457,7 @@ Public Class SecretTrails
 				Dim result() As Integer = {8, 12, 13, 14, 10, 6, 7, 11, 15, 19}
 				Return result
 			Case 7
-				Dim result() As Integer = {8, 9, 10, 6, 5, 9, 13, 14, 15, 19}
+				Dim result() As Integer = {8, 9, 10, 6, 2, 3, 7, 11, 15, 19}
 				Return result
 			Case 8
 				Dim result() As Integer = {0, 4, 5, 9, 10, 14, 15, 19}
