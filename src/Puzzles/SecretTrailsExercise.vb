@@ -93,8 +93,9 @@ Namespace Puzzles
 		End Function
 
 		Public Overrides Sub AcquireImageSolution(ByVal myGraphics As Graphics)
-			Dim myStringFormat As New StringFormat()
-			m_table.Draw(myGraphics, 0, 0, 1.0!, myStringFormat, True, False)
+			Using myStringFormat As New StringFormat()
+				m_table.Draw(myGraphics, 0, 0, 1.0!, myStringFormat, True, False)
+			End Using
 		End Sub
 
 		Public Overrides Function Clone() As Object
