@@ -73,10 +73,11 @@ Public Class RatioConversionsExercise
         Return cumulativeSizingInfo
     End Function
     Public Overrides Sub AcquireImageSolution(ByVal myGraphics As Graphics)
-        Dim thisLabelStringFormat As StringFormat = New StringFormat
-        ' Draw the table at the starting coordinates of zero, zero. 
-        ' This should be same as where the object is on its parent. 
-        Me.m_table.Draw(myGraphics, 0, 0, 1, thisLabelStringFormat, True, False)
+        Using thisLabelStringFormat As StringFormat = New StringFormat
+            ' Draw the table at the starting coordinates of zero, zero. 
+            ' This should be same as where the object is on its parent. 
+            Me.m_table.Draw(myGraphics, 0, 0, 1, thisLabelStringFormat, True, False)
+        End Using
     End Sub
     Public Overrides Function Clone() As Object
         Dim clonedObject As RatioConversionsExercise = DirectCast(Me.MemberwiseClone, RatioConversionsExercise)
