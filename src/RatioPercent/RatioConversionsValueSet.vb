@@ -68,6 +68,7 @@ Public Class RatioConversionsValueSet
         ' Handle class specific clone code here.
         ' *********************************************
         Dim clonedObject As RatioConversionsValueSet = DirectCast(Me.MemberwiseClone, RatioConversionsValueSet)
+        clonedObject._ratioValues = DirectCast(Me._ratioValues.Clone, MyCollections.TCollection(Of RatioValue))
         Return clonedObject
     End Function
 End Class

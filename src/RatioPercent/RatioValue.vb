@@ -11,6 +11,7 @@ Namespace RatioPercent
 ''' to XML.
 ''' </summary>
 Public Class RatioValue
+   Implements System.ICloneable
    Private _fraction As Fraction
    Private _indexValue As String
    Private _ratioValue As String
@@ -213,5 +214,11 @@ Public Class RatioValue
          _ratioValue = iterator.Current.Value
       End If
    End Sub
+   ''' <summary>
+   ''' A copy with its own strings and flags; the Fraction, which is only read, is shared.
+   ''' </summary>
+   Public Function Clone() As Object Implements ICloneable.Clone
+      Return MemberwiseClone()
+   End Function
 End Class
 End Namespace
