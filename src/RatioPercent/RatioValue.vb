@@ -128,8 +128,8 @@ Public Class RatioValue
       Dim newPercent As Decimal = Decimal.Round(conversion, 3) * 100
       Dim newWholePercent As Integer = Decimal.ToInt32(newPercent)
       ' Decimal.ToInt32 truncates, so a non-zero remainder means a fractional percent. 0.375 gives
-      ' 37.5 Mod 37 = 0.5, shown as "37.5%"; 0.6 gives 60.000 Mod 60 = 0, shown as "60%".
-      If (newPercent) Mod (newWholePercent) > 0 Then
+      ' 37.5 - 37 = 0.5, shown as "37.5%"; 0.6 gives 60.000 - 60 = 0, shown as "60%".
+      If (newPercent) - (newWholePercent) > 0 Then
          PercentValue = CStr(Decimal.Round(newPercent, 1)) & My.Resources.Resources.SymbolPercent
       Else
          PercentValue = CStr(newWholePercent) & My.Resources.Resources.SymbolPercent
