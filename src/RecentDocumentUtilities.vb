@@ -19,7 +19,7 @@ Module RecentDocumentUtilities
         rd.FilePath = filePath
         rd.FileName = System.IO.Path.GetFileName(filePath)
         Dim docPath As String = AcquireDocumentsFolder()
-        If docPath.Length > 0 AndAlso filePath.Contains(docPath) Then
+        If docPath.Length > 0 AndAlso filePath.StartsWith(docPath & System.IO.Path.DirectorySeparatorChar, StringComparison.Ordinal) Then
             ' With docPath "C:\Docs" and filePath "C:\Docs\Math\w1.xml", the label is "My
             ' Documents\Math\w1.xml".
             rd.FileFolder = "My Documents" & filePath.Substring(docPath.Length)
