@@ -77,7 +77,7 @@ Module RichTextUtilities
             ' too.
             For i = 0 To length
                 m_updateRichTextBox.Select(i, 1)
-                m_updateRichTextBox.SelectionFont = New Font(newFont.Name, newFont.Size, newFont.Style)
+                m_updateRichTextBox.SelectionFont = m_updateRichTextBox.Font
             Next
 
             Return m_updateRichTextBox.Rtf
@@ -179,7 +179,7 @@ Module RichTextUtilities
         ' identify text to protect
         If Regex.IsMatch(m_myRichTextBox.Text, "\{{.*?\}}") Then
             textStart = m_myRichTextBox.Text.IndexOf("{{", StringComparison.Ordinal)
-            textEnd = m_myRichTextBox.Text.IndexOf("}}", StringComparison.Ordinal) + 2
+            textEnd = m_myRichTextBox.Text.IndexOf("}}", textStart, StringComparison.Ordinal) + 2
             textLengthDifference = textEnd - textStart
             m_myRichTextBox.SelectionStart = textStart
             m_myRichTextBox.SelectionLength = textLengthDifference
@@ -331,9 +331,9 @@ Module RichTextUtilities
 
         ' check alignment
         If myRichTextBox.SelectionAlignment = HorizontalAlignment.Center OrElse myRichTextBox.SelectionAlignment = HorizontalAlignment.Right Then
-            ' For centred or right-aligned text, the X of the first character counts the offset
-            ' before the text as part of the line width.
-            lineWidth += myRichTextBox.GetPositionFromCharIndex(0).X
+            ' For centred or right-aligned text, the X of the line's first character counts the
+            ' offset before the text as part of the line width.
+            lineWidth += myRichTextBox.GetPositionFromCharIndex(selectionStart).X
 
         End If
 
