@@ -122,7 +122,7 @@ Public Class TableDrillAdditionEditor
                 cellAddend.TabStop = True
             End If
         Next y
-        For x = 1 To tblLayout.ColumnCount
+        For x = 1 To tblLayout.ColumnCount - 1
             Dim cellAddend As TableDrillTextBox = TryCast(tblLayout.Controls(x), TableDrillTextBox)
             If cellAddend IsNot Nothing Then
                 cellAddend.ReadOnly = False
@@ -189,6 +189,8 @@ Public Class TableDrillAdditionEditor
 #Region "Calculate Answers"
     Private Sub MyTextBox_Leave(ByVal sender As Object, ByVal e As EventArgs)
         Dim myTextBox As TableDrillTextBox = DirectCast(sender, TableDrillTextBox)
+        ' The corner cell holds the plus sign, not a number.
+        If myTextBox Is tblLayout.Controls(0) Then Exit Sub
         Dim myValue As Integer
         ' A cell left blank or unparseable is reset to 0, so the CInt calls in CalculateAnswers
         ' get a number from it.

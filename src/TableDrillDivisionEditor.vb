@@ -96,7 +96,7 @@ Public Class TableDrillDivisionEditor
         Next
 
         'make row 0 editable
-        For col As Integer = 1 To tblLayout.ColumnCount
+        For col As Integer = 1 To tblLayout.ColumnCount - 1
             Dim fld As TableDrillTextBox = TryCast(tblLayout.Controls(col), TableDrillTextBox)
             If fld IsNot Nothing Then
                 fld.ReadOnly = False
@@ -167,6 +167,8 @@ Public Class TableDrillDivisionEditor
 
     Private Sub MyTextBox_Leave(sender As Object, e As EventArgs)
         Dim fld As TableDrillTextBox = DirectCast(sender, TableDrillTextBox)
+        ' The corner cell holds the division format text, not a number.
+        If fld Is tblLayout.Controls(0) Then Exit Sub
         If fld.Text.Trim() = My.Resources.NumericValue0 Then fld.Text = My.Resources.NumericValue1
 
         Dim n As Integer
