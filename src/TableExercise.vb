@@ -109,9 +109,10 @@ Public MustInherit Class TableExercise : Inherits Exercise
     ''' AcquireImageSolutionSize. That call must come first to place the table at the origin.
     ''' </summary>
     Public Overrides Sub AcquireImageSolution(ByVal myGraphics As Graphics)
-        Dim myStringFormat As New StringFormat()
-        ' any value for drawKey will work here as we are drawing the base table
-        MyFlexTable.Draw(myGraphics, 0, 0, 1, myStringFormat, True, False)
+        Using myStringFormat As New StringFormat()
+            ' any value for drawKey will work here as we are drawing the base table
+            MyFlexTable.Draw(myGraphics, 0, 0, 1, myStringFormat, True, False)
+        End Using
     End Sub
 
     Public Overrides Sub Draw(graphics As Graphics, offsetLeft As Integer, offsetTop As Integer, zoom As Single, myStringFormat As StringFormat, drawKey As Boolean, toPrinter As Boolean)
