@@ -114,7 +114,7 @@ Public Class TellingTimeExercise
     End Sub
 
     Public Overrides Function Edit() As Boolean
-        Dim myEditor As New TellingTimeEditor
+        Using myEditor As New TellingTimeEditor
         myEditor.GroupBox1.Text = ExerciseNumber.Text
         ' TextBox1 holds the hour, TextBox2 the minutes and TextBox3 the seconds.
         myEditor.TextBox1.Text = ValueSet.Hour
@@ -137,6 +137,7 @@ Public Class TellingTimeExercise
                 Return False
             End If
         End If
+        End Using
         Return False
     End Function
 
@@ -164,9 +165,10 @@ Public Class TellingTimeExercise
     End Function
 
     Public Overrides Sub AcquireImageSolution(myGraphics As Graphics)
-        Dim myStringFormat As New StringFormat
+        Using myStringFormat As New StringFormat
         ' Zoom 1 with drawKey True, so the solution image contains the answer.
         DrawForAnswerBlock(myGraphics, 0, 0, 1, myStringFormat, True, False)
+        End Using
     End Sub
 
     ''' <summary>
