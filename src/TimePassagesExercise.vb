@@ -230,7 +230,7 @@ Public Class TimePassagesExercise
     ''' </summary>
     Public Overloads Overrides Function Edit() As Boolean
 
-        Dim dlgEditor As New TimePassagesEditor
+        Using dlgEditor As New TimePassagesEditor
 
         'set existing values for the editor
         dlgEditor.GroupBox1.Text = ExerciseNumber.Text
@@ -266,6 +266,8 @@ Public Class TimePassagesExercise
             Return False
 
         End If
+
+        End Using
 
     End Function
 
@@ -335,10 +337,12 @@ Public Class TimePassagesExercise
     ''' </summary>
     Public Overloads Overrides Sub AcquireImageSolution(ByVal myGraphics As Graphics)
 
-        Dim myStringFormat As New StringFormat
+        Using myStringFormat As New StringFormat
 
-        'draw the analog clocks and question
-        Me.DrawForAnswerBlock(myGraphics, 0, 0, 1.0, myStringFormat, True, False)
+            'draw the analog clocks and question
+            Me.DrawForAnswerBlock(myGraphics, 0, 0, 1.0, myStringFormat, True, False)
+
+        End Using
 
     End Sub
 
