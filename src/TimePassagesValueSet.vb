@@ -228,6 +228,8 @@ Public Class TimePassagesValueSet
         If Not (Me.NextHours = 0) Then
             ' No leading space here because the prefix already ends with one.
             strHourPart = CStr(Me.NextHours) & strHourSingularOrPlural
+        Else
+            strMinutePart = LTrim(strMinutePart)
         End If
 
         'set the question
