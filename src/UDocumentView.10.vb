@@ -561,6 +561,8 @@ Partial Public Class UDocumentView
                 Utilities.ShowErrorMessage(My.Resources.MessagePrintError)
                 Return
             Catch ex3 As ArgumentNullException
+                Utilities.ShowErrorMessage(My.Resources.MessagePrintError)
+                Return
             End Try
 
         End If
