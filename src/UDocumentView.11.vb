@@ -373,7 +373,10 @@ Partial Public Class UDocumentView
     Private Sub ShowToastNotification(ByVal message As String, ByVal interval As Integer)
 
         Try
-            Dim tFont As Font = New Font(Me.Font.Name, 12, Me.Font.Style)
+            Dim tFont As Font = ToastNotification.ToastFont
+            If tFont Is Nothing OrElse tFont.Name <> Me.Font.Name OrElse tFont.Size <> 12 OrElse tFont.Style <> Me.Font.Style Then
+                tFont = New Font(Me.Font.Name, 12, Me.Font.Style)
+            End If
             DevComponents.DotNetBar.ToastNotification.DefaultToastPosition = DevComponents.DotNetBar.eToastPosition.MiddleCenter
             ToastNotification.DefaultToastGlowColor = eToastGlowColor.Orange
             ToastNotification.ToastBackColor = Color.LightYellow
