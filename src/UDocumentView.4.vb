@@ -32,15 +32,18 @@ Partial Public Class UDocumentView
         Else
 
             Try
-                ' File.Create replaces any existing file at FilePath, so the old contents are
-                ' gone before SaveDocument writes anything.
-                Dim fs As FileStream = File.Create(FilePath)
+                ' SaveDocument writes to a temporary file, which then replaces the file at
+                ' FilePath, so the old contents stay until the new data is fully written.
+                Dim tempPath As String = FilePath & ".tmp"
+                Dim fs As FileStream = File.Create(tempPath)
                 If SaveDocument(fs) Then
                     fs.Close()
+                    If File.Exists(FilePath) Then File.Replace(tempPath, FilePath, Nothing) Else File.Move(tempPath, FilePath)
                     result = True
                     UpdateAfterSave()
                 End If
                 fs.Close()
+                If File.Exists(tempPath) Then File.Delete(tempPath)
 
 
             Catch ex1 As System.ArgumentNullException
@@ -160,9 +163,11 @@ Partial Public Class UDocumentView
             If dialog.FileName IsNot Nothing Then
                 newFilePath = dialog.FileName
             Else
+                dialog.Dispose()
                 Return False
             End If
         Else
+            dialog.Dispose()
             Return False
         End If
 
@@ -204,7 +209,7 @@ Partial Public Class UDocumentView
         End Try
 
         Try
-            SaveDocument(fs)
+            If Not SaveDocument(fs) Then Return False
             ' If saved, add new filePath and fileName to FileData object
             Me.FilePath = newFilePath
             Me.FileName = FileUtilities.GetFileNameFromPath(newFilePath)
@@ -281,13 +286,18 @@ Partial Public Class UDocumentView
 
                     ' Save AS is not applicable here. Document is an exact duplicate of this one.
                     If SaveDocument(fs) Then
+                        fs.Flush()
                         ' Only the tab tooltip shows the template path. FilePath is not
                         ' changed, so a later Save still writes to the document's own file.
                         FormWorkspace.TabControlDocuments.SelectedTab.Tooltip = templateFilePath
                         FormWorkspace.TabControlDocuments.SelectedTab.Text = FileName
+                        Return True
                     End If
 
-                    Return True
+                    Return False
+
+                Catch ex1 As IOException
+                    Return False
 
                 Finally
                     ' An IOException while closing is ignored, because the method has already
@@ -460,6 +470,7 @@ Partial Public Class UDocumentView
             ' Write thumbnail image in tag name 'image'
             writer.WriteElementString("image", ImageUtilities.ImageToBase64String(thumbnail))
         writer.WriteEndElement() ' end Thumbnail
+        thumbnail.Dispose()
 
         ' The same writer is returned so the caller can keep writing.
         Return writer
