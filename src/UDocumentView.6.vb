@@ -354,6 +354,7 @@ RedrawPage:
             pen.DashPattern = {1, 2}
             Dim colOutline As New System.Drawing.Rectangle(colLeft, colTop, colWidth, colHeight)
             graphics.DrawRectangle(pen, colOutline)
+            pen.Dispose()
         Next
 
         ' Width 2 is not scaled by zoom, unlike the highlight box pen.
