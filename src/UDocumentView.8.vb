@@ -53,24 +53,28 @@ Partial Public Class UDocumentView
                     ' that reset.
                     If dataSection.RestartNumbering Then
                         exerciseSetCounter = 1
+                        For columnIndex As Int32 = 0 To 1
                         For Each dataElement In dataSection.DataElements
-                            If dataElement.ElementType = Enumerations.ElementTypeEnumeration.ExerciseSet Then
+                            If dataElement.ElementType = Enumerations.ElementTypeEnumeration.ExerciseSet AndAlso dataElement.AssignedColumnIndex = columnIndex Then
                                 exerciseSet = CType(dataElement, DocData.ExerciseSet)
                                 exerciseSet.Title.NumberingLetter = String.Empty
                                 exerciseSet.Instructions.NumberingLetter = String.Empty
-                                ' In this pass the sets are visited in element order, whichever
-                                ' column they are assigned to.
+                                ' In this pass the sets in column 0 are visited first, then those
+                                ' in column 1, as in SetDocumentNumbering.
                                 exerciseSetCounter = exerciseSet.SetNumberingWidthDocument(decoration, exerciseSetCounter)
                             End If
                         Next
+                        Next
                     Else
+                        For columnIndex As Int32 = 0 To 1
                         For Each dataElement In dataSection.DataElements
-                            If dataElement.ElementType = Enumerations.ElementTypeEnumeration.ExerciseSet Then
+                            If dataElement.ElementType = Enumerations.ElementTypeEnumeration.ExerciseSet AndAlso dataElement.AssignedColumnIndex = columnIndex Then
                                 exerciseSet = CType(dataElement, DocData.ExerciseSet)
                                 exerciseSet.Title.NumberingLetter = String.Empty
                                 exerciseSet.Instructions.NumberingLetter = String.Empty
                                 exerciseSetCounter = exerciseSet.SetNumberingWidthDocument(decoration, exerciseSetCounter)
                             End If
+                        Next
                         Next
                     End If
                 Next
@@ -377,7 +381,7 @@ Partial Public Class UDocumentView
         message = My.Resources.MessageDuplicateExercises & lineBreak & lineBreak
 
         For indexSection As Int32 = 0 To Me.DocumentData.Sections.Count - 1
-            For Each dataElement In Me.AcquireActiveDataSection.DataElements
+            For Each dataElement In Me.DocumentData.Sections(indexSection).DataElements
                 If dataElement.ElementType = Enumerations.ElementTypeEnumeration.ExerciseSet Then
                     exerciseSet = CType(dataElement, DocData.ExerciseSet)
                     ' Sets with BlockMessages set are never listed, even when they have
