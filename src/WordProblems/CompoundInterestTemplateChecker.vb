@@ -120,11 +120,11 @@ Public Class CompoundInterestTemplateChecker
             principalCentsValue = CDec(principalCentsValue * 0.01)
         End If
 
-        ' This value is only displayed; rateDec below takes the raw rate as a percent, so 5
+        ' This value is displayed, and rateDec below takes it as a percent, so 5
         ' becomes 0.05.
         Dim rateValue As Decimal = rateList(0) * decimalMultipliers(0) 'rate is converted to percentage
         Dim numPeriods As Int32 = CompoundInterestUtilities.GetNumberOfPeriods(CInt(compoundRate))
-        Dim rateDec As Decimal = CDec(rateList(0) * 0.01)
+        Dim rateDec As Decimal = CDec(rateValue * 0.01D)
         ' Effective yearly rate (1 + r/n)^n - 1; the ^ operator works in Double, hence the CDec.
         ' Example: r 0.05 with n 12 gives about 0.05116.
         Dim powerFactor As Decimal = CDec((((1 + rateDec / numPeriods) ^ numPeriods)) - 1)
