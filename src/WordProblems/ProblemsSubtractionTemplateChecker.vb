@@ -70,8 +70,13 @@ Public Class ProblemsSubtractionTemplateChecker
         ' 9 give values 2 to 9.
         Dim v1 As Int32 = FormWorkspace.MyRandom.Next(firstValueMin, firstValueMax + 1)
         Dim v2 As Int32 = FormWorkspace.MyRandom.Next(secondValueMin, secondValueMax + 1)
-        ' Nothing orders the two draws, so the difference is negative when v2 exceeds v1, e.g. 3 -
-        ' 7 = -4; the defaults give -7 to 7.
+        ' The two draws are ordered so the larger comes first and the difference is never
+        ' negative; the defaults give 0 to 7.
+        If v2 > v1 Then
+            Dim swapValue As Int32 = v1
+            v1 = v2
+            v2 = swapValue
+        End If
         Dim ans As Int32 = v1 - v2
 
         Dim preamble As String = "This is a sample of how your problem will appear when the tags are replaced with data selected from the current value ranges, name collection, and object collection as set in the exercise set options:" & vbCrLf & vbCrLf
