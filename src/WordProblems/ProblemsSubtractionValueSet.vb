@@ -215,8 +215,8 @@ Public Class ProblemsSubtractionValueSet : Implements ICloneable
         ' When both texts are blank, the values are read from the attributes one level up and the
         ' text is rebuilt from them.
         If ProblemText.Trim = String.Empty AndAlso Solution.Trim = String.Empty Then
-            myIterator.Current.MoveToParent()
             If Not myIterator Is Nothing Then
+                myIterator.Current.MoveToParent()
                 myIterator.Current.MoveToFirstAttribute()
                 ' The first attribute is taken as the item index whatever its name. It is never
                 ' matched by name in the loop below.
