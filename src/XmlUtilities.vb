@@ -243,6 +243,8 @@ Friend Module XmlUtilities
 									propInfo.SetValue(properties, Utilities.DecimalStringToInvariantDecimal(pValue), Nothing)
 								Case "Single"
 									propInfo.SetValue(properties, CSng(pValue), Nothing)
+								Case "Double"
+									propInfo.SetValue(properties, CDbl(pValue), Nothing)
 								Case "Boolean"
 									propInfo.SetValue(properties, CBool(pValue), Nothing)
 								Case Else
@@ -631,6 +633,7 @@ Friend Module XmlUtilities
 				' short pause. A second failure of any handled kind returns Nothing.
 				GC.Collect()
 				Utilities.PauseForEvents(50)
+				fsP.Position = 0
 				Try
 					document.Load(fsP)
 				Catch xe As XmlException
