@@ -584,7 +584,7 @@ Namespace Geometry
         End Sub
 
         Public Overrides Function Edit() As Boolean
-            Dim editForm As New MeasuringRectanglesEditor
+            Using editForm As New MeasuringRectanglesEditor
 
             editForm.GroupBox1.Text = ExerciseNumber.Text
 
@@ -594,9 +594,9 @@ Namespace Geometry
             Dim dr As DialogResult = editForm.ShowDialog
 
             If dr = DialogResult.OK Then
-                ' An empty width box is handled as a cancel; otherwise both boxes are read as
-                ' whole numbers in 100ths of an inch, the unit used by the size limits.
-                If editForm.TextBox1.Text <> String.Empty Then
+                ' A box that is empty or not a number is handled as a cancel; otherwise both
+                ' boxes are read as whole numbers in 100ths of an inch, the unit used by the size limits.
+                If IsNumeric(editForm.TextBox1.Text) AndAlso IsNumeric(editForm.TextBox2.Text) Then
                     mValueSet.BaseWidth = CInt(editForm.TextBox1.Text)
                     mValueSet.BaseHeight = CInt(editForm.TextBox2.Text)
 
@@ -613,6 +613,7 @@ Namespace Geometry
             Else
                 Return False
             End If
+            End Using
 
         End Function
 
