@@ -663,8 +663,8 @@ Namespace MakeALineGraph
             End Using
         End Function
         ''' <summary>
-        ''' In this method only _valueSets gets its own copy. MemberwiseClone leaves _dataLabels and
-        ''' _graphProgressions referring to the same objects as the source.
+        ''' In this method _valueSets, _dataLabels and _graphProgressions each get their own copy.
+        ''' MemberwiseClone alone would leave them referring to the same objects as the source.
         ''' </summary>
         Public Overrides Function Clone() As Object
             'Copy the simple variables
@@ -672,6 +672,13 @@ Namespace MakeALineGraph
 
             ''Copy the object variables
             newLineGraphs._valueSets = CType(ValueSets.Clone, MyCollections.TCollection(Of LineGraphsValueSet))
+            newLineGraphs._dataLabels = CType(DataLabels.Clone, MyCollections.TCollection(Of DataLabel))
+            newLineGraphs._graphProgressions = New GraphProgressions()
+            newLineGraphs._graphProgressions.Arc = Me.GraphProgressions.Arc
+            newLineGraphs._graphProgressions.ReverseArc = Me.GraphProgressions.ReverseArc
+            newLineGraphs._graphProgressions.Ascending = Me.GraphProgressions.Ascending
+            newLineGraphs._graphProgressions.Descending = Me.GraphProgressions.Descending
+            newLineGraphs._graphProgressions.Random = Me.GraphProgressions.Random
 
             newLineGraphs = CType(MyBase.Clone(newLineGraphs), LineGraphs)
             Return newLineGraphs
