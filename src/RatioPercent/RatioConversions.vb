@@ -274,11 +274,11 @@ Public Class RatioConversions
                     ratioValue.Fraction = New Fractions.Fraction(numerator, denominator, 0)
                     ' At most one ratio with equal numerator and denominator is kept per exercise.
                     ' A second one skips the duplicate check and is redrawn, but the draw still
-                    ' counts as an attempt.
+                    ' counts as an attempt. On the last attempt it goes through the duplicate check.
                     If ratioValue.Fraction.Numerator = ratioValue.Fraction.Denominator Then
                         If hasOneToOneRatio = False Then
                             hasOneToOneRatio = True
-                        Else
+                        ElseIf attempts < 1000 Then
                             GoTo getAnotherPartOfProblem
                         End If
                     End If
