@@ -93,10 +93,11 @@ Public Class TableDrillDivisionExercise
 
         ' Only OK replaces the values table; any other result leaves the exercise unchanged.
         If dr = DialogResult.OK Then
-            MyValuesTable = edtr.UpdateValuesTable()
-            If MyValuesTable Is Nothing Then
+            Dim updatedTable As ValuesTable = edtr.UpdateValuesTable()
+            If updatedTable Is Nothing Then
                 Return False
             End If
+            MyValuesTable = updatedTable
             ' Quotients are recomputed only after a non-Nothing table comes back, so the shown
             ' answers match the edited values.
             CalculateSolution()
