@@ -175,8 +175,8 @@ Public Class NumberPatternsExercise
     Select Case myEditor.ShowDialog()
       Case System.Windows.Forms.DialogResult.OK
         ' With an empty pattern nothing is stored and False is returned, even after OK. The check
-        ' is on the untrimmed text, so a pattern of only spaces passes and is stored as empty.
-        If myEditor.TextBox1.Text <> String.Empty Then
+        ' is on the trimmed text, so a pattern of only spaces counts as empty.
+        If myEditor.TextBox1.Text.Trim <> String.Empty Then
           ValueSet.Pattern = myEditor.TextBox1.Text.Trim
           ValueSet.Solution = myEditor.TextBox2.Text.Trim
           Return True
