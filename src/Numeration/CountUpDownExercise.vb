@@ -110,9 +110,10 @@ Public Class CountUpDownExercise : Inherits Exercise
     End Function
 
     Public Overrides Sub AcquireImageSolution(ByVal myGraphics As Graphics)
-        Dim myStringFormat As New StringFormat()
+        Using myStringFormat As New StringFormat()
         ' Zoom 1 at offset 0 with the key drawn, for the answer image.
         Me.m_table.Draw(myGraphics, 0, 0, 1, myStringFormat, True, False)
+        End Using
     End Sub
 
 #Region " Implementation of System.ICloneable "
