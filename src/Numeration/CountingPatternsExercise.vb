@@ -113,8 +113,9 @@ Namespace Numeration
 
 
         Public Overrides Sub AcquireImageSolution(ByVal myGraphics As System.Drawing.Graphics)
-            Dim myStringFormat As StringFormat = New StringFormat()
-            Me.m_table.Draw(myGraphics, 0, 0, 1, myStringFormat, True, False)
+            Using myStringFormat As StringFormat = New StringFormat()
+                Me.m_table.Draw(myGraphics, 0, 0, 1, myStringFormat, True, False)
+            End Using
         End Sub
 
         Public Overrides Function Clone() As Object
