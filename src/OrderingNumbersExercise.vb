@@ -29,6 +29,7 @@ Public Class OrderingNumbersExercise
 
         'Reset the collections
         m_labels.Clear()
+        m_answerLines.Clear()
 
         Dim label As Components.XLabel
         Dim line As Components.XLine
@@ -521,11 +522,12 @@ Public Class OrderingNumbersExercise
 
     Public Overrides Sub AcquireImageSolution(ByVal myGraphics As Graphics)
 
-        Dim stringFormat As New StringFormat
+        Using stringFormat As New StringFormat
 
         ' Drawn at the origin at zoom 1 with drawKey True, so the answer-block image always
         ' shows the sorted key.
         DrawForAnswerBlock(myGraphics, 0, 0, 1, stringFormat, True, False)
+        End Using
 
     End Sub
 
