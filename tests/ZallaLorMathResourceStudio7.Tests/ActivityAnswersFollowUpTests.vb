@@ -126,4 +126,35 @@ Public Class ActivityAnswersFollowUpTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub AnUndoneCountUpDownEditCountsFromItsOldStartAgain()
+        Dim document = NewDocumentWith("Count Up and Down")
+        Dim activity = DirectCast(ActiveElement(document), Numeration.CountUpDown)
+        Answer("CountUpDownEditor", Sub(f)
+                                        Dim editor = DirectCast(f, Numeration.CountUpDownEditor)
+                                        editor.TextBox1.Text = "500"
+                                        editor.ButtonOk.PerformClick()
+                                    End Sub)
+        Assert.True(activity.EditItem(activity.Items(0)))
+        document.RefreshActiveElementAndBuild()
+        document.Undo()
+        Dim valueSet = DirectCast(ActiveElement(document), Numeration.CountUpDown).ValueSets(0)
+        Assert.NotEqual(500, valueSet.CountFrom)
+        Assert.Equal(valueSet.CountFrom, valueSet.Values(0))
+    End Sub
+
+    <Fact>
+    Public Sub ANumberPatternEditedToSpacesKeepsItsPattern()
+        Dim activity = NewSet(Of NumberPatterns)("Number Patterns")
+        Dim exercise = DirectCast(activity.Items(0), NumberPatternsExercise)
+        Dim pattern = exercise.ValueSet.Pattern
+        Answer("NumberPatternsEditor", Sub(f)
+                                           Dim editor = DirectCast(f, NumberPatternsEditor)
+                                           editor.TextBox1.Text = "   "
+                                           editor.ButtonOk.PerformClick()
+                                       End Sub)
+        Assert.False(activity.EditItem(exercise))
+        Assert.Equal(pattern, exercise.ValueSet.Pattern)
+    End Sub
+
 End Class

@@ -179,4 +179,121 @@ Public Class ActivityFixesTests
         Assert.Equal(answers, Solutions(Reopen(Of Algebra.Inequalities)()))
     End Sub
 
+    <Fact>
+    Public Sub SimplifyingEquivalentFractionsFromRangeLowOneAreAllScaled()
+        Dim document = NewDocumentWith("Simplifying Fractions")
+        Dim activity = ActiveSet(Of SimplifyingFractions)(document)
+        activity.EquivalentFractions = True
+        activity.Denominators = "7"
+        activity.RangeLow = 1
+        activity.RangeHigh = 1
+        document.GenerateSet()
+        ' The multiplier is at least 2, so sevenths always show as fourteenths.
+        Assert.All(activity.Items.Cast(Of SimplifyingFractionsExercise)(), Sub(e) Assert.Equal(14L, e.Fraction.Denominator))
+    End Sub
+
+    <Fact>
+    Public Sub FractionsAdditionEditorRefusesADenominatorOfTwoZeros()
+        Dim activity = NewSet(Of FractionsAddition)("Fractions Addition")
+        Dim refused As Boolean
+        Answer("FractionsAdditionEditor", Sub(f)
+                                              DirectCast(f, FractionsAdditionEditor).txtDen1.Text = "00"
+                                              f.DialogResult = DialogResult.OK
+                                          End Sub)
+        Answer("MessageBoxForm", Sub(m)
+                                     refused = True
+                                     m.DialogResult = DialogResult.OK
+                                     Answer("FractionsAdditionEditor", DialogResult.Cancel)
+                                 End Sub)
+        Assert.False(activity.EditItem(activity.Items(0)))
+        Assert.True(refused)
+    End Sub
+
+    <Fact>
+    Public Sub PastedPolygonsKeepTheirOwnShapeSelection()
+        Dim document = NewDocumentWith("Polygons")
+        Dim original = ActiveSet(Of Geometry.Polygons)(document)
+        Dim active = original.PolygonItems.Cast(Of Geometry.PolygonItem)().Count(Function(p) p.Active)
+        document.PasteObject(document.CopyActiveObject(), Enumerations.PastePositionEnumeration.PasteAfter)
+        Dim pasted = ActiveSet(Of Geometry.Polygons)(document)
+        Assert.NotSame(original, pasted)
+        Answer("PolygonSelector", Sub(f)
+                                      Dim list = DirectCast(f, PolygonSelector).CheckListValues
+                                      For i = 0 To list.Items.Count - 1
+                                          list.SetItemChecked(i, i = 0)
+                                      Next
+                                      f.DialogResult = DialogResult.OK
+                                  End Sub)
+        Assert.True(pasted.EditElement1())
+        Assert.Equal(1, pasted.PolygonItems.Cast(Of Geometry.PolygonItem)().Count(Function(p) p.Active))
+        Assert.Equal(active, original.PolygonItems.Cast(Of Geometry.PolygonItem)().Count(Function(p) p.Active))
+    End Sub
+
+    <Fact>
+    Public Sub MeasuringRectanglesEditWithABlankHeightChangesNothing()
+        Dim activity = NewSet(Of Geometry.MeasuringRectangles)("Measuring Rectangles")
+        Dim height = activity.ValueSets(0).BaseHeight
+        Answer("MeasuringRectanglesEditor", Sub(f)
+                                                DirectCast(f, Geometry.MeasuringRectanglesEditor).TextBox2.Text = ""
+                                                f.DialogResult = DialogResult.OK
+                                            End Sub)
+        Assert.False(activity.EditItem(activity.Items(0)))
+        Assert.Equal(height, activity.ValueSets(0).BaseHeight)
+    End Sub
+
+    <Theory>
+    <InlineData("Make a Line Graph")>
+    <InlineData("Make a Bar Graph")>
+    Public Sub APastedGraphKeepsItsOwnProgressions(listName As String)
+        Dim document = NewDocumentWith(listName)
+        Dim original As Object = ActiveElement(document)
+        document.PasteObject(document.CopyActiveObject(), Enumerations.PastePositionEnumeration.PasteAfter)
+        Dim pasted As Object = ActiveElement(document)
+        Assert.NotSame(original, pasted)
+        Dim random As Boolean = original.GraphProgressions.Random
+        pasted.GraphProgressions.Random = Not random
+        Assert.Equal(random, original.GraphProgressions.Random)
+    End Sub
+
+    <Fact>
+    Public Sub EditingAPastedOrderingNumbersSetLeavesTheOriginalsNumbers()
+        Dim document = NewDocumentWith("Ordering Numbers")
+        Dim original = ActiveSet(Of OrderingNumbers)(document)
+        Dim numbers = original.ValueSets(0).Numbers.ToList()
+        document.PasteObject(document.CopyActiveObject(), Enumerations.PastePositionEnumeration.PasteAfter)
+        Dim pasted = ActiveSet(Of OrderingNumbers)(document)
+        Assert.NotSame(original, pasted)
+        Answer("OrderingNumbersEditor", Sub(f)
+                                            DirectCast(f, OrderingNumbersEditor).TextBoxArray(0).Text = "123"
+                                            f.DialogResult = DialogResult.OK
+                                        End Sub)
+        Assert.True(pasted.EditItem(pasted.Items(0)))
+        Assert.Equal(numbers, original.ValueSets(0).Numbers.ToList())
+    End Sub
+
+    <Fact>
+    Public Sub PercentDecimalsEditorRefusesADenominatorOfZeros()
+        Dim activity = NewSet(Of PercentDecimals)("Percent and Decimals")
+        Dim percent = activity.ValueSets(0).Percent
+        Answer("PercentDecimalsEditor", Sub(f)
+                                            DirectCast(f, PercentDecimalsEditor).txtDen1.Text = "00"
+                                            f.DialogResult = DialogResult.OK
+                                        End Sub)
+        Answer("MessageBoxForm", Sub(f)
+                                     f.DialogResult = DialogResult.OK
+                                     Answer("PercentDecimalsEditor", DialogResult.Cancel)
+                                 End Sub)
+        Assert.False(activity.EditItem(activity.Items(0)))
+        Assert.Same(percent, activity.ValueSets(0).Percent)
+    End Sub
+
+    <Fact>
+    Public Sub AnEditedOrderingNumbersExerciseKeepsOneAnswerLinePerNumber()
+        Dim activity = NewSet(Of OrderingNumbers)("Ordering Numbers")
+        Answer("OrderingNumbersEditor", DialogResult.OK)
+        Assert.True(activity.EditItem(activity.Items(0)))
+        Dim lines = GetType(OrderingNumbersExercise).GetField("m_answerLines", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Assert.Equal(activity.ValueSets(0).OrderedNumbers.Count, DirectCast(lines.GetValue(activity.Items(0)), Components.XLineCollection).Count)
+    End Sub
+
 End Class

@@ -140,4 +140,17 @@ Public Class FractionsAlgebraActivitiesTests
         Assert.Equal({"3|4", "+|", "5|6"}, shown)
     End Sub
 
+    ''' <summary>Ratio Conversions with one value in its range: every exercise still holds all its conversions.</summary>
+    <Fact>
+    Public Sub RatioConversionsWithOneValueInTheRangeFillEveryConversion()
+        Dim activity = DirectCast(AddActivity("Ratio Conversions"), RatioPercent.RatioConversions)
+        activity.RangeLow = 5
+        activity.RangeHigh = 5
+        activity.NumberOfConversions = 3
+        activity.ExerciseSetGenerate()
+        For Each valueSet As RatioPercent.RatioConversionsValueSet In activity.ValueSets
+            Assert.Equal(3, valueSet.RatioValues.Count)
+        Next
+    End Sub
+
 End Class

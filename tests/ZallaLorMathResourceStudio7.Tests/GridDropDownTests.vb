@@ -50,4 +50,54 @@ Public Class GridDropDownTests
         Assert.Equal("Typed text", DirectCast(document.AcquireActiveDataSection().AcquireActiveDataElement(), TextElement).Text)
     End Sub
 
+    ''' <summary>Mean, Median, Mode's Numbers drop-down: every box unticked, then the drop-down opened again.</summary>
+    <Fact>
+    Public Sub TheNumbersDropDownOpensAgainAfterEveryBoxIsUnticked()
+        Dim numbers As String
+        Using editor As New Properties.Editors.EditorNumbersControl With {.Numbers = "6"}
+            editor.Setup()
+            editor.CheckBox1.Checked = False
+            numbers = editor.Numbers
+        End Using
+        Using editor As New Properties.Editors.EditorNumbersControl With {.Numbers = numbers}
+            editor.Setup()
+            Assert.False(editor.CheckBox1.Checked)
+        End Using
+    End Sub
+
+    ''' <summary>Counting Money's Number of Units drop-down: the boxes stand in ascending rows, the two buttons side by side below them.</summary>
+    <Fact>
+    Public Sub TheMoneyUnitsDropDownShowsItsBoxesInOrderAboveItsButtons()
+        Using editor As New Properties.Editors.EditorMoneyUnitsControl
+            editor.CreateControl()
+            editor.PerformLayout()
+            Dim boxes = editor.TableLayoutPanel1.Controls.OfType(Of CheckBox)().OrderBy(Function(b) b.Top).ThenBy(Function(b) b.Left).ToList()
+            Assert.Equal({3, 4, 5, 6, 7, 8, 9, 10, 12, 14, 16, 20}, boxes.Select(Function(b) CInt(b.Text)).ToArray())
+            Assert.True(editor.ButtonSelectAll.Top >= boxes.Last().Bottom)
+            Assert.Equal(editor.ButtonSelectAll.Top, editor.ButtonClear.Top)
+            Assert.True(editor.ButtonClear.Left >= editor.ButtonSelectAll.Right)
+        End Using
+    End Sub
+
+    ''' <summary>Quick Facts' drop-down: Clear All unticks box 0 too.</summary>
+    <Fact>
+    Public Sub TheQuickFactsClearButtonUnticksBoxZero()
+        Using editor As New Properties.Editors.EditorQuickFactsControl With {.Values = "0|5"}
+            editor.Setup()
+            editor.ButtonClear.PerformClick()
+            Assert.False(editor.CheckBox0.Checked)
+        End Using
+    End Sub
+
+    ''' <summary>The Decimal Places drop-down shows its six toggle buttons in the order 0 to 5.</summary>
+    <Fact>
+    Public Sub TheDecimalsDropDownShowsItsButtonsInOrder()
+        Using editor As New Properties.Editors.EditorDecimalsControl
+            editor.PerformLayout()
+            Dim lefts = {editor.chk0, editor.chk1, editor.chk2, editor.chk3, editor.chk4, editor.chk5}.Select(Function(c) c.Left).ToList()
+            Assert.Equal(lefts.OrderBy(Function(x) x).ToList(), lefts)
+            Assert.Equal(6, lefts.Distinct().Count())
+        End Using
+    End Sub
+
 End Class

@@ -117,4 +117,26 @@ Public Class LayoutTests
         Assert.Equal(20, activity.Appearance.MyFont.Size)
     End Sub
 
+    ''' <summary>
+    ''' A two-column section whose column 1 set comes first in the element list: that set is numbered
+    ''' after column 0's ten exercises, so its numbering area fits two-digit numbers.
+    ''' </summary>
+    <Fact>
+    Public Sub ASetNumberedAfterTheOtherColumnHasRoomForItsNumbers()
+        Workspace.NewDocument()
+        Dim document = Workspace.ActiveDocument
+        document.AddSection(Enumerations.SectionTypeEnumeration.TwoColumn)
+        document.AcquireActiveDataSection().ActiveSegmentColumnIndex = 1
+        document.AddExerciseSetElement("Basic Addition", True, True)
+        Dim secondColumnSet = ActiveSet(document)
+        document.AcquireActiveDataSection().ActiveSegmentColumnIndex = 0
+        document.AddExerciseSetElement("Basic Addition", True, True)
+        secondColumnSet.NumberOfExercises = 5
+        ActiveSet(document).NumberOfExercises = 10
+        document.GenerateSets()
+        Dim last = secondColumnSet.Items.OfType(Of Items.Exercise)().Last()
+        Assert.Equal(15, last.ExerciseNumberValue)
+        Assert.True(last.ExerciseNumberingWidth >= MyMath.Utilities.GetStringWidth("15", secondColumnSet.Numbering.MyFont), $"width {last.ExerciseNumberingWidth}")
+    End Sub
+
 End Class

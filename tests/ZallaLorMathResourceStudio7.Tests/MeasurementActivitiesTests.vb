@@ -123,4 +123,19 @@ Public Class MeasurementActivitiesTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub APastedMetricMeasuresSetKeepsItsOwnUnits()
+        Dim document = AddSet("Metric Weights and Measures")
+        Dim original = ActiveSet(Of MetricMeasure)(document)
+        document.PasteObject(document.CopyActiveObject(), Enumerations.PastePositionEnumeration.PasteAfter)
+        Dim pasted = ActiveSet(Of MetricMeasure)(document)
+        Assert.NotSame(original, pasted)
+        Dim ticked = original.Measures(0).Units(2).Checked, litre = original.Measures(2).Units(3).Abbreviation
+        pasted.Measures(0).Units(2).Checked = Not ticked
+        pasted.LiterFormat = If(litre = "L", Enumerations.MetricLiterFormatEnumeration.Lowercase, Enumerations.MetricLiterFormatEnumeration.Uppercase)
+        pasted.ExerciseSetGenerate()
+        Assert.Equal(ticked, original.Measures(0).Units(2).Checked)
+        Assert.Equal(litre, original.Measures(2).Units(3).Abbreviation)
+    End Sub
+
 End Class

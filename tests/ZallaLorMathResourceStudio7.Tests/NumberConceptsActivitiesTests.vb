@@ -75,4 +75,29 @@ Public Class NumberConceptsActivitiesTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub SquareRootRadicandsFrom10To99StayInTheRange()
+        Dim roots = NewSet(Of Roots)("Roots")
+        roots.RangeLow = 10
+        roots.RangeHigh = 99
+        Workspace.ActiveDocument.GenerateSet()
+        For Each valueSet As RootsValueSet In roots.ValueSets
+            Assert.InRange(valueSet.Radicand, 10, 99)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub FractionNumberLinesInSixthsKeepTheirValuesWhenOpened()
+        Dim lines = NewSet(Of NumberLinesFractions)("Number Lines - Fractions")
+        lines.Denominator = 6
+        Workspace.ActiveDocument.GenerateSet()
+        For Each valueSet In lines.ValueSets
+            For Each point In valueSet.Points
+                Assert.Equal(Decimal.Round(valueSet.StartPoint + point.Position / 6D, 3), point.Value)
+            Next
+        Next
+        Dim shown = Function(s As NumberLinesFractions) s.ValueSets.SelectMany(Function(v) v.Points.Select(Function(p) p.Value.ToString())).ToList()
+        Assert.Equal(shown(lines), shown(Reopen(Of NumberLinesFractions)()))
+    End Sub
+
 End Class

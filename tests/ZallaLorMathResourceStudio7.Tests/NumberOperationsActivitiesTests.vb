@@ -153,4 +153,18 @@ Public Class NumberOperationsActivitiesTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub MixedAdvancedSubtractionsAcrossNeverGoBelowZero()
+        ' A minuend with 3 places is redrawn until the subtrahend has 3 places too, in every group.
+        Dim mixed = AddSet(Of MixedAdvancedOps)("MixedAdvancedOps",
+            Sub(s)
+                s.Operation = MixedAdvancedOps.MixedAdvancedOpsEnumerations.Subtraction
+                s.DecimalsSubtraction = "0|3"
+                s.NumberOfExercises = 200
+            End Sub)
+        For Each exercise As AdvancedSubtractionExercise In mixed.Items
+            Assert.True(exercise.NumberGroup.Solution.DecimalValue >= 0)
+        Next
+    End Sub
+
 End Class

@@ -137,4 +137,28 @@ Public Class WordProblemActivitiesTests
         Assert.Equal(shown(ConsumerMath.WagesValueSet.SolveForOption.GrossPay), shown(ConsumerMath.WagesValueSet.SolveForOption.Deductions) + shown(ConsumerMath.WagesValueSet.SolveForOption.NetPay))
     End Sub
 
+    <Fact>
+    Public Sub SubtractionPreviewTakesTheSmallerValueFromTheLarger()
+        Dim subtraction = NewActivity(Of WordProblems.ProblemsSubtraction)("WordProblems.ProblemsSubtraction")
+        Using checker As New WordProblems.ProblemsSubtractionTemplateChecker With {
+                .FirstValueRangeLow = 2, .FirstValueRangeHigh = 2, .SecondValueRangeLow = 9, .SecondValueRangeHigh = 9,
+                .NumberFormat = WordProblems.NumberFormatType.AllNumbersAsNumerals,
+                .TemplateText = "<n1> has <a1> <op> and gives <a2> away. How many are left?",
+                .ProblemNames = subtraction.ProblemNames, .ProblemObjects1 = subtraction.ProblemObjects1}
+            checker.CheckTemplate()
+            Assert.EndsWith("Answer: 7", checker.TextBoxCheck.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CompoundInterestPreviewTakesTheRateWithItsDecimals()
+        Using checker As New WordProblems.CompoundInterestTemplateChecker With {
+                .PrincipalRangeLow = 1000, .PrincipalRangeHigh = 1000, .RateRangeLow = 50, .RateRangeHigh = 50, .RateDecimals = "1",
+                .TimeRangeLow = 2, .TimeRangeHigh = 2, .CompoundingRates = CompoundingRatesEnumerations.Annually,
+                .TemplateText = "<p> at <r> for <t> earns <i>."}
+            checker.CheckTemplate()
+            Assert.EndsWith("Answer: " & FormatCurrency(102.5D, 2), checker.TextBoxCheck.Text)
+        End Using
+    End Sub
+
 End Class
