@@ -750,12 +750,7 @@ Public Class BarGraphs
         Dim set1 As BarGraphs = CType(Me.MemberwiseClone, BarGraphs)
         set1._valueSets = CType(ValueSets.Clone, TCollection(Of BarGraphsValueSet))
         set1._dataLabels = CType(DataLabels.Clone, TCollection(Of DataLabel))
-        set1._graphProgressions = New GraphProgressions
-        set1._graphProgressions.Arc = Me.GraphProgressions.Arc
-        set1._graphProgressions.ReverseArc = Me.GraphProgressions.ReverseArc
-        set1._graphProgressions.Ascending = Me.GraphProgressions.Ascending
-        set1._graphProgressions.Descending = Me.GraphProgressions.Descending
-        set1._graphProgressions.Random = Me.GraphProgressions.Random
+        set1._graphProgressions = GraphProgressions.Clone
         set1 = CType(MyBase.Clone(set1), BarGraphs)
         Return set1
     End Function

@@ -141,6 +141,11 @@ Namespace MakeABarGraph
             Return True
         End Function
 
+        ''' <summary>A copy with the same five flags; the flags are values, so it shares nothing.</summary>
+        Public Function Clone() As GraphProgressions
+            Return CType(Me.MemberwiseClone, GraphProgressions)
+        End Function
+
     End Class
 
     Public Class DataLabel

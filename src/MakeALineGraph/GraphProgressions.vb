@@ -136,6 +136,10 @@ Public Class GraphProgressions
     Public Overloads Function ReadProperties(ByVal navigator As System.Xml.XPath.XPathNavigator) As Boolean
         Return True
     End Function
+    ''' <summary>A copy with the same five flags; the flags are values, so it shares nothing.</summary>
+    Public Function Clone() As GraphProgressions
+        Return CType(MemberwiseClone(), GraphProgressions)
+    End Function
 #End Region
 
 #Region "Internal IDisposable Implementation"

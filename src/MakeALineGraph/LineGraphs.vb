@@ -673,12 +673,7 @@ Namespace MakeALineGraph
             ''Copy the object variables
             newLineGraphs._valueSets = CType(ValueSets.Clone, MyCollections.TCollection(Of LineGraphsValueSet))
             newLineGraphs._dataLabels = CType(DataLabels.Clone, MyCollections.TCollection(Of DataLabel))
-            newLineGraphs._graphProgressions = New GraphProgressions()
-            newLineGraphs._graphProgressions.Arc = Me.GraphProgressions.Arc
-            newLineGraphs._graphProgressions.ReverseArc = Me.GraphProgressions.ReverseArc
-            newLineGraphs._graphProgressions.Ascending = Me.GraphProgressions.Ascending
-            newLineGraphs._graphProgressions.Descending = Me.GraphProgressions.Descending
-            newLineGraphs._graphProgressions.Random = Me.GraphProgressions.Random
+            newLineGraphs._graphProgressions = GraphProgressions.Clone
 
             newLineGraphs = CType(MyBase.Clone(newLineGraphs), LineGraphs)
             Return newLineGraphs
