@@ -68,44 +68,34 @@ Public Class FractionsAdditionEditor
 	''' </summary>
 	Private Function IsValidEdit() As Boolean
 
-		If Not IsBlankOrWholeNumber(txtWhl1.Text) Then
+		If txtWhl1.Text <> "" AndAlso Not MyMath.Utilities.IsWholeNumber(txtWhl1.Text, 0) Then
 			InvalidMessage(Me.txtWhl1)
 			Return False
 		End If
-		If Not IsPositiveWholeNumber(txtNum1.Text) Then
+		If Not MyMath.Utilities.IsWholeNumber(txtNum1.Text, 1) Then
 			InvalidMessage(Me.txtNum1)
 			Return False
 		End If
-		If Not IsPositiveWholeNumber(txtDen1.Text) Then
+		If Not MyMath.Utilities.IsWholeNumber(txtDen1.Text, 1) Then
 			InvalidMessage(Me.txtDen1)
 			Return False
 		End If
 
-		If Not IsBlankOrWholeNumber(txtWhl2.Text) Then
+		If txtWhl2.Text <> "" AndAlso Not MyMath.Utilities.IsWholeNumber(txtWhl2.Text, 0) Then
 			InvalidMessage(Me.txtWhl2)
 			Return False
 		End If
-		If Not IsPositiveWholeNumber(txtNum2.Text) Then
+		If Not MyMath.Utilities.IsWholeNumber(txtNum2.Text, 1) Then
 			InvalidMessage(Me.txtNum2)
 			Return False
 		End If
-		If Not IsPositiveWholeNumber(txtDen2.Text) Then
+		If Not MyMath.Utilities.IsWholeNumber(txtDen2.Text, 1) Then
 			InvalidMessage(Me.txtDen2)
 			Return False
 		End If
 
 		Return True
 
-	End Function
-
-	Private Shared Function IsPositiveWholeNumber(text As String) As Boolean
-		Dim value As Integer
-		Return Integer.TryParse(text, System.Globalization.NumberStyles.None, System.Globalization.CultureInfo.InvariantCulture, value) AndAlso value > 0
-	End Function
-
-	Private Shared Function IsBlankOrWholeNumber(text As String) As Boolean
-		Dim value As Integer
-		Return text = "" OrElse Integer.TryParse(text, System.Globalization.NumberStyles.None, System.Globalization.CultureInfo.InvariantCulture, value)
 	End Function
 
 	Private Shared Sub InvalidMessage(txtBox As TextBox)

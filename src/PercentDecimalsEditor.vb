@@ -65,23 +65,18 @@ Public Class PercentDecimalsEditor
     ''' An empty whole-number box is allowed because an empty box becomes 0 when read.
     ''' </summary>
     Private Function IsValidEdit() As Boolean
-        If Not IsWholeNumber(txtNum1.Text, 1) Then
+        If Not MyMath.Utilities.IsWholeNumber(txtNum1.Text, 1) Then
             InvalidMessage(txtNum1)
             Return False
-        ElseIf Not IsWholeNumber(txtDen1.Text, 1) Then
+        ElseIf Not MyMath.Utilities.IsWholeNumber(txtDen1.Text, 1) Then
             InvalidMessage(txtDen1)
             Return False
-        ElseIf txtWhl1.Text <> "" AndAlso Not IsWholeNumber(txtWhl1.Text, 0) Then
+        ElseIf txtWhl1.Text <> "" AndAlso Not MyMath.Utilities.IsWholeNumber(txtWhl1.Text, 0) Then
             InvalidMessage(txtWhl1)
             Return False
         End If
 
         Return True
-    End Function
-
-    Private Shared Function IsWholeNumber(ByVal text As String, ByVal minimum As Integer) As Boolean
-        Dim value As Integer
-        Return Integer.TryParse(text, System.Globalization.NumberStyles.None, System.Globalization.CultureInfo.InvariantCulture, value) AndAlso value >= minimum
     End Function
 
     Private Shared Sub InvalidMessage(ByVal txtBox As TextBox)

@@ -1537,6 +1537,12 @@ Module Utilities
     End If
   End Function
 
+  ' Check if String is a whole number of at least minimum, in digits only: no sign, spaces or grouping.
+  Public Function IsWholeNumber(ByVal text As String, ByVal minimum As Integer) As Boolean
+    Dim value As Integer
+    Return Integer.TryParse(text, NumberStyles.None, CultureInfo.InvariantCulture, value) AndAlso value >= minimum
+  End Function
+
   ' Check if String Is an Integer
   Public Function IsInteger(ByVal value As Char) As Boolean
     Dim returnInt As Integer
