@@ -811,9 +811,9 @@ Module StringUtilities
 
         Dim myRichTextBox As RichTextBox = Nothing
         Dim myPoint As Point
-        Dim charIndex, previousCharIndex As Integer
-        Dim text1 As String
-        Dim text2 As Integer
+        Dim charIndex, previousRowIndex As Integer
+        Dim lineText As String
+        Dim lineStart As Integer
         Dim lineArray As New ArrayList
         Dim y As Integer
 
@@ -838,7 +838,7 @@ Module StringUtilities
             ' foot of the last character's line. Rows below that height are never scanned.
             m_myRichTextBoxHeight = myRichTextBox.GetPositionFromCharIndex(myRichTextBox.TextLength - 1).Y + myRichTextBox.Font.Height
             myRichTextBox.Height = m_myRichTextBoxHeight
-            text1 = String.Empty
+            lineText = String.Empty
 
             'Walk through a loop getting each line of text and saving it to an arraylist
             For y = 0 To myRichTextBox.ClientRectangle.Height
@@ -847,22 +847,22 @@ Module StringUtilities
                 charIndex = myRichTextBox.GetCharIndexFromPosition(myPoint)
                 'Find the row that the char at that index is in.
                 Dim rowIndex As Integer = myRichTextBox.GetLineFromCharIndex(charIndex)
-                If rowIndex <> previousCharIndex Then
-                    previousCharIndex = rowIndex
-                    ' text2 is the start index of the line being collected. The line runs to
+                If rowIndex <> previousRowIndex Then
+                    previousRowIndex = rowIndex
+                    ' lineStart is the start index of the line being collected. The line runs to
                     ' just before the new row's first character, so trailing spaces and line
                     ' breaks stay with the line they end. It is cut from Text: Mono's Select
                     ' selects nothing when it starts where the last selection ended.
-                    text1 = myRichTextBox.Text.Substring(text2, charIndex - text2)
-                    text2 = charIndex
-                    lineArray.Add(CStr(text1.Clone))
+                    lineText = myRichTextBox.Text.Substring(lineStart, charIndex - lineStart)
+                    lineStart = charIndex
+                    lineArray.Add(CStr(lineText.Clone))
                 End If
 
             Next y
 
             'Add last line
-            text1 = myRichTextBox.Text.Substring(text2)
-            lineArray.Add(CStr(text1.Clone))
+            lineText = myRichTextBox.Text.Substring(lineStart)
+            lineArray.Add(CStr(lineText.Clone))
 
             Return lineArray
 
