@@ -381,8 +381,8 @@ Module RichTextUtilities
         Dim textLineStartPosition As Integer
         Dim textLineStart As Integer
         Dim pointLine As Integer
-        Dim texLineSelectionAndLength As TextLineStartAndLength
-        Dim TextLineStartAndLenghts As New TCollection(Of TextLineStartAndLength)
+        Dim lineStartAndLength As TextLineStartAndLength
+        Dim lineStartsAndLengths As New TCollection(Of TextLineStartAndLength)
 
         ' Mono adds an empty paragraph at each trip through Rtf, raises no ContentsResized (so the
         ' box is sized here from where its text ends) and reads no selection that starts on a
@@ -403,23 +403,23 @@ Module RichTextUtilities
 
             If Not pointLine = lastLineIndex Then
                 lastLineIndex = pointLine
-                texLineSelectionAndLength = New TextLineStartAndLength
-                texLineSelectionAndLength.SelectionStart = textLineStart
-                texLineSelectionAndLength.SelectionLength = textLineStartPosition - textLineStart
+                lineStartAndLength = New TextLineStartAndLength
+                lineStartAndLength.SelectionStart = textLineStart
+                lineStartAndLength.SelectionLength = textLineStartPosition - textLineStart
                 textLineStart = textLineStartPosition
-                TextLineStartAndLenghts.Add(texLineSelectionAndLength)
+                lineStartsAndLengths.Add(lineStartAndLength)
             End If
         Next
 
         ' The last line always runs to the end of the text, so the result has at least one entry.
         ' Empty text gives a single entry of length 0.
-        texLineSelectionAndLength = New TextLineStartAndLength
-        texLineSelectionAndLength.SelectionStart = textLineStart
-        texLineSelectionAndLength.SelectionLength = myRichTextBox.TextLength - textLineStart
-        TextLineStartAndLenghts.Add(texLineSelectionAndLength)
+        lineStartAndLength = New TextLineStartAndLength
+        lineStartAndLength.SelectionStart = textLineStart
+        lineStartAndLength.SelectionLength = myRichTextBox.TextLength - textLineStart
+        lineStartsAndLengths.Add(lineStartAndLength)
         myRichTextBox.WordWrap = False
 
-        Return TextLineStartAndLenghts
+        Return lineStartsAndLengths
 
     End Function
 
