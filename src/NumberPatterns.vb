@@ -60,12 +60,12 @@ Public Class NumberPatterns
 
     If propGrid Is Nothing Then Throw New ArgumentNullException(NameOf(propGrid))
 
-    Dim PropGroub As PropertyEnumerator = Nothing
+    Dim propGroup As PropertyEnumerator = Nothing
     Dim header As PropertyEnumerator = Nothing
 
-    PropGroub = GetInitialProperties(propGrid)
+    propGroup = GetInitialProperties(propGrid)
 
-    header = propGrid.AppendProperty(PropGroub, 3, "Level of Difficulty", Me, "Difficulty", "")
+    header = propGrid.AppendProperty(propGroup, 3, "Level of Difficulty", Me, "Difficulty", "")
     header.Property.Feel = propGrid.GetRegisteredFeel("radiobutton")
     header.Property.Value.Look = New PropertyRadioButtonLook
     ' One row for each displayed option of the radio-button list.
@@ -73,7 +73,7 @@ Public Class NumberPatterns
     header.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
     header.Property.Comment = "Sets the level of difficulty of the patterns."
 
-    header = propGrid.AppendProperty(PropGroub, 3, "Decimals", Me, "Decimals", "")
+    header = propGrid.AppendProperty(propGroup, 3, "Decimals", Me, "Decimals", "")
     header.Property.Feel = propGrid.GetRegisteredFeel("radiobutton")
     header.Property.Value.Look = New PropertyRadioButtonLook
     header.Property.HeightMultiplier = header.Property.Value.GetDisplayedValues.Length
@@ -123,14 +123,14 @@ Public Class NumberPatterns
     Dim attempt As Integer
     Dim duplicate As Boolean
 
-    Dim declimals As Boolean
+    Dim isDecimals As Boolean
     Dim decmixed As Boolean
 
     Select Case Decimals
       Case NumberPatternsDecimalsEnumeration.NoDecimals
-        declimals = False
+        isDecimals = False
       Case NumberPatternsDecimalsEnumeration.Decimals
-        declimals = True
+        isDecimals = True
       Case NumberPatternsDecimalsEnumeration.Mixed
         decmixed = True
 
@@ -166,16 +166,16 @@ Public Class NumberPatterns
         ' exercise, so a redrawn duplicate may come back with different settings. Next(2) yields 0
         ' or 1, which CBool maps to False or True.
         If decmixed Then
-          declimals = CBool(FormWorkspace.MyRandom.Next(2))
+          isDecimals = CBool(FormWorkspace.MyRandom.Next(2))
         End If
         If difmixed Then
           difficult = CBool(FormWorkspace.MyRandom.Next(2))
         End If
 
         If difficult Then
-          GetDifficultPattern(pattern, solution, declimals)
+          GetDifficultPattern(pattern, solution, isDecimals)
         Else
-          GetEasyPattern(pattern, solution, declimals)
+          GetEasyPattern(pattern, solution, isDecimals)
         End If
 
         ' Only the seven shown terms are compared, so two exercises with equal terms but different
