@@ -441,8 +441,8 @@ Public Class MixedAdvancedOps
         Dim addend2Low As Long = Addend2.RangeLow
         Dim addend1High As Long = Addend1.RangeHigh
         Dim addend2High As Long = Addend2.RangeHigh
-        Dim addend1Distibution As DistributionEnumeration = Addend1.Distribution
-        Dim addend2Distibution As DistributionEnumeration = Addend2.Distribution
+        Dim addend1Distribution As DistributionEnumeration = Addend1.Distribution
+        Dim addend2Distribution As DistributionEnumeration = Addend2.Distribution
         Dim groupList As New TCollection(Of MyMath.NumberGroup)
 
         addend1Low = MyMath.NumberSet.CheckMinValue(addend1Low, addend1High)
@@ -468,8 +468,8 @@ Public Class MixedAdvancedOps
                 ' Up to 51 draws are made. If every draw duplicates an earlier pair, the last
                 ' one is kept anyway, so duplicates can still reach the worksheet;
                 ' GenerateNewData counts them afterwards.
-                number1.GeneratedValue = GetRandomLong(addend1Low, addend1High, addend1Distibution, addend1Ranges)
-                number2.GeneratedValue = GetRandomLong(addend2Low, addend2High, addend2Distibution, addend2Ranges)
+                number1.GeneratedValue = GetRandomLong(addend1Low, addend1High, addend1Distribution, addend1Ranges)
+                number2.GeneratedValue = GetRandomLong(addend2Low, addend2High, addend2Distribution, addend2Ranges)
                 If IsDuplicate(myGroup, groupList) = False Then Exit For
             Next
 
@@ -485,8 +485,8 @@ Public Class MixedAdvancedOps
         Dim subtrahend2Low As Long = Subtrahend.RangeLow
         Dim minuend1High As Long = Minuend.RangeHigh
         Dim subtrahend2High As Long = Subtrahend.RangeHigh
-        Dim minuend1Distibution As DistributionEnumeration = Minuend.Distribution
-        Dim subtrahend2Distibution As DistributionEnumeration = Subtrahend.Distribution
+        Dim minuend1Distribution As DistributionEnumeration = Minuend.Distribution
+        Dim subtrahend2Distribution As DistributionEnumeration = Subtrahend.Distribution
         Dim groupList As New TCollection(Of MyMath.NumberGroup)
 
         ' CInt narrows the Long result before it is widened back, so the checked low values
@@ -543,7 +543,7 @@ Public Class MixedAdvancedOps
                         ' When Minuend.Round is set, the minuend is compared after
                         ' RoundToHighestValue, the same call SetRounding later applies to it.
                         ' The subtrahend is compared as generated.
-                        number1.GeneratedValue = GetRandomLong(minuend1Low, minuend1High, minuend1Distibution, minuend1Ranges)
+                        number1.GeneratedValue = GetRandomLong(minuend1Low, minuend1High, minuend1Distribution, minuend1Ranges)
                         Dim value1 As Long
 
                         'Chceck whether rounding is necessary.
@@ -553,7 +553,7 @@ Public Class MixedAdvancedOps
                             value1 = number1.GeneratedValue
                         End If
 
-                        number2.GeneratedValue = GetRandomLong(subtrahend2Low, subtrahend2High, subtrahend2Distibution, subtrahend2Ranges)
+                        number2.GeneratedValue = GetRandomLong(subtrahend2Low, subtrahend2High, subtrahend2Distribution, subtrahend2Ranges)
 
                         'Determine whether the difference is negative.
                         If value1 - number2.GeneratedValue >= 0 Then Exit For
@@ -569,8 +569,8 @@ Public Class MixedAdvancedOps
                         End If
                     Next
                 Else
-                    number1.GeneratedValue = GetRandomLong(minuend1Low, minuend1High, minuend1Distibution, minuend1Ranges)
-                    number2.GeneratedValue = GetRandomLong(subtrahend2Low, subtrahend2High, subtrahend2Distibution, subtrahend2Ranges)
+                    number1.GeneratedValue = GetRandomLong(minuend1Low, minuend1High, minuend1Distribution, minuend1Ranges)
+                    number2.GeneratedValue = GetRandomLong(subtrahend2Low, subtrahend2High, subtrahend2Distribution, subtrahend2Ranges)
                 End If
                 If IsDuplicate(myGroup, groupList) = False Then Exit For
 
@@ -589,8 +589,8 @@ Public Class MixedAdvancedOps
         Dim multiplier2Low As Long = Multiplier.RangeLow
         Dim multiplicand1High As Long = Multiplicand.RangeHigh
         Dim multiplier2High As Long = Multiplier.RangeHigh
-        Dim multiplicand1Distibution As DistributionEnumeration = Multiplicand.Distribution
-        Dim multiplier2Distibution As DistributionEnumeration = Multiplier.Distribution
+        Dim multiplicand1Distribution As DistributionEnumeration = Multiplicand.Distribution
+        Dim multiplier2Distribution As DistributionEnumeration = Multiplier.Distribution
         Dim groupList As New TCollection(Of MyMath.NumberGroup)
 
         multiplicand1Low = MyMath.NumberSet.CheckMinValue(multiplicand1Low, multiplicand1High)
@@ -614,8 +614,8 @@ Public Class MixedAdvancedOps
 
             'Loop to prevent duplicates.
             For n As Integer = 0 To 50
-                number1.GeneratedValue = GetRandomLong(multiplicand1Low, multiplicand1High, multiplicand1Distibution, multiplicand1Ranges)
-                number2.GeneratedValue = GetRandomLong(multiplier2Low, multiplier2High, multiplier2Distibution, multiplier2Ranges)
+                number1.GeneratedValue = GetRandomLong(multiplicand1Low, multiplicand1High, multiplicand1Distribution, multiplicand1Ranges)
+                number2.GeneratedValue = GetRandomLong(multiplier2Low, multiplier2High, multiplier2Distribution, multiplier2Ranges)
                 If IsDuplicate(myGroup, groupList) = False Then Exit For
             Next
 
@@ -631,8 +631,8 @@ Public Class MixedAdvancedOps
         Dim divisor2Low As Long = Divisor.RangeLow
         Dim dividend1High As Long = Dividend.RangeHigh
         Dim divisor2High As Long = Divisor.RangeHigh
-        Dim dividend1Distibution As DistributionEnumeration = Dividend.Distribution
-        Dim divisor2Distibution As DistributionEnumeration = Divisor.Distribution
+        Dim dividend1Distribution As DistributionEnumeration = Dividend.Distribution
+        Dim divisor2Distribution As DistributionEnumeration = Divisor.Distribution
         Dim groupList As New TCollection(Of MyMath.NumberGroup)
 
         dividend1Low = MyMath.NumberSet.CheckMinValue(dividend1Low, dividend1High)
@@ -655,8 +655,8 @@ Public Class MixedAdvancedOps
 
             'Loop to prevent duplicates.
             For n As Integer = 0 To 50
-                number1.GeneratedValue = GetRandomLong(dividend1Low, dividend1High, dividend1Distibution, dividend1Ranges)
-                number2.GeneratedValue = GetRandomLong(divisor2Low, divisor2High, divisor2Distibution, divisor2Ranges)
+                number1.GeneratedValue = GetRandomLong(dividend1Low, dividend1High, dividend1Distribution, dividend1Ranges)
+                number2.GeneratedValue = GetRandomLong(divisor2Low, divisor2High, divisor2Distribution, divisor2Ranges)
                 ' A zero drawn for either number becomes 1, so no exercise divides by zero or
                 ' has a zero dividend. The substitution happens before the duplicate check, so
                 ' pairs are compared with their final values. A divisor range of 0 to 1
