@@ -395,9 +395,9 @@ Public Class MyLightColorDrawManager
     Public Overrides Sub DrawSubCategoryLabelBackground(graphics As System.Drawing.Graphics, labelRectX As Integer, rect As System.Drawing.Rectangle, enumSelf As VisualHint.SmartPropertyGrid.PropertyEnumerator)
         Dim bLightDraw As Boolean = True
 
-        Dim amigo As Rectangle
-        amigo = Rectangle.Intersect(Grid.TransformRectIfRTL(rect), Rectangle.Round(graphics.ClipBounds))
-        If amigo.IsEmpty Then
+        Dim fillRect As Rectangle
+        fillRect = Rectangle.Intersect(Grid.TransformRectIfRTL(rect), Rectangle.Round(graphics.ClipBounds))
+        If fillRect.IsEmpty Then
             Return
         End If
 
@@ -412,19 +412,19 @@ Public Class MyLightColorDrawManager
         Dim signRect As Rectangle
 
         innerLeft = enumSelf.Property.ParentGrid.GlobalTextMargin
-        amigo = rect
+        fillRect = rect
         signRect = enumSelf.Property.GetSignRect(rect, enumSelf)
 
         If signRect <> Rectangle.Empty Then
             ' The start X is a Double that is rounded to even when stored. The gradient begins
             ' half a margin past the sign, or past the label column's left edge when the row has
             ' no sign, and runs to the row's right edge.
-            amigo.X = signRect.Right + (innerLeft / 2)
+            fillRect.X = signRect.Right + (innerLeft / 2)
         Else
-            amigo.X = innerLabelRect.Left + (innerLeft / 2)
+            fillRect.X = innerLabelRect.Left + (innerLeft / 2)
         End If
-        amigo.Width = rect.Right - amigo.Left
-        amigo = Grid.TransformRectIfRTL(amigo)
+        fillRect.Width = rect.Right - fillRect.Left
+        fillRect = Grid.TransformRectIfRTL(fillRect)
 
         Dim brush As Brush
         If enumSelf.Property.Selected Then
@@ -432,12 +432,12 @@ Public Class MyLightColorDrawManager
             brush = New SolidBrush(If(Grid.GridContainsFocus, Grid.SelectedBackColor, Grid.SelectedNotFocusedBackColor))
         Else
             If Me.Grid.RightToLeft = RightToLeft.Yes Then
-                brush = New System.Drawing.Drawing2D.LinearGradientBrush(amigo, _subCategoryBkgColor2, _subCategoryBkgColor1, 0.0F)
+                brush = New System.Drawing.Drawing2D.LinearGradientBrush(fillRect, _subCategoryBkgColor2, _subCategoryBkgColor1, 0.0F)
             Else
-                brush = New System.Drawing.Drawing2D.LinearGradientBrush(amigo, _subCategoryBkgColor1, _subCategoryBkgColor2, 0.0F)
+                brush = New System.Drawing.Drawing2D.LinearGradientBrush(fillRect, _subCategoryBkgColor1, _subCategoryBkgColor2, 0.0F)
             End If
         End If
-        graphics.FillRectangle(brush, amigo)
+        graphics.FillRectangle(brush, fillRect)
         brush.Dispose()
     End Sub
 
