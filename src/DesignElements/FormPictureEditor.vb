@@ -78,8 +78,8 @@ Public Class FormPictureEditor
         Me.Height = FormWorkspace.AppSettings.MyLocationSize.PictureEditorLocationSize.Height
         Me.Left = FormWorkspace.AppSettings.MyLocationSize.PictureEditorLocationSize.Left
         Me.Top = FormWorkspace.AppSettings.MyLocationSize.PictureEditorLocationSize.Top
-        Dim splitterRato As Single = FormWorkspace.AppSettings.MyLocationSize.PictureEditorLocationSize.SplitterRatio2
-        SplitPanel1.SizeInfo.RelativeRatio = New SizeF(splitterRato, 0.0F)
+        Dim splitterRatio As Single = FormWorkspace.AppSettings.MyLocationSize.PictureEditorLocationSize.SplitterRatio2
+        SplitPanel1.SizeInfo.RelativeRatio = New SizeF(splitterRatio, 0.0F)
         AddHandlers()
         AddScreenTipsAndShortcuts()
         AddImageEditorScreenTips()
@@ -295,7 +295,7 @@ Public Class FormPictureEditor
 
     End Sub
 
-    Private Sub DoResizeCanvas(width As Integer, height As Integer, imageAlignemnt As ContentAlignment, background As Color)
+    Private Sub DoResizeCanvas(width As Integer, height As Integer, imageAlignment As ContentAlignment, background As Color)
 
         Dim adjustmentFactor As Decimal = GetAdjustmentFactor()
 
@@ -304,7 +304,7 @@ Public Class FormPictureEditor
 
         m_shadowImageSize = New System.Drawing.Size(adjustedWidth, adjustedHeight)
         m_displayImageSize = New System.Drawing.Size(width, height)
-        Me.ShadowImageEditor.ImageEditorElement.ResizeCanvas(adjustedWidth, adjustedHeight, imageAlignemnt, background)
+        Me.ShadowImageEditor.ImageEditorElement.ResizeCanvas(adjustedWidth, adjustedHeight, imageAlignment, background)
 
     End Sub
 
