@@ -464,31 +464,31 @@ Public Class MyWordProblems
                 template.ProcessQuestion()
                 valueSet.QuestionText = template.QuestionText
 
-                Dim part1 As String = String.Empty
-                Dim part2 As String = String.Empty
-                Dim part3 As String = String.Empty
-                Dim part4 As String = String.Empty
-                Dim part5 As String = String.Empty
+                Dim answer As String = String.Empty
+                Dim formulaError As String = String.Empty
+                Dim solution As String = String.Empty
+                Dim solutionFormatted As String = String.Empty
+                Dim answerTagError As String = String.Empty
 
                 ' A blank formula gives the answer text "No formula." and leaves no numeric
                 ' solution.
                 If template.Formula.Trim = String.Empty Then
-                    part2 = "No formula."
+                    formulaError = "No formula."
                 Else
                     template.ParseAnswerTags()
                     template.Solution = template.CalculateSolutionAsString(formula)
 
                     If template.Solution.Trim = String.Empty Then
-                        part2 = "Formula has error(s)."
+                        formulaError = "Formula has error(s)."
                     Else
                         ' A solution that starts with "#" is treated as an error, and the text
                         ' after the "#" is shown as the answer. The Substring call is reached only
                         ' after the trimmed solution has been checked as non-empty.
                         If template.Solution.Trim.Substring(0, 1) = "#" Then
-                            part2 = template.Solution.Trim.Substring(1) ' Assuming here that an error message will follow #.
+                            formulaError = template.Solution.Trim.Substring(1) ' Assuming here that an error message will follow #.
                         Else
-                            part3 = template.Solution.Trim
-                            part4 = WordProblemsUtilities.NumberValueToWords(template.Solution.Trim, Me.NumberFormat)
+                            solution = template.Solution.Trim
+                            solutionFormatted = WordProblemsUtilities.NumberValueToWords(template.Solution.Trim, Me.NumberFormat)
                         End If
                     End If
 
@@ -496,10 +496,10 @@ Public Class MyWordProblems
                     ' when there is both an answer tag and a numeric solution.
                     If template.AnswerTags.Count = 0 Then
                         ' The answer tag is missing.
-                        part5 = "Answer tag <ans> missing."
+                        answerTagError = "Answer tag <ans> missing."
                     Else
-                        If part3.Trim <> String.Empty Then
-                            template.ProcessAnswer(part3, part4, problemObject1Singular)
+                        If solution.Trim <> String.Empty Then
+                            template.ProcessAnswer(solution, solutionFormatted, problemObject1Singular)
                         End If
                     End If
                 End If
@@ -507,18 +507,18 @@ Public Class MyWordProblems
                 ' Answer text priority: a formula error comes first, then a missing answer tag,
                 ' and only then the processed answer. SolutionValue stays empty whenever the
                 ' formula produced no numeric solution.
-                If part2.Trim <> String.Empty Then
+                If formulaError.Trim <> String.Empty Then
                     ' There's an error with the formula
-                    part1 &= part2
-                ElseIf part5.Trim <> String.Empty Then
+                    answer &= formulaError
+                ElseIf answerTagError.Trim <> String.Empty Then
                     ' There's an error with the answer template
-                    part1 &= part5
+                    answer &= answerTagError
                 Else
-                    part1 &= template.AnswerText
+                    answer &= template.AnswerText
                 End If
 
-                valueSet.SolutionValue = part3
-                valueSet.AnswerText = part1
+                valueSet.SolutionValue = solution
+                valueSet.AnswerText = answer
 
                 If IsDuplicate(valueSet) = False Then
                     ' Test passed, so exit loop
