@@ -118,7 +118,7 @@ Public Class OrderingNumbersValueSet
     Public Sub Copy(ByVal target As TCollection(Of Decimal))
         Dim tempValue As Decimal
         For i As Integer = 0 To target.Count - 1
-            tempValue = CDec(target(i))
+            tempValue = target(i)
             Numbers.Add(tempValue)
         Next
     End Sub
@@ -132,8 +132,8 @@ Public Class OrderingNumbersValueSet
             Return False
         End If
         For i As Integer = 0 To target.Count - 1
-            targetValue = CDec(target(i))
-            value = CDec(Numbers(i))
+            targetValue = target(i)
+            value = Numbers(i)
             If targetValue <> value Then
                 Return False
             End If

@@ -634,11 +634,11 @@ Module StringUtilities
                 Else
                     hyphen = " "
                 End If
-                Return tensPlace(tensDigit) & hyphen & NumberToWords(CInt(number Mod 10))
+                Return tensPlace(tensDigit) & hyphen & NumberToWords(number Mod 10)
             Case 100 To 999
-                Return NumberToWords(CInt(number \ 100)) & "hundred " & NumberToWords(CInt(number Mod 100))
+                Return NumberToWords(number \ 100) & "hundred " & NumberToWords(number Mod 100)
             Case 1000 To 999999
-                Return NumberToWords(CInt(number \ 1000)) & "thousand " & NumberToWords(CInt(number Mod 1000))
+                Return NumberToWords(number \ 1000) & "thousand " & NumberToWords(number Mod 1000)
         End Select
 
         'could be modified for larger numbers (million, trillion), or other units
