@@ -252,7 +252,7 @@ Public Class PercentBasic : Inherits ExerciseSet
         ' on a value set. Each update draws a new choice per exercise.
         vs.HiddenValue = FormWorkspace.MyRandom.Next(3)
       Else
-        vs.HiddenValue = CType(Me.HiddenValue, PercentBasicHiddenValueType)
+        vs.HiddenValue = Me.HiddenValue
       End If
     Next
   End Sub
