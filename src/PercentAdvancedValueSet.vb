@@ -135,8 +135,7 @@ Public Class PercentAdvancedValueSet
     End Function
 
     Public Function AcquireFormattedPercent() As String
-        Dim myPercent As String = Utilities.NumberToCurrentCultureFormat(Percent) & "%"
-        Return myPercent
+        Return Utilities.NumberToCurrentCultureFormat(Percent) & "%"
     End Function
 
     Public Function AcquireFormattedSolution() As String

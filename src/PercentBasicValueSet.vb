@@ -212,8 +212,7 @@ Public Class PercentBasicValueSet
     ''' <returns></returns>
     Public Function Clone() As Object Implements System.ICloneable.Clone
         ' Every field is a value type, so MemberwiseClone already gives a fully independent copy.
-        Dim newValueSet As PercentBasicValueSet = MemberwiseClone()
-        Return newValueSet
+        Return MemberwiseClone()
     End Function
 #End Region    ' Clone
 End Class

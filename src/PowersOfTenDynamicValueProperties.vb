@@ -30,8 +30,7 @@ Public Class PowersOfTenDynamicValueProperties
 	Public Function Clone() As Object Implements ICloneable.Clone
 		' MemberwiseClone is enough for an independent copy because every property is a value type
 		' or an immutable String.
-		Dim myClone As PowersOfTenDynamicValueProperties = MemberwiseClone()
-		Return myClone
+		Return MemberwiseClone()
 	End Function
 
 	''' <summary>

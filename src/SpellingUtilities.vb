@@ -122,8 +122,7 @@ Module SpellingUtilities
     Public Function GetUserDictionaryFilePath() As String
         ' A fixed file name under the application data folder. It is shared by the dialog,
         ' spell-as-you-type and both checkers.
-        Dim myUserDictionaryFilePath As String = FileUtilities.AcquireApplicationDataPath() & "\user.dict"
-        Return myUserDictionaryFilePath
+        Return FileUtilities.AcquireApplicationDataPath() & "\user.dict"
     End Function
 
     ''' <summary>
