@@ -84,10 +84,10 @@ Public Class MixedBasicOps
             numberGroup.Numbers.Add(number2)
             For iterations As Integer = 0 To 1000
                 Select Case numberGroup.Operation
-                    Case 0
+                    Case MyMath.OperationEnumeration.Addition
                         number1.GeneratedValue = DrawValue(Addend1.RangeLow, Addend1.RangeHigh, Addend1.Distribution)
                         number2.GeneratedValue = DrawValue(Addend2.RangeLow, Addend2.RangeHigh, Addend2.Distribution)
-                    Case 1
+                    Case MyMath.OperationEnumeration.Subtraction
                         number1.GeneratedValue = DrawValue(Minuend.RangeLow, Minuend.RangeHigh, Minuend.Distribution)
                         number2.GeneratedValue = DrawValue(Subtrahend.RangeLow, Subtrahend.RangeHigh, Subtrahend.Distribution)
                         If number1.GeneratedValue < number2.GeneratedValue Then
@@ -95,10 +95,10 @@ Public Class MixedBasicOps
                             number2.GeneratedValue = number1.GeneratedValue
                             number1.GeneratedValue = larger
                         End If
-                    Case 2
+                    Case MyMath.OperationEnumeration.Multiplication
                         number1.GeneratedValue = DrawValue(Multiplicand.RangeLow, Multiplicand.RangeHigh, Multiplicand.Distribution)
                         number2.GeneratedValue = DrawValue(Multiplier.RangeLow, Multiplier.RangeHigh, Multiplier.Distribution)
-                    Case 3
+                    Case MyMath.OperationEnumeration.Division
                         ' As in BasicDivision: the divisor first, then the dividend made from a quotient.
                         number1.GeneratedValue = DrawValue(Divisor.RangeLow, Divisor.RangeHigh, Divisor.Distribution)
                         number2.GeneratedValue = number1.GeneratedValue * DrawValue(Quotient.RangeLow, Quotient.RangeHigh, Quotient.Distribution)
@@ -128,9 +128,9 @@ Public Class MixedBasicOps
         For i As Integer = 0 To NumberSet.Groups.Count - 1
             Dim exercise As BasicOperationsExercise
             Select Case NumberSet.Groups(i).Operation
-                Case 1 : exercise = New BasicSubtractionExercise(NumberSet.Groups(i))
-                Case 2 : exercise = New BasicMultiplicationExercise(NumberSet.Groups(i))
-                Case 3 : exercise = New BasicDivisionExercise(NumberSet.Groups(i))
+                Case MyMath.OperationEnumeration.Subtraction : exercise = New BasicSubtractionExercise(NumberSet.Groups(i))
+                Case MyMath.OperationEnumeration.Multiplication : exercise = New BasicMultiplicationExercise(NumberSet.Groups(i))
+                Case MyMath.OperationEnumeration.Division : exercise = New BasicDivisionExercise(NumberSet.Groups(i))
                 Case Else : exercise = New BasicAdditionExercise(NumberSet.Groups(i))
             End Select
             exercise.CalculateSolution()

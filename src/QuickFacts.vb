@@ -77,10 +77,10 @@ Public Class QuickFacts
                 Dim fact As Integer = factValues(FormWorkspace.MyRandom.Next(factValues.Length))
                 Dim other As Integer = FormWorkspace.MyRandom.Next(low, RangeHigh + 1)
                 Select Case group.Operation
-                    Case 1
+                    Case MyMath.OperationEnumeration.Subtraction
                         number1.GeneratedValue = fact + other
                         number2.GeneratedValue = fact
-                    Case 3
+                    Case MyMath.OperationEnumeration.Division
                         ' As in BasicDivision: the divisor first, then the dividend; a fact of 0 divides by 1.
                         number1.GeneratedValue = Math.Max(fact, 1)
                         number2.GeneratedValue = number1.GeneratedValue * other
