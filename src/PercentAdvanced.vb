@@ -408,11 +408,11 @@ Public Class PercentAdvanced
         ' the blanks across exercises.
         For Each ex In Me.Items
             Select Case ex.AcquireHiddenValue
-                Case 0
+                Case PercentAdvancedHiddenValueType.Percent
                     ex.SetPercentLabelWidth(percentWidth)
-                Case 1
+                Case PercentAdvancedHiddenValueType.Number
                     ex.SetNumberLabelWidth(numberWidth)
-                Case 2
+                Case PercentAdvancedHiddenValueType.Answer
                     ex.SetAnswerLabelWidth(answerWidth)
             End Select
         Next

@@ -235,11 +235,11 @@ Public Class PercentAdvancedExercise
     Public Overrides Function AcquireStringSolution() As String
         ' This uses the same 0/1/2 mapping as Draw. Any other value yields an empty answer.
         Select Case _valueSet.HiddenValue
-            Case 0
+            Case Enumerations.PercentAdvancedHiddenValueType.Percent
                 Return _valueSet.AcquireFormattedPercent
-            Case 1
+            Case Enumerations.PercentAdvancedHiddenValueType.Number
                 Return _valueSet.AcquireFormattedNumericValue
-            Case 2
+            Case Enumerations.PercentAdvancedHiddenValueType.Answer
                 Return _valueSet.AcquireFormattedSolution
             Case Else
                 Return String.Empty
@@ -292,11 +292,11 @@ Public Class PercentAdvancedExercise
         ' A HiddenValue outside 0 to 2 leaves hiddenEntity empty. No label key then matches, and
         ' every label is drawn normally.
         Select Case _valueSet.HiddenValue
-            Case 0
+            Case Enumerations.PercentAdvancedHiddenValueType.Percent
                 hiddenEntity = "percent"
-            Case 1
+            Case Enumerations.PercentAdvancedHiddenValueType.Number
                 hiddenEntity = "number"
-            Case 2
+            Case Enumerations.PercentAdvancedHiddenValueType.Answer
                 hiddenEntity = "solution"
         End Select
 

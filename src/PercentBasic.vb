@@ -325,11 +325,11 @@ Public Class PercentBasic : Inherits ExerciseSet
       ' Only the column that is hidden in this exercise is widened. Visible values keep their
       ' own width.
       Select Case ex.AcquireHiddenValue
-        Case 0 'Percent
+        Case PercentBasicHiddenValueType.Percent
           ex.SetPercentLabelWidth(pWidth)
-        Case 1 'Number
+        Case PercentBasicHiddenValueType.Number
           ex.SetNumberLabelWidth(nWidth)
-        Case 2 'Answer
+        Case PercentBasicHiddenValueType.Answer
           ex.SetAnswerLabelWidth(aWidth)
       End Select
     Next ex

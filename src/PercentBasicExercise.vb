@@ -251,11 +251,11 @@ Public Class PercentBasicExercise
     Public Overrides Function AcquireStringSolution() As String
         ' Any HiddenValue outside 0 to 2 gives an empty answer-sheet entry.
         Select Case _valueSet.HiddenValue
-            Case 0
+            Case Enumerations.PercentBasicHiddenValueType.Percent
                 Return _valueSet.FormattedPercent()
-            Case 1
+            Case Enumerations.PercentBasicHiddenValueType.Number
                 Return _valueSet.FormattedNumericValue()
-            Case 2
+            Case Enumerations.PercentBasicHiddenValueType.Answer
                 Return _valueSet.FormattedSolution()
             Case Else
                 Return String.Empty
@@ -313,11 +313,11 @@ Public Class PercentBasicExercise
         ' A HiddenValue outside 0 to 2 leaves the key empty, so no label matches and every label
         ' is drawn normally.
         Select Case _valueSet.HiddenValue
-            Case 0
+            Case Enumerations.PercentBasicHiddenValueType.Percent
                 hiddenValue = "percent"
-            Case 1
+            Case Enumerations.PercentBasicHiddenValueType.Number
                 hiddenValue = "number"
-            Case 2
+            Case Enumerations.PercentBasicHiddenValueType.Answer
                 hiddenValue = "solution"
         End Select
         For Each label In _labels
