@@ -828,7 +828,7 @@ Namespace Algebra
             ' the product uses Decimal arithmetic.
             Dim factor As Decimal = CDec((0.1) ^ decimalPlace)
             Dim wholeNumber As Decimal = CDec(value)
-            Dim firstNumber As Decimal = CDec(wholeNumber * factor)
+            Dim firstNumber As Decimal = wholeNumber * factor
             Dim temp As String = MyMath.Utilities.FormatNumber(firstNumber, decimalPlace, False)
             Return temp
         End Function

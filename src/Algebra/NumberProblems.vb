@@ -367,7 +367,7 @@ Namespace Algebra
             For i As Integer = 0 To ValueSets.Count - 1
 
                 If ValueSets(i).ProblemIndex = valueSet.ProblemIndex And _
-                            CType(ValueSets(i), NumberProblemsValueSet).ProblemSolution = valueSet.ProblemSolution Then
+                            ValueSets(i).ProblemSolution = valueSet.ProblemSolution Then
                     Return True
                 End If
 

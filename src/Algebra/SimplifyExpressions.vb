@@ -335,7 +335,7 @@ Namespace Algebra
 
             'Create the simplify expression questions
             For i As Integer = 0 To Expressions.Count - 1
-                expression = CType(Expressions(i), SimplifyExpression)
+                expression = Expressions(i)
                 ' Any "/" in the pattern counts as a fraction, and in a fraction every number and
                 ' coefficient is redrawn to avoid zero.
                 If expression.Pattern.IndexOf("/", StringComparison.Ordinal) > -1 Then
@@ -565,7 +565,7 @@ Namespace Algebra
             Next
 
             For Each expressionExercise As SimplifyExpressionsExercise In Items
-                expressionExercise.Expression = CType(Expressions(counter), SimplifyExpression)
+                expressionExercise.Expression = Expressions(counter)
                 counter += 1
             Next
         End Sub

@@ -73,7 +73,7 @@ Namespace ConsumerMath
                 Return Me._obverseImage
             End Get
             Set(ByVal Value As Image)
-                Me._obverseImage = CType(Value, Image)
+                Me._obverseImage = Value
             End Set
         End Property
 
@@ -82,7 +82,7 @@ Namespace ConsumerMath
                 Return Me._reverseImage
             End Get
             Set(ByVal Value As Image)
-                Me._reverseImage = CType(Value, Image)
+                Me._reverseImage = Value
             End Set
         End Property
 
