@@ -724,9 +724,7 @@ Public Class EquationsDefinedVariable
         ' unchanged.
         Dim pwr As Double = 0.1 ^ decimalPlace
         Dim d As Decimal = value * CDec(pwr)
-        Dim d2 As String = Utilities.FormatNumber(d, decimalPlace, False)
-
-        Return d2
+        Return Utilities.FormatNumber(d, decimalPlace, False)
     End Function
 
     Private Sub CreateExercises()

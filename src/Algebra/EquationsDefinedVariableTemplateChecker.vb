@@ -322,8 +322,7 @@ Public Class EquationsDefinedVariableTemplateChecker
         'Use the decimalPlace increment value to determine the number decimal places
         Dim increment As Decimal = 0.1 ^ decimalPlace
         Dim myValue As Decimal = value * increment
-        Dim fValue As String = MyMath.Utilities.FormatNumber(myValue, decimalPlace, False)
-        Return fValue
+        Return MyMath.Utilities.FormatNumber(myValue, decimalPlace, False)
     End Function
 
     Private Sub DrawExpression(myExpression As EquationsDefinedVariableExpression)

@@ -829,8 +829,7 @@ Namespace Algebra
             Dim factor As Decimal = CDec((0.1) ^ decimalPlace)
             Dim wholeNumber As Decimal = CDec(value)
             Dim firstNumber As Decimal = wholeNumber * factor
-            Dim temp As String = MyMath.Utilities.FormatNumber(firstNumber, decimalPlace, False)
-            Return temp
+            Return MyMath.Utilities.FormatNumber(firstNumber, decimalPlace, False)
         End Function
 
         Private Sub CreateExercises()

@@ -351,9 +351,7 @@ Partial Public Class EquationsIPatternChecker
         ' with 2 places gives 0.37, and with 0 places gives 37.
         Dim decimalFactor As Decimal = CType(0.1 ^ CType(decimalPlace, Double), Decimal)
         Dim numberValue As Decimal = CType(value, Decimal) * decimalFactor
-        Dim returnValue As String = MyMath.Utilities.FormatNumber(numberValue, decimalPlace, False)
-
-        Return returnValue
+        Return MyMath.Utilities.FormatNumber(numberValue, decimalPlace, False)
 
     End Function
 
