@@ -698,7 +698,7 @@ Public Class NumberProblemsValueSet
         Dim iNumber As Integer
         Dim iDiff As Integer
         Dim iNumberMultiplied As Integer
-        Dim iOrignal As Integer
+        Dim iResult As Integer
         Dim sWord As String = String.Empty
         Dim sPartialQuestion As String
         Dim nOperator As Integer
@@ -711,7 +711,7 @@ Public Class NumberProblemsValueSet
         iNumber = MyMath.Utilities.GetRandomInteger(2, 11)
         iNumberMultiplied = MyMath.Utilities.GetRandomInteger(2, 13)
         iDiff = MyMath.Utilities.GetRandomInteger(iNumber * iNumberMultiplied) + 1
-        iOrignal = iNumber * iNumberMultiplied - iDiff
+        iResult = iNumber * iNumberMultiplied - iDiff
 
         If iNumber <> 2 Then
             sWord = StringUtilities.CapFirstChar(Trim(StringUtilities.NumberToWords(iNumber))) & " times"
@@ -730,7 +730,7 @@ Public Class NumberProblemsValueSet
 
         sPartialQuestion = sWord & " a number " & sOperator & " by " & CStr(iDiff)
 
-        ProblemText = sPartialQuestion & " is " & CStr(iOrignal) & ". Find the number."
+        ProblemText = sPartialQuestion & " is " & CStr(iResult) & ". Find the number."
         ProblemSolution = CStr(iNumberMultiplied)
     End Sub
     Private Sub Problem1016()
@@ -769,7 +769,7 @@ Public Class NumberProblemsValueSet
         Dim iNumber As Integer
         Dim iNumberMultiplied As Integer
         Dim iDiff As Integer
-        Dim iOrignal As Integer
+        Dim iResult As Integer
         Dim sWord As String = String.Empty
         Dim sWord2 As String = String.Empty
 
@@ -780,7 +780,7 @@ Public Class NumberProblemsValueSet
         iNumberMultiplied = MyMath.Utilities.GetRandomInteger(2, 9)
         iNumber = MyMath.Utilities.GetRandomInteger(2, 13)
         iDiff = MyMath.Utilities.GetRandomInteger(iNumberMultiplied * iNumber) + 1
-        iOrignal = iNumberMultiplied * iNumber - iDiff
+        iResult = iNumberMultiplied * iNumber - iDiff
 
         sWord = StringUtilities.CapFirstChar(Trim(StringUtilities.NumberToWords(iDiff)))
 
@@ -790,7 +790,7 @@ Public Class NumberProblemsValueSet
             sWord2 = "twice"
         End If
 
-        ProblemText = sWord & " less than " & sWord2 & " a number is " & CStr(iOrignal) & ". Find the number."
+        ProblemText = sWord & " less than " & sWord2 & " a number is " & CStr(iResult) & ". Find the number."
         ProblemSolution = CStr(iNumber)
     End Sub
     Private Sub Problem1018()
@@ -1428,11 +1428,11 @@ Public Class NumberProblemsValueSet
     End Sub
     Private Sub Problem1045()
         Dim iTotal As Integer
-        Dim iSum As Integer
+        Dim iLargest As Integer
         Dim iSmallest As Integer
         Dim iMiddle As Integer
-        Dim iLargest As Integer
-        Dim iLargetTimesAdded As Integer
+        Dim iFactor As Integer
+        Dim iGap As Integer
         Dim sWord As String = String.Empty
         Dim sWord2 As String = String.Empty
 
@@ -1444,29 +1444,29 @@ Public Class NumberProblemsValueSet
         If iSmallest = 0 Then
             iSmallest = 2
         End If
-        iLargest = MyMath.Utilities.GetRandomInteger(5, 11)
-        iLargetTimesAdded = MyMath.Utilities.GetRandomInteger(6, 8)
+        iFactor = MyMath.Utilities.GetRandomInteger(5, 11)
+        iGap = MyMath.Utilities.GetRandomInteger(6, 8)
 
         If MyMath.Utilities.IsNegative(iSmallest) Then
-            iLargest = MyMath.Utilities.ToNegative(iLargest)
+            iFactor = MyMath.Utilities.ToNegative(iFactor)
         End If
 
-        ' iSum holds the largest number. Example: smallest 3, factor 5, gap 6 gives middle 9,
-        ' largest 15 and total 27; the solution lists smallest, middle, largest.
-        iSum = iLargest * iSmallest
-        iMiddle = iSmallest + iLargetTimesAdded
-        iTotal = iSmallest + iMiddle + iSum
+        ' Example: smallest 3, factor 5, gap 6 gives middle 9, largest 15 and total 27; the
+        ' solution lists smallest, middle, largest.
+        iLargest = iFactor * iSmallest
+        iMiddle = iSmallest + iGap
+        iTotal = iSmallest + iMiddle + iLargest
 
-        If iLargest <> 2 Then
-            sWord = Trim(StringUtilities.NumberToWords(iLargest)) & " times"
+        If iFactor <> 2 Then
+            sWord = Trim(StringUtilities.NumberToWords(iFactor)) & " times"
         Else
             sWord = "twice"
         End If
 
-        sWord2 = Trim(StringUtilities.NumberToWords(iLargetTimesAdded))
+        sWord2 = Trim(StringUtilities.NumberToWords(iGap))
 
         ProblemText = "The sum of three numbers is " & CStr(iTotal) & ". The largest number is " & sWord & " the smallest, and the smallest is " & sWord2 & " less than the middle number. Find the numbers."
-        ProblemSolution = CStr(iSmallest) & ", " & CStr(iMiddle) & ", " & CStr(iSum)
+        ProblemSolution = CStr(iSmallest) & ", " & CStr(iMiddle) & ", " & CStr(iLargest)
     End Sub
 
 
