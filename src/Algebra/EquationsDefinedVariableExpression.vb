@@ -577,7 +577,7 @@ Namespace Algebra
         ''' Adds all display components that represent the expression of the defined variable expression
         ''' </summary>
         Public Sub AddDisplayComponents()
-            Dim sepearatorIndices() As Integer = Nothing
+            Dim separatorIndices() As Integer = Nothing
             Dim i As Integer
             Dim sepIndex As Integer
             Dim divisionFound As Boolean
@@ -592,16 +592,16 @@ Namespace Algebra
                     divisionFound = True
                     ' The array grows by one per division symbol. It stays Nothing when none is
                     ' found, which is why divisionFound guards the loops below.
-                    ReDim Preserve sepearatorIndices(sepIndex)
-                    sepearatorIndices(sepIndex) = j
+                    ReDim Preserve separatorIndices(sepIndex)
+                    separatorIndices(sepIndex) = j
                     sepIndex += 1
                 End If
             Next
 
             ' find at least one division symbol that represents a fraction
             If divisionFound Then
-                For ind As Integer = 0 To sepearatorIndices.Length - 1
-                    i = sepearatorIndices(ind)
+                For ind As Integer = 0 To separatorIndices.Length - 1
+                    i = separatorIndices(ind)
 
                     ' A division counts as a fraction only when the component just before it is a
                     ' right curly brace. Otherwise the whole expression is laid out as one
@@ -617,8 +617,8 @@ Namespace Algebra
 
             ' if a fractional division is found, make locations of curly braces hold values for all sepIndices
             If fractionFound Then
-                For ind As Integer = 0 To sepearatorIndices.Length - 1
-                    i = sepearatorIndices(ind)
+                For ind As Integer = 0 To separatorIndices.Length - 1
+                    i = separatorIndices(ind)
 
                     If i > 0 Then
                         If ParseComponents(i - 1).ParseType = AlgebraComponentTypeEnumeration.RightCurlyBrace Then

@@ -384,7 +384,7 @@ Namespace Algebra
             ' from this copy and gets its own separator replacement.
             Dim usePattern As String = ParseTrial
             Dim substitutionPattern As String
-            Dim delForSubstitution As Decimal
+            Dim substitutedValue As Decimal
             Dim solutions As ArrayList
             Dim roundToString As String
             Dim roundTo As Decimal
@@ -452,7 +452,7 @@ Namespace Algebra
                         ' CDec throws OverflowException when the Double is infinite, NaN or beyond
                         ' Decimal range; such a substitute, like one the parser rejects, is
                         ' skipped rather than ending the search.
-                        delForSubstitution = CDec(parser.ValueAsDouble)
+                        substitutedValue = CDec(parser.ValueAsDouble)
                     Catch ex As Bestcode.MathParser.ParserException
                         Continue For
                     Catch ex1 As OverflowException
@@ -460,7 +460,7 @@ Namespace Algebra
                     End Try
                     ' A substitute counts only when its result, converted from Double to Decimal,
                     ' equals SolutionValue exactly.
-                    If delForSubstitution = SolutionValue Then
+                    If substitutedValue = SolutionValue Then
                         solutions.Add(substitute)
                         ' The search stops once four values are held (the variable's value plus
                         ' three found), so at most four are listed.

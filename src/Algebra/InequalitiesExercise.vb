@@ -157,41 +157,41 @@ Public Class InequalitiesExercise
         ' This centres the inequality in the workspace: InnerLeft + 12 + 48 - half the inequality
         ' width for a 96-wide workspace.
         Dim xPos As Integer = Me.InnerLeft + m_borderPaddingHorizontal + m_workspaceWidth \ 2 - m_inequalityWidth \ 2
-        Dim nominator As Boolean
+        Dim hasNumerator As Boolean
         For Each myLabel As Components.XLabel In m_inequalityLabels
             myLabel.Left = xPos
             ' The numerator does not advance xPos, so the next label starts at the same x and sits
             ' underneath it as the denominator.
             If myLabel.Key = "variableNumerator" Then
-                nominator = True
+                hasNumerator = True
             Else
                 xPos += myLabel.Width
             End If
         Next
-        If nominator Then
+        If hasNumerator Then
             ' The wider part keeps its flowed position and the narrower part is centred on it.
             ' This assumes a question with a "variableNumerator" label also has a
             ' "valueDenominator" label.
             If m_inequalityLabels("valueDenominator").Width > m_inequalityLabels("variableNumerator").Width Then
                 m_inequalityLabels("variableNumerator").Left = m_inequalityLabels("valueDenominator").Left + m_inequalityLabels("valueDenominator").Width \ 2 - m_inequalityLabels("variableNumerator").Width \ 2
-            Else    'center denominator over nominator
+            Else    'center denominator over numerator
                 m_inequalityLabels("valueDenominator").Left = m_inequalityLabels("variableNumerator").Left + m_inequalityLabels("variableNumerator").Width \ 2 - m_inequalityLabels("valueDenominator").Width \ 2
             End If
         End If
         xPos = Me.InnerLeft + m_borderPaddingHorizontal + m_workspaceWidth \ 2 - m_answerWidth \ 2
-        nominator = False
+        hasNumerator = False
         For Each myLabel As Components.XLabel In m_answerLabels
             myLabel.Left = xPos
             If myLabel.Key = "valueNumerator" Then
-                nominator = True
+                hasNumerator = True
             Else
                 xPos += myLabel.Width
             End If
         Next
-        If nominator Then
+        If hasNumerator Then
             If m_answerLabels("valueDenominator").Width > m_answerLabels("valueNumerator").Width Then
                 m_answerLabels("valueNumerator").Left = m_answerLabels("valueDenominator").Left + m_answerLabels("valueDenominator").Width \ 2 - m_answerLabels("valueNumerator").Width \ 2
-            Else    'center denominator over nominator
+            Else    'center denominator over numerator
                 m_answerLabels("valueDenominator").Left = m_answerLabels("valueNumerator").Left + m_answerLabels("valueNumerator").Width \ 2 - m_answerLabels("valueDenominator").Width \ 2
             End If
         End If

@@ -298,7 +298,7 @@ Namespace Algebra
             Dim rangeLow As Integer = Me.RangeLow
             Dim rangeHigh As Integer = Me.RangeHigh
             Dim i As Integer
-            Dim duplicateMode As Integer
+            Dim decimalMode As Integer
             Dim wholeNumber As Decimal
             Dim variable As Decimal
             Dim factor As Decimal
@@ -343,15 +343,15 @@ Namespace Algebra
                     ' Mixed picks 0 or 1 for each equation. Otherwise the Decimals setting is used
                     ' directly as the mode.
                     If Me.Decimals = DecimalsEnumeration.Mixed Then
-                        duplicateMode = FormWorkspace.MyRandom.Next(0, 2)
+                        decimalMode = FormWorkspace.MyRandom.Next(0, 2)
                     Else
-                        duplicateMode = CType(Me.Decimals, Integer)
+                        decimalMode = CType(Me.Decimals, Integer)
                     End If
 
                     ' Mode 1 scales all three numbers by 0.1, e.g. 7 becomes 0.7 and -12 becomes
                     ' -1.2. The scaled values can fall outside the range as entered, e.g. 9
                     ' becomes 0.9 with a range of 1 to 9.
-                    If duplicateMode = 1 Then
+                    If decimalMode = 1 Then
                         wholeNumber = CType(wholeNumber * 0.1, Decimal)
                         variable = CType(variable * 0.1, Decimal)
                         factor = CType(factor * 0.1, Decimal)

@@ -116,22 +116,22 @@ Public Class PreAlgebraEquations1SideValueSet
                 symbol = My.Resources.SymbolAddition
                 rightSideValue = MyMath.Utilities.NumberToCurrentCultureFormat(_number + _variable)
             Case "subtraction"
-                Dim temp As Decimal = _variable
-                Dim temp2 As Decimal = _number
+                Dim originalVariable As Decimal = _variable
+                Dim originalNumber As Decimal = _number
                 ' Swapping changes which value is the answer. For example, with variable 3 and
                 ' number 7, they swap to give "x - 3 = 4", so x = 7.
                 If rnd = 0 Then
                     'Ensure positive answer
                     If _variable < _number Then
-                        _variable = temp2
-                        _number = temp
+                        _variable = originalNumber
+                        _number = originalVariable
                     End If
                     rightSideValue = MyMath.Utilities.NumberToCurrentCultureFormat(_variable - _number)
                 Else
                     'Ensure positive answer
                     If _variable > _number Then
-                        _variable = temp2
-                        _number = temp
+                        _variable = originalNumber
+                        _number = originalVariable
                     End If
                     rightSideValue = MyMath.Utilities.NumberToCurrentCultureFormat(_number - _variable)
                 End If
