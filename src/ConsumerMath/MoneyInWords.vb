@@ -343,18 +343,18 @@ Namespace ConsumerMath
 #Region "...................... Arrange Exercises ..........................."
 
         Public Overrides Sub AdjustQuestionsToFitColumnWidth(ByVal columnWidth As Integer, ByVal numberOfItemColumns As Integer)
-            Dim wd As Integer
+            Dim numberLabelWidth As Integer
             For Each s As MoneyInWordsExercise In Items
-                If s.AcquireNumberLabelWidth > wd Then wd = s.AcquireNumberLabelWidth
+                If s.AcquireNumberLabelWidth > numberLabelWidth Then numberLabelWidth = s.AcquireNumberLabelWidth
             Next
 
             Dim answerLineWidth As Integer
             ' With more than one column, a further 8 is taken off; for example, a column width of
             ' 300 and a label width of 40 give 256 in one column and 248 in several.
             If numberOfItemColumns > 1 Then
-                answerLineWidth = columnWidth - wd - 4 - 8
+                answerLineWidth = columnWidth - numberLabelWidth - 4 - 8
             Else
-                answerLineWidth = columnWidth - wd - 4
+                answerLineWidth = columnWidth - numberLabelWidth - 4
             End If
 
             For Each i As MoneyInWordsExercise In Items

@@ -240,14 +240,14 @@ Public Class ShoppingProblems2
         propertyEnumerator.Property.Comment = "Sets the formatting for quantity values in the problems."
 
         'Discount
-        Dim tempString1 As String = "Valid values: " & (1).ToString("N0", CultureInfo.CurrentCulture) & " to " & (9999).ToString("N0", CultureInfo.CurrentCulture)
+        Dim validValues As String = "Valid values: " & (1).ToString("N0", CultureInfo.CurrentCulture) & " to " & (9999).ToString("N0", CultureInfo.CurrentCulture)
         subLevelEnumerator = propGrid.AppendSubCategory(topLevelEnumerator, 1, "Discount")
         propertyEnumerator = propGrid.AppendProperty(subLevelEnumerator, 1, "Range High", Me, "DiscountHigh", "")
-        propertyEnumerator.Property.Comment = "Sets the high end of the discount value range. " & tempString1
+        propertyEnumerator.Property.Comment = "Sets the high end of the discount value range. " & validValues
         propertyEnumerator.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
 
         propertyEnumerator = propGrid.AppendProperty(subLevelEnumerator, 1, "Range Low", Me, "DiscountLow", "")
-        propertyEnumerator.Property.Comment = "Sets the low end of the discount value range. " & tempString1
+        propertyEnumerator.Property.Comment = "Sets the low end of the discount value range. " & validValues
         propertyEnumerator.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
 
         propertyEnumerator = propGrid.AppendProperty(subLevelEnumerator, 1, "Decimals", Me, "DiscountDecimals", "")
@@ -257,11 +257,11 @@ Public Class ShoppingProblems2
         'Sales Tax
         subLevelEnumerator = propGrid.AppendSubCategory(topLevelEnumerator, 1, "Sales Tax")
         propertyEnumerator = propGrid.AppendProperty(subLevelEnumerator, 1, "Range High", Me, "SalesTaxHigh", "")
-        propertyEnumerator.Property.Comment = "Sets the high end of the sales tax value range. " & tempString1
+        propertyEnumerator.Property.Comment = "Sets the high end of the sales tax value range. " & validValues
         propertyEnumerator.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
 
         propertyEnumerator = propGrid.AppendProperty(subLevelEnumerator, 1, "Range Low", Me, "SalesTaxLow", "")
-        propertyEnumerator.Property.Comment = "Sets the low end of the sales tax value range. " & tempString1
+        propertyEnumerator.Property.Comment = "Sets the low end of the sales tax value range. " & validValues
         propertyEnumerator.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
 
         propertyEnumerator = propGrid.AppendProperty(subLevelEnumerator, 1, "Decimals", Me, "SalesTaxDecimals", "")

@@ -390,18 +390,18 @@ End Sub
     End Sub
 
     Public Overrides Sub AdjustQuestionsToFitColumnWidth(ByVal columnWidth As Integer, ByVal numberOfItemColumns As Integer)
-        Dim q As Integer
+        Dim questionWidth As Integer
         ' With more than one item column, each question is given 8 units less than the column
         ' width.
         If numberOfItemColumns > 1 Then
-            q = columnWidth - 8
+            questionWidth = columnWidth - 8
         Else
-            q = columnWidth
+            questionWidth = columnWidth
         End If
         Dim wage As WagesExercise
         For Each o As Object In Me.Items
             wage = DirectCast(o, WagesExercise)
-            wage.ReCalculateDimensions(q)
+            wage.ReCalculateDimensions(questionWidth)
             wage.SetAnswerLineOptions(Me.Appearance.AnswerLines)
         Next
     End Sub
@@ -415,9 +415,9 @@ End Sub
         Dim scrambled As TCollection(Of WagesValueSet) = New TCollection(Of WagesValueSet)
         Dim shuffledItemCollection As New ItemCollection()
         Dim indexes As TCollection(Of Int32) = Utilities.GetScrambledIntegers(Me.ValueSets.Count)
-        For c2 As Integer = 0 To Me.ValueSets.Count - 1
-            scrambled.Add(Me.ValueSets(indexes(c2)))
-            shuffledItemCollection.Add(Me.Items(indexes(c2)))
+        For i As Integer = 0 To Me.ValueSets.Count - 1
+            scrambled.Add(Me.ValueSets(indexes(i)))
+            shuffledItemCollection.Add(Me.Items(indexes(i)))
         Next
         Me.ValueSets.Clear()
         Me.Items.Clear()
@@ -491,13 +491,13 @@ End Sub
     Public Overrides Function EditItem(ByVal item As Item) As Boolean
         If item Is Nothing = False Then
             If item.ItemType = Enumerations.ItemTypeEnumeration.Exercise Then
-                Dim ex1 As WagesExercise = TryCast(item, WagesExercise)
-                If ex1 Is Nothing = False Then
-                    Dim rslt As Boolean = ex1.Edit()
+                Dim exercise As WagesExercise = TryCast(item, WagesExercise)
+                If exercise Is Nothing = False Then
+                    Dim rslt As Boolean = exercise.Edit()
                     If rslt Then
                         ' Rewrites the answer at this exercise's index, so the key matches the
                         ' edited problem.
-                        Me.AnswerBank.ChangeAnswerBank(ex1.ExerciseIndex, ex1.AcquireStringSolution())
+                        Me.AnswerBank.ChangeAnswerBank(exercise.ExerciseIndex, exercise.AcquireStringSolution())
                         Return True
                     End If
                 End If
