@@ -596,25 +596,25 @@ Public Class ExpandedNotation
         ' base read left.
         HasExercisesPerRowLimited2 = True
 
-        Dim bI As XPathNodeIterator
+        Dim valueSetsIterator As XPathNodeIterator
 
         ' Only the first ValueSets element is used, in the same namespace that WriteElement
         ' writes.
-        bI = iterator.Current.SelectDescendants("ValueSets", "http://www.zallalor.com", True)
+        valueSetsIterator = iterator.Current.SelectDescendants("ValueSets", "http://www.zallalor.com", True)
 
-        bI.MoveNext()
+        valueSetsIterator.MoveNext()
 
-        bI = bI.Current.SelectChildren(XPathNodeType.Element)
+        valueSetsIterator = valueSetsIterator.Current.SelectChildren(XPathNodeType.Element)
 
         ' The read loop is skipped when ValueSets has no child elements.
-        If bI.Count > 0 Then
+        If valueSetsIterator.Count > 0 Then
 
-            Do While bI.MoveNext()
+            Do While valueSetsIterator.MoveNext()
                 Dim valueSet As New ExpandedNotationValueSet
-                Dim vI As XPathNodeIterator
+                Dim valueSetIterator As XPathNodeIterator
 
-                vI = bI.Current.SelectChildren(XPathNodeType.Element)
-                valueSet.ReadXml(vI)
+                valueSetIterator = valueSetsIterator.Current.SelectChildren(XPathNodeType.Element)
+                valueSet.ReadXml(valueSetIterator)
                 ' Value sets are appended to whatever ValueSets already holds.
                 ValueSets.Add(valueSet)
 

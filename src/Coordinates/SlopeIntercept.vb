@@ -361,17 +361,17 @@ CheckDone:
 
         Items.Clear()
 
-        Dim newExcercise As SlopeInterceptExercise
+        Dim newExercise As SlopeInterceptExercise
 
         For i As Integer = 0 To m_valueSets.Count - 1
 
             ' The solution is calculated before the exercise is built from the value set.
             m_valueSets(i).CalculateSolution()
-            newExcercise = New SlopeInterceptExercise(m_valueSets(i))
+            newExercise = New SlopeInterceptExercise(m_valueSets(i))
             ' ExerciseIndex is the position in m_valueSets. EditItem uses it to address the answer
             ' bank.
-            newExcercise.ExerciseIndex = i
-            Items.Add(newExcercise)
+            newExercise.ExerciseIndex = i
+            Items.Add(newExercise)
 
         Next i
 
@@ -427,9 +427,9 @@ CheckDone:
             m_valueSets.Add(item)
         Next
 
-        Dim i2 As Exercise
-        For Each i2 In shuffledExercises
-            Items.Add(i2)
+        Dim exercise As Exercise
+        For Each exercise In shuffledExercises
+            Items.Add(exercise)
         Next
 
     End Sub
@@ -505,22 +505,22 @@ CheckDone:
 
         If iterator Is Nothing Then Exit Sub
 
-        Dim i1, i2 As XPathNodeIterator
+        Dim valueSetsIterator, valueSetIterator As XPathNodeIterator
 
         XmlUtilities.ReadProperties(iterator, Me, "General", False)
         MyBase.ReadElement(iterator)
 
         ' Each child element of ValueSets is one value set. Its own child elements are handed to
         ' ReadXml.
-        i1 = iterator.Current.SelectDescendants("ValueSets", "http://www.zallalor.com", True)
-        i1.MoveNext()
-        i1 = i1.Current.SelectChildren(XPath.XPathNodeType.Element)
+        valueSetsIterator = iterator.Current.SelectDescendants("ValueSets", "http://www.zallalor.com", True)
+        valueSetsIterator.MoveNext()
+        valueSetsIterator = valueSetsIterator.Current.SelectChildren(XPath.XPathNodeType.Element)
 
-        If i1.Count > 0 Then
-            Do While i1.MoveNext()
+        If valueSetsIterator.Count > 0 Then
+            Do While valueSetsIterator.MoveNext()
                 Dim item As New SlopeInterceptValueSet
-                i2 = i1.Current.SelectChildren(XPath.XPathNodeType.Element)
-                item.ReadXml(i2)
+                valueSetIterator = valueSetsIterator.Current.SelectChildren(XPath.XPathNodeType.Element)
+                item.ReadXml(valueSetIterator)
                 m_valueSets.Add(item)
             Loop
         End If
