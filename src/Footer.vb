@@ -130,8 +130,8 @@ Public Class Footer
 
         ' A row with no text in any of its three fields gets zero height, so a single filled row
         ' makes a one-line footer.
-        Dim notBottomRow1 As Boolean = False
-        Dim notBottomRow2 As Boolean = False
+        Dim topRowHasText As Boolean = False
+        Dim bottomRowHasText As Boolean = False
 
         Dim fieldIndex As Integer
         For fieldIndex = 0 To 5
@@ -143,27 +143,27 @@ Public Class Footer
                 Case 0
                     aLabel.Text = myProperties.Fields.Field1
                     aLabel.Alignment = StringAlignment.Near
-                    If aLabel.Text <> String.Empty Then notBottomRow1 = True
+                    If aLabel.Text <> String.Empty Then topRowHasText = True
                 Case 1
                     aLabel.Text = myProperties.Fields.Field2
                     aLabel.Alignment = StringAlignment.Center
-                    If aLabel.Text <> String.Empty Then notBottomRow1 = True
+                    If aLabel.Text <> String.Empty Then topRowHasText = True
                 Case 2
                     aLabel.Text = myProperties.Fields.Field3
                     aLabel.Alignment = StringAlignment.Far
-                    If aLabel.Text <> String.Empty Then notBottomRow1 = True
+                    If aLabel.Text <> String.Empty Then topRowHasText = True
                 Case 3
                     aLabel.Text = myProperties.Fields.Field4
                     aLabel.Alignment = StringAlignment.Near
-                    If aLabel.Text <> String.Empty Then notBottomRow2 = True
+                    If aLabel.Text <> String.Empty Then bottomRowHasText = True
                 Case 4
                     aLabel.Text = myProperties.Fields.Field5
                     aLabel.Alignment = StringAlignment.Center
-                    If aLabel.Text <> String.Empty Then notBottomRow2 = True
+                    If aLabel.Text <> String.Empty Then bottomRowHasText = True
                 Case 5
                     aLabel.Text = myProperties.Fields.Field6
                     aLabel.Alignment = StringAlignment.Far
-                    If aLabel.Text <> String.Empty Then notBottomRow2 = True
+                    If aLabel.Text <> String.Empty Then bottomRowHasText = True
             End Select
             m_labels.Add(aLabel)
         Next
@@ -187,11 +187,11 @@ Public Class Footer
         'determine dimensions
         inBoxHeight = StringUtilities.GetSingleLineStringHeight("A", m_labels(0).Font)
 
-        If notBottomRow1 Then
+        If topRowHasText Then
             oddRowHeight = inBoxHeight
         End If
 
-        If notBottomRow2 Then
+        If bottomRowHasText Then
             evenRowHeight = inBoxHeight
         End If
 

@@ -56,8 +56,8 @@ Public Class Header
         ' store if any text is entered in left, centre, right slots for both top and bottom fields
         ' then use this to determine if there is the need to allow the empty line to display or not
         '###################################################################################################################################
-        Dim textExists1 As Boolean
-        Dim textExists2 As Boolean
+        Dim topRowHasText As Boolean
+        Dim bottomRowHasText As Boolean
         ' deal with the picture
         Dim pictureVisible As Boolean
 
@@ -122,7 +122,7 @@ Public Class Header
 
         '####################################################
         ' handle the creation and inserting values into the labels
-        ' also sets the 'textExists' variables
+        ' also sets topRowHasText and bottomRowHasText
         '####################################################
         m_labels.Clear()
         ' This loop makes exactly six labels. Indices 0 to 2 are the top row (left, centre, right)
@@ -139,37 +139,37 @@ Public Class Header
                     ' The text flags are judged on the raw field text, before any tag
                     ' substitution. A field holding only a tag still counts as text.
                     If myLabel.Text <> String.Empty Then
-                        textExists1 = True
+                        topRowHasText = True
                     End If
                 Case 1
                     myLabel.Text = myProperties.Fields.Field2
                     myLabel.Alignment = StringAlignment.Center
                     If myLabel.Text <> String.Empty Then
-                        textExists1 = True
+                        topRowHasText = True
                     End If
                 Case 2
                     myLabel.Text = myProperties.Fields.Field3
                     myLabel.Alignment = StringAlignment.Far
                     If myLabel.Text <> String.Empty Then
-                        textExists1 = True
+                        topRowHasText = True
                     End If
                 Case 3
                     myLabel.Text = myProperties.Fields.Field4
                     myLabel.Alignment = StringAlignment.Near
                     If myLabel.Text <> String.Empty Then
-                        textExists2 = True
+                        bottomRowHasText = True
                     End If
                 Case 4
                     myLabel.Text = myProperties.Fields.Field5
                     myLabel.Alignment = StringAlignment.Center
                     If myLabel.Text <> String.Empty Then
-                        textExists2 = True
+                        bottomRowHasText = True
                     End If
                 Case 5
                     myLabel.Text = myProperties.Fields.Field6
                     myLabel.Alignment = StringAlignment.Far
                     If myLabel.Text <> String.Empty Then
-                        textExists2 = True
+                        bottomRowHasText = True
                     End If
             End Select
             m_labels.Add(myLabel)
@@ -214,9 +214,9 @@ Public Class Header
         Dim firstLineTotalHeight As Integer
         ' A row with no text gets zero height, which collapses it. An empty row shares its top
         ' with the row that follows it.
-        If textExists1 Then firstLineTotalHeight = firstLineHeight
+        If topRowHasText Then firstLineTotalHeight = firstLineHeight
         Dim secondLineTotalHeight As Integer
-        If textExists2 Then
+        If bottomRowHasText Then
             secondLineTotalHeight = firstLineHeight
         End If
         '####################################################
