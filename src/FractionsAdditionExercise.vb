@@ -58,16 +58,16 @@ Public Class FractionsAdditionExercise
 
         ' Only the first two fractions of the group are added, so the group must hold at least two
         ' or the indexing above throws.
-        Dim f3 As Fractions.Fraction = f1 + f2
+        Dim sum As Fractions.Fraction = f1 + f2
 
         ' Use Settings;
-        If Me.AnswerInLowestTerms = True Then f3.ToLowestTerms()
+        If Me.AnswerInLowestTerms = True Then sum.ToLowestTerms()
         ' This runs after the lowest-terms step, so the mixed or improper form is built from the
         ' already reduced value.
-        If Me.AnswerAsMixedNumber = True Then f3.ToMixedNumber() Else f3.ToImproperFraction()
+        If Me.AnswerAsMixedNumber = True Then sum.ToMixedNumber() Else sum.ToImproperFraction()
 
         ' Solution;
-        Me.Solution.SetValues(f3.Numerator, f3.Denominator, f3.CardinalNumber)
+        Me.Solution.SetValues(sum.Numerator, sum.Denominator, sum.CardinalNumber)
     End Sub
 
     Public Overrides Function Edit() As Boolean

@@ -36,10 +36,10 @@ Public Class FractionsMultiplicationExercise
     End Sub
 
     Public Overrides Sub CalculateSolution()
-        Dim f3 As Fractions.Fraction = Me.FractionValueGroup.Fractions(0) * Me.FractionValueGroup.Fractions(1)
-        If Me.AnswerInLowestTerms = True Then f3.ToLowestTerms()
-        If Me.AnswerAsMixedNumber = True Then f3.ToMixedNumber() Else f3.ToImproperFraction()
-        Me.Solution.SetValues(f3.Numerator, f3.Denominator, f3.CardinalNumber)
+        Dim product As Fractions.Fraction = Me.FractionValueGroup.Fractions(0) * Me.FractionValueGroup.Fractions(1)
+        If Me.AnswerInLowestTerms = True Then product.ToLowestTerms()
+        If Me.AnswerAsMixedNumber = True Then product.ToMixedNumber() Else product.ToImproperFraction()
+        Me.Solution.SetValues(product.Numerator, product.Denominator, product.CardinalNumber)
     End Sub
 
     Public Overrides Function Edit() As Boolean

@@ -36,10 +36,10 @@ Public Class FractionsSubtractionExercise
     End Sub
 
     Public Overrides Sub CalculateSolution()
-        Dim f3 As Fractions.Fraction = Me.FractionValueGroup.Fractions(0) - Me.FractionValueGroup.Fractions(1)
-        If Me.AnswerInLowestTerms = True Then f3.ToLowestTerms()
-        If Me.AnswerAsMixedNumber = True Then f3.ToMixedNumber() Else f3.ToImproperFraction()
-        Me.Solution.SetValues(f3.Numerator, f3.Denominator, f3.CardinalNumber)
+        Dim difference As Fractions.Fraction = Me.FractionValueGroup.Fractions(0) - Me.FractionValueGroup.Fractions(1)
+        If Me.AnswerInLowestTerms = True Then difference.ToLowestTerms()
+        If Me.AnswerAsMixedNumber = True Then difference.ToMixedNumber() Else difference.ToImproperFraction()
+        Me.Solution.SetValues(difference.Numerator, difference.Denominator, difference.CardinalNumber)
     End Sub
 
     Public Overrides Function Edit() As Boolean
