@@ -65,14 +65,14 @@ Public Module Exceptions
                 Dim count As Integer = 0
 
                 Do
-                    Dim index1 As Integer = stackTrace.IndexOf("\", StringComparison.OrdinalIgnoreCase)
-                    If index1 <> -1 Then
-                        exceptionInfo.Append(stackTrace.Substring(0, index1 - 2))
-                        stackTrace = stackTrace.Substring(index1, stackTrace.Length - index1)
+                    Dim backslashIndex As Integer = stackTrace.IndexOf("\", StringComparison.OrdinalIgnoreCase)
+                    If backslashIndex <> -1 Then
+                        exceptionInfo.Append(stackTrace.Substring(0, backslashIndex - 2))
+                        stackTrace = stackTrace.Substring(backslashIndex, stackTrace.Length - backslashIndex)
                     End If
-                    Dim index2 As Integer = stackTrace.IndexOf(":", StringComparison.OrdinalIgnoreCase)
-                    If index1 <> -1 AndAlso index2 <> -1 Then
-                        stackTrace = stackTrace.Substring(index2, stackTrace.Length - index2)
+                    Dim colonIndex As Integer = stackTrace.IndexOf(":", StringComparison.OrdinalIgnoreCase)
+                    If backslashIndex <> -1 AndAlso colonIndex <> -1 Then
+                        stackTrace = stackTrace.Substring(colonIndex, stackTrace.Length - colonIndex)
                     End If
                     If stackTrace.IndexOfAny("\".ToCharArray) = -1 Then
                         exceptionInfo.Append(stackTrace)
@@ -168,14 +168,14 @@ Public Module Exceptions
                 Dim count As Integer = 0
 
                 Do
-                    Dim index1 As Integer = text.IndexOf("\", StringComparison.OrdinalIgnoreCase)
-                    If index1 <> -1 Then
-                        info.Append(text.Substring(0, index1 - 2))
-                        text = text.Substring(index1, text.Length - index1)
+                    Dim backslashIndex As Integer = text.IndexOf("\", StringComparison.OrdinalIgnoreCase)
+                    If backslashIndex <> -1 Then
+                        info.Append(text.Substring(0, backslashIndex - 2))
+                        text = text.Substring(backslashIndex, text.Length - backslashIndex)
                     End If
-                    Dim index2 As Integer = text.IndexOf(":", StringComparison.OrdinalIgnoreCase)
-                    If index1 <> -1 AndAlso index2 <> -1 Then
-                        text = text.Substring(index2, text.Length - index2)
+                    Dim colonIndex As Integer = text.IndexOf(":", StringComparison.OrdinalIgnoreCase)
+                    If backslashIndex <> -1 AndAlso colonIndex <> -1 Then
+                        text = text.Substring(colonIndex, text.Length - colonIndex)
                     End If
                     If text.IndexOfAny("\".ToCharArray) = -1 Then
                         info.Append(text)
