@@ -383,12 +383,12 @@ Public Class DistributivePropertyExercise
     ''' as in this instance until they are replaced.
     ''' </summary>
     Public Overrides Function Clone() As Object
-        Dim clone1 As DistributivePropertyExercise = CType(MemberwiseClone(), DistributivePropertyExercise)
+        Dim copy As DistributivePropertyExercise = CType(MemberwiseClone(), DistributivePropertyExercise)
         If Me.ValueSet IsNot Nothing Then
-            clone1.ValueSet = CType(Me.ValueSet.Clone(), DistributivePropertyValueSet)
+            copy.ValueSet = CType(Me.ValueSet.Clone(), DistributivePropertyValueSet)
         End If
-        clone1 = CType(MyBase.Clone(clone1), DistributivePropertyExercise)
-        Return clone1
+        copy = CType(MyBase.Clone(copy), DistributivePropertyExercise)
+        Return copy
     End Function
 
 #End Region
@@ -540,7 +540,7 @@ Public Class DistributivePropertyValueSet
     ''' All fields are value types, so the shallow copy is fully independent.
     ''' </summary>
     Public Function Clone() As Object Implements System.ICloneable.Clone
-        Dim clone1 As DistributivePropertyValueSet = CType(Me.MemberwiseClone(), DistributivePropertyValueSet)
-        Return clone1
+        Dim copy As DistributivePropertyValueSet = CType(Me.MemberwiseClone(), DistributivePropertyValueSet)
+        Return copy
     End Function
 End Class

@@ -40,8 +40,8 @@ Public Class ExpandedNotationEditor
   Private Function IsValidEdit() As Boolean
 
     Dim newValue As Decimal
-    Dim decimalPlaces As Decimal
-    Dim temp As String
+    Dim fractionalPart As Decimal
+    Dim fractionalPartText As String
     If Not Decimal.TryParse(TextBox1.Text.Trim, newValue) Then
       MsgBox("Not a valid number.", MsgBoxStyle.Exclamation, Application.ProductName)
       TextBox1.SelectionStart = 0
@@ -60,12 +60,12 @@ Public Class ExpandedNotationEditor
     End If
 
     If newValue <> 0 Then
-      decimalPlaces = newValue - Decimal.Truncate(newValue)
-      If decimalPlaces > 0 Then
+      fractionalPart = newValue - Decimal.Truncate(newValue)
+      If fractionalPart > 0 Then
         ' For 12.345 the fraction is 0.345, and CStr gives "0.345", which is five characters. A
         ' fourth decimal place makes it six and is rejected.
-        temp = CStr(decimalPlaces)
-        If temp.Length > 5 Then
+        fractionalPartText = CStr(fractionalPart)
+        If fractionalPartText.Length > 5 Then
           MsgBox("Decimal places cannot be greater than three.", MsgBoxStyle.Exclamation, Application.ProductName)
           TextBox1.SelectionStart = 0
           TextBox1.SelectionLength = 0

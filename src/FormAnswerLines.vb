@@ -161,13 +161,13 @@ Public Class FormAnswerLines
 
             Dim pen As Pen = Nothing
 
-            Dim dashValues1() As Single
+            Dim dashPattern() As Single
             ' Dash pattern entries are multiples of the pen width, so at width 2 this draws 6 px
             ' dashes with 4 px gaps.
-            dashValues1 = {3, 2, 3, 2}
+            dashPattern = {3, 2, 3, 2}
 
-            Dim dashValues2() As Single
-            dashValues2 = {1, 2, 1, 2}
+            Dim dotPattern() As Single
+            dotPattern = {1, 2, 1, 2}
 
             Try
 
@@ -187,9 +187,9 @@ Public Class FormAnswerLines
                     Case Drawing2D.DashStyle.Solid
                         pen.DashStyle = Drawing2D.DashStyle.Solid
                     Case Drawing2D.DashStyle.Dash
-                        pen.DashPattern = dashValues1
+                        pen.DashPattern = dashPattern
                     Case Drawing2D.DashStyle.Dot
-                        pen.DashPattern = dashValues2
+                        pen.DashPattern = dotPattern
                 End Select
 
                 'draw in canvas

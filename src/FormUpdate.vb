@@ -44,13 +44,13 @@ Public Class FormUpdate
         Try
 
             'Read the version file
-            Dim strmBld As New System.Net.WebClient
+            Dim webClient As New System.Net.WebClient
             ' This setting lives on ServicePointManager for the whole process, so it also applies
             ' to every later web request in the application.
             System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls Or System.Net.SecurityProtocolType.Tls11 Or System.Net.SecurityProtocolType.Tls12
             Dim url As New Uri(My.Settings.UpdateAddress)
 
-            Dim sr As New StreamReader(strmBld.OpenRead(url))
+            Dim sr As New StreamReader(webClient.OpenRead(url))
             Dim sData As String = sr.ReadToEnd
             sr.Close()
 

@@ -137,7 +137,7 @@ Public Class XLine
 
         If Visible = False Then Return
         Dim myPen As Pen     ' Line Pen
-        Dim myPen2 As Pen     ' Line Pen
+        Dim armPen As Pen     ' Division arm pen
         ' CInt rounds half to even: Width 3 at zoom 1.5 gives 4.5, which becomes 4. Width 1 at
         ' zoom 0.4 gives 0, and GDI+ draws a zero-width pen one pixel wide.
         Dim linewidth As Integer = CInt(Width * zoom)    ' Line Width
@@ -154,7 +154,7 @@ Public Class XLine
         myPen = New Pen(Me.Color, linewidth)
         ' The second pen never gets a dash pattern, so the division arm stays solid even when the
         ' main line is dotted or dashed.
-        myPen2 = New Pen(Me.Color, linewidth)
+        armPen = New Pen(Me.Color, linewidth)
         If DashStyle = Drawing2D.DashStyle.Dot Then
             ' Dash pattern entries are multiples of the pen width: a dot one width long, then a
             ' gap three widths long.
@@ -182,7 +182,7 @@ Public Class XLine
                 ' y + 10) and (x, y + 20).
                 pt(1) = New PointF(startX + armDep, (startY + armHt * 0.5))
                 pt(2) = New PointF(startX, startY + armHt)
-                graphics.DrawCurve(myPen2, pt, 0.7F)
+                graphics.DrawCurve(armPen, pt, 0.7F)
             Else
                 ' Any other format draws a straight vertical stroke at X1, rounded to whole
                 ' pixels, from Y1 down to Y2 minus ArmHeight. ArmHeight is subtracted before
@@ -191,12 +191,12 @@ Public Class XLine
                 endX = CInt((X1 * zoom) - offsetLeft)
                 startY = CInt((Y1 * zoom) - offsetTop)
                 endY = CInt(((Y2 - ArmHeight) * zoom) - offsetTop)
-                graphics.DrawLine(myPen2, startX, startY, endX, endY)
+                graphics.DrawLine(armPen, startX, startY, endX, endY)
             End If
         End If
 
         myPen.Dispose()
-        myPen2.Dispose()
+        armPen.Dispose()
 
     End Sub
 
@@ -212,7 +212,7 @@ Public Class XLine
 
         If Visible = False Then Return
         Dim myPen As Pen     ' Line Pen
-        Dim myPen2 As Pen     ' Line Pen
+        Dim armPen As Pen     ' Division arm pen
         Dim linewidth As Integer = 0     ' Line Width
         Dim startX As Single         ' Starting X Coordinate
         Dim endX As Single         ' Ending X Coordinate
@@ -226,7 +226,7 @@ Public Class XLine
         endY = (Y2 * zoom) - offsetTop
 
         myPen = New Pen(Me.Color, linewidth)
-        myPen2 = New Pen(Me.Color, linewidth)
+        armPen = New Pen(Me.Color, linewidth)
         If DashStyle = Drawing2D.DashStyle.Dot Then
             myPen.DashPattern = New Single() {1, 3}
         ElseIf DashStyle = Drawing2D.DashStyle.Dash Then
@@ -245,18 +245,18 @@ Public Class XLine
                 pt(0) = New PointF(startX, startY)
                 pt(1) = New PointF(startX + armDep, (startY + armHt * 0.5))
                 pt(2) = New PointF(startX, startY + armHt)
-                myGraphics.DrawCurve(myPen2, pt, 0.7F)
+                myGraphics.DrawCurve(armPen, pt, 0.7F)
             Else
                 startX = CInt((X1 * zoom) - offsetLeft)
                 endX = CInt((X1 * zoom) - offsetLeft)
                 startY = CInt((Y1 * zoom) - offsetTop)
                 endY = CInt(((Y2 - ArmHeight) * zoom) - offsetTop)
-                myGraphics.DrawLine(myPen2, startX, startY, endX, endY)
+                myGraphics.DrawLine(armPen, startX, startY, endX, endY)
             End If
         End If
 
         myPen.Dispose()
-        myPen2.Dispose()
+        armPen.Dispose()
 
     End Sub
 

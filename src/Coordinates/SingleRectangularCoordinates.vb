@@ -414,7 +414,7 @@ Public Class SingleRectangularCoordinates : Inherits ExerciseSet
                     coordinate = New SingleRectangularCoordinate()
 
                     'This loop is used to protect against duplicate coordinate pairs in value sets. After 10 tries the coordinate is added anyway.
-                    Dim duplicateiLoopIndex2 = 0
+                    Dim duplicateCoordinateLoopIndex = 0
                     ' Each retry picks fresh x and y values. Next has an exclusive upper bound, so
                     ' XAxisMaxValue + 1 gives 0 to XAxisMaxValue inclusive; a maximum of 9 gives
                     ' ten values per axis.
@@ -434,14 +434,14 @@ Public Class SingleRectangularCoordinates : Inherits ExerciseSet
                         ' only 5 × 5 = 25 distinct points, so 26 points can never all be distinct.
                         ' After the add, the index becomes 11 and the loop ends, so each pass of j
                         ' adds exactly one coordinate.
-                        If duplicateiLoopIndex2 = 10 Then
+                        If duplicateCoordinateLoopIndex = 10 Then
                             'We've reached our maximum allowed number of duplicates. Add the coordinate anyway.
                             coordinates.Add(coordinate)
                         End If
 
                         'Increment the duplicate loop counter and try again for a new number
-                        duplicateiLoopIndex2 = duplicateiLoopIndex2 + 1
-                    Loop While duplicateiLoopIndex2 <= 10
+                        duplicateCoordinateLoopIndex = duplicateCoordinateLoopIndex + 1
+                    Loop While duplicateCoordinateLoopIndex <= 10
 
                 Next
 

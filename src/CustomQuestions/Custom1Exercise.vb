@@ -365,13 +365,13 @@ Namespace CustomQuestions
             ' MemberwiseClone copies the integer settings. The object fields are then replaced
             ' with their own clones, so the copy does not reuse this instance's value set, labels,
             ' pictures or number label.
-            Dim copyCfit1Exercise As Custom1Exercise = CType(MemberwiseClone(), Custom1Exercise)
-            copyCfit1Exercise.m_valueSet = CType(m_valueSet.Clone(), Custom1ValueSet)
-            copyCfit1Exercise.m_labels = CType(m_labels.Clone(), XRichLabelCollection)
-            copyCfit1Exercise.m_questionPicture = CType(m_questionPicture.Clone(), HqPicture)
-            copyCfit1Exercise.m_answerPicture = CType(m_answerPicture.Clone(), HqPicture)
-            copyCfit1Exercise.ExerciseNumber = CType(ExerciseNumber.Clone, XLabel)
-            Return copyCfit1Exercise
+            Dim copy As Custom1Exercise = CType(MemberwiseClone(), Custom1Exercise)
+            copy.m_valueSet = CType(m_valueSet.Clone(), Custom1ValueSet)
+            copy.m_labels = CType(m_labels.Clone(), XRichLabelCollection)
+            copy.m_questionPicture = CType(m_questionPicture.Clone(), HqPicture)
+            copy.m_answerPicture = CType(m_answerPicture.Clone(), HqPicture)
+            copy.ExerciseNumber = CType(ExerciseNumber.Clone, XLabel)
+            Return copy
         End Function
 
         Public Overrides Sub Draw(ByVal graphics As Graphics, ByVal offsetLeft As Integer, ByVal offsetTop As Integer, ByVal zoom As Single, ByVal myStringFormat As StringFormat, ByVal drawKey As Boolean, ByVal toPrinter As Boolean)
