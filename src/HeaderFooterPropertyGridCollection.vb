@@ -112,7 +112,7 @@ Public Class HeaderFooterPropertyGridCollection
         ' Text that is not an integer is left as it is. A step past Integer.MaxValue or MinValue
         ' throws an OverflowException.
         If Integer.TryParse(e.Value, n) Then
-            Dim i As Integer = CInt(n) + change
+            Dim i As Integer = n + change
             e.Value = CStr(i)
         End If
         MyBase.OnPropertyUpDown(e)

@@ -91,10 +91,10 @@ Namespace Components
             Dim penThickness As Single = 1.0F * zoom
             borderPen = New Pen(Color.Black, penThickness)
 
-            Dim x1 As Single = CSng(Me.Left * zoom - CSng(offsetLeft))
-            Dim x2 As Single = CSng((Me.Left + Me.Width) * zoom - CSng(offsetLeft))
-            Dim y1 As Single = CSng(Me.Top * zoom - CSng(offsetTop))
-            Dim y2 As Single = CSng(Me.Top * zoom - CSng(offsetTop))
+            Dim x1 As Single = Me.Left * zoom - CSng(offsetLeft)
+            Dim x2 As Single = (Me.Left + Me.Width) * zoom - CSng(offsetLeft)
+            Dim y1 As Single = Me.Top * zoom - CSng(offsetTop)
+            Dim y2 As Single = Me.Top * zoom - CSng(offsetTop)
             graphics.DrawLine(borderPen, x1, y1, x2, y2)
 
             borderPen.Dispose()
@@ -371,10 +371,10 @@ Namespace Components
             ' The font size scales with zoom, and the font is disposed at the end of the call.
             myFont = New Font(Me.Font.Name, (Me.Font.Size * zoom), Me.Font.Style)
 
-            Dim textLeft As Single = CSng(Me.Left * zoom - CSng(offsetLeft))
-            Dim textTop As Single = CSng(Me.Top * zoom - CSng(offsetTop))
-            Dim textWidth As Single = CSng(Me.Width * zoom)
-            Dim textHeight As Single = CSng(Me.Height * zoom)
+            Dim textLeft As Single = Me.Left * zoom - CSng(offsetLeft)
+            Dim textTop As Single = Me.Top * zoom - CSng(offsetTop)
+            Dim textWidth As Single = Me.Width * zoom
+            Dim textHeight As Single = Me.Height * zoom
             myRectangleF = New RectangleF(textLeft, textTop, textWidth, textHeight)
 
             ' The format is cloned so the caller's StringFormat is not changed. The cell's own

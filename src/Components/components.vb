@@ -265,10 +265,10 @@ Namespace Components
             ' The position is zoomed first and then shifted by the offset, so offsets are in
             ' zoomed units. Left 50, zoom 2 and offsetLeft 30 give x = 70. Width and height are
             ' only scaled.
-            Dim x1 As Single = CSng((Me.Left * zoom) - offsetLeft)
-            Dim y1 As Single = CSng((Me.Top * zoom) - offsetTop)
-            Dim x2 As Single = CSng(Me.Width * zoom)
-            Dim y2 As Single = CSng(Me.Height * zoom)
+            Dim x1 As Single = (Me.Left * zoom) - offsetLeft
+            Dim y1 As Single = (Me.Top * zoom) - offsetTop
+            Dim x2 As Single = Me.Width * zoom
+            Dim y2 As Single = Me.Height * zoom
 
             graphics.DrawRectangle(myPen, x1, y1, x2, y2)
 
@@ -663,17 +663,17 @@ Namespace Components
             Dim y2 As Single
 
             'lines (VERTICAL lines vary only in X (x1 = x2) and change in Y (y1 <> y2), HORIZONTAL lines vary only in Y (y1 = y2) and change in X (x1 <> x2))....
-            x1 = CSng(((Me.Left + Me.Width) * zoom) - offsetLeft)
-            x2 = CSng(((Me.Left + Me.Width) * zoom) - offsetLeft)
-            y1 = CSng((Me.Top * zoom) - offsetTop)
-            y2 = CSng(((Me.Top + Me.TableHeight) * zoom) - offsetTop)
+            x1 = ((Me.Left + Me.Width) * zoom) - offsetLeft
+            x2 = ((Me.Left + Me.Width) * zoom) - offsetLeft
+            y1 = (Me.Top * zoom) - offsetTop
+            y2 = ((Me.Top + Me.TableHeight) * zoom) - offsetTop
             graphics.DrawLine(myPen, x1, y1, x2, y2)
 
-            x1 = CSng((Me.Left * zoom) - offsetLeft)
-            x2 = CSng(((Me.Left + Me.Width) * zoom) - offsetLeft)
+            x1 = (Me.Left * zoom) - offsetLeft
+            x2 = ((Me.Left + Me.Width) * zoom) - offsetLeft
             ' Bottom edge across the full grid width.
-            y1 = CSng(((Me.Top + Me.TableHeight) * zoom) - offsetTop)
-            y2 = CSng(((Me.Top + Me.TableHeight) * zoom) - offsetTop)
+            y1 = ((Me.Top + Me.TableHeight) * zoom) - offsetTop
+            y2 = ((Me.Top + Me.TableHeight) * zoom) - offsetTop
             graphics.DrawLine(myPen, x1, y1, x2, y2)
 
             myPen.Dispose()
@@ -743,10 +743,10 @@ Namespace Components
             'VERTICAL lines vary only in X (x1 = x2) And change in Y (y1 <> y2)
             'HORIZONTAL lines vary only in Y (y1 = y2) And change in X (x1 <> x2)
 
-            x1 = CSng((Me.Left * zoom) - offsetLeft)
-            x2 = CSng((Me.Left * zoom) - offsetLeft)
-            y1 = CSng((Me.Top * zoom) - offsetTop)
-            y2 = CSng(((Me.Top + Me.Height) * zoom) - offsetTop)
+            x1 = (Me.Left * zoom) - offsetLeft
+            x2 = (Me.Left * zoom) - offsetLeft
+            y1 = (Me.Top * zoom) - offsetTop
+            y2 = ((Me.Top + Me.Height) * zoom) - offsetTop
             graphics.DrawLine(myPen, x1, y1, x2, y2)
 
             myPen.Dispose()

@@ -593,7 +593,7 @@ Public Class PlotLines
                     valueSet.Slope = GetSlope()
                     ' Random.Next excludes its upper bound, so the intercept is a whole number
                     ' from -QuadrantPoints to QuadrantPoints.
-                    valueSet.Intercept = FormWorkspace.MyRandom.Next(CInt(minYValue), CInt(QuadrantPoints + 1))
+                    valueSet.Intercept = FormWorkspace.MyRandom.Next(minYValue, QuadrantPoints + 1)
                     coordinates = GetPlottedCoordinates(minXValue, QuadrantPoints, minYValue, QuadrantPoints, NumberOfPoints, valueSet.Slope, valueSet.Intercept)
 
                     If coordinates.Count = NumberOfPoints Then Exit For

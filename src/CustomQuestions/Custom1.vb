@@ -328,7 +328,7 @@ Namespace CustomQuestions
             Me.Items.Clear()
             For i As Integer = 0 To ValueSets.Count - 1
                 ' ExerciseIndex matches the value set position, which Shuffle keeps in step.
-                Dim customExercise As New Custom1Exercise(CType(ValueSets(i), Custom1ValueSet))
+                Dim customExercise As New Custom1Exercise(ValueSets(i))
                 customExercise.ExerciseIndex = i
                 Me.Items.Add(customExercise)
             Next
