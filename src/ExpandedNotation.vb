@@ -337,9 +337,7 @@ Public Class ExpandedNotation
     ''' </summary>
     Private Sub SetDefaultInstructions()
         If UseDefaultInstructions = True Then
-            Dim str As String = Task
-
-            Select Case str
+            Select Case Task
                 Case "Standard to Words"
                     Instructions.Text = "Write each value in words."
                 Case "Words to Standard"

@@ -92,8 +92,7 @@ Public Class ExpandedNotationExercise
   ''' </summary>
   Public Function GetNumberOfExpandedLines() As Integer
     Dim space As Integer = m_labels.Item("number").Height + 1
-    Dim result As Integer = m_labels.Item("expanded").Height \ space
-    Return result
+    Return m_labels.Item("expanded").Height \ space
   End Function
   Public Sub CreateExpandedLines(ByVal numberOfLines As Integer, ByVal expandedLineHeight As Integer)
     ' Creates the lines for the expanded members and sets the height.

@@ -562,8 +562,7 @@ Friend Module FontUtilities
         ' Assumes the current renderer is an Office2007Renderer; any other renderer makes CType
         ' throw InvalidCastException.
         Dim t = CType(GlobalManager.Renderer, Office2007Renderer).ColorTable
-        Dim c = t.CheckBoxItem.Default.Text
-        Return c
+        Return t.CheckBoxItem.Default.Text
 
     End Function
 

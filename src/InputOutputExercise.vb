@@ -113,8 +113,7 @@ Public Class InputOutputExercise : Inherits Items.Exercise
         m_table.SetLocationTop(0)
         Dim width As Integer = m_table.Width + 2
         Dim height = m_table.Height
-        Dim sizingInfo = New CumulativeAnswerBlockSizingInfo(width, height, True, 0, False)
-        Return sizingInfo
+        Return New CumulativeAnswerBlockSizingInfo(width, height, True, 0, False)
     End Function
 
     ''' <summary>
