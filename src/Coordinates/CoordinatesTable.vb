@@ -129,7 +129,7 @@ Namespace Coordinates
                            ByVal width As Integer, ByVal task As Integer, ByVal rowSpacing As Integer, ByVal numberOfColumns As Integer)
             Dim names As New List(Of String), values As New List(Of String), answers As New List(Of Boolean)
             For Each c As SingleRectangularCoordinate In valueSet.Coordinates
-                names.Add(c.Label) : values.Add(c.Solution) : answers.Add(task = 0)
+                names.Add(c.Label) : values.Add(c.Solution) : answers.Add(task = Enumerations.SingleRectangularCoordinatesTaskEnumeration.IdentifyPoints)
             Next
             Build(names, values, answers, font, color, keyColor, width, rowSpacing, numberOfColumns)
         End Sub
@@ -142,7 +142,7 @@ Namespace Coordinates
                            ByVal width As Integer, ByVal task As Integer, ByVal rowSpacing As Integer, ByVal numberOfColumns As Integer)
             Dim names As New List(Of String), values As New List(Of String), answers As New List(Of Boolean)
             For Each c As RectangularCoordinate In valueSet.Coordinates
-                names.Add(c.Label) : values.Add(c.Solution) : answers.Add(task = 0)
+                names.Add(c.Label) : values.Add(c.Solution) : answers.Add(task = Enumerations.SingleRectangularCoordinatesTaskEnumeration.IdentifyPoints)
             Next
             Build(names, values, answers, font, color, keyColor, width, rowSpacing, numberOfColumns)
         End Sub

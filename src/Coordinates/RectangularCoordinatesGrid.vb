@@ -499,7 +499,7 @@ Namespace Coordinates
         Dim w As Single = 8 * zoom
         Dim h As Single = 8 * zoom
         Dim r As New RectangleF(x, y, w, h)
-        If coordinate.Task = 0 Then
+        If coordinate.Task = Enumerations.SingleRectangularCoordinatesTaskEnumeration.IdentifyPoints Then
           brush = New SolidBrush(m_color)
           graphics.FillEllipse(brush, r)
           brush.Dispose()
@@ -540,7 +540,7 @@ Namespace Coordinates
       For Each coordinate As RectangularCoordinate In m_coordinates
         Dim x As Single = coordinate.Left * zoom + adjustY * 3 - offsetLeft
         Dim y As Single = coordinate.Top * zoom + adjustY * 1 - offsetTop
-        If coordinate.Task = 0 Then
+        If coordinate.Task = Enumerations.SingleRectangularCoordinatesTaskEnumeration.IdentifyPoints Then
           brush = New SolidBrush(m_color)
           graphics.DrawString(coordinate.Label, font, brush, x, y, mySF)
           brush.Dispose()

@@ -376,7 +376,7 @@ Namespace Coordinates
 
             ' Task 0 points are always drawn. The others are answer points and appear, in the key
             ' colour, only when drawKey is set.
-            If ( coordinate.Task = 0 ) Then
+            If ( coordinate.Task = Enumerations.SingleRectangularCoordinatesTaskEnumeration.IdentifyPoints ) Then
                brush = New SolidBrush( m_color )
                graphics.FillEllipse( brush, layoutRectangle )
                brush.Dispose()
@@ -412,7 +412,7 @@ Namespace Coordinates
             left = (coordinate.Left * zoom) + (yPos * 3) - offsetLeft
             top = (coordinate.Top * zoom) + (yPos * 1) - offsetTop
 
-            If coordinate.Task = 0 Then
+            If coordinate.Task = Enumerations.SingleRectangularCoordinatesTaskEnumeration.IdentifyPoints Then
                brush = New SolidBrush( m_color )
                graphics.DrawString( coordinate.Label, font, brush, left, top, sf )
                brush.Dispose()
