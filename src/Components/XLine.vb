@@ -173,7 +173,7 @@ Public Class XLine
         If Style = "division" Then   ' It is a division line
             ' Format 0 draws a curved arm that bulges right by ArmDepth at mid-height and ends
             ' ArmHeight below the start point.
-            If FormWorkspace.AppSettings.VerticalDivisionFormat = 0 Then
+            If FormWorkspace.AppSettings.VerticalDivisionFormat = Enumerations.VerticalDivisionDisplayEnumeration.Standard Then
                 Dim pt(2) As PointF
                 Dim armDep As Single = (ArmDepth * zoom)
                 Dim armHt As Single = (ArmHeight * zoom)
@@ -238,7 +238,7 @@ Public Class XLine
         End Try
 
         If Style = "division" Then   ' It is a division line
-            If FormWorkspace.AppSettings.VerticalDivisionFormat = 0 Then
+            If FormWorkspace.AppSettings.VerticalDivisionFormat = Enumerations.VerticalDivisionDisplayEnumeration.Standard Then
                 Dim pt(2) As PointF
                 Dim armDep As Single = (ArmDepth * zoom)
                 Dim armHt As Single = (ArmHeight * zoom)
