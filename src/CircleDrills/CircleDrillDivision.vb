@@ -332,26 +332,26 @@ Namespace CircleDrills
 		End Sub
 
 		Public Overrides Sub GenerateNewData()
-			Dim e As CircleDrillValueSet
-			Dim t As Integer = TargetRangeLow
-			Dim t1 As Integer = TargetRangeHigh
+			Dim valueSet As CircleDrillValueSet
+			Dim targetLow As Integer = TargetRangeLow
+			Dim targetHigh As Integer = TargetRangeHigh
 			Dim target As Decimal
 			Dim targets As New List(Of Decimal)
 
 			' The low bound is passed through CheckMinValue against the high bound before ranges
 			' are built, and the checked value is used for every draw.
-			t = Utilities.CheckMinValue(t, t1)
-			Dim t2 As TCollection(Of DigitRange) = Utilities.SetRanges(t, t1)
+			targetLow = Utilities.CheckMinValue(targetLow, targetHigh)
+			Dim targetRanges As TCollection(Of DigitRange) = Utilities.SetRanges(targetLow, targetHigh)
 			Dim targetMultipliers() As Decimal = Utilities.AcquireDecimalMultipliers(TargetDecimals, 100)
 
-			Dim r As Integer = RangeLow
-			Dim r1 As Integer = RangeHigh
-			Dim newValue As Decimal
-			Dim listValue As New List(Of Decimal)
+			Dim ringLow As Integer = RangeLow
+			Dim ringHigh As Integer = RangeHigh
+			Dim ringNumber As Decimal
+			Dim ringNumbers As New List(Of Decimal)
 
-			r = Utilities.CheckMinValue(r, r1)
-			Dim r2 As TCollection(Of DigitRange) = Utilities.SetRanges(r, r1)
-			Dim vMultipliers() As Decimal = Utilities.AcquireDecimalMultipliers(Decimals, 100)
+			ringLow = Utilities.CheckMinValue(ringLow, ringHigh)
+			Dim ringRanges As TCollection(Of DigitRange) = Utilities.SetRanges(ringLow, ringHigh)
+			Dim ringMultipliers() As Decimal = Utilities.AcquireDecimalMultipliers(Decimals, 100)
 
 			Dim exerciseCount As Integer
 			Dim loopVar As Integer
@@ -377,7 +377,7 @@ Namespace CircleDrills
 				' Draws up to 101 times to avoid a repeated target. After that the last draw is
 				' kept even if it repeats, so a narrow range cannot loop forever.
 				Do
-					target = CDec(Utilities.GetDistributedRandomInteger(t, t1, TargetDistribution, t2))
+					target = CDec(Utilities.GetDistributedRandomInteger(targetLow, targetHigh, TargetDistribution, targetRanges))
 					' The integer draw is scaled by a randomly picked entry of targetMultipliers
 					' to apply TargetDecimals.
 					target = target * targetMultipliers(Utilities.GetRandomCounter100)
@@ -402,20 +402,20 @@ Namespace CircleDrills
 			' example, with 5 exercises and 7 kept sets, no new targets are drawn and the first 5
 			' are used.
 			For loopVar = 0 To NumberOfExercises - 1
-				e = New CircleDrillValueSet()
-				e.Target = targets(loopVar)
-				listValue.Clear()
+				valueSet = New CircleDrillValueSet()
+				valueSet.Target = targets(loopVar)
+				ringNumbers.Clear()
 
-				Dim loopVar3 As Integer = 0
-				' Runs for loopVar3 = 0 to 9, giving exactly ten ring numbers. Repeats are checked
+				Dim ringIndex As Integer = 0
+				' Runs for ringIndex = 0 to 9, giving exactly ten ring numbers. Repeats are checked
 				' only within this ring, not across drills. A range with fewer than ten distinct
 				' values will still yield ten numbers, some repeated.
 				Do
 					Dim duplicateCounter As Integer = 0
 					Do
-						newValue = CDec(Utilities.GetDistributedRandomInteger(r, r1, Distribution, r2))
-						newValue = newValue * vMultipliers(Utilities.GetRandomCounter100)
-						If Not IsDuplicate(newValue, listValue) Then
+						ringNumber = CDec(Utilities.GetDistributedRandomInteger(ringLow, ringHigh, Distribution, ringRanges))
+						ringNumber = ringNumber * ringMultipliers(Utilities.GetRandomCounter100)
+						If Not IsDuplicate(ringNumber, ringNumbers) Then
 							Exit Do
 						End If
 						duplicateCounter += 1
@@ -423,11 +423,11 @@ Namespace CircleDrills
 							Exit Do
 						End If
 					Loop
-					listValue.Add(newValue)
-					loopVar3 += 1
-				Loop While loopVar3 <= 9
-				e.AddValues(listValue)
-				ValueSets.Add(e)
+					ringNumbers.Add(ringNumber)
+					ringIndex += 1
+				Loop While ringIndex <= 9
+				valueSet.AddValues(ringNumbers)
+				ValueSets.Add(valueSet)
 			Next
 		End Sub
 

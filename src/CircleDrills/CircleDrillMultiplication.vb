@@ -332,37 +332,37 @@ Namespace CircleDrills
             ValueSets.Clear()
             ' Counts restart with the fresh data.
             DuplicateCount = 0
-            Dim counter1 As Integer
+            Dim exerciseIndex As Integer
 
             'Targets
-            For counter1 = 0 To NumberOfExercises - 1
+            For exerciseIndex = 0 To NumberOfExercises - 1
                 vs = New CircleDrillValueSet
-                vs.Target = targetValues(counter1)
+                vs.Target = targetValues(exerciseIndex)
                 ' Ring numbers are kept distinct within one drill only. The same ring value may
                 ' appear in different drills.
                 ringValues.Clear()
 
-                Dim counter2 As Integer
-                For counter2 = 0 To 9
+                Dim ringIndex As Integer
+                For ringIndex = 0 To 9
 
                     'Rings
-                    Dim counter3 As Integer
+                    Dim attempt As Integer
                     ' Same 101-try rule as for targets. A ring range narrower than ten values,
                     ' such as 1 to 5, must repeat numbers.
-                    For counter3 = 0 To 100
+                    For attempt = 0 To 100
                         ringRandom = Utilities.GetDistributedRandomInteger(ringLowValue, ringHighValue, Distribution, ringRanges)
                         ringRandom = Decimal.Multiply(ringRandom, ringMultipliers(Utilities.GetRandomCounter100()))
                         If Not IsDuplicate(ringRandom, ringValues) Then
                             Exit For
                         End If
-                    Next counter3
+                    Next attempt
                     ringValues.Add(ringRandom)
-                Next counter2
+                Next ringIndex
 
                 vs.AddValues(ringValues)
                 ValueSets.Add(vs)
 
-            Next counter1
+            Next exerciseIndex
 
         End Sub
 

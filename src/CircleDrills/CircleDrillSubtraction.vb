@@ -229,7 +229,7 @@ Namespace CircleDrills
             Dim rangeContainer As TCollection(Of DigitRange) = Utilities.SetRanges(ringRangeLow, ringRangeHigh)
             Dim multipliers() As Decimal = Utilities.AcquireDecimalMultipliers(Decimals, 100)
             Dim nCount As Integer
-            Dim taco As Integer
+            Dim keptIndex As Integer
 
             ' Target Number
             If LockEdit = False Then
@@ -237,8 +237,8 @@ Namespace CircleDrills
             Else
                 nCount = NumberOfExercises - ValueSets.Count
                 If nCount < 0 Then nCount = 0
-                For taco = 0 To ValueSets.Count - 1
-                    valuesT.Add(ValueSets.Item(taco).Target)
+                For keptIndex = 0 To ValueSets.Count - 1
+                    valuesT.Add(ValueSets.Item(keptIndex).Target)
                 Next
             End If
 
