@@ -41,38 +41,37 @@ Public Class BasicDivision
         GenerateNumberPairs()
     End Sub
     Public Sub GenerateNumberPairs()
-        ' The addend values come from Divisor and the sum values come from Quotient.
-        Dim addendRangeLow As Integer = Me.Divisor.RangeLow
-        Dim sumRangeLow As Integer = Me.Quotient.RangeLow
-        Dim addendRangeHigh As Integer = Me.Divisor.RangeHigh
-        Dim sumRangeHigh As Integer = Me.Quotient.RangeHigh
-        Dim addendDistribution As Enumerations.DistributionEnumeration = Me.Divisor.Distribution
-        Dim sumDistribution As Enumerations.DistributionEnumeration = Me.Quotient.Distribution
+        Dim divisorRangeLow As Integer = Me.Divisor.RangeLow
+        Dim quotientRangeLow As Integer = Me.Quotient.RangeLow
+        Dim divisorRangeHigh As Integer = Me.Divisor.RangeHigh
+        Dim quotientRangeHigh As Integer = Me.Quotient.RangeHigh
+        Dim divisorDistribution As Enumerations.DistributionEnumeration = Me.Divisor.Distribution
+        Dim quotientDistribution As Enumerations.DistributionEnumeration = Me.Quotient.Distribution
         ' Reset on each call, so the count covers only this generation run.
         Me.DuplicateCount = 0
-        addendRangeLow = MyMath.NumberSet.CheckMinValue(addendRangeLow, addendRangeHigh)
-        sumRangeLow = MyMath.NumberSet.CheckMinValue(sumRangeLow, sumRangeHigh)
-        Dim product As Integer
-        Dim allRanges As MyCollections.TCollection(Of MyMath.DigitRange) = MyMath.Utilities.SetRanges(addendRangeLow, addendRangeHigh)
-        Dim sumRanges As MyCollections.TCollection(Of MyMath.DigitRange) = MyMath.Utilities.SetRanges(sumRangeLow, sumRangeHigh)
+        divisorRangeLow = MyMath.NumberSet.CheckMinValue(divisorRangeLow, divisorRangeHigh)
+        quotientRangeLow = MyMath.NumberSet.CheckMinValue(quotientRangeLow, quotientRangeHigh)
+        Dim groupIndex As Integer
+        Dim divisorRanges As MyCollections.TCollection(Of MyMath.DigitRange) = MyMath.Utilities.SetRanges(divisorRangeLow, divisorRangeHigh)
+        Dim quotientRanges As MyCollections.TCollection(Of MyMath.DigitRange) = MyMath.Utilities.SetRanges(quotientRangeLow, quotientRangeHigh)
         For Each gs As MyMath.NumberGroup In Me.NumberSet.Groups
-            Dim a1 As MyMath.Number = gs.Numbers(0)
-            Dim a3 As MyMath.Number = gs.Numbers(1)
+            Dim divisorNumber As MyMath.Number = gs.Numbers(0)
+            Dim dividendNumber As MyMath.Number = gs.Numbers(1)
             Dim i As Integer
-            Dim multiplicand As Integer
+            Dim quotientValue As Integer
             ' Tries up to 1001 times per group. If every try repeats an earlier group, the last
             ' pair is kept and the group is counted in DuplicateCount.
             For i = 0 To 1000
-                a1.GeneratedValue = MyMath.Utilities.GetRandomLong(addendRangeLow, addendRangeHigh, addendDistribution, allRanges)
-                multiplicand = CInt(MyMath.Utilities.GetRandomLong(sumRangeLow, sumRangeHigh, sumDistribution, sumRanges))
+                divisorNumber.GeneratedValue = MyMath.Utilities.GetRandomLong(divisorRangeLow, divisorRangeHigh, divisorDistribution, divisorRanges)
+                quotientValue = CInt(MyMath.Utilities.GetRandomLong(quotientRangeLow, quotientRangeHigh, quotientDistribution, quotientRanges))
                 ' Dividend = divisor × quotient, so the division never leaves a remainder. For
                 ' example, 7 and 8 give 56 ÷ 7 = 8, and a quotient of 0 gives a dividend of 0.
-                a3.GeneratedValue = a1.GeneratedValue * multiplicand
-                ' product starts at 0 and rises once per group, so here it holds the index of gs.
-                If Me.NumberSet.CheckForDuplicates(product, gs) = False Then Exit For
+                dividendNumber.GeneratedValue = divisorNumber.GeneratedValue * quotientValue
+                ' groupIndex starts at 0 and rises once per group, so here it holds the index of gs.
+                If Me.NumberSet.CheckForDuplicates(groupIndex, gs) = False Then Exit For
                 If i = 1000 Then Me.DuplicateCount += 1
             Next
-            product += 1
+            groupIndex += 1
         Next
         If Me.DuplicateCount > 0 Then Me.ShowDuplicates = True
     End Sub
