@@ -199,9 +199,9 @@ Public Class AdditionSubtraction : Inherits BasicOperations
         'Generate the random values
         For s = 0 To sequences.Count - 1
             subtractionSequence = sequences(s)
-            Dim numValueds As Integer = valueCounts(s)
+            Dim numValues As Integer = valueCounts(s)
             Dim numSubtrahend As Integer = subtrahendCounts(s)
-            Dim numAddend As Integer = numValueds - numSubtrahend
+            Dim numAddend As Integer = numValues - numSubtrahend
             ' extraSubtractions and movements are always negatives of each other. For example, 5
             ' values with 3 subtrahends give extraSubtractions 1 and movements -1.
             Dim extraSubtractions As Integer = numSubtrahend - numAddend
@@ -212,7 +212,7 @@ Public Class AdditionSubtraction : Inherits BasicOperations
                 newGroup = New NumberGroup
                 Dim workingValue As Integer = 0
                 'cycle through the sequence, creating the values of a single equation
-                For i = 0 To numValueds - 1
+                For i = 0 To numValues - 1
                     If i = 0 Then
                         num = New Number
                         ' When subtractions outnumber additions, the first addend's range is
@@ -287,18 +287,18 @@ Public Class AdditionSubtraction : Inherits BasicOperations
     ''' the same add/subtract type. So 5+3 and 5-3 are not duplicates.
     ''' </summary>
     Private Function IsDuplicate(ByVal myNumbergroup As NumberGroup) As Boolean
-        Dim isDuplcate As Boolean = Nothing
+        Dim allMatch As Boolean = Nothing
         For i = 0 To NumberSet.Groups.Count - 1
             If NumberSet.Groups(i).Numbers.Count = myNumbergroup.Numbers.Count Then
-                isDuplcate = True
+                allMatch = True
                 For j = 0 To NumberSet.Groups(i).Numbers.Count - 1
                     If Not (myNumbergroup.Numbers(j).GeneratedValue = NumberSet.Groups(i).Numbers(j).GeneratedValue) OrElse
                         Not (myNumbergroup.Numbers(j).NumberType = NumberSet.Groups(i).Numbers(j).NumberType) Then
-                        isDuplcate = False
+                        allMatch = False
                         Exit For
                     End If
                 Next
-                If isDuplcate Then Return True
+                If allMatch Then Return True
             End If
         Next
         Return False

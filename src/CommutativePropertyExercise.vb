@@ -264,14 +264,14 @@ Public Class CommutativePropertyExercise
 #Region " Clone "
 
     Public Overrides Function Clone() As Object
-        Dim xX As CommutativePropertyExercise = CType(MemberwiseClone(), CommutativePropertyExercise)
+        Dim copy As CommutativePropertyExercise = CType(MemberwiseClone(), CommutativePropertyExercise)
 
         ' The value set is cloned as well, so editing the copy leaves the original's numbers
         ' unchanged.
-        xX.ValueSet = CType(ValueSet.Clone, CommutativePropertyValueSet)
-        xX = CType(Clone(xX), CommutativePropertyExercise)
+        copy.ValueSet = CType(ValueSet.Clone, CommutativePropertyValueSet)
+        copy = CType(Clone(copy), CommutativePropertyExercise)
 
-        Return xX
+        Return copy
     End Function
 
 

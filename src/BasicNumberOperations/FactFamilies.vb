@@ -228,13 +228,13 @@ Namespace BasicNumberOperations
                     value2 = FormWorkspace.MyRandom.Next(secondLow, secondHigh + 1)
 
                     'Value 1 and value 2 should be different
-                    Dim counter2 As Integer = 0
+                    Dim retries As Integer = 0
                     ' Retries at most 5 times, so a range with no other choice (e.g. both ranges 3
                     ' to 3) keeps an equal pair instead of looping forever.
                     While value1 = value2
                         value2 = FormWorkspace.MyRandom.Next(secondLow, secondHigh + 1)
-                        counter2 += 1
-                        If (counter2 = 5) Then
+                        retries += 1
+                        If (retries = 5) Then
                             Exit While
                         End If
                     End While
