@@ -266,7 +266,7 @@ Namespace CircleDrills
             For i = 0 To NumberOfExercises - 1
                 newValueSet = New CircleDrillValueSet
                 newValueSet.Target = valuesT.Item(i)
-                newValueSet.SubractionDirection = CInt(SubtractionDirection)
+                newValueSet.SubtractionDirection = CInt(SubtractionDirection)
 
                 values.Clear()
                 ' Each drill has exactly ten ring numbers.
@@ -419,7 +419,7 @@ Namespace CircleDrills
                     ' Operation and direction are applied after ReadXml, so they come from this
                     ' set's settings.
                     value.Operation = 1
-                    value.SubractionDirection = CInt(SubtractionDirection)
+                    value.SubtractionDirection = CInt(SubtractionDirection)
                     ValueSets.Add(value)
                 Loop
             End If

@@ -25,7 +25,7 @@ Namespace CircleDrills
         End Property
 
         Private _subtractionDirection As Integer
-        Public Property SubractionDirection() As Integer
+        Public Property SubtractionDirection() As Integer
             Get
                 Return _subtractionDirection
             End Get
@@ -70,7 +70,7 @@ Namespace CircleDrills
                     Dim i As Integer
                     ' Direction 0 subtracts the ring value from the target (target 10, value 3
                     ' gives 7); any other direction gives 3 - 10 = -7.
-                    If SubractionDirection = 0 Then
+                    If SubtractionDirection = 0 Then
                         For i = 0 To MyRingValues.Count - 1
                             MySolutions.Add(Target - MyRingValues(i))
                         Next
