@@ -379,7 +379,7 @@ Public Class CircleDrillAddition
    ''' </summary>
    Private Sub SetSolutions()
       For Each valueSet As CircleDrillValueSet In ValueSets
-         valueSet.Operation = 0
+         valueSet.Operation = OperationType.Add
          valueSet.CalculateSolution()
       Next
    End Sub
@@ -393,7 +393,7 @@ Public Class CircleDrillAddition
 
       Items.Clear()
       For index = 0 To ValueSets.Count - 1
-         exercise = New CircleDrillExercise(ValueSets(index), 0)
+         exercise = New CircleDrillExercise(ValueSets(index), OperationType.Add)
          exercise.ExerciseIndex = index
          Items.Add(exercise)
       Next
@@ -486,7 +486,7 @@ Public Class CircleDrillAddition
                valueSet = New CircleDrillValueSet
                valueSetIterator = valueSetsIterator.Current.SelectChildren(XPathNodeType.Element)
                valueSet.ReadXml(valueSetIterator)
-               valueSet.Operation = 0
+               valueSet.Operation = OperationType.Add
                ' Loaded sets are appended to ValueSets as it stands.
                ValueSets.Add(valueSet)
             End While

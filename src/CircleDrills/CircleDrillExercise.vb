@@ -217,10 +217,10 @@ Public Class CircleDrillExercise : Inherits Items.Exercise
         ' Here the symbol sits mostly above the centre line and the target below it. In the other
         ' branch the target is above and the symbol starts at the centre. For example, a diameter
         ' of 200 and a label height of 20 put the target at 84 and the symbol at 100.
-        If m_valueSet.Operation = 1 AndAlso m_valueSet.SubtractionDirection = 1 Then 'reverse subtraction
+        If m_valueSet.Operation = CircleDrillValueSet.CircleDrillNumOperation.Subtraction AndAlso m_valueSet.SubtractionDirection = CircleDrillSubtraction.SubtractionDirectionEnumeration.SubtractTarget Then 'reverse subtraction
             m_OperandLabel.Top = innerY + Me.Diameter \ 2 - m_OperandLabel.Height * 0.9
             m_TargetLabel.Top = innerY + Me.Diameter \ 2 - m_TargetLabel.Height * 0.1
-        ElseIf m_valueSet.Operation = 3 Then 'division
+        ElseIf m_valueSet.Operation = CircleDrillValueSet.CircleDrillNumOperation.Division Then 'division
             m_OperandLabel.Top = innerY + Me.Diameter \ 2 - m_OperandLabel.Height * 0.9
             m_TargetLabel.Top = innerY + Me.Diameter \ 2 - m_TargetLabel.Height * 0.1
         Else

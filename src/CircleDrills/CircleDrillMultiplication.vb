@@ -388,7 +388,7 @@ Namespace CircleDrills
         ''' </summary>
         Private Sub SetSolutions()
             For Each vs As CircleDrillValueSet In ValueSets
-                vs.Operation = 2
+                vs.Operation = OperationType.Multiply
                 vs.CalculateSolution()
             Next
         End Sub
@@ -402,7 +402,7 @@ Namespace CircleDrills
             Dim eCounter As Integer
             Dim exercise As CircleDrillExercise
             For eCounter = 0 To ValueSets.Count - 1
-                exercise = New CircleDrillExercise(ValueSets(eCounter), 2)
+                exercise = New CircleDrillExercise(ValueSets(eCounter), OperationType.Multiply)
                 exercise.ExerciseIndex = eCounter
                 Items.Add(exercise)
             Next eCounter
@@ -510,7 +510,7 @@ Namespace CircleDrills
                         vsIterator = temp.Current.SelectChildren(System.Xml.XPath.XPathNodeType.Element)
                         vs.ReadXml(vsIterator)
                         ' Operation is set here after ReadXml, in step with SetSolutions.
-                        vs.Operation = 2
+                        vs.Operation = OperationType.Multiply
                         ValueSets.Add(vs)
                     End While
                 End If

@@ -303,7 +303,7 @@ Namespace CircleDrills
             Dim d As CircleDrillValueSet
             For Each d In ValueSets
                 ' Operation is set on every set before its solution is calculated.
-                d.Operation = 1
+                d.Operation = OperationType.Subtract
                 d.CalculateSolution()
             Next
         End Sub
@@ -315,7 +315,7 @@ Namespace CircleDrills
             Dim [eNum] As Integer
             For [eNum] = 0 To ValueSets.Count - 1
                 ' ExerciseIndex keeps the exercise aligned with its value set's position.
-                newExer = New CircleDrillExercise(ValueSets.Item([eNum]), 1)
+                newExer = New CircleDrillExercise(ValueSets.Item([eNum]), OperationType.Subtract)
                 newExer.ExerciseIndex = [eNum]
                 Items.Add(newExer) ' add new exercise
             Next
@@ -418,7 +418,7 @@ Namespace CircleDrills
                     value.ReadXml(iter2)
                     ' Operation and direction are applied after ReadXml, so they come from this
                     ' set's settings.
-                    value.Operation = 1
+                    value.Operation = OperationType.Subtract
                     value.SubtractionDirection = CInt(SubtractionDirection)
                     ValueSets.Add(value)
                 Loop

@@ -59,18 +59,18 @@ Namespace CircleDrills
             'clear MySolutions
             MySolutions.Clear()
             Select Case Operation
-                Case 0 'addition version
+                Case CircleDrillNumOperation.Addition 'addition version
                     'loop through myValues, performing math operation
                     'and storing result in mySolution
                     Dim i As Integer
                     For i = 0 To MyRingValues.Count - 1
                         MySolutions.Add(Target + MyRingValues(i))
                     Next
-                Case 1 'subtraction version
+                Case CircleDrillNumOperation.Subtraction 'subtraction version
                     Dim i As Integer
                     ' Direction 0 subtracts the ring value from the target (target 10, value 3
                     ' gives 7); any other direction gives 3 - 10 = -7.
-                    If SubtractionDirection = 0 Then
+                    If SubtractionDirection = CircleDrillSubtraction.SubtractionDirectionEnumeration.SubtractFromTarget Then
                         For i = 0 To MyRingValues.Count - 1
                             MySolutions.Add(Target - MyRingValues(i))
                         Next
@@ -79,7 +79,7 @@ Namespace CircleDrills
                             MySolutions.Add(MyRingValues(i) - Target)
                         Next
                     End If
-                Case 2 'multiplication version
+                Case CircleDrillNumOperation.Multiplication 'multiplication version
                     'loop through myValues, performing math operation
                     'and storing result in mySolution
                     Dim i As Integer
@@ -89,7 +89,7 @@ Namespace CircleDrills
                 ' Each ring value is made a multiple of the target, so dividing it by the target
                 ' gives the entered value. Example: target 4 and value 6 give ring 24 and solution
                 ' 6. A target of 0 makes every ring value 0.
-                Case 3 'division version
+                Case CircleDrillNumOperation.Division 'division version
                     'values become the solutions; ring values are the products with the target
                     Dim i As Integer
                     For i = 0 To MyRingValues.Count - 1
