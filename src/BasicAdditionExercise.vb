@@ -10,7 +10,7 @@ Public Class BasicAdditionExercise
 
     Public Overrides Sub CalculateSolution()
 
-        Me.Operation = 0
+        Me.Operation = PossibleOperations.Addition
 
         ' Only the first two numbers are summed, so the group needs at least two.
         Dim addend1 As Number = Me.NumberGroup.Numbers(0)

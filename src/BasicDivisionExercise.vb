@@ -49,7 +49,7 @@ Public Class BasicDivisionExercise
     Public Overrides Sub CalculateSolution()
 
         'Set operation
-        Operation = 3 'Simplify issues later
+        Operation = PossibleOperations.Division 'Simplify issues later
 
         'Alias numbers
         Dim value1 As Number = NumberGroup.Numbers(0) 'Divisor

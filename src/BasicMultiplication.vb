@@ -6,7 +6,7 @@ Public Class BasicMultiplicationExercise
     End Sub
 
     Public Overrides Sub CalculateSolution()
-        Operation = 2
+        Operation = PossibleOperations.Multiplication
 
         Dim number1 As MyMath.Number = NumberGroup.Numbers(0)
         Dim number2 As MyMath.Number = NumberGroup.Numbers(1)

@@ -137,10 +137,10 @@ Public MustInherit Class BasicOperationsExercise
                 Case "operand"
                     ' An Operation outside 0 to 3 leaves the operand label's text unchanged.
                     Select Case Operation
-                        Case 0 : label.Text = My.Resources.SymbolAddition
-                        Case 1 : label.Text = My.Resources.SymbolSubtraction
-                        Case 2 : label.Text = My.Resources.SymbolMultiplication
-                        Case 3 : label.Text = MyMath.Utilities.GetHorizontalDivisionFormat()
+                        Case PossibleOperations.Addition : label.Text = My.Resources.SymbolAddition
+                        Case PossibleOperations.Subtraction : label.Text = My.Resources.SymbolSubtraction
+                        Case PossibleOperations.Multiplication : label.Text = My.Resources.SymbolMultiplication
+                        Case PossibleOperations.Division : label.Text = MyMath.Utilities.GetHorizontalDivisionFormat()
                     End Select
                 Case "equals" : label.Text = My.Resources.SymbolEquivalent
                 Case "answer" : label.Text = NumberGroup.Solution.FormattedValue
@@ -195,7 +195,7 @@ Public MustInherit Class BasicOperationsExercise
         operandColumnWidth += Labels("operand").Width
 
         ' make sure the 'answer' label fits exactly underneath the divider
-        If Operation <> 3 Then
+        If Operation <> PossibleOperations.Division Then
             ' A hidden answer with style 0 is widened to the full column so its blank spans the
             ' divider; e.g. value1 40, value2 35 and operand 10 give 50, and a 30-wide answer
             ' becomes 50. Division is excluded.
@@ -414,9 +414,9 @@ Public MustInherit Class BasicOperationsExercise
 
         ' An Operation outside 0 to 3 draws no labels, only the exercise number and any lines.
         Select Case Operation
-            Case 0, 1, 2
+            Case PossibleOperations.Addition, PossibleOperations.Subtraction, PossibleOperations.Multiplication
                 DrawNonDivision(graphics, offsetLeft, offsetTop, zoom, myStringFormat, drawKey, toPrinter)
-            Case 3
+            Case PossibleOperations.Division
                 DrawDivision(graphics, offsetLeft, offsetTop, zoom, myStringFormat, drawKey, toPrinter)
         End Select
 
