@@ -45,7 +45,7 @@ Public Class AdditionSubtractionEditor
         ElseIf MyMath.Utilities.IsDecimalSeparator(e.KeyChar) = Handled Then
             'Suppress adding a decimal point;
             e.Handled = True
-        ElseIf e.KeyChar = CStr("-") Then
+        ElseIf e.KeyChar = "-" Then
             e.Handled = NotHandled
         Else
             e.Handled = Handled

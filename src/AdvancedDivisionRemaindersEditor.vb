@@ -47,15 +47,15 @@ Public Class AdvancedDivisionRemaindersEditor
 
         Select Case True
 
-            Case CBool(Char.IsNumber(e.KeyChar))
+            Case Char.IsNumber(e.KeyChar)
                 '' ditto!
                 e.Handled = False
 
-            Case CBool(Char.IsControl(e.KeyChar))
+            Case Char.IsControl(e.KeyChar)
                 '' allow backspace, delete, etc...
                 e.Handled = False
 
-            Case CBool(e.KeyChar = "-")
+            Case e.KeyChar = "-"
                 '' allow negation
                 e.Handled = False
 

@@ -596,7 +596,7 @@ Public Class AdvancedDivisionRemaindersExercise
             For Each number In Me.NumberGroup.Numbers
 
                 '' transfer edit box contents into equations
-                If CStr(myEditor.TextBoxArray(index).Text) <> String.Empty Then
+                If myEditor.TextBoxArray(index).Text <> String.Empty Then
 
                     variableDecimal = CDec(myEditor.TextBoxArray(index).Text)
                     If number.Currency Then variableDecimal = Math.Round(variableDecimal, 2, MidpointRounding.AwayFromZero)

@@ -163,7 +163,7 @@ Namespace BasicNumberOperations
       Dim fontWidth As Integer = CInt(font.Size * 3)
 
       ' Counts as one row more than Rows.Count because row 0 is double height: 72 + 4 * 36 = 216.
-      Height = CInt((Rows.Count + 1) * fontWidth)
+      Height = (Rows.Count + 1) * fontWidth
 
       For rowIndex = 0 To Rows.Count - 1
 

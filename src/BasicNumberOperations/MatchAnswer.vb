@@ -158,7 +158,7 @@ Public Class MatchAnswer
 
         ' The dot is centred 3 units right of the left edge. DrawCircle draws it 6 units wide, so
         ' it fills the first 6 units of the 12-unit margin.
-        Me._connectionPoint.X = Me._left + CInt(3)
+        Me._connectionPoint.X = Me._left + 3
 
     End Sub
     Public Sub SetLocationTop(ByVal top As Integer)

@@ -369,7 +369,7 @@ Namespace BasicNumberOperations
                     If Value1 = 0 Or Value2 = 0 Then
                         Solution = 0
                     Else
-                        Solution = CInt(Value1 \ Value2)
+                        Solution = Value1 \ Value2
                     End If
             End Select
         End Sub
