@@ -230,12 +230,10 @@ Public Class BasicSubtractionRegrouping
                 m = 0
                 Do
                     n2.GeneratedValue = Utilities.GetRandomLong(tempLow, tempHigh, distribution2, r2)
-                    Dim re1 As Number = n1
-                    Dim re2 As Number = n2
                     ' SetRegrouping rewrites both values through ByRef, and that includes the
                     ' minuend. Later retries therefore start from the minuend already adjusted by
                     ' earlier tries.
-                    Me.SetRegrouping(re1.GeneratedValue, re2.GeneratedValue)
+                    Me.SetRegrouping(n1.GeneratedValue, n2.GeneratedValue)
                     m += 1
                     If m = 4 Then Exit Do
                 Loop While n1.GeneratedValue - n2.GeneratedValue < 3

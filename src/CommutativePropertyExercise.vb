@@ -226,8 +226,7 @@ Public Class CommutativePropertyExercise
     End Sub
 
     Public Overrides Function AcquireAnswerLabelWidth() As Integer
-        Dim answerLabelWidth As Integer = Labels("answer").Width
-        Return answerLabelWidth
+        Return Labels("answer").Width
     End Function
 
     Public Overrides Function Edit() As Boolean

@@ -580,8 +580,7 @@ Namespace BasicNumberOperations
 
         Public Overrides Function AcquireStringSolution() As String
             ' This exercise has no text answer. Its key is given as an image.
-            Dim s As String = String.Empty
-            Return s
+            Return String.Empty
         End Function
 
         Public Overrides Function AcquireImageSolutionSize() As CumulativeAnswerBlockSizingInfo
