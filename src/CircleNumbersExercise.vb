@@ -23,7 +23,7 @@ Public Class CircleNumbersExercise
     Private m_horizontalSpacing As Integer = 8
 
     'enhance horizontal readibility feature
-    Private m_enhanceHorizontalReadibility As Boolean
+    Private m_enhanceHorizontalReadability As Boolean
 
     ''' <summary>
     ''' Kept so the answer-block positioning can pass the base class the same column width used on
@@ -65,7 +65,7 @@ Public Class CircleNumbersExercise
             ' Added alongside each label so positioning code can index m_numberLines with the
             ' label's counter.
             numberLineBeingConstructed = New XLine
-            ' The number lines are made visible (or not) later, based upon m_enhanceReadibility flag
+            ' The number lines are made visible (or not) later, based upon m_enhanceHorizontalReadability flag
             m_numberLines.Add(numberLineBeingConstructed)
 
         Next
@@ -76,10 +76,10 @@ Public Class CircleNumbersExercise
     Public Sub RefreshStructureFormat(
         font As Font, color As Color, keyColor As Color,
         orientation As Enumerations.OrientationEnumeration,
-        enhanceHorizontalReadibility As Boolean)
+        enhanceHorizontalReadability As Boolean)
 
         Me.Orientation = orientation
-        m_enhanceHorizontalReadibility = enhanceHorizontalReadibility
+        m_enhanceHorizontalReadability = enhanceHorizontalReadability
 
         Dim numberCounter As Integer
         For Each labelBeingFormatted As XLabel In m_labels
@@ -163,7 +163,7 @@ Public Class CircleNumbersExercise
         ' Each label is forced to the same width and right-aligned so digits line up in even
         ' columns. These widths are what SetLocationLeft uses, so dimensions are calculated before
         ' positioning.
-        If m_enhanceHorizontalReadibility Then
+        If m_enhanceHorizontalReadability Then
             For Each labelBeingMeasured As XLabel In m_labels
                 labelBeingMeasured.Width = Me.HorizontalLabelWidth
                 labelBeingMeasured.Alignment = StringAlignment.Far
@@ -439,7 +439,7 @@ Public Class CircleNumbersExercise
 
         ' Lines are positioned in every layout but drawn only in a row with readability
         ' enhancement on.
-        If Me.Orientation = Enumerations.OrientationEnumeration.Horizontal AndAlso m_enhanceHorizontalReadibility Then
+        If Me.Orientation = Enumerations.OrientationEnumeration.Horizontal AndAlso m_enhanceHorizontalReadability Then
             For Each numberLine As XLine In m_numberLines
                 numberLine.Draw(graphics, offsetLeft, offsetTop, zoom)
             Next
@@ -458,7 +458,7 @@ Public Class CircleNumbersExercise
             label.Draw(graphics, offsetLeft, offsetTop, zoom, myStringFormat, drawKey, toPrinter)
         Next
 
-        If Me.Orientation = Enumerations.OrientationEnumeration.Horizontal AndAlso m_enhanceHorizontalReadibility Then
+        If Me.Orientation = Enumerations.OrientationEnumeration.Horizontal AndAlso m_enhanceHorizontalReadability Then
             For Each numberLine As XLine In m_numberLines
                 numberLine.Draw(graphics, offsetLeft, offsetTop, zoom)
             Next

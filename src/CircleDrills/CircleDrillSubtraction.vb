@@ -345,11 +345,11 @@ Namespace CircleDrills
             Dim newValueSets As New TCollection(Of CircleDrillValueSet)
             Dim newItems As New ItemCollection
             ' A permutation of 0 to Count - 1.
-            Dim indicies As TCollection(Of Integer) = Utilities.GetScrambledIntegers(ValueSets.Count)
+            Dim indices As TCollection(Of Integer) = Utilities.GetScrambledIntegers(ValueSets.Count)
             Dim vi As Integer
             For vi = 0 To ValueSets.Count - 1
-                newValueSets.Add(ValueSets.Item(indicies.Item(vi)))
-                newItems.Add(Items.Item(indicies.Item(vi)))
+                newValueSets.Add(ValueSets.Item(indices.Item(vi)))
+                newItems.Add(Items.Item(indices.Item(vi)))
             Next
             ' The originals are cleared only after all copies are taken, because the copies are
             ' read from the old positions.
