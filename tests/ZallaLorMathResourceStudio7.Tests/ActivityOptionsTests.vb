@@ -3,10 +3,10 @@ Imports ZallaLor.MathResourceStudio7.Enumerations
 Imports ZallaLor.MathResourceStudio7.GraphPaper
 
 ''' <summary>
-''' Issue 24, items 5 to 7: Angles' Measure task and the table drills' operands after Save As, Close
-''' and Open, and where XY Graphs draws its axis numbers.
+''' Angles' Measure task and the table drills' operands after Save As, Close and Open, and where
+''' XY Graphs draws its axis numbers.
 ''' </summary>
-Public Class ActivityOptionsFollowUpTests
+Public Class ActivityOptionsTests
     Inherits DialogAnsweringTests
 
     <Fact>
