@@ -3,11 +3,11 @@ Imports ZallaLor.MathResourceStudio7
 Imports ZallaLor.MathResourceStudio7.DocData
 
 ''' <summary>
-''' Activities whose answers were wrong by use: factors and multiples out of their range, a rod
-''' remainder rounded, an edited equivalent fraction made 0, fraction word problems that ask
-''' something else than their key, and rectangle keys whose label runs into its value.
+''' Activities' answers as they are generated and edited: factors and multiples within their range,
+''' a rod remainder kept unrounded, an edited equivalent fraction kept, fraction word problems that
+''' ask what their key answers, and rectangle keys whose label stands apart from its value.
 ''' </summary>
-Public Class ActivityAnswersFollowUpTests
+Public Class ActivityAnswersTests
     Inherits DialogAnsweringTests
 
     <Theory>
