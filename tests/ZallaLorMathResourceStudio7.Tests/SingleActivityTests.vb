@@ -3,10 +3,10 @@ Imports ZallaLor.MathResourceStudio7.DocData
 Imports ZallaLor.MathResourceStudio7.Fractions
 
 ''' <summary>
-''' Single activities' own faults, each through the activity as the main window adds it: generated,
-''' laid out on pages, and saved and opened again.
+''' Single activities, each through the activity as the main window adds it: generated, edited,
+''' pasted, laid out on pages, and saved and opened again.
 ''' </summary>
-Public Class ActivityFixesTests
+Public Class SingleActivityTests
     Inherits DialogAnsweringTests
 
     Private Shared Function ActiveSet(Of T As ExerciseSet)(document As UDocumentView) As T
