@@ -5,7 +5,7 @@ Imports System.Text.RegularExpressions
 ''' Answers the activities work out, as the main window adds them: a division drill's remainders
 ''' and a default custom word problem's cubic yards.
 ''' </summary>
-Public Class CalculationFollowUpTests
+Public Class CalculationTests
 
     <Fact>
     Public Sub TableDrillDivisionCellWithQuotientZeroHasTheDividendAsRemainder()
