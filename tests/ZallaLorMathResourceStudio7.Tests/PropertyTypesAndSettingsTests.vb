@@ -4,7 +4,7 @@ Imports System.Xml.XPath
 Imports ZallaLor.MathResourceStudio7
 Imports ZallaLor.MathResourceStudio7.Properties.TypeConverters
 
-Public Class CoreTypes2Tests
+Public Class PropertyTypesAndSettingsTests
 
     <Fact>
     Public Sub ConverterGenericShowsPipeListAsCommasAndTakesItBack()
