@@ -6,7 +6,7 @@ Imports ZallaLor.MathResourceStudio7.Enumerations
 ''' Insert > Save Design Group's dialog after an empty name, and Insert > Cumulative Answer Block
 ''' while an empty answer block section is active.
 ''' </summary>
-Public Class DocumentViewFollowUpTests
+Public Class DocumentViewTests
     Inherits DialogAnsweringTests
 
     <Fact>

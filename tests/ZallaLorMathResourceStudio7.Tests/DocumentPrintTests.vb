@@ -6,7 +6,7 @@ Imports ZallaLor.MathResourceStudio7.DocData
 ''' Load Design Group's options grid, Quick Print after an even-pages print, the epigraph editor's
 ''' grid on the printer and the print dialog's labels.
 ''' </summary>
-Public Class DocumentPrintFollowUpTests
+Public Class DocumentPrintTests
     Inherits DialogAnsweringTests
 
     <Fact>
