@@ -4,7 +4,7 @@ Imports ZallaLor.MathResourceStudio7
 ''' The epigraph editor's grid: Spelling over rows typed into it, and the number of a row typed into
 ''' its new row.
 ''' </summary>
-Public Class EpigraphEditorFollowUpTests
+Public Class EpigraphEditorTests
     Inherits DialogAnsweringTests
 
     ''' <summary>Types the text into the grid's new row and commits it.</summary>

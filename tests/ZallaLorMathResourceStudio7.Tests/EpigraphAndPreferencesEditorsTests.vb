@@ -5,7 +5,7 @@ Imports ZallaLor.MathResourceStudio7.DocData
 ''' The epigraph editor's default-set question, Preferences' Cancel, and the thesaurus in a cell of
 ''' the epigraph grid being edited.
 ''' </summary>
-Public Class EditorsFollowUpTests
+Public Class EpigraphAndPreferencesEditorsTests
     Inherits DialogAnsweringTests
 
     <Fact>
