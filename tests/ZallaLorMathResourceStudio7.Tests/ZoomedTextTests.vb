@@ -6,7 +6,7 @@ Imports ZallaLor.MathResourceStudio7.DocData
 ''' Text drawn in a zoomed font: the circle's radius value at every zoom, and the coordinates grids'
 ''' axis letters at the grid's scale.
 ''' </summary>
-Public Class ZoomedTextFollowUpTests
+Public Class ZoomedTextTests
 
     Private Const Flags = BindingFlags.NonPublic Or BindingFlags.Instance
 

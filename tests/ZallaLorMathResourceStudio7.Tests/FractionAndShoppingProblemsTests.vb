@@ -5,7 +5,7 @@ Imports ZallaLor.MathResourceStudio7.DocData
 ''' Fraction word problems keep their width when the page is laid out again, and each shopping
 ''' problem names the prices its key adds up.
 ''' </summary>
-Public Class WordProblemsFollowUpTests
+Public Class FractionAndShoppingProblemsTests
 
     <Fact>
     Public Sub FractionWordProblemsKeepTheirWidthWhenThePageIsLaidOutAgain()

@@ -2,7 +2,7 @@ Imports ZallaLor.MathResourceStudio7
 Imports ZallaLor.MathResourceStudio7.DocData
 
 ''' <summary>Document > Global Colors... as the main window opens it for the active document.</summary>
-Public Class GlobalColorFollowUpTests
+Public Class GlobalColorTests
     Inherits DialogAnsweringTests
 
     <Fact>
