@@ -2,11 +2,11 @@ Imports System.Reflection
 Imports ZallaLor.MathResourceStudio7
 
 ''' <summary>
-''' Follow-ups of the main window found by use: Ctrl+wheel at the zoom's ends; a missing
-''' file in File > Recent Documents; the colour Answer Key Color shows again;
+''' The main window: Ctrl+wheel at the zoom's ends; a missing file in File > Recent
+''' Documents; the colour Answer Key Color shows again;
 ''' the symbols of the status bar above the page.
 ''' </summary>
-Public Class MainWindowFollowUpTests
+Public Class MainWindowTests
     Inherits DialogAnsweringTests
 
     Private Shared Sub Raise(target As Control, onEvent As String, e As EventArgs)
