@@ -4,7 +4,7 @@ Imports ZallaLor.MathResourceStudio7.DocData
 ''' <summary>
 ''' Factors, Comparing Numbers and Ordering Numbers, added to a document as the main window adds them.
 ''' </summary>
-Public Class NumerationMoreActivitiesTests
+Public Class FactorsComparingOrderingTests
 
     Private Shared Function AddSet(Of T As ExerciseSet)(listName As String) As T
         Dim workspace As FormWorkspace = ZallaLor.MathResourceStudio7.My.MyProject.Forms.FormWorkspace
