@@ -3,14 +3,14 @@ Imports ZallaLor.MathResourceStudio7
 Imports ZallaLor.MathResourceStudio7.DocData
 Imports VisualHint.SmartPropertyGrid
 
-''' <summary>What the check of the grid's editors by use found and mended.</summary>
+''' <summary>The option grid's drop-down editors as a user works them.</summary>
 Public Class GridDropDownTests
 
     Private Const Hidden As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
 
     ''' <summary>
     ''' A text block's Text drop-down: the text typed there and Escape close it and reach the element
-    ''' (the drop-down's loop never saw Escape or a click outside, so it stayed open for good).
+    ''' (should Escape leave it open, the test clicks outside it after eight ticks and fails).
     ''' </summary>
     <Fact>
     Public Sub EscapeClosesAGridDropDownAndKeepsItsText()

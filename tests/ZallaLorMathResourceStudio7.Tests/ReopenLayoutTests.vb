@@ -2,8 +2,8 @@ Imports ZallaLor.MathResourceStudio7
 Imports ZallaLor.MathResourceStudio7.DocData
 
 ''' <summary>
-''' Activities checked by use after the merges: what still failed, each through the activity as the
-''' main window adds it, saved and opened again as File > Save As, Close and Open do.
+''' Activities as the main window adds them, saved and opened again as File > Save As, Close and
+''' Open do: Missing Operators' hints, Expanded Notation's row heights and a spinner's questions.
 ''' </summary>
 Public Class ReopenLayoutTests
 
