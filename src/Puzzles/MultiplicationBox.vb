@@ -329,9 +329,9 @@ Public Class MultiplicationBox : Inherits ExerciseSet
         Next
         ValueSets.Clear()
         Me.Items.Clear()
-        Dim cloneValueSet As MultiplicationBoxValueSet
-        For Each cloneValueSet In shuffledValueSets
-            ValueSets.Add(cloneValueSet)
+        Dim valueSet As MultiplicationBoxValueSet
+        For Each valueSet In shuffledValueSets
+            ValueSets.Add(valueSet)
         Next
         Dim exercise As Exercise
         For Each exercise In shuffledItems

@@ -228,7 +228,7 @@ Public Class SecretTrails
 	'''</remarks>
 	Public Overrides Sub GenerateNewData()
 		Dim valueSet As SecretTrailsValueSet
-		Dim dummyInteger As Integer
+		Dim attempt As Integer
 		Dim value As Decimal
 
 		' Random.Next excludes its upper bound, so high + 1 below makes RangeHigh reachable: low
@@ -258,7 +258,7 @@ Public Class SecretTrails
 
 		' Every exercise gets exactly one value set, even when no unique one is found.
 		For valueSetIndex As Integer = 0 To Me.NumberOfExercises - 1
-			dummyInteger = 0
+			attempt = 0
 
 			' Up to 1001 attempts per exercise. Attempts 0 to 999 keep only a set whose solution
 			' is new. Attempt 1000 keeps a duplicate and counts it, then the counter reaches 1001
@@ -295,14 +295,14 @@ Public Class SecretTrails
 					ValueSets.Add(valueSet)
 					Exit Do
 				Else
-					If dummyInteger = 1000 Then
+					If attempt = 1000 Then
 						ValueSets.Add(valueSet)
 						DuplicateCount += 1
 					End If
 				End If
 
-				dummyInteger += 1
-				If dummyInteger > 1000 Then Exit Do
+				attempt += 1
+				If attempt > 1000 Then Exit Do
 			Loop
 		Next
 

@@ -207,24 +207,24 @@ Namespace Puzzles
         End Sub
 
         Public Overrides Sub Shuffle()
-            Dim temp1 As New TCollection(Of SudokuValueSet)
-            Dim temp2 As New ItemCollection
-            Dim tempCollection As TCollection(Of Integer) = MyMath.Utilities.GetScrambledIntegers(ValueSets.Count)
+            Dim shuffledValueSets As New TCollection(Of SudokuValueSet)
+            Dim shuffledItems As New ItemCollection
+            Dim scrambledIndexes As TCollection(Of Integer) = MyMath.Utilities.GetScrambledIntegers(ValueSets.Count)
             Dim loop1 As Integer
             For loop1 = 0 To ValueSets.Count - 1
                 ' The same scrambled index is used for both collections, so each exercise stays
                 ' paired with its value set at the new position.
-                temp1.Add(ValueSets.Item(tempCollection.Item(loop1)))
-                temp2.Add(Items.Item(tempCollection.Item(loop1)))
+                shuffledValueSets.Add(ValueSets.Item(scrambledIndexes.Item(loop1)))
+                shuffledItems.Add(Items.Item(scrambledIndexes.Item(loop1)))
             Next
             ' Both collections are emptied only after the shuffled copies exist, then refilled
             ' from them.
             ValueSets.Clear()
             Items.Clear()
-            For Each valueSet As SudokuValueSet In temp1
+            For Each valueSet As SudokuValueSet In shuffledValueSets
                 ValueSets.Add(valueSet)
             Next
-            For Each item As Exercise In temp2
+            For Each item As Exercise In shuffledItems
                 Items.Add(item)
             Next
         End Sub

@@ -26,13 +26,13 @@ Public Class EditorDenominatorsWith0Control
         For y As Integer = 0 To arrChkBoxes.Length - 1
             arrChkBoxes(y).Checked = False
         Next
-        Dim nDion0 As String = String.Empty
+        Dim denominator As String = String.Empty
         For x As Integer = 0 To arr.Length - 1
-            nDion0 = arr(x)
+            denominator = arr(x)
             For y As Integer = 0 To arrChkBoxes.Length - 1
                 ' Matching is exact text. "05" or " 5" checks nothing, and values with no box are
                 ' dropped on the next OK.
-                If arrChkBoxes(y).Text = nDion0 Then
+                If arrChkBoxes(y).Text = denominator Then
                     arrChkBoxes(y).Checked = True
                     Exit For
                 End If
