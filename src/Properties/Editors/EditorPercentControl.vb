@@ -32,7 +32,7 @@ Public Class EditorPercentControl
 
 
         chDelimiter = "|"c
-        strNumbers = Percents.Split(CType(chDelimiter, Char))
+        strNumbers = Percents.Split(chDelimiter)
 
         ' Clears every box first so a repeated Setup shows only the current Percents.
         For v = 0 To arrChkBoxes.Length - 1
@@ -44,7 +44,7 @@ Public Class EditorPercentControl
 
         Dim z As Integer
         For x = 0 To strNumbers.Length - 1
-            strNumber = CStr(strNumbers(x))
+            strNumber = strNumbers(x)
             For z = 0 To arrChkBoxes.Length - 1
                 ' Matching is exact text, so a token like " 5" or "05" checks nothing and is
                 ' silently dropped; duplicates just re-check the same box.
