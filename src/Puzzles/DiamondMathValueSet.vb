@@ -62,8 +62,7 @@ Namespace Puzzles
 
     Public Function Clone() As Object Implements ICloneable.Clone
       ' A shallow copy is complete here because every property is an enum or Decimal value.
-      Dim c As DiamondMathValueSet = DirectCast(MemberwiseClone(), DiamondMathValueSet)
-      Return c
+      Return MemberwiseClone()
     End Function
   End Class
 

@@ -212,8 +212,7 @@ Namespace Puzzles
 
         Public Function Clone() As Object Implements ICloneable.Clone
             ' Only value fields are held, so MemberwiseClone gives a full copy.
-            Dim newMagicStarNumber As MagicStarNumber = CType(MemberwiseClone(), MagicStarNumber)
-            Return newMagicStarNumber
+            Return MemberwiseClone()
         End Function
 
     End Class
@@ -303,8 +302,7 @@ Namespace Puzzles
             ' MemberwiseClone copies only the references to InnerRingValues and OuterRingValues,
             ' so the clone and the original share the same ring collections and the same
             ' MagicStarNumber objects.
-            Dim newMagicStarsValueSet As MagicStarsValueSet = CType(MemberwiseClone(), MagicStarsValueSet)
-            Return newMagicStarsValueSet
+            Return MemberwiseClone()
         End Function
 
     End Class

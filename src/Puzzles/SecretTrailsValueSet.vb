@@ -183,8 +183,7 @@ Public Class SecretTrailsValueSet
 	Public Function Clone() As Object Implements ICloneable.Clone
 		' MemberwiseClone copies references, so the copy shares the values collection and the
 		' trail array with this instance.
-		Dim copy As SecretTrailsValueSet = CType(MyBase.MemberwiseClone(), SecretTrailsValueSet)
-		Return copy
+		Return MyBase.MemberwiseClone()
 	End Function
 
 
