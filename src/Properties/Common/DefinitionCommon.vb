@@ -342,9 +342,7 @@ Namespace Properties.Common
         Public Function Clone() As Object Implements ICloneable.Clone
             ' A memberwise copy is enough for the value-type fields, but the clone shares the
             ' original's Font instance.
-            Dim myClone As NumberingProperties = MyBase.MemberwiseClone
-
-            Return myClone
+            Return MyBase.MemberwiseClone
         End Function
     End Class
 
@@ -508,9 +506,7 @@ Namespace Properties.Common
         Public Function Clone() As Object Implements ICloneable.Clone
             ' Every field here is a value type (Color, Integer, Boolean and enumerations), so a
             ' memberwise copy is fully independent.
-            Dim myClone As AnswerLineProperties = MyBase.MemberwiseClone
-
-            Return myClone
+            Return MyBase.MemberwiseClone
         End Function
 
     End Class
@@ -647,9 +643,7 @@ Namespace Properties.Common
         Public Function Clone() As Object Implements ICloneable.Clone
             ' Every field is a value type, so a memberwise copy is fully independent of the
             ' original.
-            Dim myClone As BackgroundGridProperties = MyBase.MemberwiseClone
-
-            Return myClone
+            Return MyBase.MemberwiseClone
         End Function
 
     End Class

@@ -429,9 +429,7 @@ Public Class BorderProperties
         ' Every field is a Boolean, Integer or Color, all value types, so the member-wise copy
         ' shares no state with the original; a reference-type field added later would be shared by
         ' both copies.
-        Dim myClone As BorderProperties = CType(Me.MemberwiseClone(), BorderProperties)
-
-        Return myClone
+        Return Me.MemberwiseClone()
 
     End Function
 
@@ -637,9 +635,7 @@ Public Class BorderProperties2
     End Sub
     Public Function Clone() As Object Implements System.ICloneable.Clone
         ' Every field is a value type, so this member-wise copy is independent of the original.
-        Dim myClone As BorderProperties2 = CType(Me.MemberwiseClone(), BorderProperties2)
-
-        Return myClone
+        Return Me.MemberwiseClone()
 
     End Function
 
@@ -770,9 +766,7 @@ Public Class PaddingProperties
     End Sub
     Public Function Clone() As Object Implements System.ICloneable.Clone
         ' All four fields are Integers, so the member-wise copy is independent of the original.
-        Dim myClone As PaddingProperties = CType(Me.MemberwiseClone(), PaddingProperties)
-
-        Return myClone
+        Return Me.MemberwiseClone()
 
     End Function
 
@@ -893,9 +887,7 @@ Public Class PaddingProperties2
     End Sub
     Public Function Clone() As Object Implements System.ICloneable.Clone
         ' All four fields are Integers, so the member-wise copy is independent of the original.
-        Dim myClone As PaddingProperties2 = CType(Me.MemberwiseClone(), PaddingProperties2)
-
-        Return myClone
+        Return Me.MemberwiseClone()
 
     End Function
 
