@@ -677,13 +677,13 @@ Public Class MagicStars
     End Function
 
     Public Overrides Function Clone() As Object
-        Dim val As MagicStars = CType(Me.MemberwiseClone(), MagicStars)
+        Dim clonedSet As MagicStars = CType(Me.MemberwiseClone(), MagicStars)
         ' MemberwiseClone would leave both objects on the same collection, so the copy gets its
         ' own from ValueSets.Clone.
-        val._valueSets = CType(Me.ValueSets.Clone(), Global.ZallaLor.MathResourceStudio7.MyCollections.TCollection(Of MagicStarsValueSet))
-        val = CType(Clone(val), MagicStars)
+        clonedSet._valueSets = CType(Me.ValueSets.Clone(), Global.ZallaLor.MathResourceStudio7.MyCollections.TCollection(Of MagicStarsValueSet))
+        clonedSet = CType(Clone(clonedSet), MagicStars)
 
-        Return val
+        Return clonedSet
     End Function
 
 #End Region
