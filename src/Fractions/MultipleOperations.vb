@@ -218,12 +218,12 @@ Namespace Fractions
 
             'Generate New Data
             Expressions.Clear()
-            For counter3 As Integer = 0 To NumberOfExercises - 1 Step 1
+            For exerciseIndex As Integer = 0 To NumberOfExercises - 1 Step 1
                 Dim expression As New MultipleOperationsExpression
                 ' Random.Next(count) returns 0 to count - 1. A pattern listed more than once is
                 ' picked more often.
-                Dim i1 As Integer = My.Forms.FormWorkspace.MyRandom.Next(patternlist.Count)
-                expression.Pattern = CStr(patternlist.Item(i1))
+                Dim patternIndex As Integer = My.Forms.FormWorkspace.MyRandom.Next(patternlist.Count)
+                expression.Pattern = CStr(patternlist.Item(patternIndex))
                 expression.MultiplicationFormat = Utilities.BooleanToInteger(UseDotForMultiplication)
                 Expressions.Add(expression)
             Next
@@ -231,23 +231,23 @@ Namespace Fractions
             Dim rn1 As Integer() = MyMath.Utilities.GetRandomIntegerArray(FractionProperties1.Denominators, 200)
             Dim rn2 As Integer() = MyMath.Utilities.GetRandomIntegerArray(FractionProperties2.Denominators, 200)
             DuplicateCount = 0
-            For counter2 As Integer = 0 To Expressions.Count - 1 Step 1
-                Dim ex As MultipleOperationsExpression = Expressions.Item(counter2)
+            For expressionIndex As Integer = 0 To Expressions.Count - 1 Step 1
+                Dim ex As MultipleOperationsExpression = Expressions.Item(expressionIndex)
                 Dim pe As List(Of String) = MultipleOperationsUtilities.GetPatternElements(ex.Pattern)
-                ' Each expression gets up to 1001 tries (counter7 runs 0 to 1000). If the last try
+                ' Each expression gets up to 1001 tries (attempt runs 0 to 1000). If the last try
                 ' is still a duplicate, it is kept anyway and counted in DuplicateCount.
-                For counter7 As Integer = 0 To 1000 Step 1
+                For attempt As Integer = 0 To 1000 Step 1
                     Dim den1 As Integer = rn1(MyMath.Utilities.GetRandomCounter200())
                     Dim den2 As Integer = rn2(MyMath.Utilities.GetRandomCounter200())
                     MultipleOperationsUtilities.GetExpressionParseComponents(ex, pe, FractionProperties1, FractionProperties2, den1, den2, low, high)
                     'Check for duplicates
-                    For counter4 As Integer = 0 To counter2 - 1 Step 1
-                        If ex.ParseComponents.Count <> Expressions.Item(counter4).ParseComponents.Count Then
+                    For earlierIndex As Integer = 0 To expressionIndex - 1 Step 1
+                        If ex.ParseComponents.Count <> Expressions.Item(earlierIndex).ParseComponents.Count Then
                             duplicate = False
                         Else
                             duplicate = True
-                            For counter5 As Integer = 0 To ex.ParseComponents.Count - 1 Step 1
-                                If ex.ParseComponents(counter5).Value <> Expressions.Item(counter4).ParseComponents(counter5).Value Then
+                            For componentIndex As Integer = 0 To ex.ParseComponents.Count - 1 Step 1
+                                If ex.ParseComponents(componentIndex).Value <> Expressions.Item(earlierIndex).ParseComponents(componentIndex).Value Then
                                     duplicate = False
                                 End If
                             Next
@@ -258,7 +258,7 @@ Namespace Fractions
                     If duplicate = False Then
                         ex.Process()
                         Exit For
-                    ElseIf counter7 = 1000 Then
+                    ElseIf attempt = 1000 Then
                         ex.Process()
                         DuplicateCount += 1
                     Else
@@ -274,9 +274,9 @@ Namespace Fractions
         End Sub
 
         Private Sub ProcessExpressions()
-            For Each boa As MultipleOperationsExpression In Expressions
-                boa.MultiplicationFormat = Utilities.BooleanToInteger(UseDotForMultiplication)
-                boa.Process()
+            For Each expression As MultipleOperationsExpression In Expressions
+                expression.MultiplicationFormat = Utilities.BooleanToInteger(UseDotForMultiplication)
+                expression.Process()
             Next
         End Sub
 
