@@ -113,54 +113,54 @@ Public Class ShapeTA
         ' Only the printed labels are scaled by ValuesAdjustment. The drawn outline keeps using
         ' the pixel sizes stored above.
         Dim tempWidth As Decimal = Me.Width * adjustment
-        Dim tempHeight As Decimal = m_topHeight * adjustment
-        Dim tempDepth As Decimal = m_stemWidth * adjustment
-        Dim tempRation As Decimal = m_stemHeight * adjustment
+        Dim tempTopHeight As Decimal = m_topHeight * adjustment
+        Dim tempStemWidth As Decimal = m_stemWidth * adjustment
+        Dim tempStemHeight As Decimal = m_stemHeight * adjustment
 
-        'VARIOUS FRACTIONAL SCENARIO - SET WIDTH, HEIGHT, DEPTH
+        'VARIOUS FRACTIONAL SCENARIO - SET WIDTH, TOP HEIGHT, STEM WIDTH, STEM HEIGHT
         Dim width As Decimal
-        Dim height As Decimal
-        Dim depth As Decimal
-        Dim ration As Decimal
+        Dim topHeight As Decimal
+        Dim stemWidth As Decimal
+        Dim stemHeight As Decimal
         Select Case (FractionalValues)
             Case PerimeterAreaFractionalEnumeration.None
                 'WIDTH
                 width = CInt(tempWidth)
 
-                'HEIGHT
-                height = CInt(tempHeight)
+                'TOP HEIGHT
+                topHeight = CInt(tempTopHeight)
 
-                'DEPTH
-                depth = CInt(tempDepth)
+                'STEM WIDTH
+                stemWidth = CInt(tempStemWidth)
 
-                'RATION
-                ration = CInt(tempRation)
+                'STEM HEIGHT
+                stemHeight = CInt(tempStemHeight)
                 Exit Select
             Case PerimeterAreaFractionalEnumeration.Decimals
                 'WIDTH
                 width = tempWidth
 
-                'HEIGHT
-                height = tempHeight
+                'TOP HEIGHT
+                topHeight = tempTopHeight
 
-                'DEPTH
-                depth = tempDepth
+                'STEM WIDTH
+                stemWidth = tempStemWidth
 
-                'RATION
-                ration = tempRation
+                'STEM HEIGHT
+                stemHeight = tempStemHeight
                 Exit Select
             Case PerimeterAreaFractionalEnumeration.Common
                 'WIDTH
                 width = CInt(tempWidth)
 
-                'HEIGHT
-                height = CInt(tempHeight)
+                'TOP HEIGHT
+                topHeight = CInt(tempTopHeight)
 
-                'DEPTH
-                depth = CInt(tempDepth)
+                'STEM WIDTH
+                stemWidth = CInt(tempStemWidth)
 
-                'RATION
-                ration = CInt(tempRation)
+                'STEM HEIGHT
+                stemHeight = CInt(tempStemHeight)
                 Exit Select
         End Select
 
@@ -168,9 +168,9 @@ Public Class ShapeTA
         'TOP DIMENSIONS
         'width
         Labels("width").SetValuesForShapes(CInt(num1), CInt(den1), width)
-        Labels("topHeight").SetValuesForShapes(CInt(num2), CInt(den2), height)
-        Labels("stemWidth").SetValuesForShapes(CInt(num3), CInt(den3), depth)
-        Labels("stemHeight").SetValuesForShapes(CInt(num4), CInt(den4), ration)
+        Labels("topHeight").SetValuesForShapes(CInt(num2), CInt(den2), topHeight)
+        Labels("stemWidth").SetValuesForShapes(CInt(num3), CInt(den3), stemWidth)
+        Labels("stemHeight").SetValuesForShapes(CInt(num4), CInt(den4), stemHeight)
 
     End Sub
 
@@ -197,12 +197,12 @@ Public Class ShapeTA
             Case PerimeterAreaFractionalEnumeration.None, PerimeterAreaFractionalEnumeration.Decimals
                 'ALGEBRAIC OPERATION
                 Dim width As Decimal = CDec(Me.Labels("width").CardinalNumber.Text)
-                Dim height As Decimal = CDec(Me.Labels("stemHeight").CardinalNumber.Text)
-                Dim topWidth As Decimal = CDec(Me.Labels("topHeight").CardinalNumber.Text)
+                Dim stemHeight As Decimal = CDec(Me.Labels("stemHeight").CardinalNumber.Text)
+                Dim topHeight As Decimal = CDec(Me.Labels("topHeight").CardinalNumber.Text)
                 ' The outline has two top-bar sides, two stem sides, the top edge, and three
                 ' bottom pieces that together equal the full width. Example: width 12, top height
                 ' 4, stem height 6 gives 12+12+4+4+6+6 = 44.
-                cardinal = height + width + height + width + topWidth + topWidth
+                cardinal = stemHeight + width + stemHeight + width + topHeight + topHeight
                 Exit Select
 
             Case PerimeterAreaFractionalEnumeration.Common
@@ -213,19 +213,19 @@ Public Class ShapeTA
                 Dim denominator As Integer = CInt(Me.Labels("width").Denominator.Text)
                 Dim width As Fraction = New Fraction(numerator, denominator, number)
 
-                'ration
+                'stem height
                 number = CInt(Me.Labels("stemHeight").CardinalNumber.Text)
                 numerator = CInt(Me.Labels("stemHeight").Numerator.Text)
                 denominator = CInt(Me.Labels("stemHeight").Denominator.Text)
-                Dim height As Fraction = New Fraction(numerator, denominator, number)
+                Dim stemHeight As Fraction = New Fraction(numerator, denominator, number)
 
                 'top height
                 number = CInt(Me.Labels("topHeight").CardinalNumber.Text)
                 numerator = CInt(Me.Labels("topHeight").Numerator.Text)
                 denominator = CInt(Me.Labels("topHeight").Denominator.Text)
-                Dim topWidth As Fraction = New Fraction(numerator, denominator, number)
+                Dim topHeight As Fraction = New Fraction(numerator, denominator, number)
 
-                Dim perim As Fraction = height + width + height + width + topWidth + topWidth
+                Dim perim As Fraction = stemHeight + width + stemHeight + width + topHeight + topHeight
                 ' The sum is normalized before its parts are read, so the result label gets its
                 ' whole part and remaining fraction from the reduced value.
                 perim.Normalize(True)
@@ -251,8 +251,8 @@ Public Class ShapeTA
                 'width
                 Dim width As Decimal = CDec(Me.Labels("width").CardinalNumber.Text)
 
-                'height
-                Dim height As Decimal = CDec(Me.Labels("stemHeight").CardinalNumber.Text)
+                'stem height
+                Dim stemHeight As Decimal = CDec(Me.Labels("stemHeight").CardinalNumber.Text)
 
                 'stem width
                 Dim stemWidth As Decimal = CDec(Me.Labels("stemWidth").CardinalNumber.Text)
@@ -261,7 +261,7 @@ Public Class ShapeTA
                 Dim topHeight As Decimal = CDec(Me.Labels("topHeight").CardinalNumber.Text)
 
                 'ALGEBRAIC OPERATION
-                cardinal = (stemWidth * height) + (width * topHeight)
+                cardinal = (stemWidth * stemHeight) + (width * topHeight)
                 Exit Select
 
             Case PerimeterAreaFractionalEnumeration.Common
@@ -271,13 +271,13 @@ Public Class ShapeTA
                 Dim denominator As Integer = CInt(Me.Labels("width").Denominator.Text)
                 Dim width As Fraction = New Fraction(numerator, denominator, number)
 
-                'ration
+                'stem height
                 number = CInt(Me.Labels("stemHeight").CardinalNumber.Text)
                 numerator = CInt(Me.Labels("stemHeight").Numerator.Text)
                 denominator = CInt(Me.Labels("stemHeight").Denominator.Text)
-                Dim height As Fraction = New Fraction(numerator, denominator, number)
+                Dim stemHeight As Fraction = New Fraction(numerator, denominator, number)
 
-                'depth
+                'stem width
                 number = CInt(Me.Labels("stemWidth").CardinalNumber.Text)
                 numerator = CInt(Me.Labels("stemWidth").Numerator.Text)
                 denominator = CInt(Me.Labels("stemWidth").Denominator.Text)
@@ -287,13 +287,13 @@ Public Class ShapeTA
                 number = CInt(Me.Labels("topHeight").CardinalNumber.Text)
                 numerator = CInt(Me.Labels("topHeight").Numerator.Text)
                 denominator = CInt(Me.Labels("topHeight").Denominator.Text)
-                Dim topWidth As Fraction = New Fraction(numerator, denominator, number)
+                Dim topHeight As Fraction = New Fraction(numerator, denominator, number)
 
                 'ALGEBRAIC OPERATION
-                Dim area1 As Fraction = stemWidth * height
+                Dim area1 As Fraction = stemWidth * stemHeight
                 area1.Normalize(True)
 
-                Dim area2 As Fraction = width * topWidth
+                Dim area2 As Fraction = width * topHeight
                 area2.Normalize(True)
 
                 Dim area As Fraction = area2 + area1
