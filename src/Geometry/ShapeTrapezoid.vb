@@ -87,12 +87,12 @@ Public Class ShapeTrapezoid : Inherits Shape
         pow1 = Math.Pow(m_hypotenuseBase1, 2)
         pow2 = Math.Pow(heightValue, 2)
         innerMath = Math.Sqrt(pow1 + pow2)
-        Dim deminatorF5 As Decimal = innerMath * Convert.ToDouble(valuesAdjustment)
+        Dim side1F As Decimal = innerMath * Convert.ToDouble(valuesAdjustment)
 
         pow1 = Math.Pow(m_hypotenuseBase2, 2)
         pow2 = Math.Pow(heightValue, 2)
         innerMath = Math.Sqrt(pow1 + pow2)
-        Dim deminatorF6 As Decimal = innerMath * Convert.ToDouble(valuesAdjustment)
+        Dim side2F As Decimal = innerMath * Convert.ToDouble(valuesAdjustment)
 
         Dim widthF As Decimal = base1 * Convert.ToDouble(valuesAdjustment)
         Dim base2F As Decimal = base2 * Convert.ToDouble(valuesAdjustment)
@@ -111,23 +111,23 @@ Public Class ShapeTrapezoid : Inherits Shape
         Select Case FractionalValues
 
             Case PerimeterAreaFractionalEnumeration.None
-                hypotenuseBase1 = Math.Round(deminatorF5, 0)
-                hypotenuseBase2 = Math.Round(deminatorF6, 0)
+                hypotenuseBase1 = Math.Round(side1F, 0)
+                hypotenuseBase2 = Math.Round(side2F, 0)
                 firstBase = Math.Round(widthF, 0)
                 secondBase = Math.Round(base2F, 0)
                 heightRounded = Math.Round(heightF, 0)
 
             Case PerimeterAreaFractionalEnumeration.Decimals
-                hypotenuseBase1 = Math.Round(deminatorF5, 2)
-                hypotenuseBase2 = Math.Round(deminatorF6, 2)
+                hypotenuseBase1 = Math.Round(side1F, 2)
+                hypotenuseBase2 = Math.Round(side2F, 2)
                 firstBase = Math.Round(widthF, 1)
                 secondBase = Math.Round(base2F, 1)
                 heightRounded = Math.Round(heightF, 1)
 
             Case PerimeterAreaFractionalEnumeration.Common
 
-                hypotenuseBase1 = Math.Round(deminatorF5, 2)
-                hypotenuseBase2 = Math.Round(deminatorF6, 2)
+                hypotenuseBase1 = Math.Round(side1F, 2)
+                hypotenuseBase2 = Math.Round(side2F, 2)
                 firstBase = Math.Round(widthF, 1)
                 secondBase = Math.Round(base2F, 1)
                 heightRounded = Math.Round(heightF, 1)
@@ -207,20 +207,20 @@ Public Class ShapeTrapezoid : Inherits Shape
             ' so the answer matches the printed numbers. SetValues must have run first, and each
             ' label's text must parse with CDec under the current culture.
             Case PerimeterAreaFractionalEnumeration.None, PerimeterAreaFractionalEnumeration.Decimals
-                Dim fraction1 As Decimal = CDec(m_fractionBase1.CardinalNumber.Text)
-                Dim fraction2 As Decimal = CDec(m_fractionBase2.CardinalNumber.Text)
-                Dim fraction3 As Decimal = CDec(m_fractionSide1.CardinalNumber.Text)
-                Dim fraction4 As Decimal = CDec(m_fractionSide2.CardinalNumber.Text)
-                cardinalNumber = fraction1 + fraction2 + fraction3 + fraction4
+                Dim base1 As Decimal = CDec(m_fractionBase1.CardinalNumber.Text)
+                Dim base2 As Decimal = CDec(m_fractionBase2.CardinalNumber.Text)
+                Dim side1 As Decimal = CDec(m_fractionSide1.CardinalNumber.Text)
+                Dim side2 As Decimal = CDec(m_fractionSide2.CardinalNumber.Text)
+                cardinalNumber = base1 + base2 + side1 + side2
 
             Case PerimeterAreaFractionalEnumeration.Common
-                Dim field1, field2, field3, field4 As Fractions.Fraction
-                field1 = New Fractions.Fraction(m_fractionBase1)
-                field2 = New Fractions.Fraction(m_fractionBase2)
-                field3 = New Fractions.Fraction(m_fractionSide1)
-                field4 = New Fractions.Fraction(m_fractionSide2)
+                Dim base1, base2, side1, side2 As Fractions.Fraction
+                base1 = New Fractions.Fraction(m_fractionBase1)
+                base2 = New Fractions.Fraction(m_fractionBase2)
+                side1 = New Fractions.Fraction(m_fractionSide1)
+                side2 = New Fractions.Fraction(m_fractionSide2)
 
-                Dim result As Fractions.Fraction = field1 + field2 + field3 + field4
+                Dim result As Fractions.Fraction = base1 + base2 + side1 + side2
                 result.Normalize(True)
                 numerator = result.Numerator
                 denominator = result.Denominator
@@ -260,14 +260,14 @@ Public Class ShapeTrapezoid : Inherits Shape
                 cardinalNumber = Math.Round(areaWithDecimal, 2)
 
             Case PerimeterAreaFractionalEnumeration.Common
-                Dim field1, field2, heightFraction, two As Fractions.Fraction
-                field1 = New Fractions.Fraction(m_fractionBase1)
-                field2 = New Fractions.Fraction(m_fractionBase2)
+                Dim base1, base2, heightFraction, half As Fractions.Fraction
+                base1 = New Fractions.Fraction(m_fractionBase1)
+                base2 = New Fractions.Fraction(m_fractionBase2)
                 heightFraction = New Fractions.Fraction(m_fractionHeight)
-                two = New Fractions.Fraction(1, 2, 0)
-                ' The area is kept in exact fractions: height times the sum of the bases times the
-                ' fraction named two. No decimal rounding enters the answer.
-                Dim result As Fractions.Fraction = heightFraction * ((field1 + field2) * two)
+                half = New Fractions.Fraction(1, 2, 0)
+                ' The area is kept in exact fractions: height times the sum of the bases times one
+                ' half. No decimal rounding enters the answer.
+                Dim result As Fractions.Fraction = heightFraction * ((base1 + base2) * half)
                 result.Normalize(True)
                 numerator = result.Numerator
                 denominator = result.Denominator
