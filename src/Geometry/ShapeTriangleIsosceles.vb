@@ -37,26 +37,26 @@ Namespace Geometry
             Dim denom1 = valueSet.Denominator1
             Dim denom2 = valueSet.Denominator2
             Dim denom3 = valueSet.Denominator3
-            Dim adjHeight = CDec(Height)
+            Dim adjSide = CDec(Height)
             Dim adjWidth = CDec(Width)
             ' Limits the base to 80% of the side, so half the base is always shorter than the side
             ' and the altitude is greater than zero. For example, Width 120 and Height 100 give a
             ' base of 80.
             If adjWidth > Height Then adjWidth = CDec(Height * 0.8)
             Dim adjWidthDisplay As Decimal
-            Dim adjHeightDisplay As Decimal
-            Dim adjSide1 As Decimal
+            Dim adjSideDisplay As Decimal
+            Dim adjAltitude As Decimal
             Dim cardinalWidth As Decimal
             Dim cardinalHeight As Decimal
             Dim cardinalSide1 As Decimal
             ' Drawn altitude by Pythagoras: sqrt(side^2 - (base/2)^2). With base 80 and side 100
             ' that is sqrt(10000 - 1600), about 91.65, which is drawn as 92 pixels.
-            Dim calculatedHeight = CDec(Math.Pow((CDec(adjWidth / 2D)), 2.0))
-            Dim calculatedSide1 = CDec(Math.Pow(CDec(adjHeight), 2.0))
-            Dim interimSide1 = Math.Abs(calculatedSide1 - calculatedHeight)
-            Dim sqrresultSide1 = CDec(Math.Sqrt(CDbl(interimSide1)))
+            Dim halfBaseSquared = CDec(Math.Pow((CDec(adjWidth / 2D)), 2.0))
+            Dim sideSquared = CDec(Math.Pow(CDec(adjSide), 2.0))
+            Dim altitudeSquared = Math.Abs(sideSquared - halfBaseSquared)
+            Dim altitude = CDec(Math.Sqrt(CDbl(altitudeSquared)))
             ' Convert.ToInt32 on a Decimal rounds a .5 to the nearest even integer.
-            m_triangleHeight = Convert.ToInt32(sqrresultSide1)
+            m_triangleHeight = Convert.ToInt32(altitude)
             m_triangleWidth = Convert.ToInt32(adjWidth)
             Select Case FractionalValues
                 Case PerimeterAreaFractionalEnumeration.None
@@ -66,73 +66,73 @@ Namespace Geometry
                     ' again from the rounded values so the three labels agree with each other.
                     adjWidthDisplay = adjWidth * adjustment
                     adjWidthDisplay = Math.Round(adjWidthDisplay, 0)
-                    adjHeightDisplay = adjHeight * adjustment
-                    adjHeightDisplay = Math.Round(adjHeightDisplay, 0)
-                    adjSide1 = CDec(Math.Pow((CDec(adjWidthDisplay / 2D)), 2.0))
-                    Dim interimValue = CDec(Math.Pow(CDec(adjHeightDisplay), 2.0))
-                    Dim interimDifference = Math.Abs(interimValue - adjSide1)
+                    adjSideDisplay = adjSide * adjustment
+                    adjSideDisplay = Math.Round(adjSideDisplay, 0)
+                    adjAltitude = CDec(Math.Pow((CDec(adjWidthDisplay / 2D)), 2.0))
+                    Dim interimValue = CDec(Math.Pow(CDec(adjSideDisplay), 2.0))
+                    Dim interimDifference = Math.Abs(interimValue - adjAltitude)
                     Dim interimResult = CDec(Math.Sqrt(CDbl(interimDifference)))
-                    adjSide1 = interimResult
-                    adjSide1 = Math.Round(adjSide1, 2)
+                    adjAltitude = interimResult
+                    adjAltitude = Math.Round(adjAltitude, 2)
                     ' The base label gets the base, the height label gets the computed altitude,
                     ' and the side labels get the side length.
                     cardinalWidth = adjWidthDisplay
-                    cardinalHeight = adjSide1
-                    cardinalSide1 = adjHeightDisplay
+                    cardinalHeight = adjAltitude
+                    cardinalSide1 = adjSideDisplay
                 Case PerimeterAreaFractionalEnumeration.Decimals
                     ' Decimal mode shows base and side to one place and the altitude to three.
                     adjWidthDisplay = adjWidth * adjustment
                     adjWidthDisplay = Math.Round(adjWidthDisplay, 1)
-                    adjHeightDisplay = adjHeight * adjustment
-                    adjHeightDisplay = Math.Round(adjHeightDisplay, 1)
-                    adjSide1 = CDec(Math.Pow((CDec(adjWidthDisplay / 2D)), 2.0))
-                    Dim interimValue = CDec(Math.Pow(CDec(adjHeightDisplay), 2.0))
-                    Dim interimDifference = Math.Abs(interimValue - adjSide1)
+                    adjSideDisplay = adjSide * adjustment
+                    adjSideDisplay = Math.Round(adjSideDisplay, 1)
+                    adjAltitude = CDec(Math.Pow((CDec(adjWidthDisplay / 2D)), 2.0))
+                    Dim interimValue = CDec(Math.Pow(CDec(adjSideDisplay), 2.0))
+                    Dim interimDifference = Math.Abs(interimValue - adjAltitude)
                     Dim interimResult = CDec(Math.Sqrt(CDbl(interimDifference)))
-                    adjSide1 = interimResult
-                    adjSide1 = Math.Round(adjSide1, 3)
+                    adjAltitude = interimResult
+                    adjAltitude = Math.Round(adjAltitude, 3)
                     cardinalWidth = adjWidthDisplay
-                    cardinalHeight = adjSide1
-                    cardinalSide1 = adjHeightDisplay
+                    cardinalHeight = adjAltitude
+                    cardinalSide1 = adjSideDisplay
                 Case PerimeterAreaFractionalEnumeration.Common
                     adjWidthDisplay = adjWidth * adjustment
                     adjWidthDisplay = Math.Round(adjWidthDisplay, 1)
-                    adjHeightDisplay = adjHeight * adjustment
-                    adjHeightDisplay = Math.Round(adjHeightDisplay, 1)
-                    adjSide1 = CDec(Math.Pow((CDec(adjWidthDisplay / 2D)), 2.0))
-                    Dim interimValue = CDec(Math.Pow(CDec(adjHeightDisplay), 2.0))
-                    Dim interimDifference = Math.Abs(interimValue - adjSide1)
+                    adjSideDisplay = adjSide * adjustment
+                    adjSideDisplay = Math.Round(adjSideDisplay, 1)
+                    adjAltitude = CDec(Math.Pow((CDec(adjWidthDisplay / 2D)), 2.0))
+                    Dim interimValue = CDec(Math.Pow(CDec(adjSideDisplay), 2.0))
+                    Dim interimDifference = Math.Abs(interimValue - adjAltitude)
                     Dim interimResult = CDec(Math.Sqrt(CDbl(interimDifference)))
-                    adjSide1 = interimResult
-                    adjSide1 = Math.Round(adjSide1, 3)
+                    adjAltitude = interimResult
+                    adjAltitude = Math.Round(adjAltitude, 3)
                     ' Common mode turns each rounded value into a mixed number. The numerators and
                     ' denominators replace the ones taken from the value set, which are used only
                     ' in the other two modes.
-                    Dim fraction1 As New Fraction(adjWidthDisplay, False)
-                    fraction1.Normalize(True)
-                    If fraction1.Denominator = 0 OrElse fraction1.Numerator = 0 Then
-                        cardinalWidth = fraction1.CardinalNumber
+                    Dim baseFraction As New Fraction(adjWidthDisplay, False)
+                    baseFraction.Normalize(True)
+                    If baseFraction.Denominator = 0 OrElse baseFraction.Numerator = 0 Then
+                        cardinalWidth = baseFraction.CardinalNumber
                     Else
-                        cardinalWidth = ((fraction1.CardinalNumber * fraction1.Denominator) + fraction1.Numerator) / fraction1.Denominator
+                        cardinalWidth = ((baseFraction.CardinalNumber * baseFraction.Denominator) + baseFraction.Numerator) / baseFraction.Denominator
                     End If
-                    Dim fraction2 As New Fraction(adjHeightDisplay, False)
-                    fraction2.Normalize(True)
-                    If fraction2.Denominator = 0 OrElse fraction2.Numerator = 0 Then
-                        cardinalSide1 = fraction2.CardinalNumber
+                    Dim sideFraction As New Fraction(adjSideDisplay, False)
+                    sideFraction.Normalize(True)
+                    If sideFraction.Denominator = 0 OrElse sideFraction.Numerator = 0 Then
+                        cardinalSide1 = sideFraction.CardinalNumber
                     Else
-                        cardinalSide1 = ((fraction2.CardinalNumber * fraction2.Denominator) + fraction2.Numerator) / fraction2.Denominator
+                        cardinalSide1 = ((sideFraction.CardinalNumber * sideFraction.Denominator) + sideFraction.Numerator) / sideFraction.Denominator
                     End If
-                    Dim fraction3 As New Fraction(adjSide1, False)
-                    fraction3.Normalize(True)
-                    cardinalWidth = fraction1.CardinalNumber
-                    num1 = fraction1.Numerator
-                    denom1 = fraction1.Denominator
-                    cardinalHeight = fraction3.CardinalNumber
-                    num2 = fraction3.Numerator
-                    denom2 = fraction3.Denominator
-                    cardinalSide1 = fraction2.CardinalNumber
-                    num3 = fraction2.Numerator
-                    denom3 = fraction2.Denominator
+                    Dim altitudeFraction As New Fraction(adjAltitude, False)
+                    altitudeFraction.Normalize(True)
+                    cardinalWidth = baseFraction.CardinalNumber
+                    num1 = baseFraction.Numerator
+                    denom1 = baseFraction.Denominator
+                    cardinalHeight = altitudeFraction.CardinalNumber
+                    num2 = altitudeFraction.Numerator
+                    denom2 = altitudeFraction.Denominator
+                    cardinalSide1 = sideFraction.CardinalNumber
+                    num3 = sideFraction.Numerator
+                    denom3 = sideFraction.Denominator
             End Select
             _fractionBase.SetValuesForShapes(num1, denom1, cardinalWidth)
             _fractionHeight.SetValuesForShapes(num2, denom2, cardinalHeight)
