@@ -60,14 +60,14 @@ Public Class TriangularPrism
         Dim geometryBaseLeft As Decimal
         Dim geometryBaseRight As Decimal
         Dim geometryDepth As Decimal
-        Dim tempFormVal58 As Decimal
-        Dim tempFormVal59 As Decimal
-        Dim tempFormVal60 As Decimal
-        Dim tempFormVal61 As Decimal
-        Dim tempFormVal62 As Decimal
-        Dim tempFormVal63 As Decimal
-        Dim tempFormVal64 As Decimal
-        Dim tempFormVal65 As Decimal
+        Dim offCentreSide As Decimal
+        Dim rightAngleSide As Decimal
+        Dim mixedBaseRight As Decimal
+        Dim mixedBaseLeft As Decimal
+        Dim mixedBase As Decimal
+        Dim mixedBaseHeight As Decimal
+        Dim mixedDepth As Decimal
+        Dim slantLeft As Decimal
 
         Dim originalWidth As New Decimal(Me.Width)
         Dim originalHeight As New Decimal(Me.Height)
@@ -76,8 +76,8 @@ Public Class TriangularPrism
         'distribute width and height
         Select Case FormWorkspace.MyRandom.Next(3)
             Case 0
-                tempFormVal58 = FormWorkspace.MyRandom.Next(2)
-                If tempFormVal58 = 0 Then
+                offCentreSide = FormWorkspace.MyRandom.Next(2)
+                If offCentreSide = 0 Then
                     ' The upper bound of Random.Next is exclusive: width 100 gives 20 to 29 here,
                     ' or 70 to 79 below, keeping the apex well off centre.
                     geometryBaseLeft = FormWorkspace.MyRandom.Next(originalWidth * 0.2, originalWidth * 0.3)
@@ -90,8 +90,8 @@ Public Class TriangularPrism
                 geometryBaseLeft = Convert.ToInt32(originalWidth / 2)
             Case 2
                 'one base is surely zero, and the the remaing sides need to make a right triangle
-                tempFormVal59 = FormWorkspace.MyRandom.Next(2)
-                If tempFormVal59 = 0 Then
+                rightAngleSide = FormWorkspace.MyRandom.Next(2)
+                If rightAngleSide = 0 Then
                     geometryBaseLeft = 0
                 Else
                     geometryBaseLeft = Convert.ToInt32(originalWidth)
@@ -154,28 +154,28 @@ Public Class TriangularPrism
                 ' Each value becomes a mixed number value + n/d rounded to 1 decimal, e.g. 3 + 1/2
                 ' gives 3.5. Every denominator must be nonzero here, or the Decimal division
                 ' throws.
-                tempFormVal60 = Math.Round((((geometryBaseRight * denominator1) + numerator1) / denominator1), 1)
-                tempFormVal61 = Math.Round((((geometryBaseLeft * denominator2) + numerator2) / denominator2), 1)
-                tempFormVal62 = Math.Round((((geometryBase * denominator3) + numerator3) / denominator3), 1)
-                tempFormVal63 = Math.Round((((geometryBaseHeight * denominator4) + numerator4) / denominator4), 1)
-                tempFormVal64 = Math.Round((((geometryDepth * denominator5) + numerator5) / denominator5), 1)
-                geometryValue2 = tempFormVal63 ^ 2
-                geometryValue1 = tempFormVal61 ^ 2
+                mixedBaseRight = Math.Round((((geometryBaseRight * denominator1) + numerator1) / denominator1), 1)
+                mixedBaseLeft = Math.Round((((geometryBaseLeft * denominator2) + numerator2) / denominator2), 1)
+                mixedBase = Math.Round((((geometryBase * denominator3) + numerator3) / denominator3), 1)
+                mixedBaseHeight = Math.Round((((geometryBaseHeight * denominator4) + numerator4) / denominator4), 1)
+                mixedDepth = Math.Round((((geometryDepth * denominator5) + numerator5) / denominator5), 1)
+                geometryValue2 = mixedBaseHeight ^ 2
+                geometryValue1 = mixedBaseLeft ^ 2
                 ' Slants are computed from the already rounded values, e.g. 3.5 and 4.5 give
                 ' sqrt(32.5) = 5.70, so 5.7. Math.Sqrt works in Double and the result is converted
                 ' back to Decimal.
-                tempFormVal65 = Math.Round(CDec(Math.Sqrt(geometryValue1 + geometryValue2)), 1)
-                geometryValue1 = tempFormVal60 ^ 2
+                slantLeft = Math.Round(CDec(Math.Sqrt(geometryValue1 + geometryValue2)), 1)
+                geometryValue1 = mixedBaseRight ^ 2
                 geometryHeightHypotenuse = Math.Round(CDec(Math.Sqrt(geometryValue1 + geometryValue2)), 1)
-                Dim fraction1 As New Fraction(tempFormVal62, False)
+                Dim fraction1 As New Fraction(mixedBase, False)
                 fraction1.Normalize(True)
-                Dim fraction2 As New Fraction(tempFormVal63, False)
+                Dim fraction2 As New Fraction(mixedBaseHeight, False)
                 fraction2.Normalize(True)
-                Dim fraction3 As New Fraction(tempFormVal65, False)
+                Dim fraction3 As New Fraction(slantLeft, False)
                 fraction3.Normalize(True)
                 Dim fraction4 As New Fraction(geometryHeightHypotenuse, False)
                 fraction4.Normalize(True)
-                Dim fraction5 As New Fraction(tempFormVal64, False)
+                Dim fraction5 As New Fraction(mixedDepth, False)
                 fraction5.Normalize(True)
                 geometryValue1 = fraction1.CardinalNumber
                 ' From here the numerators and denominators come from the normalised fractions
