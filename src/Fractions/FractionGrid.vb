@@ -144,7 +144,7 @@ Public Class FractionGrid
         Dim remainingShadeCells As Long = numberOfShadeCells
 
         Dim shadedCellsForThisRow As Long
-        For loop00 As Integer = 0 To numberOfCellsAcross - 1
+        For rowIndex As Integer = 0 To numberOfCellsAcross - 1
 
             ' determine how many shaded cells do I have for this row?
             If remainingShadeCells > 9 Then
@@ -159,7 +159,7 @@ Public Class FractionGrid
             Dim newRow As New Row(newRowWidth, newRowHeight, numberOfCellsAcross, shadedCellsForThisRow, isKey, shadingColor, keyColor)
             Rows.Add(newRow)
 
-        Next loop00
+        Next rowIndex
 
     End Sub
     ''' <summary>
@@ -589,7 +589,7 @@ Public Class FractionGrid
 
             Dim numberOfShadedCellsSoFar As Integer
 
-            For loop00 As Integer = 0 To numberOfCells - 1
+            For cellIndex As Integer = 0 To numberOfCells - 1
 
                 'make a new cell with my cell width
                 Dim newCell As New Cell(cellWidth, cellHeight, shadingColor, keyColor)
