@@ -212,7 +212,7 @@ Inherits DocData.ExerciseSet
         options = GetSelectedFractionFormats()
 
         Dim n As Integer
-        Dim option1 As String = String.Empty
+        Dim fractionFormat As String = String.Empty
 
         'fill the helper array
         Dim iArrayDenominators() As Integer = MyMath.Utilities.GetRandomIntegerArray(Denominators, 200)
@@ -230,14 +230,14 @@ Inherits DocData.ExerciseSet
         For i As Integer = 0 To NumberOfExercises - 1 Step 1
             ' Retry counter. Each exercise gets up to 1001 attempts before a duplicate is
             ' accepted.
-            Dim curern As Integer = 0
+            Dim attempt As Integer = 0
 
             'generate but check for repetition
 
-            Do While curern <= 1000
+            Do While attempt <= 1000
 
                 n = MyMath.Utilities.GetRandomInteger(0, options.Count)
-                option1 = options.Item(n).ToString
+                fractionFormat = options.Item(n).ToString
                 den = iArrayDenominators(MyMath.Utilities.GetRandomCounter200())
                 ' Random.Next excludes its upper bound, so the numerator is 1 to den - 1 and the
                 ' fraction is proper. With den 1 it returns 1.
@@ -260,7 +260,7 @@ Inherits DocData.ExerciseSet
                 ' The strings must match those added by GetSelectedFractionFormats, and an
                 ' unmatched one leaves the fraction proper. Both improper cases use den after any
                 ' scaling.
-                Select Case option1 'generate different fraction formats if set
+                Select Case fractionFormat 'generate different fraction formats if set
                     Case "proper"
                     Case "improper"
                         f = My.Forms.FormWorkspace.MyRandom.Next(lowValue, highValue + 1)
@@ -292,13 +292,13 @@ Inherits DocData.ExerciseSet
                     Exit Do
                 Else
                     ' On the final attempt the duplicate is kept so every exercise slot is filled.
-                    ' curern then passes 1000 and the loop ends.
-                    If curern = 1000 Then
+                    ' attempt then passes 1000 and the loop ends.
+                    If attempt = 1000 Then
                         Fractions.Add(fraction1)
                         DuplicateCount += 1
                     End If
                 End If
-                curern += 1
+                attempt += 1
             Loop
         Next
 
