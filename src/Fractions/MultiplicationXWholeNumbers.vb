@@ -233,9 +233,9 @@ Public Class MultiplicationXWholeNumbers
 
         'Create a new ValueSet
         Dim valueSet As MultiplicationXWholeNumbersValueSet
-        Dim v1i0, v, w, v1i1, v1i2, v1i3 As Integer
+        Dim denominator, numerator, fractionWhole, wholeNumerator, wholeDenominator, wholeNumber As Integer
         Dim fraction1, fraction2 As Fraction
-        Dim r1 As Integer
+        Dim valueSetTask As Integer
 
         'Step 2 - Evaluate Specific E's Properties 
 
@@ -264,42 +264,42 @@ Public Class MultiplicationXWholeNumbers
             Do While j <= 1000
                 Select Case Task
                     Case MultiplicationTaskEnumeration.FractionsOfWholeNumbers
-                        r1 = 0
+                        valueSetTask = 0
 
                     Case MultiplicationTaskEnumeration.WholeNumbersXFractions
-                        r1 = 1
+                        valueSetTask = 1
 
                     Case MultiplicationTaskEnumeration.Mixed
                         ' Next(2) returns 0 or 1, so Mixed picks either order with equal chance
                         ' per attempt.
-                        r1 = FormWorkspace.MyRandom.Next(2)
+                        valueSetTask = FormWorkspace.MyRandom.Next(2)
 
                 End Select
 
                 'Determine the denominators
-                v1i0 = denominators(MyMath.Utilities.GetRandomCounter200())
+                denominator = denominators(MyMath.Utilities.GetRandomCounter200())
                 ' The upper bound of Random.Next is exclusive, so the numerator is 1 to
                 ' denominator - 1 and the fraction is always proper. For denominator 8 this gives
                 ' 1/8 to 7/8. A denominator of 1 yields 1/1, and a denominator below 1 makes
                 ' Random.Next throw.
-                v = FormWorkspace.MyRandom.Next(1, v1i0)
-                w = 0
-                fraction1 = New Fraction(CLng(v), CLng(v1i0), CLng(w))
+                numerator = FormWorkspace.MyRandom.Next(1, denominator)
+                fractionWhole = 0
+                fraction1 = New Fraction(CLng(numerator), CLng(denominator), CLng(fractionWhole))
 
-                v1i1 = 0
-                v1i2 = 0
+                wholeNumerator = 0
+                wholeDenominator = 0
                 If NoRemainders Then
                     ' Next(low, high + 1) makes RangeHigh inclusive. The validator caps RangeHigh
                     ' at 99999, so the + 1 cannot overflow.
-                    v1i3 = FormWorkspace.MyRandom.Next(cardinalNumberRangeLow, cardinalNumberRangeHigh + 1)
+                    wholeNumber = FormWorkspace.MyRandom.Next(cardinalNumberRangeLow, cardinalNumberRangeHigh + 1)
                     ' Raising the value to at least the denominator keeps the truncation below
                     ' from producing 0. With range 1 to 9 and denominator 8, a draw of 5 becomes
                     ' 8, giving 3/8 of 8 = 3.
-                    If v1i3 < v1i0 Then v1i3 = v1i0
+                    If wholeNumber < denominator Then wholeNumber = denominator
                     If arrayRounding.Count > 0 Then
                         ' Values of 9 or less are never rounded. This keeps single-digit whole
                         ' numbers from rounding to 0.
-                        If v1i3 > 9 Then v1i3 = GetRoundedValue(v1i3, arrayRounding)
+                        If wholeNumber > 9 Then wholeNumber = GetRoundedValue(wholeNumber, arrayRounding)
                     End If
                     ' Integer division drops the whole number to the nearest multiple of the
                     ' denominator at or below it, so the product has no fractional remainder. For
@@ -307,20 +307,20 @@ Public Class MultiplicationXWholeNumbers
                     ' of 18 is 15. This runs after rounding, so it can undo a rounded value: 1200
                     ' with denominator 7 becomes 1197. That is why the grid notes say No
                     ' Remainders overrides rounding.
-                    v1i3 = (v1i3 \ v1i0) * v1i0
+                    wholeNumber = (wholeNumber \ denominator) * denominator
                 Else
-                    v1i3 = FormWorkspace.MyRandom.Next(cardinalNumberRangeLow, cardinalNumberRangeHigh + 1)
+                    wholeNumber = FormWorkspace.MyRandom.Next(cardinalNumberRangeLow, cardinalNumberRangeHigh + 1)
                     If arrayRounding.Count > 0 Then
-                        If v1i3 > 9 Then v1i3 = GetRoundedValue(v1i3, arrayRounding)
+                        If wholeNumber > 9 Then wholeNumber = GetRoundedValue(wholeNumber, arrayRounding)
                     End If
                 End If
                 ' The whole number travels as a fraction whose first two arguments are 0 and whose
                 ' third argument holds the value.
-                fraction2 = New Fraction(CLng(v1i1), CLng(v1i2), CLng(v1i3))
+                fraction2 = New Fraction(CLng(wholeNumerator), CLng(wholeDenominator), CLng(wholeNumber))
 
                 'check for dupes
                 For k As Integer = 0 To i - 1
-                    If (r1 = 0 And fraction1 = ValueSets(k).Fraction1 And fraction2 = ValueSets(k).Fraction2) Or (r1 <> 0 And fraction2 = ValueSets(k).Fraction1 And fraction1 = ValueSets(k).Fraction2) Then
+                    If (valueSetTask = 0 And fraction1 = ValueSets(k).Fraction1 And fraction2 = ValueSets(k).Fraction2) Or (valueSetTask <> 0 And fraction2 = ValueSets(k).Fraction1 And fraction1 = ValueSets(k).Fraction2) Then
                         dupe = True
                         Exit For
                     Else
@@ -332,28 +332,28 @@ Public Class MultiplicationXWholeNumbers
                 If Not dupe Then
                     valueSet = New MultiplicationXWholeNumbersValueSet()
                     'swap fractions if required
-                    If r1 = 0 Then
+                    If valueSetTask = 0 Then
                         valueSet.Fraction1 = fraction1
                         valueSet.Fraction2 = fraction2
                     Else
                         valueSet.Fraction1 = fraction2
                         valueSet.Fraction2 = fraction1
                     End If
-                    valueSet.Task = r1
+                    valueSet.Task = valueSetTask
                     'Add Valueset to ValueSets
                     ValueSets.Add(valueSet)
                     Exit Do
                 ElseIf j = 1000 Then
                     valueSet = New MultiplicationXWholeNumbersValueSet()
                     'swap fractions if required
-                    If r1 = 0 Then
+                    If valueSetTask = 0 Then
                         valueSet.Fraction1 = fraction1
                         valueSet.Fraction2 = fraction2
                     Else
                         valueSet.Fraction1 = fraction2
                         valueSet.Fraction2 = fraction1
                     End If
-                    valueSet.Task = r1
+                    valueSet.Task = valueSetTask
                     'Add Duplicate Valueset to ValueSets
                     ValueSets.Add(valueSet)
                     'Increment the duplicate count
