@@ -76,8 +76,8 @@ Namespace Fractions
 				previousMultiple = multiple
 				' Both parts are scaled by the same factor, e.g. 3/4 with multiple 5 gives 15/20.
 				Dim numerator As Long = num * previousMultiple
-				Dim denomiator As Long = den * previousMultiple
-				fraction = New Fraction(numerator, denomiator, 0)
+				Dim denominator As Long = den * previousMultiple
+				fraction = New Fraction(numerator, denominator, 0)
 				Fractions.Add(fraction)
 			Next
 		End Sub
@@ -201,12 +201,12 @@ Namespace Fractions
 		End Sub
 
 		''' <summary>
-		''' Expects the attributes in the order salt, numerator, denominator, hiddenNumerator,
+		''' Expects the attributes in the order cardinalNumber, numerator, denominator, hiddenNumerator,
 		''' hiddenDenominator.
 		''' </summary>
 		Private Shared Function ReadFraction(iterator As XPathNodeIterator) As Fraction
 			iterator.Current.MoveToFirstAttribute()
-			Dim salt As Integer = MyMath.Utilities.IntegerStringToInvariantInteger(iterator.Current.Value)
+			Dim cardinalNumber As Integer = MyMath.Utilities.IntegerStringToInvariantInteger(iterator.Current.Value)
 
 			iterator.Current.MoveToNextAttribute()
 			Dim numerator As Integer = MyMath.Utilities.IntegerStringToInvariantInteger(iterator.Current.Value)
@@ -223,7 +223,7 @@ Namespace Fractions
 			' Returns the navigator to the element so the caller's MoveNext continues with its
 			' siblings.
 			iterator.Current.MoveToParent()
-			Dim fraction As New Fraction(numerator, denominator, salt)
+			Dim fraction As New Fraction(numerator, denominator, cardinalNumber)
 			fraction.HiddenNumerator = hiddenNumerator
 			fraction.HiddenDenominator = hiddenDenominator
 
@@ -233,9 +233,9 @@ Namespace Fractions
 		Public Function Clone() As Object Implements ICloneable.Clone
 			' MemberwiseClone leaves BaseFraction shared with the original; only the collection is
 			' replaced, with the one from Fractions.Clone().
-			Dim newt As EquivalentFractionsValueSet = CType(MemberwiseClone(), EquivalentFractionsValueSet)
-			newt._fractions = CType(Fractions.Clone(), TCollection(Of Fraction))
-			Return newt
+			Dim copy As EquivalentFractionsValueSet = CType(MemberwiseClone(), EquivalentFractionsValueSet)
+			copy._fractions = CType(Fractions.Clone(), TCollection(Of Fraction))
+			Return copy
 		End Function
 	End Class
 
