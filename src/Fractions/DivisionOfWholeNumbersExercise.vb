@@ -54,7 +54,7 @@ Public Class DivisionWholeNumbersEditor
     ''' holds at most 99.
     ''' </summary>
     Private Sub TextBox_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtWhl.KeyPress, txtDen.KeyPress, txtNum.KeyPress
-        Dim supressKeypress = True
+        Dim suppressKeypress = True
 
         Select Case Char.IsNumber(e.KeyChar)
             Case True
@@ -63,7 +63,7 @@ Public Class DivisionWholeNumbersEditor
                 If Char.IsControl(e.KeyChar) Then
                     e.Handled = False
                 Else
-                    e.Handled = supressKeypress
+                    e.Handled = suppressKeypress
                 End If
         End Select
     End Sub

@@ -183,7 +183,7 @@ Public Class FractionGrids
         myFractions.Clear()
         DuplicateCount = 0
 
-        Dim flag As Boolean
+        Dim isDuplicate As Boolean
         For i As Integer = 0 To NumberOfExercises - 1
             ' Up to 101 tries per exercise. If the last try is still a duplicate it is added
             ' anyway and counted in DuplicateCount.
@@ -196,17 +196,17 @@ Public Class FractionGrids
                 fraction = New Fraction(myNum, myDen, 0)
                 If LowestTerms Then fraction.ToLowestTerms()
                 ' The check runs after the optional reduction, so it compares the fraction in the
-                ' form it will take. For i = 0 the loop is skipped and flag is still False, so the
+                ' form it will take. For i = 0 the loop is skipped and isDuplicate is still False, so the
                 ' first fraction is always added.
                 For M As Integer = 0 To i - 1
                     If fraction = myFractions(M) Then
-                        flag = True
+                        isDuplicate = True
                         Exit For
                     Else
-                        flag = False
+                        isDuplicate = False
                     End If
                 Next M
-                If flag = False Then
+                If isDuplicate = False Then
                     myFractions.Add(fraction)
                     Exit For
                 ElseIf j = 100 Then

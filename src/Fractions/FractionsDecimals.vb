@@ -448,7 +448,7 @@ Namespace Fractions
 		End Function
 
 		Public Overrides Sub ReadElement(iterator As XPathNodeIterator)
-			Dim descenantIterator, tmpIterator As XPathNodeIterator
+			Dim descendantIterator, tmpIterator As XPathNodeIterator
 			Dim tmpValueSet As FractionsDecimalsValueSet
 
 			If Not iterator Is Nothing Then
@@ -457,17 +457,17 @@ Namespace Fractions
 				MyBase.ReadElement(iterator)
 
 				' Only the first ValueSets element found is used.
-				descenantIterator = iterator.Current.SelectDescendants("ValueSets", "http://www.zallalor.com", True)
-				descenantIterator.MoveNext()
+				descendantIterator = iterator.Current.SelectDescendants("ValueSets", "http://www.zallalor.com", True)
+				descendantIterator.MoveNext()
 
-				descenantIterator = descenantIterator.Current.SelectChildren(XPathNodeType.Element)
+				descendantIterator = descendantIterator.Current.SelectChildren(XPathNodeType.Element)
 				' Each child element is one value set. Its own child elements are passed to
 				' ReadXml.
-				If descenantIterator.Count > 0 Then
+				If descendantIterator.Count > 0 Then
 
-					While descenantIterator.MoveNext()
+					While descendantIterator.MoveNext()
 						tmpValueSet = New FractionsDecimalsValueSet
-						tmpIterator = descenantIterator.Current.SelectChildren(XPathNodeType.Element)
+						tmpIterator = descendantIterator.Current.SelectChildren(XPathNodeType.Element)
 
 						tmpValueSet.ReadXml(tmpIterator)
 
