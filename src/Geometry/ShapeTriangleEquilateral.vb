@@ -46,8 +46,8 @@ Public Class ShapeTriangleEquilateral
 		Dim valueGenAdjustment As Decimal = valueSet.ValuesAdjustment
 		' In None and Decimals modes these stay as given by the value set. Common mode replaces
 		' them with the reduced fractions of the side and the height.
-		Dim nom1 As Long = valueSet.Numerator1
-		Dim nom2 As Long = valueSet.Numerator2
+		Dim num1 As Long = valueSet.Numerator1
+		Dim num2 As Long = valueSet.Numerator2
 		Dim den1 As Long = valueSet.Denominator1
 		Dim den2 As Long = valueSet.Denominator2
 		Dim sideLengthWidth As Decimal = CDec(Me.Width)
@@ -96,20 +96,20 @@ Public Class ShapeTriangleEquilateral
 				Dim myFractionHeight As New Fraction(adjustedLengthHeight, False)
 				myFractionHeight.Normalize(True)
 				fractionThemeWidth = CDec(myFractionWidth.CardinalNumber)
-				nom1 = myFractionWidth.Numerator
+				num1 = myFractionWidth.Numerator
 				den1 = myFractionWidth.Denominator
 				fractionThemeHeight = CDec(myFractionHeight.CardinalNumber)
-				nom2 = myFractionHeight.Numerator
+				num2 = myFractionHeight.Numerator
 				den2 = myFractionHeight.Denominator
 		End Select
 		' The pixel height follows the drawn triangle, not valueSet.ShapeHeight. CInt rounds, so
 		' 86.60 becomes 87.
 		Me.Height = CInt(m_triangleHeight)
 		' All three sides share one value, which the perimeter and area reads rely on.
-		_fractionSide1.SetValuesForShapes(CDec(nom1), CDec(den1), fractionThemeWidth)
-		_fractionSide2.SetValuesForShapes(CDec(nom1), CDec(den1), fractionThemeWidth)
-		_fractionSide3.SetValuesForShapes(CDec(nom1), CDec(den1), fractionThemeWidth)
-		_fractionHeight.SetValuesForShapes(CDec(nom2), CDec(den2), fractionThemeHeight)
+		_fractionSide1.SetValuesForShapes(CDec(num1), CDec(den1), fractionThemeWidth)
+		_fractionSide2.SetValuesForShapes(CDec(num1), CDec(den1), fractionThemeWidth)
+		_fractionSide3.SetValuesForShapes(CDec(num1), CDec(den1), fractionThemeWidth)
+		_fractionHeight.SetValuesForShapes(CDec(num2), CDec(den2), fractionThemeHeight)
 	End Sub
 
 	Public Overrides Sub SetMeasurementUnit(ByVal measurementUnit As String)
@@ -125,7 +125,7 @@ Public Class ShapeTriangleEquilateral
 	''' perimeter 13.2. Common mode adds the side fraction three times and reduces the result.
 	''' </summary>
 	Public Overrides Function AcquirePerimeter() As XFractionLabel
-		Dim myNominator As Long
+		Dim myNumerator As Long
 		Dim myDenominator As Long
 		Dim fractionTheme As Decimal
 		Dim myFractionLabel As XFractionLabel
@@ -138,12 +138,12 @@ Public Class ShapeTriangleEquilateral
 				Dim localFraction1 As New Fraction(_fractionSide1)
 				Dim localFractionPerimeter As Fraction = localFraction1 + localFraction1 + localFraction1
 				localFractionPerimeter.Normalize(True)
-				myNominator = localFractionPerimeter.Numerator
+				myNumerator = localFractionPerimeter.Numerator
 				myDenominator = localFractionPerimeter.Denominator
 				fractionTheme = CDec(localFractionPerimeter.CardinalNumber)
 		End Select
 		myFractionLabel = New XFractionLabel
-		myFractionLabel.SetValuesForShapes(CDec(myNominator), CDec(myDenominator), fractionTheme)
+		myFractionLabel.SetValuesForShapes(CDec(myNumerator), CDec(myDenominator), fractionTheme)
 		Return myFractionLabel
 	End Function
 
@@ -153,7 +153,7 @@ Public Class ShapeTriangleEquilateral
 	''' </summary>
 	Public Overrides Function AcquireArea() As XFractionLabel
 		' Calculate fraction theme
-		Dim myNominator As Long
+		Dim myNumerator As Long
 		Dim myDenominator As Long
 		Dim fractionTheme As Decimal
 		Dim myFractionLabel As XFractionLabel
@@ -169,12 +169,12 @@ Public Class ShapeTriangleEquilateral
 				Dim localFractionHalf As New Fraction(1, 2, 0)
 				Dim localFractionArea As Fraction = localFractionBase * localFractionHeight * localFractionHalf
 				localFractionArea.Normalize(True)
-				myNominator = localFractionArea.Numerator
+				myNumerator = localFractionArea.Numerator
 				myDenominator = localFractionArea.Denominator
 				fractionTheme = CDec(localFractionArea.CardinalNumber)
 		End Select
 		myFractionLabel = New XFractionLabel
-		myFractionLabel.SetValuesForShapes(CDec(myNominator), CDec(myDenominator), fractionTheme)
+		myFractionLabel.SetValuesForShapes(CDec(myNumerator), CDec(myDenominator), fractionTheme)
 		Return myFractionLabel
 	End Function
 
