@@ -69,9 +69,9 @@ Public Class MeasuringLinesValueSet
     Public Sub CalculateSolution()
         Dim unitLength As Decimal
         Dim minLineLength As Integer
-        Dim prevLineLength As Integer
-        Dim numerator As Integer
-        Dim denominator As Integer
+        Dim unitCount As Integer
+        Dim wholeInches As Integer
+        Dim leftoverParts As Integer
 
         Select Case Me.MeasureToNearest
             Case "cm"
@@ -83,44 +83,44 @@ Public Class MeasuringLinesValueSet
                 ' The unit count is taken from the rounded, clamped length. For raw 250: 250 /
                 ' 39.37 = 6.35, rounded to 6 units, so 236 hundredths. Then 236 / 39.37 = 5.99,
                 ' which rounds back to 6.
-                prevLineLength = Convert.ToInt32(Me.LineLength / unitLength)
-                Me.Solution = New Fraction(0, 0, prevLineLength)
+                unitCount = Convert.ToInt32(Me.LineLength / unitLength)
+                Me.Solution = New Fraction(0, 0, unitCount)
                 Me.Unit = "cm"
             Case "mm"
                 minLineLength = 28
                 unitLength = New Decimal(3937, 0, 0, False, CType(3, Byte))
                 Me.LineLength = CalculateLineLength(Me.RawLineLength, unitLength, minLineLength)
-                prevLineLength = Convert.ToInt32(Me.LineLength / unitLength)
-                Me.Solution = New Fraction(0, 0, prevLineLength)
+                unitCount = Convert.ToInt32(Me.LineLength / unitLength)
+                Me.Solution = New Fraction(0, 0, unitCount)
                 Me.Unit = "mm"
             Case "1"
                 minLineLength = 100
                 unitLength = New Decimal(100)
                 Me.LineLength = CalculateLineLength(Me.RawLineLength, unitLength, minLineLength)
-                prevLineLength = Convert.ToInt32(Me.LineLength / unitLength)
-                Me.Solution = New Fraction(0, 0, prevLineLength)
+                unitCount = Convert.ToInt32(Me.LineLength / unitLength)
+                Me.Solution = New Fraction(0, 0, unitCount)
                 Me.Unit = ""
             Case "1/2"
                 minLineLength = 50
                 unitLength = New Decimal(50)
                 Me.LineLength = CalculateLineLength(Me.RawLineLength, unitLength, minLineLength)
-                prevLineLength = Convert.ToInt32(Me.LineLength / unitLength)
+                unitCount = Convert.ToInt32(Me.LineLength / unitLength)
                 ' The quotient is whole inches and the remainder the leftover halves. For 5 halves
                 ' that gives 2 and 1. The Fraction gets the remainder, the unit denominator and
                 ' the whole count, in that order.
-                numerator = prevLineLength \ 2
-                denominator = prevLineLength Mod 2
-                Me.Solution = New Fraction(CLng(denominator), 2, CLng(numerator))
+                wholeInches = unitCount \ 2
+                leftoverParts = unitCount Mod 2
+                Me.Solution = New Fraction(CLng(leftoverParts), 2, CLng(wholeInches))
                 Me.Solution.Normalize(True)
                 Me.Unit = ""
             Case "1/4"
                 minLineLength = 25
                 unitLength = New Decimal(25)
                 Me.LineLength = CalculateLineLength(Me.RawLineLength, unitLength, minLineLength)
-                prevLineLength = Convert.ToInt32(Me.LineLength / unitLength)
-                numerator = prevLineLength \ 4
-                denominator = prevLineLength Mod 4
-                Me.Solution = New Fraction(CLng(denominator), 4, CLng(numerator))
+                unitCount = Convert.ToInt32(Me.LineLength / unitLength)
+                wholeInches = unitCount \ 4
+                leftoverParts = unitCount Mod 4
+                Me.Solution = New Fraction(CLng(leftoverParts), 4, CLng(wholeInches))
                 Me.Solution.Normalize(True)
                 Me.Unit = ""
             Case "1/8"
@@ -129,30 +129,30 @@ Public Class MeasuringLinesValueSet
                 ' cases use 6.25 and 3.125.
                 unitLength = New Decimal(125, 0, 0, False, CType(1, Byte))
                 Me.LineLength = CalculateLineLength(Me.RawLineLength, unitLength, minLineLength)
-                prevLineLength = Convert.ToInt32(Me.LineLength / unitLength)
-                numerator = prevLineLength \ 8
-                denominator = prevLineLength Mod 8
-                Me.Solution = New Fraction(CLng(denominator), 8, CLng(numerator))
+                unitCount = Convert.ToInt32(Me.LineLength / unitLength)
+                wholeInches = unitCount \ 8
+                leftoverParts = unitCount Mod 8
+                Me.Solution = New Fraction(CLng(leftoverParts), 8, CLng(wholeInches))
                 Me.Solution.Normalize(True)
                 Me.Unit = ""
             Case "1/16"
                 minLineLength = 25
                 unitLength = New Decimal(625, 0, 0, False, CType(2, Byte))
                 Me.LineLength = CalculateLineLength(Me.RawLineLength, unitLength, minLineLength)
-                prevLineLength = Convert.ToInt32(Me.LineLength / unitLength)
-                numerator = prevLineLength \ 16
-                denominator = prevLineLength Mod 16
-                Me.Solution = New Fraction(CLng(denominator), 16, CLng(numerator))
+                unitCount = Convert.ToInt32(Me.LineLength / unitLength)
+                wholeInches = unitCount \ 16
+                leftoverParts = unitCount Mod 16
+                Me.Solution = New Fraction(CLng(leftoverParts), 16, CLng(wholeInches))
                 Me.Solution.Normalize(True)
                 Me.Unit = ""
             Case "1/32"
                 minLineLength = 25
                 unitLength = New Decimal(3125, 0, 0, False, CType(3, Byte))
                 Me.LineLength = CalculateLineLength(Me.RawLineLength, unitLength, minLineLength)
-                prevLineLength = Convert.ToInt32(Me.LineLength / unitLength)
-                numerator = prevLineLength \ 32
-                denominator = prevLineLength Mod 32
-                Me.Solution = New Fraction(CLng(denominator), 32, CLng(numerator))
+                unitCount = Convert.ToInt32(Me.LineLength / unitLength)
+                wholeInches = unitCount \ 32
+                leftoverParts = unitCount Mod 32
+                Me.Solution = New Fraction(CLng(leftoverParts), 32, CLng(wholeInches))
                 Me.Solution.Normalize(True)
                 Me.Unit = ""
         End Select
@@ -161,8 +161,8 @@ Public Class MeasuringLinesValueSet
     Private Shared Function CalculateLineLength(ByVal rawLineLength As Integer, ByVal unitLength As Decimal, ByVal minLineLength As Integer) As Integer
         ' Convert.ToInt32 on a Decimal rounds half to even. For "1/2", raw 125 gives 2.5, which
         ' becomes 2 units, so 100 hundredths.
-        Dim prevLineLength As Integer = Convert.ToInt32(rawLineLength / unitLength)
-        Dim lineLength As Integer = Convert.ToInt32(prevLineLength * unitLength)
+        Dim unitCount As Integer = Convert.ToInt32(rawLineLength / unitLength)
+        Dim lineLength As Integer = Convert.ToInt32(unitCount * unitLength)
         ' The floor can exceed one unit. For "1/32", the length 25 counts as 8 thirty-seconds.
         If lineLength < minLineLength Then lineLength = minLineLength
         Return lineLength
