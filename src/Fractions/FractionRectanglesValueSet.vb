@@ -34,15 +34,15 @@ Public Class FractionRectanglesValueSet
 
             Case FractionRectanglesTaskEnumeration.IdentifyFraction
 
-                Return CType(ReducedFraction.ToString, String)
+                Return ReducedFraction.ToString
 
             Case FractionRectanglesTaskEnumeration.ShadeFraction
 
-                Return CType(ReducedFraction.ToString, String)
+                Return ReducedFraction.ToString
 
         End Select
 
-        Return CType(ReducedFraction.ToString(), String)
+        Return ReducedFraction.ToString()
 
     End Function
 

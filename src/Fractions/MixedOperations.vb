@@ -168,7 +168,7 @@ Public Class MixedOperations
 		' this run.
 		Me.ValueSets.Clear()
 		Me.DuplicateCount = 0
-		For p As Integer = 0 To CInt(Me.NumberOfExercises) - 1
+		For p As Integer = 0 To Me.NumberOfExercises - 1
 			Dim loopCount As Integer = 0
 			Do
 				opIndex = Utilities.GetRandomInteger(0, selectedOperations.Count)

@@ -79,29 +79,29 @@ Namespace Geometry
             Select Case FractionalValues
                 Case PerimeterAreaFractionalEnumeration.None
                     ' Decimal rounding here goes to even, so a midpoint like 2.5 becomes 2.
-                    decimal_number_base = Math.Round(CType(leftPart_Decimal, Decimal), 0)
-                    decimal_number_height = Math.Round(CType(rightPart_Decimal, Decimal), 0)
+                    decimal_number_base = Math.Round(leftPart_Decimal, 0)
+                    decimal_number_height = Math.Round(rightPart_Decimal, 0)
                     decimal_number_length = Math.Round(CType(hyp_Decimal, Decimal), 0)
 
                 Case PerimeterAreaFractionalEnumeration.Decimals
                     'decimal rounding enabled with setting of 2
-                    decimal_number_base = Math.Round(CType(leftPart_Decimal, Decimal), 2)
-                    decimal_number_height = Math.Round(CType(rightPart_Decimal, Decimal), 2)
+                    decimal_number_base = Math.Round(leftPart_Decimal, 2)
+                    decimal_number_height = Math.Round(rightPart_Decimal, 2)
                     decimal_number_length = Math.Round(CType(hyp_Decimal, Decimal), 2)
 
                 Case PerimeterAreaFractionalEnumeration.Common
                     'decimal rounding enabled with setting of 2
-                    decimal_number_base = Math.Round(CType(leftPart_Decimal, Decimal), 2)
-                    decimal_number_height = Math.Round(CType(rightPart_Decimal, Decimal), 2)
+                    decimal_number_base = Math.Round(leftPart_Decimal, 2)
+                    decimal_number_height = Math.Round(rightPart_Decimal, 2)
                     decimal_number_length = Math.Round(CType(hyp_Decimal, Decimal), 2)
                     ' convert to fraction object
-                    Dim f_base = New Fraction(CType(decimal_number_base, Decimal), False)
+                    Dim f_base = New Fraction(decimal_number_base, False)
                     'normalize fraction
                     f_base.Normalize(True)
-                    Dim f_height = New Fraction(CType(decimal_number_height, Decimal), False)
+                    Dim f_height = New Fraction(decimal_number_height, False)
                     'normalize fraction
                     f_height.Normalize(True)
-                    Dim f_hyp = New Fraction(CType(decimal_number_length, Decimal), False)
+                    Dim f_hyp = New Fraction(decimal_number_length, False)
                     'normalize fraction
                     f_hyp.Normalize(True)
                     'get normalized numbers

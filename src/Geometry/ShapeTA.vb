@@ -167,10 +167,10 @@ Public Class ShapeTA
         'Assign values to labels
         'TOP DIMENSIONS
         'width
-        Labels("width").SetValuesForShapes(CInt(num1), CInt(den1), width)
-        Labels("topHeight").SetValuesForShapes(CInt(num2), CInt(den2), topHeight)
-        Labels("stemWidth").SetValuesForShapes(CInt(num3), CInt(den3), stemWidth)
-        Labels("stemHeight").SetValuesForShapes(CInt(num4), CInt(den4), stemHeight)
+        Labels("width").SetValuesForShapes(num1, den1, width)
+        Labels("topHeight").SetValuesForShapes(num2, den2, topHeight)
+        Labels("stemWidth").SetValuesForShapes(num3, den3, stemWidth)
+        Labels("stemHeight").SetValuesForShapes(num4, den4, stemHeight)
 
     End Sub
 
@@ -395,7 +395,7 @@ Public Class ShapeTA
         Me.Labels("stemHeight").SetHorizontalLeft(CInt(Me.Lines("stemLeft").X1) + 2)
 
         'stemWidth
-        Me.Labels("stemWidth").SetHorizontalLeft(left + m_lengthUnderLeft + CInt(m_stemWidth \ 2) - CInt(Me.Labels("stemWidth").Width \ 2))
+        Me.Labels("stemWidth").SetHorizontalLeft(left + m_lengthUnderLeft + m_stemWidth \ 2 - Me.Labels("stemWidth").Width \ 2)
     End Sub
 
     Public Overrides Sub SetLocationTop(ByVal top As Integer)
@@ -438,13 +438,13 @@ Public Class ShapeTA
         Me.Lines("stemBase").Y2 = top + Me.Height
 
         'stemHeight
-        Me.Labels("stemHeight").SetLocationTop(CInt(Me.Lines("underLeft").Y2) + CInt(m_stemHeight \ 2) - Me.Labels("stemHeight").Height)
+        Me.Labels("stemHeight").SetLocationTop(CInt(Me.Lines("underLeft").Y2) + m_stemHeight \ 2 - Me.Labels("stemHeight").Height)
 
         'width
         Me.Labels("width").SetLocationTop(top)
 
         'topHeight
-        Me.Labels("topHeight").SetLocationTop(top + CInt(m_topHeight \ 2) - CInt(Me.Labels("topHeight").Height \ 2))
+        Me.Labels("topHeight").SetLocationTop(top + m_topHeight \ 2 - Me.Labels("topHeight").Height \ 2)
 
         'stemWidth
         Me.Labels("stemWidth").SetLocationTop(top + Me.Height - Me.Labels("stemWidth").Height)

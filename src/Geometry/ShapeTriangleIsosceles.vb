@@ -52,7 +52,7 @@ Namespace Geometry
             ' Drawn altitude by Pythagoras: sqrt(side^2 - (base/2)^2). With base 80 and side 100
             ' that is sqrt(10000 - 1600), about 91.65, which is drawn as 92 pixels.
             Dim halfBaseSquared = CDec(Math.Pow((CDec(adjWidth / 2D)), 2.0))
-            Dim sideSquared = CDec(Math.Pow(CDec(adjSide), 2.0))
+            Dim sideSquared = CDec(Math.Pow(adjSide, 2.0))
             Dim altitudeSquared = Math.Abs(sideSquared - halfBaseSquared)
             Dim altitude = CDec(Math.Sqrt(CDbl(altitudeSquared)))
             ' Convert.ToInt32 on a Decimal rounds a .5 to the nearest even integer.
@@ -69,7 +69,7 @@ Namespace Geometry
                     adjSideDisplay = adjSide * adjustment
                     adjSideDisplay = Math.Round(adjSideDisplay, 0)
                     adjAltitude = CDec(Math.Pow((CDec(adjWidthDisplay / 2D)), 2.0))
-                    Dim interimValue = CDec(Math.Pow(CDec(adjSideDisplay), 2.0))
+                    Dim interimValue = CDec(Math.Pow(adjSideDisplay, 2.0))
                     Dim interimDifference = Math.Abs(interimValue - adjAltitude)
                     Dim interimResult = CDec(Math.Sqrt(CDbl(interimDifference)))
                     adjAltitude = interimResult
@@ -86,7 +86,7 @@ Namespace Geometry
                     adjSideDisplay = adjSide * adjustment
                     adjSideDisplay = Math.Round(adjSideDisplay, 1)
                     adjAltitude = CDec(Math.Pow((CDec(adjWidthDisplay / 2D)), 2.0))
-                    Dim interimValue = CDec(Math.Pow(CDec(adjSideDisplay), 2.0))
+                    Dim interimValue = CDec(Math.Pow(adjSideDisplay, 2.0))
                     Dim interimDifference = Math.Abs(interimValue - adjAltitude)
                     Dim interimResult = CDec(Math.Sqrt(CDbl(interimDifference)))
                     adjAltitude = interimResult
@@ -100,7 +100,7 @@ Namespace Geometry
                     adjSideDisplay = adjSide * adjustment
                     adjSideDisplay = Math.Round(adjSideDisplay, 1)
                     adjAltitude = CDec(Math.Pow((CDec(adjWidthDisplay / 2D)), 2.0))
-                    Dim interimValue = CDec(Math.Pow(CDec(adjSideDisplay), 2.0))
+                    Dim interimValue = CDec(Math.Pow(adjSideDisplay, 2.0))
                     Dim interimDifference = Math.Abs(interimValue - adjAltitude)
                     Dim interimResult = CDec(Math.Sqrt(CDbl(interimDifference)))
                     adjAltitude = interimResult

@@ -320,13 +320,13 @@ Public Class ShapeUA
 
 
         ' Reconfigure and Recaculate Labels
-        Me.Labels("height").SetHorizontalLeft(left + CInt(2))
+        Me.Labels("height").SetHorizontalLeft(left + 2)
         ' Right-aligned at 90% of the width. Example: Width 200 puts the label's right edge 180
         ' units in.
         Me.Labels("width").SetHorizontalLeft(left + CInt(Me.Width * 0.9) - Me.Labels("width").Width)
-        Me.Labels("cutHeight").SetHorizontalLeft(left + Me.m_lengthTop1 + CInt(2))
+        Me.Labels("cutHeight").SetHorizontalLeft(left + Me.m_lengthTop1 + 2)
         ' Centred over the notch's width.
-        Me.Labels("cutWidth").SetHorizontalLeft(left + Me.m_lengthTop1 + CInt(Me.m_lengthUCutHorizontal \ 2) - Me.Labels("cutWidth").Width \ 2)
+        Me.Labels("cutWidth").SetHorizontalLeft(left + Me.m_lengthTop1 + Me.m_lengthUCutHorizontal \ 2 - Me.Labels("cutWidth").Width \ 2)
 
     End Sub
 
