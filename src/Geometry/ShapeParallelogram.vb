@@ -67,8 +67,8 @@ Namespace Geometry
 
             ' Label values are pixel lengths times ValuesAdjustment; with 0.1, base 240, height 80
             ' and side 100 become 24, 8 and 10.
-            Dim leftPart_Decimal As Decimal = baseBase * adjustment
-            Dim rightPart_Decimal As Decimal = baseHeight * adjustment
+            Dim base_Decimal As Decimal = baseBase * adjustment
+            Dim height_Decimal As Decimal = baseHeight * adjustment
             Dim hyp_Decimal = length * adjustment
             Dim decimal_number_base As Decimal
             Dim decimal_number_height As Decimal
@@ -79,20 +79,20 @@ Namespace Geometry
             Select Case FractionalValues
                 Case PerimeterAreaFractionalEnumeration.None
                     ' Decimal rounding here goes to even, so a midpoint like 2.5 becomes 2.
-                    decimal_number_base = Math.Round(leftPart_Decimal, 0)
-                    decimal_number_height = Math.Round(rightPart_Decimal, 0)
+                    decimal_number_base = Math.Round(base_Decimal, 0)
+                    decimal_number_height = Math.Round(height_Decimal, 0)
                     decimal_number_length = Math.Round(CType(hyp_Decimal, Decimal), 0)
 
                 Case PerimeterAreaFractionalEnumeration.Decimals
                     'decimal rounding enabled with setting of 2
-                    decimal_number_base = Math.Round(leftPart_Decimal, 2)
-                    decimal_number_height = Math.Round(rightPart_Decimal, 2)
+                    decimal_number_base = Math.Round(base_Decimal, 2)
+                    decimal_number_height = Math.Round(height_Decimal, 2)
                     decimal_number_length = Math.Round(CType(hyp_Decimal, Decimal), 2)
 
                 Case PerimeterAreaFractionalEnumeration.Common
                     'decimal rounding enabled with setting of 2
-                    decimal_number_base = Math.Round(leftPart_Decimal, 2)
-                    decimal_number_height = Math.Round(rightPart_Decimal, 2)
+                    decimal_number_base = Math.Round(base_Decimal, 2)
+                    decimal_number_height = Math.Round(height_Decimal, 2)
                     decimal_number_length = Math.Round(CType(hyp_Decimal, Decimal), 2)
                     ' convert to fraction object
                     Dim f_base = New Fraction(decimal_number_base, False)
