@@ -111,15 +111,15 @@ Namespace Fractions
 		''' </summary>
 		Private Sub SetHiddenValue(fraction As Fraction)
 			Dim choice As Integer
-			If HiddenValues = 2 Then
+			If HiddenValues = HiddenValuesEnumeration.Mixed Then
 				choice = MyMath.Utilities.GetRandomInteger(0, 2)
 			Else
 				choice = HiddenValues
 			End If
 			Select Case choice
-				Case 0
+				Case HiddenValuesEnumeration.Numerators
 					fraction.HiddenNumerator = True
-				Case 1
+				Case HiddenValuesEnumeration.Denominators
 					fraction.HiddenDenominator = True
 			End Select
 		End Sub
