@@ -141,8 +141,7 @@ Namespace Fractions
         ' copy method
         Public Function Clone() As Object Implements System.ICloneable.Clone
             ' A shallow copy. Font and MyFraction are shared with the original.
-            Dim Copy As DisplayComponent = CType(MemberwiseClone(), DisplayComponent)
-            Return Copy
+            Return MemberwiseClone()
         End Function
 
     End Class

@@ -356,8 +356,7 @@ Public Class DivisionWholeNumbersExercise
     End Sub
 
     Public Overrides Function AcquireStringSolution() As String
-        Dim answer = _valueSet.AcquireFormattedSolution
-        Return answer
+        Return _valueSet.AcquireFormattedSolution
     End Function
 
     Public Overrides Function Edit() As Boolean

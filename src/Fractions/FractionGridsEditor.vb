@@ -58,8 +58,7 @@ Public Class FractionGridsEditor
 
     Public Function AcquireEditedValues() As Fraction
         ' Called after the dialog closes with OK, once IsValidEdit has passed.
-        Dim myFrac = New Fraction(CInt(txtNum1.Text), CInt(txtDen1.Text), 0)
-        Return myFrac
+        Return New Fraction(CInt(txtNum1.Text), CInt(txtDen1.Text), 0)
     End Function
 
     Private Sub MyEditor_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing

@@ -89,8 +89,7 @@ Public Class FractionsDecimalsEditor
             txtWhl1.Text = CStr(0)
         End If
         ' The constructor takes the numerator, then the denominator, then the whole number.
-        Dim fraction = New Fraction(CInt(txtNum1.Text), CInt(txtDen1.Text), CInt(txtWhl1.Text))
-        Return fraction
+        Return New Fraction(CInt(txtNum1.Text), CInt(txtDen1.Text), CInt(txtWhl1.Text))
     End Function
 
     Private Sub MyEditor_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing

@@ -432,8 +432,7 @@ Public Class MixedToImproperValueSet : Implements ICloneable
         Dim denominator As Integer = Utilities.IntegerStringToInvariantInteger(iterator.Current.Value)
         iterator.Current.MoveToParent()
 
-        Dim fraction As Fraction = New Fraction(numerator, denominator, cardinal)
-        Return fraction
+        Return New Fraction(numerator, denominator, cardinal)
     End Function
 
     Public Function Clone() As Object Implements ICloneable.Clone

@@ -195,8 +195,7 @@ Public Class MeasuringLinesValueSet
     Public Function Clone() As Object Implements System.ICloneable.Clone
         ' MemberwiseClone copies fields shallowly, so a reference-type Solution is shared by the
         ' original and the copy.
-        Dim valueSet As MeasuringLinesValueSet = CType(MemberwiseClone(), MeasuringLinesValueSet)
-        Return valueSet
+        Return MemberwiseClone()
     End Function
 End Class
 End Namespace

@@ -350,8 +350,7 @@ Namespace Geometry
         Public Function Clone() As Object Implements ICloneable.Clone
 
             ' This is a shallow copy; the Fraction fields are not cloned separately.
-            Dim item As MeasuringRectanglesValueSet = DirectCast(MyBase.MemberwiseClone(), MeasuringRectanglesValueSet)
-            Return item
+            Return MyBase.MemberwiseClone()
 
         End Function
 

@@ -753,8 +753,7 @@ Namespace Geometry
 
             ' All fields are value types or an immutable string, so the memberwise copy is
             ' independent of the original.
-            Dim copy As PolygonItem = CType(MemberwiseClone(), PolygonItem)
-            Return copy
+            Return MemberwiseClone()
 
         End Function
 

@@ -110,8 +110,7 @@ Public Class VolumeValueSet
     ''' original stay independent.
     ''' </summary>
     Public Function Clone() As Object Implements ICloneable.Clone
-        Dim copy As VolumeValueSet = CType(MemberwiseClone(), VolumeValueSet)
-        Return copy
+        Return MemberwiseClone()
     End Function
 
 End Class

@@ -159,8 +159,7 @@ Namespace Geometry.Pythagorean
         Public Function Clone() As Object Implements System.ICloneable.Clone
             ' All fields are value types or an immutable string, so the shallow copy shares no
             ' mutable state.
-            Dim p As PythagoreanTheoremValueSet = DirectCast(MyBase.MemberwiseClone(), PythagoreanTheoremValueSet)
-            Return p
+            Return MyBase.MemberwiseClone()
         End Function
 
     End Class
