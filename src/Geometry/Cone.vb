@@ -116,24 +116,24 @@ Public Class Cone
 
                 ' Surface area is the base pi r squared plus the lateral pi r l, where the slant l
                 ' = sqrt(r squared + h squared).
-                Dim e1 As Decimal = CType(pi * (radius ^ 2), Decimal)
-                Dim element As Decimal = CType(Math.Sqrt((radius ^ 2) + (coneHeight ^ 2)), Decimal)
+                Dim baseArea As Decimal = CType(pi * (radius ^ 2), Decimal)
+                Dim slant As Decimal = CType(Math.Sqrt((radius ^ 2) + (coneHeight ^ 2)), Decimal)
                 ' Diameter 6 and height 4 give r 3 and l 5, so 9 pi + 15 pi = 24 pi = 75.398,
                 ' stored as 75.
-                resultWhole = CType(Convert.ToSingle(e1) + pi * radius * Convert.ToSingle(element), Integer)
+                resultWhole = CType(Convert.ToSingle(baseArea) + pi * radius * Convert.ToSingle(slant), Integer)
 
             Case VolumeFractionalEnumeration.Decimals
-                ' Radius and height are Decimal here, but ^ returns Double, so e1 and the slant
+                ' Radius and height are Decimal here, but ^ returns Double, so the base area and the slant
                 ' are still computed in floating point. Diameter 6 and height 4 give 75.40.
                 Dim radius As Decimal = CType(m_fractionDiameter.CardinalNumber.Text, Decimal) / 2.0D
                 Dim coneHeight As Decimal = CType(m_fractionHeight.CardinalNumber.Text, Decimal)
                 Dim pi As Single = CSng(Math.PI)
 
-                Dim e1 As Decimal = CType(pi * (radius ^ 2), Decimal)
-                Dim element As Decimal = CType(Math.Sqrt((radius ^ 2) + (coneHeight ^ 2)), Decimal)
+                Dim baseArea As Decimal = CType(pi * (radius ^ 2), Decimal)
+                Dim slant As Decimal = CType(Math.Sqrt((radius ^ 2) + (coneHeight ^ 2)), Decimal)
 
-                resultWhole = Math.Round(CType(Convert.ToSingle(e1) + pi * Convert.ToSingle(radius) * _
-                    Convert.ToSingle(element), Decimal), 2)
+                resultWhole = Math.Round(CType(Convert.ToSingle(baseArea) + pi * Convert.ToSingle(radius) * _
+                    Convert.ToSingle(slant), Decimal), 2)
 
             Case VolumeFractionalEnumeration.Common
                 ' Get fraction radius.
@@ -143,11 +143,11 @@ Public Class Cone
                 Dim radius As Single = CType(fractionRadius.ToDecimal / 2.0D, Single)
                 Dim coneHeight As Single = CType(fractionHeight.ToDecimal, Single)
 
-                Dim e1 As Decimal = CType(pi * (radius ^ 2), Decimal)
-                Dim element As Decimal = CType(Math.Sqrt((radius ^ 2) + (coneHeight ^ 2)), Decimal)
+                Dim baseArea As Decimal = CType(pi * (radius ^ 2), Decimal)
+                Dim slant As Decimal = CType(Math.Sqrt((radius ^ 2) + (coneHeight ^ 2)), Decimal)
 
                 ' Rounded to two places before the fraction is built, as in AcquireVolume.
-                Dim value As Decimal = Math.Round(CType(Convert.ToSingle(e1) + pi * radius * Convert.ToSingle(element), Decimal), 2)
+                Dim value As Decimal = Math.Round(CType(Convert.ToSingle(baseArea) + pi * radius * Convert.ToSingle(slant), Decimal), 2)
                 ' Set the area fraction.
                 Dim fractionArea As New Fraction(value, False)
                 fractionArea.Normalize(True)
