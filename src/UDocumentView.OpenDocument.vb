@@ -466,7 +466,7 @@ Partial Public Class UDocumentView
       iterator3 = iterator3.Current.SelectChildren(XPathNodeType.Element)
       If iterator3.Count > 0 Then
         ' Elements read here are never marked as design-group elements.
-        ReadElements(iterator3, CType(dataSect, Section), False, isTemplate)
+        ReadElements(iterator3, dataSect, False, isTemplate)
       End If
 
 

@@ -189,7 +189,7 @@ Partial Public Class UDocumentView
     Private Sub SetGobalPrintProperties()
 
         'set the current printer properties
-        FormWorkspace.CurrentPrinterSettings = CType(Utilities.DeepClone(PrintDocument1.PrinterSettings), PrinterSettings)
+        FormWorkspace.CurrentPrinterSettings = Utilities.DeepClone(PrintDocument1.PrinterSettings)
 
         FormWorkspace.AppSettings.PrintSettings.Landscape = DocumentPages.PrintSettings.Landscape
         FormWorkspace.AppSettings.PrintSettings.MarginsLeft = DocumentPages.PrintSettings.MarginsLeft

@@ -68,7 +68,7 @@ Public Class WagesTemplateChecker
         Dim strAnswerSubstitute As String = String.Empty
         ' SolveFor picks the answer: 0 is gross, 1 is net, 2 is hourly rate, 3 is hours, 4 is
         ' deduction percent and 5 is the amount deducted. Any other value leaves the answer empty.
-        Select Case CInt(SolveFor)
+        Select Case SolveFor
             Case 0
                 strAnswerSubstitute = strGrossPay
             Case 1
@@ -82,7 +82,7 @@ Public Class WagesTemplateChecker
             Case 5
                 strAnswerSubstitute = strPercentDeductions
         End Select
-        Dim strProblemText As String = ConsumerMath.WagesUtilities.GetProblemText(template, strGrossPay, strNetPay, strHourlyRate, strHoursWorked, strDecimalPercentDeductions, strPercentDeductions, strName, strMaleName, strFemaleName, CInt(SolveFor))
+        Dim strProblemText As String = ConsumerMath.WagesUtilities.GetProblemText(template, strGrossPay, strNetPay, strHourlyRate, strHoursWorked, strDecimalPercentDeductions, strPercentDeductions, strName, strMaleName, strFemaleName, SolveFor)
         Dim strAnswerText As String = String.Empty
         ' An empty answer produces no answer line, so only the problem text is shown.
         Select Case strAnswerSubstitute.Trim

@@ -315,10 +315,10 @@ Namespace DocData
         ''' </summary>
         Public Overrides Function EditItem(propertyId As Enumerations.PropertyIdEnumeration) As Boolean
             Using formPicEdit As New DesignElements.FormPictureEditor
-                formPicEdit.ModifiedOriginalImage = CType(ImageUtilities.GetClonedImage(CurrentImage), Image)
+                formPicEdit.ModifiedOriginalImage = ImageUtilities.GetClonedImage(CurrentImage)
                 If formPicEdit.ShowDialog() = DialogResult.OK Then
                     If formPicEdit.ModifiedOriginalImage IsNot Nothing Then
-                        CurrentImage = CType(ImageUtilities.GetClonedImage(formPicEdit.ModifiedOriginalImage), Image)
+                        CurrentImage = ImageUtilities.GetClonedImage(formPicEdit.ModifiedOriginalImage)
                         FrameHeight = ImageUtilities.GetImageDisplayHeight(CurrentImage)
                         Return True
                     Else
@@ -337,10 +337,10 @@ Namespace DocData
         Public Overrides Function EditItem(item As Items.Item) As Boolean
             If item IsNot Nothing Then
                 Using formPicEdit As New DesignElements.FormPictureEditor
-                    formPicEdit.ModifiedOriginalImage = CType(ImageUtilities.GetClonedImage(CurrentImage), Image)
+                    formPicEdit.ModifiedOriginalImage = ImageUtilities.GetClonedImage(CurrentImage)
                     If formPicEdit.ShowDialog() = DialogResult.OK Then
                         If formPicEdit.ModifiedOriginalImage IsNot Nothing Then
-                            CurrentImage = CType(ImageUtilities.GetClonedImage(formPicEdit.ModifiedOriginalImage), Image)
+                            CurrentImage = ImageUtilities.GetClonedImage(formPicEdit.ModifiedOriginalImage)
                             FrameHeight = ImageUtilities.GetImageDisplayHeight(CurrentImage)
                             Return True
                         Else
@@ -363,10 +363,10 @@ Namespace DocData
         Public Overrides Function EditElement1() As Boolean
             ' open the image editor...
             Using formPicEdit As New DesignElements.FormPictureEditor
-                formPicEdit.ModifiedOriginalImage = CType(ImageUtilities.GetClonedImage(CurrentImage), Image)
+                formPicEdit.ModifiedOriginalImage = ImageUtilities.GetClonedImage(CurrentImage)
                 If formPicEdit.ShowDialog() = DialogResult.OK Then
                     If formPicEdit.ModifiedOriginalImage IsNot Nothing Then
-                        CurrentImage = CType(ImageUtilities.GetClonedImage(formPicEdit.ModifiedOriginalImage), Image)
+                        CurrentImage = ImageUtilities.GetClonedImage(formPicEdit.ModifiedOriginalImage)
                         FrameHeight = ImageUtilities.GetImageDisplayHeight(CurrentImage)
                         Return True
                     End If

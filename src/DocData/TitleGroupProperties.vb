@@ -712,7 +712,7 @@ Namespace DocData
         ''' <summary>
         ''' The grid shows Hide and Show in place of False and True.
         ''' </summary>
-        <Browsable(True), PropertyValueDisplayedAs(CType("Hide", String), CType("Show", String))>
+        <Browsable(True), PropertyValueDisplayedAs("Hide", "Show")>
         Public Property LineVisible() As Boolean
             Get
                 Return Me._lineVisible
@@ -814,7 +814,7 @@ Namespace DocData
         ' Title Picture Visible
         Private _pictureVisible As Boolean = True
 
-        <Browsable(True), PropertyValueDisplayedAs(CType("Hide", String), CType("Show", String))>
+        <Browsable(True), PropertyValueDisplayedAs("Hide", "Show")>
         Public Property PictureVisible() As Boolean
             Get
                 Return Me._pictureVisible
@@ -830,7 +830,7 @@ Namespace DocData
         ''' <summary>
         ''' These are the labels shown for the two radio options.
         ''' </summary>
-        <Browsable(True), PropertyValueDisplayedAs(CType("Left", String), CType("Right", String))>
+        <Browsable(True), PropertyValueDisplayedAs("Left", "Right")>
         Public Property PictureAlign() As PictureAlignmentEnumeration
             Get
                 Return Me._alignment
