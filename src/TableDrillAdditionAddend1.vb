@@ -14,8 +14,7 @@ Implements System.ICloneable
     ''' with the original.
     ''' </summary>
     Public Function Clone() As Object Implements ICloneable.Clone
-        Dim c As TableDrillAdditionAddend1 = DirectCast(Me.MemberwiseClone(), TableDrillAdditionAddend1)
-        Return c
+        Return Me.MemberwiseClone()
     End Function
 
     ''' <summary>

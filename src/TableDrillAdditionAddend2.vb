@@ -15,8 +15,7 @@ Implements System.ICloneable
     ''' with the original.
     ''' </summary>
     Public Function Clone() As Object Implements ICloneable.Clone
-        Dim c As TableDrillAdditionAddend2 = DirectCast(Me.MemberwiseClone(), TableDrillAdditionAddend2)
-        Return c
+        Return Me.MemberwiseClone()
     End Function
 
     ''' <summary>

@@ -38,8 +38,7 @@ Public Class TableDrillDivisionDivisor
    Public Function Clone() As Object Implements ICloneable.Clone
       ' Every field is an Integer or an enum value, so the member-wise copy shares nothing with
       ' the original.
-      Dim copy As TableDrillDivisionDivisor = CType(MemberwiseClone(), TableDrillDivisionDivisor)
-      Return copy
+      Return MemberwiseClone()
    End Function
 
    Public Sub GetProperties(propGrid As PropertyGrid, categoryEnum As PropertyEnumerator, subcategoryName As String)

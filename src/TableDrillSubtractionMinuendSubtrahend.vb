@@ -14,8 +14,7 @@ Public Class TableDrillSubtractionMinuend
     ''' original.
     ''' </summary>
     Public Function Clone() As Object Implements System.ICloneable.Clone
-        Dim c As TableDrillSubtractionMinuend = DirectCast(Me.MemberwiseClone(), TableDrillSubtractionMinuend)
-        Return c
+        Return Me.MemberwiseClone()
     End Function
 
     Private _rangeHigh As Integer = 18
@@ -107,8 +106,7 @@ Public Class TableDrillSubtractionSubtrahend
     ''' Every field is a value type, so the copy is fully independent.
     ''' </summary>
     Public Function Clone() As Object Implements System.ICloneable.Clone
-        Dim c As TableDrillSubtractionSubtrahend = DirectCast(Me.MemberwiseClone(), TableDrillSubtractionSubtrahend)
-        Return c
+        Return Me.MemberwiseClone()
     End Function
 
     Private _rangeHigh As Integer = 9

@@ -45,8 +45,7 @@ Public Class TimeConversionUnit
     Public Function Clone() As Object Implements System.ICloneable.Clone
         ' MemberwiseClone makes a shallow copy; the only field shown is an immutable String, so
         ' the clone and the original share nothing that can change.
-        Dim c As TimeConversionUnit = DirectCast(Me.MemberwiseClone, TimeConversionUnit)
-        Return c
+        Return Me.MemberwiseClone()
     End Function
 
 #End Region

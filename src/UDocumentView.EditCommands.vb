@@ -190,8 +190,7 @@ Partial Public Class UDocumentView
         Else
             If DocumentData.SelectedObject.ObjectType = ObjectTypeEnumeration.Section Then
                 ' Hands out a clone rather than the live section.
-                Dim newSection = CType(currentDataSection.Clone(), DocData.Section)
-                Return newSection
+                Return CType(currentDataSection.Clone(), DocData.Section)
             Else
                 Dim newElement As DocData.Element
                 Dim currentElement = currentDataSection.AcquireActiveDataElement

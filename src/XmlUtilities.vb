@@ -326,8 +326,7 @@ Friend Module XmlUtilities
 		If propInfo.DeclaringType.Name.ToLower() = "answerbank" Then
 			If propInfo.Name.ToLower() = "columns" Then
 				Try
-					Dim columns As AnswerBankColumnsEnumeration = CType(CInt(System.Enum.Parse(GetType(AnswerBankColumnsEnumeration), propertyValue)), AnswerBankColumnsEnumeration)
-					Return columns
+					Return CType(CInt(System.Enum.Parse(GetType(AnswerBankColumnsEnumeration), propertyValue)), AnswerBankColumnsEnumeration)
 				Catch ae As ArgumentException
 				End Try
 			End If
@@ -354,8 +353,7 @@ Friend Module XmlUtilities
 		If propInfo.DeclaringType.Name.ToLower() = "exerciseset" Then
 			If propInfo.Name.ToLower() = "exercisesperrow" Then
 				Try
-					Dim questionsPerRow As QuestionsPerRowEnumeration = CType(CInt(System.Enum.Parse(GetType(QuestionsPerRowEnumeration), propertyValue)), QuestionsPerRowEnumeration)
-					Return questionsPerRow
+					Return CType(CInt(System.Enum.Parse(GetType(QuestionsPerRowEnumeration), propertyValue)), QuestionsPerRowEnumeration)
 				Catch ae As ArgumentException
 				End Try
 			End If

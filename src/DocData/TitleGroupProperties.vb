@@ -700,8 +700,7 @@ Namespace DocData
 #Region " Clone "
 
         Public Function Clone() As Object Implements ICloneable.Clone
-            Dim myClone As TitleGroupLines = CType(MyBase.MemberwiseClone(), TitleGroupLines)
-            Return myClone
+            Return MyBase.MemberwiseClone()
         End Function
 
 #End Region

@@ -15,8 +15,7 @@ Public Class FractionsAdditionAddend
     ''' original.
     ''' </summary>
     Public Function Clone() As Object Implements System.ICloneable.Clone
-        Dim ClonedItem As FractionsAdditionAddend = CType(Me.MemberwiseClone, FractionsAdditionAddend)
-        Return ClonedItem
+        Return Me.MemberwiseClone()
     End Function
 
 #Region "Properties"

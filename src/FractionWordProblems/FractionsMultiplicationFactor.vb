@@ -20,8 +20,7 @@ Namespace FractionWordProblems
 		Public Function Clone() As Object Implements ICloneable.Clone
 			' MemberwiseClone copies the strings and flags. CardinalNumbers is a reference, so the
 			' copy and the original share one instance.
-			Dim factor As FractionsMultiplicationFactor = DirectCast(Me.MemberwiseClone(), FractionsMultiplicationFactor)
-			Return factor
+			Return Me.MemberwiseClone()
 		End Function
 
 		''' <summary>

@@ -28,8 +28,7 @@ Namespace FractionWordProblems
         End Sub
 
         Public Function Clone() As Object Implements ICloneable.Clone
-            Dim items As FractionsSubtraction = DirectCast(MyBase.MemberwiseClone(), FractionsSubtraction)
-            Return items
+            Return MyBase.MemberwiseClone()
         End Function
 
 #End Region

@@ -247,8 +247,7 @@ Public Class ProblemsAdditionValueSet
     Public Function Clone() As Object Implements ICloneable.Clone
         ' This is a shallow copy: the Fraction fields are copied as they stand, not through
         ' Fraction.Clone.
-        Dim newValueSet As ProblemsAdditionValueSet = CType(MemberwiseClone(), ProblemsAdditionValueSet)
-        Return newValueSet
+        Return MemberwiseClone()
     End Function
 
 End Class

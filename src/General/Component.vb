@@ -107,8 +107,7 @@ Public Class Component
     ''' This is a shallow copy, so the clone and the original share one Font object.
     ''' </summary>
     Public Function Clone() As Object Implements System.ICloneable.Clone
-        Dim c As Component = DirectCast(Me.MemberwiseClone(), Component)
-        Return c
+        Return Me.MemberwiseClone()
     End Function
 
 End Class

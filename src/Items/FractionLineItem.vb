@@ -238,8 +238,7 @@ Namespace Items
         ''' moves the original's ticks and labels.
         ''' </summary>
         Public Overrides Function Clone() As Object
-            Dim li As FractionLineItem = Me.MemberwiseClone
-            Return li
+            Return Me.MemberwiseClone()
         End Function
 
         Overrides Sub Draw(ByVal myGraphics As Drawing.Graphics, ByVal offsetLeft As Integer, ByVal offsetTop As Integer, _
@@ -288,8 +287,7 @@ Namespace Items
         End Sub
 
         Overrides Function Edit() As Boolean
-            Dim results As Boolean = False
-            Return results
+            Return False
         End Function
 
         Public Overrides Function WriteXml(ByVal writer As XmlWriter) As XmlWriter

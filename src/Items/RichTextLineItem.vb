@@ -553,8 +553,7 @@ Namespace Items
         ''' This is a shallow copy: the clone shares the same Font objects as the original.
         ''' </summary>
         Public Function Clone() As Object Implements System.ICloneable.Clone
-            Dim myTextLine As RichTextLineItem = Me.MemberwiseClone
-            Return myTextLine
+            Return Me.MemberwiseClone()
         End Function
 
 #Region "IDisposable Support"
