@@ -479,7 +479,7 @@ Public Class TimePassages
         Next
     End Sub
 
-    Private Sub GetCurrentTime(ByRef currentMinutes As Integer, ByRef currenthour As Integer, ByRef currentSeconds As Integer)
+    Private Sub GetCurrentTime(ByRef currentMinutes As Integer, ByRef currentHour As Integer, ByRef currentSeconds As Integer)
         ' Seconds are drawn even when ShowSeconds is off.
         currentSeconds = FormWorkspace.MyRandom.Next(60)
 
@@ -501,7 +501,7 @@ Public Class TimePassages
 
         ' The start hour is always 1 to 12, whatever RangeLow and RangeHigh say. Only the second
         ' time uses the 0 to 23 hour range.
-        currenthour = FormWorkspace.MyRandom.Next(1, 13)
+        currentHour = FormWorkspace.MyRandom.Next(1, 13)
     End Sub
 
     Private Function SelectedClockFaceArray() As ArrayList

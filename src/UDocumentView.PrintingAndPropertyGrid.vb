@@ -167,7 +167,7 @@ Partial Public Class UDocumentView
 
         ' Runs last so the shared settings copy what was just stored above. Printable area values
         ' are not shared; they stay with the document.
-        SetGobalPrintProperties()
+        SetGlobalPrintProperties()
 
     End Sub
 
@@ -186,7 +186,7 @@ Partial Public Class UDocumentView
     ''' <summary>
     ''' Sets Global Print Properties
     ''' </summary>
-    Private Sub SetGobalPrintProperties()
+    Private Sub SetGlobalPrintProperties()
 
         'set the current printer properties
         FormWorkspace.CurrentPrinterSettings = Utilities.DeepClone(PrintDocument1.PrinterSettings)

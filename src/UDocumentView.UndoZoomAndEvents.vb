@@ -141,15 +141,15 @@ Partial Public Class UDocumentView
     ''' match the new setting.
     ''' </summary>
     Private Sub ProcessMouseWheelZoom(ByVal zoomDirection As Integer)
-        Dim step_Renamed As Integer
+        Dim zoomStep As Integer
         Select Case zoomDirection
             Case 1 'down
-                step_Renamed = -2
+                zoomStep = -2
             Case 2 'up
-                step_Renamed = 2
+                zoomStep = 2
         End Select
         If m_isLoading Then Exit Sub
-        FormWorkspace.AppSettings.DocumentZoom += step_Renamed
+        FormWorkspace.AppSettings.DocumentZoom += zoomStep
         FormWorkspace.SliderItemZoom.Value = FormWorkspace.AppSettings.DocumentZoom
         FormWorkspace.AppSettings.DocumentZoom = FormWorkspace.SliderItemZoom.Value 'the slider stays within its ends
     End Sub

@@ -27,7 +27,7 @@ Public Class WagesTemplateChecker
         Dim femaleArrayNamesIndex As ArrayList = MyMath.Utilities.GetRandomIndexArray(femaleActiveNamesCollection.Count, 2)
         Dim arrayHoursWorked As Integer() = MyMath.Utilities.AcquireGeneratedValueArray(HoursWorkedLow, HoursWorkedHigh, DistributionEnumeration.Normal, 2)
         Dim arrayHourlyRate As Integer() = MyMath.Utilities.AcquireGeneratedValueArray(HourlyRateLow, HourlyRateHigh, DistributionEnumeration.Normal, 2)
-        Dim arrayDecuctions As Integer() = MyMath.Utilities.AcquireGeneratedValueArray(DeductionsLow, DeductionsHigh, DistributionEnumeration.Normal, 2)
+        Dim arrayDeductions As Integer() = MyMath.Utilities.AcquireGeneratedValueArray(DeductionsLow, DeductionsHigh, DistributionEnumeration.Normal, 2)
         Dim arrayDecimals As Decimal() = MyMath.Utilities.AcquireDecimalMultipliers(DeductionsDecimals, 11)
         ' RoundHourlyRate is in dollars and is parsed with the invariant culture, so it needs a
         ' period separator. Multiplying by 100 gives cents, so "0.10" becomes 10. A value below
@@ -45,7 +45,7 @@ Public Class WagesTemplateChecker
         Dim decHourlyRate As Decimal = intRoundHourlyRate * intNumberIncrementsHourlyRate * 0.01
         ' The deduction percent is the whole-number draw scaled by the first multiplier from
         ' DeductionsDecimals.
-        Dim decPercentAsDecimal As Decimal = arrayDecuctions(0) * arrayDecimals(0)
+        Dim decPercentAsDecimal As Decimal = arrayDeductions(0) * arrayDecimals(0)
         Dim strGrossPay As String = String.Empty
         Dim strNetPay As String = String.Empty
         Dim strHourlyRate As String = String.Empty

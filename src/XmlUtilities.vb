@@ -44,9 +44,9 @@ Friend Module XmlUtilities
 				End Try
 			End If
 
-			Dim proporties As PropertyInfo() = properties.GetType().GetProperties()
+			Dim propInfos As PropertyInfo() = properties.GetType().GetProperties()
 
-			For Each propInfo As PropertyInfo In proporties
+			For Each propInfo As PropertyInfo In propInfos
 				If IsBrowsable(propInfo) Then
 					val = propInfo.PropertyType.Name
 					Select Case val
@@ -504,15 +504,15 @@ Friend Module XmlUtilities
 
 			Dim propertiesIterator As XPathNodeIterator = xpathNav.Select("/")
 			Dim parse As XPathNavigator = propertiesIterator.Current
-			Dim interatorChildren As XPathNodeIterator = parse.SelectDescendants( _
+			Dim iteratorChildren As XPathNodeIterator = parse.SelectDescendants( _
 										XPathNodeType.Text, False)
 
 			Dim entry As String
 
 			customEntries = New ArrayList
-			While interatorChildren.MoveNext()
+			While iteratorChildren.MoveNext()
 				count += 1
-				entry = interatorChildren.Current.Value.ToString()
+				entry = iteratorChildren.Current.Value.ToString()
 				customEntries.Add(entry)
 			End While
 

@@ -90,7 +90,7 @@ Public Class TitleGroupElement
       Dim currentRight As Integer
       Dim currentWidth As Integer
       Dim i As Integer
-      Dim texLeft As Integer
+      Dim textLeft As Integer
       Dim textWidth As Integer
       Dim pictureWidth As Integer
 
@@ -117,7 +117,7 @@ Public Class TitleGroupElement
          displayRow = New DisplayRow(currentWidth, currentLeft)
          displayRow.SectionIndex = column.SectionIndex
          textWidth = currentWidth
-         texLeft = currentLeft
+         textLeft = currentLeft
 
          ' Nothing is passed as top, which an Integer parameter receives as 0, so the picture sits
          ' at the top of the row.
@@ -125,10 +125,10 @@ Public Class TitleGroupElement
 
             If MyProperties.Picture.PictureAlign = PictureAlignmentEnumeration.Left Then
                pictureItem = AddPicture(0, currentLeft, Nothing, currentWidth)
-               texLeft = currentLeft + horizontalSpacer + pictureItem.Width
+               textLeft = currentLeft + horizontalSpacer + pictureItem.Width
             Else
                pictureItem = AddPicture(1, currentLeft, Nothing, currentWidth)
-               texLeft = currentLeft
+               textLeft = currentLeft
             End If
 
             pictureItem.SectionIndex = column.SectionIndex
@@ -151,10 +151,10 @@ Public Class TitleGroupElement
          End If
 
          ' Caps the text start so at least 190 twips remain once the spacer is taken off. For
-         ' example, with a 9000-twip content width starting at 0, texLeft can be at most 9000 + 10
+         ' example, with a 9000-twip content width starting at 0, textLeft can be at most 9000 + 10
          ' - 200 = 8810.
-         If texLeft > (currentWidth + currentLeft + horizontalSpacer) - 200 Then
-            texLeft = (currentWidth + currentLeft + horizontalSpacer) - 200
+         If textLeft > (currentWidth + currentLeft + horizontalSpacer) - 200 Then
+            textLeft = (currentWidth + currentLeft + horizontalSpacer) - 200
          End If
 
          ' subtract width of the horizontal spacer
@@ -172,7 +172,7 @@ Public Class TitleGroupElement
             OrElse MyProperties.Fields.Field2.Trim <> String.Empty Then
             fieldsItems = AddFields(MyProperties.Fields.Field1, _
                                     MyProperties.Fields.Field2, _
-                                    texLeft, _
+                                    textLeft, _
                                     fieldsHeight, _
                                     textWidth)
             fieldsHeight += fieldsItems.Height
@@ -187,7 +187,7 @@ Public Class TitleGroupElement
             OrElse MyProperties.Fields.Field4.Trim <> String.Empty Then
             fieldsItems = AddFields(MyProperties.Fields.Field3, _
                                     MyProperties.Fields.Field4, _
-                                    texLeft, _
+                                    textLeft, _
                                     fieldsHeight, _
                                     textWidth)
             fieldsHeight += fieldsItems.Height
@@ -201,7 +201,7 @@ Public Class TitleGroupElement
             OrElse MyProperties.Fields.Field6.Trim <> String.Empty Then
             fieldsItems = AddFields(MyProperties.Fields.Field5, _
                                     MyProperties.Fields.Field6, _
-                                    texLeft, _
+                                    textLeft, _
                                     fieldsHeight, _
                                     textWidth)
             fieldsHeight += fieldsItems.Height
@@ -211,7 +211,7 @@ Public Class TitleGroupElement
             Next
          End If
 
-         titleItems = AddTitle(texLeft, fieldsHeight, textWidth)
+         titleItems = AddTitle(textLeft, fieldsHeight, textWidth)
          ' AddTitle returns Nothing for an empty title, so no title height, line or padding is
          ' added in that case.
          If titleItems IsNot Nothing Then
@@ -224,7 +224,7 @@ Public Class TitleGroupElement
 
          If MyProperties.Epigraph.Visible Then
 
-            epigraphItems = AddEpigraph(texLeft, _
+            epigraphItems = AddEpigraph(textLeft, _
                                         fieldsHeight, _
                                         textWidth)
 
@@ -238,7 +238,7 @@ Public Class TitleGroupElement
 
          If MyProperties.Instructions.Visible Then
 
-            instructionsItems = AddInstructions(texLeft, _
+            instructionsItems = AddInstructions(textLeft, _
                                                 fieldsHeight, _
                                                 textWidth)
 
