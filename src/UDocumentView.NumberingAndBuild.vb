@@ -304,32 +304,32 @@ Partial Public Class UDocumentView
         Dim index As Int32
         Dim exercise As Items.Exercise
 
-        Dim index2 As Int32
+        Dim itemIndex As Int32
         Dim exercisesPerRow As Int32 = exerciseSet.MyExercisesPerRow
-        Dim rowCtr As Int32
-        Dim colCtr As Int32
+        Dim columnIndex As Int32
+        Dim rowIndex As Int32
 
         ' The loop runs once per item, so each exercise gets exactly one number. Only the visiting
-        ' order comes from index2.
+        ' order comes from itemIndex.
         For index = 0 To exerciseSet.Items.Count - 1
 
             counter += 1
-            ' index2 starts at 0, so the top-left exercise always gets the first number.
-            exercise = CType(exerciseSet.Items(index2), Items.Exercise)
+            ' itemIndex starts at 0, so the top-left exercise always gets the first number.
+            exercise = CType(exerciseSet.Items(itemIndex), Items.Exercise)
             exercise.ExerciseNumberValue = counter
             exercise.SetExerciseNumberLabel(CStr(counter) & decoration, drawInCircle)
 
             'increment to get to the next index properly
-            colCtr += 1
+            rowIndex += 1
             ' Walks the set column by column although Items is stored row by row. Each step moves
             ' down one row (exercisesPerRow further on), and past the end it wraps to the top of
             ' the next column. For example, 5 items with 2 per row are numbered in the order 0, 2,
             ' 4, 1, 3.
-            index2 = exercisesPerRow * colCtr + rowCtr
-            If (index2) > (exerciseSet.Items.Count - 1) Then
-                colCtr = 0
-                rowCtr += 1
-                index2 = exercisesPerRow * colCtr + rowCtr
+            itemIndex = exercisesPerRow * rowIndex + columnIndex
+            If (itemIndex) > (exerciseSet.Items.Count - 1) Then
+                rowIndex = 0
+                columnIndex += 1
+                itemIndex = exercisesPerRow * rowIndex + columnIndex
             End If
 
         Next

@@ -45,24 +45,24 @@ Public Class WagesTemplateChecker
         Dim decHourlyRate As Decimal = intRoundHourlyRate * intNumberIncrementsHourlyRate * 0.01
         ' The deduction percent is the whole-number draw scaled by the first multiplier from
         ' DeductionsDecimals.
-        Dim decPercentAsDecimal As Decimal = arrayDeductions(0) * arrayDecimals(0)
+        Dim decDeductionsPercent As Decimal = arrayDeductions(0) * arrayDecimals(0)
         Dim strGrossPay As String = String.Empty
         Dim strNetPay As String = String.Empty
         Dim strHourlyRate As String = String.Empty
         Dim strHoursWorked As String = String.Empty
-        Dim strDecimalPercentDeductions As String = String.Empty
-        Dim strPercentDeductions As String = String.Empty
+        Dim strDeductionsPercent As String = String.Empty
+        Dim strDeductions As String = String.Empty
         Dim decGrossPay As Decimal = decHourlyRate * decHoursWorked
         ' The percent is turned into a fraction before applying it. For example, $12.30 × 20 hours
         ' is $246.00 gross, 15% of that is $36.90 deducted, and the net pay is $209.10.
-        Dim decPercentDeducted As Decimal = decGrossPay * (decPercentAsDecimal * 0.01)
-        Dim decNetPay As Decimal = decGrossPay - decPercentDeducted
+        Dim decDeductions As Decimal = decGrossPay * (decDeductionsPercent * 0.01)
+        Dim decNetPay As Decimal = decGrossPay - decDeductions
         strHourlyRate = FormatCurrency(decHourlyRate, 2)
         ' Hours are drawn as whole numbers, so they are written as words with a matching singular
         ' or plural for "hour".
         strHoursWorked = StringUtilities.SmallNumToWord(CInt(decHoursWorked)) & " " & StringUtilities.TimePluralityHours(CInt(decHoursWorked))
-        strDecimalPercentDeductions = decPercentAsDecimal & "%"
-        strPercentDeductions = FormatCurrency(decPercentDeducted, 2)
+        strDeductionsPercent = decDeductionsPercent & "%"
+        strDeductions = FormatCurrency(decDeductions, 2)
         strGrossPay = FormatCurrency(decGrossPay, 2)
         strNetPay = FormatCurrency(decNetPay, 2)
         Dim strAnswerSubstitute As String = String.Empty
@@ -78,11 +78,11 @@ Public Class WagesTemplateChecker
             Case 3
                 strAnswerSubstitute = strHoursWorked
             Case 4
-                strAnswerSubstitute = strDecimalPercentDeductions
+                strAnswerSubstitute = strDeductionsPercent
             Case 5
-                strAnswerSubstitute = strPercentDeductions
+                strAnswerSubstitute = strDeductions
         End Select
-        Dim strProblemText As String = ConsumerMath.WagesUtilities.GetProblemText(template, strGrossPay, strNetPay, strHourlyRate, strHoursWorked, strDecimalPercentDeductions, strPercentDeductions, strName, strMaleName, strFemaleName, SolveFor)
+        Dim strProblemText As String = ConsumerMath.WagesUtilities.GetProblemText(template, strGrossPay, strNetPay, strHourlyRate, strHoursWorked, strDeductionsPercent, strDeductions, strName, strMaleName, strFemaleName, SolveFor)
         Dim strAnswerText As String = String.Empty
         ' An empty answer produces no answer line, so only the problem text is shown.
         Select Case strAnswerSubstitute.Trim

@@ -223,7 +223,7 @@ Namespace GraphPaper
     Public Overrides Sub GetProperties(propGrid As PropertyGrid)
       If propGrid Is Nothing Then Throw New ArgumentNullException(NameOf(propGrid))
 
-      Dim subCategoryTop As PropertyEnumerator = Nothing
+      Dim prop As PropertyEnumerator = Nothing
       Dim category As PropertyEnumerator = Nothing
       Dim subCategory As PropertyEnumerator = Nothing
 
@@ -231,120 +231,120 @@ Namespace GraphPaper
       category = GetInitialProperties2(propGrid)
 
       'AppendProperty integer.
-      subCategoryTop = propGrid.AppendProperty(category, 4, "Columns", Me, "Columns", "")
+      prop = propGrid.AppendProperty(category, 4, "Columns", Me, "Columns", "")
       ' The up/down editor steps the value within the validator range given on the property.
-      subCategoryTop.Property.Feel = propGrid.GetRegisteredFeel("editupdown")
-      subCategoryTop.Property.Comment = "Determines the number of columns in the graph. Range 2 to 40."
-      subCategoryTop.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
+      prop.Property.Feel = propGrid.GetRegisteredFeel("editupdown")
+      prop.Property.Comment = "Determines the number of columns in the graph. Range 2 to 40."
+      prop.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
 
       'AppendProperty integer.
-      subCategoryTop = propGrid.AppendProperty(category, 4, "Rows", Me, "Rows", "")
-      subCategoryTop.Property.Feel = propGrid.GetRegisteredFeel("editupdown")
-      subCategoryTop.Property.Comment = "Determines the number of rows in the graph. Range 2 to 40."
-      subCategoryTop.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
+      prop = propGrid.AppendProperty(category, 4, "Rows", Me, "Rows", "")
+      prop.Property.Feel = propGrid.GetRegisteredFeel("editupdown")
+      prop.Property.Comment = "Determines the number of rows in the graph. Range 2 to 40."
+      prop.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
 
       'AppendProperty boolean.
-      subCategoryTop = propGrid.AppendProperty(category, 2, "Mirror Scale", Me, "MirrorScale", "")
-      subCategoryTop.Property.Feel = propGrid.GetRegisteredFeel("checkbox")
-      subCategoryTop.Property.Value.Look = New PropertyCheckboxLook
-      subCategoryTop.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
-      subCategoryTop.Property.Comment = "Determines whether the scales are mirrored on the opposite sides of the graph."
+      prop = propGrid.AppendProperty(category, 2, "Mirror Scale", Me, "MirrorScale", "")
+      prop.Property.Feel = propGrid.GetRegisteredFeel("checkbox")
+      prop.Property.Value.Look = New PropertyCheckboxLook
+      prop.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
+      prop.Property.Comment = "Determines whether the scales are mirrored on the opposite sides of the graph."
 
       'AppendProperty integer.
-      subCategoryTop = propGrid.AppendProperty(category, 5, "Graph Size", Me, "GraphSize", "")
-      subCategoryTop.Property.Feel = propGrid.GetRegisteredFeel("editupdown")
+      prop = propGrid.AppendProperty(category, 5, "Graph Size", Me, "GraphSize", "")
+      prop.Property.Feel = propGrid.GetRegisteredFeel("editupdown")
       ' For example, 300 is a 3 inch graph, and the 200 to 800 range spans 2 to 8 inches.
-      subCategoryTop.Property.Comment = "Sets the graph size in 100ths of an inch (25 = 1/4 inch, 40 = 1 cm). Valid values: 200 to 800."
-      subCategoryTop.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
+      prop.Property.Comment = "Sets the graph size in 100ths of an inch (25 = 1/4 inch, 40 = 1 cm). Valid values: 200 to 800."
+      prop.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
 
       'AppendProperty enumeration.
-      subCategoryTop = propGrid.AppendProperty(category, 3, "Line Style", Me, "GraphLineStyle", "")
-      subCategoryTop.Property.Feel = propGrid.GetRegisteredFeel("radiobutton")
-      subCategoryTop.Property.Value.Look = New PropertyRadioButtonLook
+      prop = propGrid.AppendProperty(category, 3, "Line Style", Me, "GraphLineStyle", "")
+      prop.Property.Feel = propGrid.GetRegisteredFeel("radiobutton")
+      prop.Property.Value.Look = New PropertyRadioButtonLook
       ' One row of height per displayed value, so each radio button gets its own line; two choices
       ' make the row two lines tall.
-      subCategoryTop.Property.HeightMultiplier = subCategoryTop.Property.Value.GetDisplayedValues.Length
-      subCategoryTop.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
-      subCategoryTop.Property.Comment = "Sets the graph line style."
+      prop.Property.HeightMultiplier = prop.Property.Value.GetDisplayedValues.Length
+      prop.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
+      prop.Property.Comment = "Sets the graph line style."
 
       'AppendProperty color.
-      subCategoryTop = propGrid.AppendProperty(category, 1, "Graph Line Color", Me, "GraphLineColor", "")
+      prop = propGrid.AppendProperty(category, 1, "Graph Line Color", Me, "GraphLineColor", "")
       ' This is the only setting tagged Refresh rather than ExerciseSetGenerate. Refresh
       ' re-applies GraphLineColor through RefreshStructure without recreating the exercises.
-      subCategoryTop.Property.Tag = PropertyTagEnumeration.Refresh
-      subCategoryTop.Property.Comment = "The color used to display the graph lines. Press the ellipsis button to display the color selection dialog."
+      prop.Property.Tag = PropertyTagEnumeration.Refresh
+      prop.Property.Comment = "The color used to display the graph lines. Press the ellipsis button to display the color selection dialog."
 
       'AppendSubCategory.
       subCategory = propGrid.AppendSubCategory(category, 1, "Horizontal Scale")
 
       'AppendProperty boolean.
-      subCategoryTop = propGrid.AppendProperty(subCategory, 2, "Visible", Me, "XVisible", "")
-      subCategoryTop.Property.Feel = propGrid.GetRegisteredFeel("checkbox")
-      subCategoryTop.Property.Value.Look = New PropertyCheckboxLook
-      subCategoryTop.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
-      subCategoryTop.Property.Comment = "Determines whether the horizontal scale is visible on the graph."
+      prop = propGrid.AppendProperty(subCategory, 2, "Visible", Me, "XVisible", "")
+      prop.Property.Feel = propGrid.GetRegisteredFeel("checkbox")
+      prop.Property.Value.Look = New PropertyCheckboxLook
+      prop.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
+      prop.Property.Comment = "Determines whether the horizontal scale is visible on the graph."
 
       'AppendProperty enumeration.
-      subCategoryTop = propGrid.AppendProperty(subCategory, 3, "Style", Me, "XStyle", "")
-      subCategoryTop.Property.Feel = propGrid.GetRegisteredFeel("radiobutton")
-      subCategoryTop.Property.Value.Look = New PropertyRadioButtonLook
-      subCategoryTop.Property.HeightMultiplier = subCategoryTop.Property.Value.GetDisplayedValues.Length
-      subCategoryTop.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
-      subCategoryTop.Property.Comment = "Sets the style for the horizontal scale."
+      prop = propGrid.AppendProperty(subCategory, 3, "Style", Me, "XStyle", "")
+      prop.Property.Feel = propGrid.GetRegisteredFeel("radiobutton")
+      prop.Property.Value.Look = New PropertyRadioButtonLook
+      prop.Property.HeightMultiplier = prop.Property.Value.GetDisplayedValues.Length
+      prop.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
+      prop.Property.Comment = "Sets the style for the horizontal scale."
 
       'AppendProperty enumeration.
-      subCategoryTop = propGrid.AppendProperty(subCategory, 3, "Order", Me, "XOrder", "")
-      subCategoryTop.Property.Feel = propGrid.GetRegisteredFeel("radiobutton")
-      subCategoryTop.Property.Value.Look = New PropertyRadioButtonLook
-      subCategoryTop.Property.HeightMultiplier = subCategoryTop.Property.Value.GetDisplayedValues.Length
-      subCategoryTop.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
-      subCategoryTop.Property.Comment = "Sets the horizontal scale order."
+      prop = propGrid.AppendProperty(subCategory, 3, "Order", Me, "XOrder", "")
+      prop.Property.Feel = propGrid.GetRegisteredFeel("radiobutton")
+      prop.Property.Value.Look = New PropertyRadioButtonLook
+      prop.Property.HeightMultiplier = prop.Property.Value.GetDisplayedValues.Length
+      prop.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
+      prop.Property.Comment = "Sets the horizontal scale order."
 
       'AppendProperty integer.
-      subCategoryTop = propGrid.AppendProperty(subCategory, 5, "Start Point", Me, "XStartPoint", "")
-      subCategoryTop.Property.Comment = "Sets the starting point for the horizontal scale. Valid values: -999 to 999"
-      subCategoryTop.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
+      prop = propGrid.AppendProperty(subCategory, 5, "Start Point", Me, "XStartPoint", "")
+      prop.Property.Comment = "Sets the starting point for the horizontal scale. Valid values: -999 to 999"
+      prop.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
 
       'AppendProperty integer.
-      subCategoryTop = propGrid.AppendProperty(subCategory, 5, "Increment", Me, "XIncrement", "")
-      subCategoryTop.Property.Comment = "Sets the increment for the horizontal scale. Valid values: 1 to 999"
-      subCategoryTop.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
+      prop = propGrid.AppendProperty(subCategory, 5, "Increment", Me, "XIncrement", "")
+      prop.Property.Comment = "Sets the increment for the horizontal scale. Valid values: 1 to 999"
+      prop.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
 
       'AppendSubCategory.
       subCategory = propGrid.AppendSubCategory(category, 1, "Vertical Scale")
 
       'AppendProperty boolean.
-      subCategoryTop = propGrid.AppendProperty(subCategory, 2, "Visible", Me, "YVisible", "")
-      subCategoryTop.Property.Feel = propGrid.GetRegisteredFeel("checkbox")
-      subCategoryTop.Property.Value.Look = New PropertyCheckboxLook
-      subCategoryTop.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
-      subCategoryTop.Property.Comment = "Determines whether the vertical scale is visible on the graph."
+      prop = propGrid.AppendProperty(subCategory, 2, "Visible", Me, "YVisible", "")
+      prop.Property.Feel = propGrid.GetRegisteredFeel("checkbox")
+      prop.Property.Value.Look = New PropertyCheckboxLook
+      prop.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
+      prop.Property.Comment = "Determines whether the vertical scale is visible on the graph."
 
       'AppendProperty enumeration.
-      subCategoryTop = propGrid.AppendProperty(subCategory, 3, "Style", Me, "YStyle", "")
-      subCategoryTop.Property.Feel = propGrid.GetRegisteredFeel("radiobutton")
-      subCategoryTop.Property.Value.Look = New PropertyRadioButtonLook
-      subCategoryTop.Property.HeightMultiplier = subCategoryTop.Property.Value.GetDisplayedValues.Length
-      subCategoryTop.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
-      subCategoryTop.Property.Comment = "Sets the style for the vertical scale."
+      prop = propGrid.AppendProperty(subCategory, 3, "Style", Me, "YStyle", "")
+      prop.Property.Feel = propGrid.GetRegisteredFeel("radiobutton")
+      prop.Property.Value.Look = New PropertyRadioButtonLook
+      prop.Property.HeightMultiplier = prop.Property.Value.GetDisplayedValues.Length
+      prop.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
+      prop.Property.Comment = "Sets the style for the vertical scale."
 
       'AppendProperty enumeration.
-      subCategoryTop = propGrid.AppendProperty(subCategory, 3, "Order", Me, "YOrder", "")
-      subCategoryTop.Property.Feel = propGrid.GetRegisteredFeel("radiobutton")
-      subCategoryTop.Property.Value.Look = New PropertyRadioButtonLook
-      subCategoryTop.Property.HeightMultiplier = subCategoryTop.Property.Value.GetDisplayedValues.Length
-      subCategoryTop.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
-      subCategoryTop.Property.Comment = "Sets the vertical scale order."
+      prop = propGrid.AppendProperty(subCategory, 3, "Order", Me, "YOrder", "")
+      prop.Property.Feel = propGrid.GetRegisteredFeel("radiobutton")
+      prop.Property.Value.Look = New PropertyRadioButtonLook
+      prop.Property.HeightMultiplier = prop.Property.Value.GetDisplayedValues.Length
+      prop.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
+      prop.Property.Comment = "Sets the vertical scale order."
 
       'AppendProperty integer.
-      subCategoryTop = propGrid.AppendProperty(subCategory, 5, "Start Point", Me, "YStartPoint", "")
-      subCategoryTop.Property.Comment = "Sets the starting point for the  vertical scale. Valid values: -999 to 999"
-      subCategoryTop.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
+      prop = propGrid.AppendProperty(subCategory, 5, "Start Point", Me, "YStartPoint", "")
+      prop.Property.Comment = "Sets the starting point for the  vertical scale. Valid values: -999 to 999"
+      prop.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
 
       'AppendProperty integer.
-      subCategoryTop = propGrid.AppendProperty(subCategory, 5, "Increment", Me, "YIncrement", "")
-      subCategoryTop.Property.Comment = "Sets the increment for the  vertical scale. Valid values: 1 to 999"
-      subCategoryTop.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
+      prop = propGrid.AppendProperty(subCategory, 5, "Increment", Me, "YIncrement", "")
+      prop.Property.Comment = "Sets the increment for the  vertical scale. Valid values: 1 to 999"
+      prop.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
 
       'Add Methods at end (Inherited from Item)
       GetFinalProperties(propGrid)
