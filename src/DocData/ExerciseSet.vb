@@ -294,10 +294,6 @@ Namespace DocData
             Return category
         End Function
 
-        Public Function GetInitialProperties2(propGrid As PropertyGrid) As PropertyEnumerator
-            Return GetInitialProperties(propGrid)
-        End Function
-
         Public Sub GetFinalProperties(propGrid As PropertyGrid)
             If propGrid Is Nothing Then Throw New ArgumentNullException(NameOf(propGrid))
             Title.GetProperties(propGrid)

@@ -249,7 +249,7 @@ Namespace GraphPaper
 
             ' Every setting below is appended under the category returned here, and
             ' GetFinalProperties runs last, so the base settings follow these.
-            propCategory = GetInitialProperties2(propGrid)
+            propCategory = GetInitialProperties(propGrid)
 
             propSubCategory = propGrid.AppendProperty(propCategory, 4, "Columns", Me, "Columns", "")
             ' The up-down editor pairs with the min-max validator on Columns.

@@ -228,7 +228,7 @@ Namespace GraphPaper
       Dim subCategory As PropertyEnumerator = Nothing
 
       'Add the TopCategory (Inherited from ExerciseSet)
-      category = GetInitialProperties2(propGrid)
+      category = GetInitialProperties(propGrid)
 
       'AppendProperty integer.
       prop = propGrid.AppendProperty(category, 4, "Columns", Me, "Columns", "")

@@ -182,7 +182,7 @@ Namespace GraphPaper
             Dim sc As PropertyEnumerator = Nothing, scp As PropertyEnumerator = Nothing
 
             ' Begin with the properties defined in the base object
-            scp = GetInitialProperties2(propGrid)
+            scp = GetInitialProperties(propGrid)
 
             ' General
             pe = propGrid.AppendProperty(scp, 4, "Columns", Me, "Columns", "")
