@@ -144,7 +144,7 @@ Namespace DocData
             Dim pe As PropertyEnumerator = Nothing
 
             ' Rows bind by NameOf, so renaming a property keeps its grid row bound.
-            pe = propGrid.AppendProperty(category, 12, "Text", Me, NameOf(Text), "")
+            pe = propGrid.AppendProperty(category, PropertyIdEnumeration.ButtonEditElement1, "Text", Me, NameOf(Text), "")
             pe.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
             pe.Property.Tag = PropertyTagEnumeration.Refresh
             pe.Property.ImageIndex = 0
@@ -152,7 +152,7 @@ Namespace DocData
 
             ' This row binds to the EditMyFont string, not MyFont, so typed values go through its
             ' parse-and-revert setter.
-            pe = propGrid.AppendProperty(category, 17, "Font", Me, NameOf(EditMyFont), "")
+            pe = propGrid.AppendProperty(category, PropertyIdEnumeration.ButtonEditFont, "Font", Me, NameOf(EditMyFont), "")
             pe.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
             pe.Property.Tag = PropertyTagEnumeration.Refresh
             pe.Property.Comment = "The font used to display the epigraph. Press the ellipsis button to display the font selection dialog. Maximum font size is 144 points."

@@ -196,7 +196,7 @@ Public Class FractionLineElement
 
         ' Bound to the text property, not to the Font. A new font is set through EditFont, and its
         ' assignment to LineLabelsFont refreshes this text.
-        propLine = propGrid.AppendProperty(prop, 17, "Line Labels Font", Me, "EditLineLabelsFont", "")
+        propLine = propGrid.AppendProperty(prop, PropertyIdEnumeration.ButtonEditFont, "Line Labels Font", Me, "EditLineLabelsFont", "")
         propLine.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
         propLine.Property.Tag = PropertyTagEnumeration.Refresh
         propLine.Property.Comment = "The font used to display the fraction line units. Press the ellipsis button to display the font selection dialog."

@@ -117,7 +117,7 @@ Namespace DocData
             Dim category As PropertyEnumerator = propGrid.AppendRootCategory(1, "Element Options")
             category.Property.Tag = PropertyTagEnumeration.Category
             Dim pe As PropertyEnumerator = Nothing
-            pe = propGrid.AppendProperty(category, 12, "Picture", Me, "MyPicture", "")
+            pe = propGrid.AppendProperty(category, PropertyIdEnumeration.ButtonEditElement1, "Picture", Me, "MyPicture", "")
             pe.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
             pe.Property.Tag = PropertyTagEnumeration.Refresh
             pe.Property.Comment = "To select or modify a picture, click the ellipsis " & _

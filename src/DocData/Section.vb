@@ -531,7 +531,7 @@ Namespace DocData
 
             ' The font is edited as its text description through EditMyFont, which parses it back
             ' into MyFont.
-            myProp = propGrid.AppendProperty(instEnum, 7, "Font", Me, "EditMyFont", "")
+            myProp = propGrid.AppendProperty(instEnum, PropertyIdEnumeration.ButtonEditInstructionsFont, "Font", Me, "EditMyFont", "")
             myProp.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
             myProp.Property.Tag = PropertyTagEnumeration.Refresh
             myProp.Property.Comment = "The font used to display the instructions. Press the ellipsis button to display the font selection dialog. Maximum font size is 144 points."

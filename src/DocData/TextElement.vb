@@ -128,7 +128,7 @@ Public Class TextElement
         item.Property.Tag = Enumerations.PropertyTagEnumeration.Refresh
         item.Property.Comment = "Sets the text. Maximum length is 1000 characters."
         ' This row is bound to the EditMyFont string, not to MyFont.
-        item = propGrid.AppendProperty(category, 17, "Font", Me, "EditMyFont", "")
+        item = propGrid.AppendProperty(category, Enumerations.PropertyIdEnumeration.ButtonEditFont, "Font", Me, "EditMyFont", "")
         item.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
         item.Property.Tag = Enumerations.PropertyTagEnumeration.Refresh
         item.Property.Comment = "The font used to display the title. Press the ellipsis button to display the font selection dialog. Maximum font size is 144 points."

@@ -129,7 +129,7 @@ Public Class TitleElement
         item.Property.Tag = Enumerations.PropertyTagEnumeration.Refresh
         item.Property.Comment = "Set the text for the title. Maximum length is 1000 characters."
         ' This row is bound to EditMyFont, the string form of the font.
-        item = propGrid.AppendProperty(category, 17, "Font", Me, "EditMyFont", "")
+        item = propGrid.AppendProperty(category, Enumerations.PropertyIdEnumeration.ButtonEditFont, "Font", Me, "EditMyFont", "")
         item.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
         item.Property.Tag = Enumerations.PropertyTagEnumeration.Refresh
         item.Property.Comment = "The font used to display the card items. Press the ellipsis button to display the font selection dialog. Maximum font size is 144 points."

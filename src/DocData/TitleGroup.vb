@@ -128,14 +128,14 @@ Public Class TitleGroupEpigraph : Implements ICloneable
         tempEnum.Property.Value.Look = New PropertyCheckboxLook
         tempEnum.Property.Tag = PropertyTagEnumeration.Refresh
         tempEnum.Property.Comment = "Determine whether the epigraph is displayed in the title group."
-        tempEnum = propGrid.AppendProperty(propEnum, 13, "Epigraph", Me, "MyText", "")
+        tempEnum = propGrid.AppendProperty(propEnum, PropertyIdEnumeration.ButtonEditElement2, "Epigraph", Me, "MyText", "")
         tempEnum.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
         tempEnum.Property.Tag = PropertyTagEnumeration.Refresh
         tempEnum.Property.ImageIndex = 0
         tempEnum.Property.Comment = "Set the epigraph text. Maximum length is 1000 characters. Press the ellipsis button to display the epigraph selector."
         ' The grid edits the text form of the font. MyFont itself is changed through the
         ' EditMyFont setter.
-        tempEnum = propGrid.AppendProperty(propEnum, 20, "Font", Me, "EditMyFont", "")
+        tempEnum = propGrid.AppendProperty(propEnum, PropertyIdEnumeration.ButtonEditTitleGroupEpigraphFont, "Font", Me, "EditMyFont", "")
         tempEnum.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
         tempEnum.Property.Tag = PropertyTagEnumeration.Refresh
         tempEnum.Property.Comment = "The font used to display the epigraph. Press the ellipsis button to display the font selection dialog. Maximum font size is 144 points."
@@ -267,7 +267,7 @@ Public Class TitleGroupInstructions : Implements ICloneable
         tempEnum.Property.Comment = "Set the text for the instructions. Maximum length is 1000 characters."
         ' The grid edits the text form of the font. MyFont itself is changed through the
         ' EditMyFont setter.
-        tempEnum = propGrid.AppendProperty(propEnum, 7, "Font", Me, "EditMyFont", "")
+        tempEnum = propGrid.AppendProperty(propEnum, PropertyIdEnumeration.ButtonEditInstructionsFont, "Font", Me, "EditMyFont", "")
         tempEnum.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
         tempEnum.Property.Tag = PropertyTagEnumeration.Refresh
         tempEnum.Property.Comment = "The font used to display the instructions. Press the ellipsis button to display the font selection dialog. Maximum font size is 144 points."
@@ -401,7 +401,7 @@ Public Class SetTitle : Implements ICloneable
         tempEnum.Property.Comment = "Specifies the text for the exercise set title. Maximum length is 500 characters."
         ' The grid edits the text form of the font. MyFont itself is changed through the
         ' EditMyFont setter.
-        tempEnum = propGrid.AppendProperty(propEnum, 22, "Font", Me, "EditMyFont", "")
+        tempEnum = propGrid.AppendProperty(propEnum, PropertyIdEnumeration.ButtonEditSetTitleFont, "Font", Me, "EditMyFont", "")
         tempEnum.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
         tempEnum.Property.Tag = PropertyTagEnumeration.Refresh
         tempEnum.Property.Comment = "The font used to display the set title. Press the ellipsis button to display the font selection dialog. Maximum font size is 144 points."

@@ -441,7 +441,7 @@ Namespace DocData
             prop.Property.Comment = "Sets the text for the bottom right field. " & tagInfo
 
             'Fields Font Family
-            prop = propGrid.AppendProperty(subCategory, 18, "Font", Me, "EditMyFont", "")
+            prop = propGrid.AppendProperty(subCategory, PropertyIdEnumeration.ButtonEditTitleGroupFieldsFont, "Font", Me, "EditMyFont", "")
             ' The Font row edits the EditMyFont string, not the Font object. The parse-or-revert
             ' logic in EditMyFont handles what the user types.
             prop.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
@@ -643,7 +643,7 @@ Namespace DocData
             prop.Property.Comment = "Set the text for the title. Maximum length is 500 characters."
 
             'Title Font Family
-            prop = propGrid.AppendProperty(subCategory, 19, "Font", Me, "EditMyFont", "")
+            prop = propGrid.AppendProperty(subCategory, PropertyIdEnumeration.ButtonEditTitleGroupTitleFont, "Font", Me, "EditMyFont", "")
             prop.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
             prop.Property.Tag = PropertyTagEnumeration.Refresh
             prop.Property.Comment = "The font used to display the title. Press the ellipsis button to display the font selection dialog. Maximum font size is 144 points."
@@ -902,7 +902,7 @@ Namespace DocData
             prop.Property.Comment = "Determine whether the picture is displayed in the title groupo."
 
             'Picture
-            prop = propGrid.AppendProperty(subCategory, 12, "Picture", Me, "ImageFileName", "")
+            prop = propGrid.AppendProperty(subCategory, PropertyIdEnumeration.ButtonEditElement1, "Picture", Me, "ImageFileName", "")
             ' The Picture row edits ImageFileName through the edit button.
             prop.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
             prop.Property.Tag = PropertyTagEnumeration.Refresh

@@ -68,17 +68,17 @@ Namespace FractionWordProblems
             Dim pInitial As PropertyEnumerator = GetInitialProperties(propGrid)
             Dim p As PropertyEnumerator
 
-            p = propGrid.AppendProperty(pInitial, 12, "Edit Problem Templates", Me, "TemplatesEditor", "")
+            p = propGrid.AppendProperty(pInitial, PropertyIdEnumeration.ButtonEditElement1, "Edit Problem Templates", Me, "TemplatesEditor", "")
             p.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
             p.Property.ImageIndex = 0
             p.Property.Tag = PropertyTagEnumeration.Refresh
             p.Property.Comment = "Opens the problem templates editor."
-            p = propGrid.AppendProperty(pInitial, 13, "Edit Problem Objects", Me, "ObjectsEditor1", "")
+            p = propGrid.AppendProperty(pInitial, PropertyIdEnumeration.ButtonEditElement2, "Edit Problem Objects", Me, "ObjectsEditor1", "")
             p.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
             p.Property.ImageIndex = 1
             p.Property.Tag = PropertyTagEnumeration.Refresh
             p.Property.Comment = "Opens the problem objects editor."
-            p = propGrid.AppendProperty(pInitial, 14, "Edit Problem Names", Me, "NamesEditor", "")
+            p = propGrid.AppendProperty(pInitial, PropertyIdEnumeration.ButtonEditElement3, "Edit Problem Names", Me, "NamesEditor", "")
             p.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
             p.Property.ImageIndex = 2
             p.Property.Tag = PropertyTagEnumeration.Refresh
