@@ -69,17 +69,17 @@ Public Class WagesTemplateChecker
         ' SolveFor picks the answer: 0 is gross, 1 is net, 2 is hourly rate, 3 is hours, 4 is
         ' deduction percent and 5 is the amount deducted. Any other value leaves the answer empty.
         Select Case SolveFor
-            Case 0
+            Case ConsumerMath.WagesValueSet.SolveForOption.GrossPay
                 strAnswerSubstitute = strGrossPay
-            Case 1
+            Case ConsumerMath.WagesValueSet.SolveForOption.NetPay
                 strAnswerSubstitute = strNetPay
-            Case 2
+            Case ConsumerMath.WagesValueSet.SolveForOption.HourlyRate
                 strAnswerSubstitute = strHourlyRate
-            Case 3
+            Case ConsumerMath.WagesValueSet.SolveForOption.HoursWorked
                 strAnswerSubstitute = strHoursWorked
-            Case 4
+            Case ConsumerMath.WagesValueSet.SolveForOption.DeductionsPercent
                 strAnswerSubstitute = strDeductionsPercent
-            Case 5
+            Case ConsumerMath.WagesValueSet.SolveForOption.Deductions
                 strAnswerSubstitute = strDeductions
         End Select
         Dim strProblemText As String = ConsumerMath.WagesUtilities.GetProblemText(template, strGrossPay, strNetPay, strHourlyRate, strHoursWorked, strDeductionsPercent, strDeductions, strName, strMaleName, strFemaleName, SolveFor)
