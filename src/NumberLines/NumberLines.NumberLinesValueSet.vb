@@ -190,10 +190,9 @@ Namespace NumberLines
 
             ' get a random array of indexes that are not label dipslay points
             Dim placementPointCandidateIndexes As New ArrayList
-            Dim counterUpper2 As Integer = pointCollection.Count - 1
             ' Unlabelled whole-number ticks are also candidates, so an answer can land on a whole
             ' number.
-            For counter = 0 To counterUpper2
+            For counter = 0 To pointCollection.Count - 1
                 If Not pointCollection(counter).IsDisplayedPointLabel Then
                     placementPointCandidateIndexes.Add(counter)
                 End If
@@ -202,11 +201,10 @@ Namespace NumberLines
             ' set the requested number of placementPoints -
             ' randomize the answers
             placementPointCandidateIndexes = ZallaLor.MathResourceStudio7.MyMath.Utilities.RandomizeIntegerArray(placementPointCandidateIndexes, Me.NumberOfPlacementPoints)
-            Dim counterUpper3 As Integer = placementPointCandidateIndexes.Count - 1
             Dim placementPointCounter As Integer
             Dim placementPointIterator As Integer
             Dim placementPointIndex As Integer
-            For placementPointIterator = 0 To counterUpper3
+            For placementPointIterator = 0 To placementPointCandidateIndexes.Count - 1
                 placementPointIndex = CInt(placementPointCandidateIndexes(placementPointIterator))
                 numberLinePoint = pointCollection(placementPointIndex)
                 numberLinePoint.IsAnswerPoint = True
@@ -221,8 +219,7 @@ Namespace NumberLines
             ' blank out the current set of non answer, or displayed points
             ' and make sure that no blank points are displayed
             Me.SetPoints.Clear()
-            Dim counterUpper4 As Integer = pointCollection.Count - 1
-            For counter = 0 To counterUpper4
+            For counter = 0 To pointCollection.Count - 1
                 If pointCollection(counter).IsAnswerPoint OrElse pointCollection(counter).IsDisplayedPoint OrElse pointCollection(counter).IsDisplayedPointLabel Then
                     ' Cloning keeps SetPoints entries separate from the objects in Points, so
                     ' changing a flag in one does not change the other.
@@ -233,8 +230,7 @@ Namespace NumberLines
             ' determine the placement point indexes
             Dim answerIndexes As New ArrayList
             Dim answerPointsXml As String = String.Empty
-            Dim counterUpper5 As Integer = pointCollection.Count - 1
-            For counter = 0 To counterUpper5
+            For counter = 0 To pointCollection.Count - 1
                 If pointCollection(counter).IsAnswerPoint Then
                     answerIndexes.Add(counter)
                 End If
@@ -305,11 +301,9 @@ Namespace NumberLines
             ' line, and whole-number ticks are rounded to 0 places. Saved points whose
             ' Position has no matching tick are ignored. PlacementPointIndexes is kept as read and
             ' is not regenerated.
-            Dim counterUpper1 As Integer = Me.SetPoints.Count - 1
             Dim counter2 As Integer
-            For counter = 0 To counterUpper1
-                Dim counterUpper2 As Integer = pointCollection.Count - 1
-                For counter2 = 0 To counterUpper2
+            For counter = 0 To Me.SetPoints.Count - 1
+                For counter2 = 0 To pointCollection.Count - 1
                     If pointCollection(counter2).Position = Me.SetPoints(counter).Position Then
                         pointCollection(counter2).IsAnswerPoint = Me.SetPoints(counter).IsAnswerPoint
                         pointCollection(counter2).IsDisplayedPoint = Me.SetPoints(counter).IsDisplayedPoint
