@@ -167,7 +167,7 @@ Namespace NumberLines
             Next
 
             ' Determine the points that are displayed with thier values
-            Dim displayedValueaIndex As Integer
+            Dim displayedValueIndex As Integer
             Dim displayedValueIterator As Decimal
             For counter = 0 To pointCollection.Count - 1
                 ' Every Denominator-th index from 0 is a whole-number tick (StartPoint, StartPoint
@@ -184,8 +184,8 @@ Namespace NumberLines
             ' determine the points that are displaying the value
             Dim displayedPointValueLabels As ArrayList = Me.GetDisplayedValuesArray(Me.DisplayedPointValues, Me.NumberOfDisplayedPoints, dDenominator)
             For counter = 0 To displayedPointValueLabels.Count - 1
-                displayedValueaIndex = CInt(displayedPointValueLabels(counter))
-                pointCollection(displayedValueaIndex).IsDisplayedPointLabel = True
+                displayedValueIndex = CInt(displayedPointValueLabels(counter))
+                pointCollection(displayedValueIndex).IsDisplayedPointLabel = True
             Next
 
             ' get a random array of indexes that are not label dipslay points
@@ -301,15 +301,15 @@ Namespace NumberLines
             ' line, and whole-number ticks are rounded to 0 places. Saved points whose
             ' Position has no matching tick are ignored. PlacementPointIndexes is kept as read and
             ' is not regenerated.
-            Dim counter2 As Integer
+            Dim pointIndex As Integer
             For counter = 0 To Me.SetPoints.Count - 1
-                For counter2 = 0 To pointCollection.Count - 1
-                    If pointCollection(counter2).Position = Me.SetPoints(counter).Position Then
-                        pointCollection(counter2).IsAnswerPoint = Me.SetPoints(counter).IsAnswerPoint
-                        pointCollection(counter2).IsDisplayedPoint = Me.SetPoints(counter).IsDisplayedPoint
-                        pointCollection(counter2).IsDisplayedPointLabel = Me.SetPoints(counter).IsDisplayedPointLabel
-                        If pointCollection(counter2).IsDisplayedPoint Then
-                            pointCollection(counter2).Value = Decimal.Round(pointCollection(counter2).Value, 0)
+                For pointIndex = 0 To pointCollection.Count - 1
+                    If pointCollection(pointIndex).Position = Me.SetPoints(counter).Position Then
+                        pointCollection(pointIndex).IsAnswerPoint = Me.SetPoints(counter).IsAnswerPoint
+                        pointCollection(pointIndex).IsDisplayedPoint = Me.SetPoints(counter).IsDisplayedPoint
+                        pointCollection(pointIndex).IsDisplayedPointLabel = Me.SetPoints(counter).IsDisplayedPointLabel
+                        If pointCollection(pointIndex).IsDisplayedPoint Then
+                            pointCollection(pointIndex).Value = Decimal.Round(pointCollection(pointIndex).Value, 0)
                         End If
                         Exit For
                     End If
