@@ -164,34 +164,34 @@ Namespace NumberLines
             Next
 
             Dim randomNonVisibleIndices = MyMath.Utilities.GetRandomIndexArray(allIndices.Count, allIndices.Count)
-            Dim count2 As Integer
+            Dim candidateIndex As Integer
             Dim answerCount As Integer
             ' The minimum gap between answers grows with the line length. For example, 5 displayed
             ' points gives 0.25. Candidates strictly within that distance of an accepted answer
             ' are skipped; a gap of exactly 0.25 is allowed.
             Dim increment As Decimal = New Decimal(NumberOfDisplayedPoints * 0.05)
-            Dim addPoints As Boolean
-            Dim points2 As New TCollection(Of NumberLinePoint)
+            Dim tooClose As Boolean
+            Dim acceptedAnswers As New TCollection(Of NumberLinePoint)
 
             For i = 0 To randomNonVisibleIndices.Count - 1
-                count2 = randomNonVisibleIndices(i)
-                index = allIndices(count2)
+                candidateIndex = randomNonVisibleIndices(i)
+                index = allIndices(candidateIndex)
                 point = newPoints(index)
-                addPoints = False
+                tooClose = False
                 'look backwards to see if any points exist
 
-                For k = 0 To points2.Count - 1
+                For k = 0 To acceptedAnswers.Count - 1
                     ' True here means the candidate is too close to an answer already accepted.
-                    If point.Value > points2(k).Value - increment AndAlso point.Value < points2(k).Value + increment Then
-                        addPoints = True
+                    If point.Value > acceptedAnswers(k).Value - increment AndAlso point.Value < acceptedAnswers(k).Value + increment Then
+                        tooClose = True
                         Exit For
                     End If
                 Next
 
-                If Not addPoints Then
+                If Not tooClose Then
                     point.IsAnswerPoint = True
                     answerCount += 1
-                    points2.Add(point.Clone())
+                    acceptedAnswers.Add(point.Clone())
                     ' If too few candidates are far enough apart, fewer than
                     ' NumberOfPlacementPoints answers are marked. With a value of 0 or less this
                     ' never matches, so every well-spaced candidate becomes an answer.
