@@ -248,9 +248,9 @@ Public Class NumberLinesDecimalsNumberLine
         ' Example: width 440 minus an indent of 20 on each side leaves 400. With 11 points there
         ' are 10 gaps, so the spacing is 40. With 4 points there are 3 gaps, so the spacing is
         ' 133.333 after rounding to 3 places.
-        Dim foo1 As Double = pointableWidth / gridSize
-        Dim foo2 As Double = Math.Round(foo1, 3)
-        m_pointSpacing = CDec(foo2)
+        Dim exactSpacing As Double = pointableWidth / gridSize
+        Dim roundedSpacing As Double = Math.Round(exactSpacing, 3)
+        m_pointSpacing = CDec(roundedSpacing)
     End Sub
 
     Public Sub SetAnswerLineOptions(ByVal answerLineOptions As AnswerLineProperties)
@@ -278,32 +278,32 @@ Public Class NumberLinesDecimalsNumberLine
         For Each aLine As XLine In m_displayedPointLines
             ' x = Left + m_pointsIndent + spacing * position. For example, left 0, spacing 40 and
             ' position 3 give 160.
-            Dim foo = m_pointSpacing * aLine.Tag1 + tPointsLeft
-            aLine.X1 = CSng(foo)
-            aLine.X2 = CSng(foo)
+            Dim tickX = m_pointSpacing * aLine.Tag1 + tPointsLeft
+            aLine.X1 = CSng(tickX)
+            aLine.X2 = CSng(tickX)
         Next
         For Each aLine As XLine In m_answerPointLines
-            Dim foo = m_pointSpacing * aLine.Tag1 + tPointsLeft
-            aLine.X1 = CSng(foo)
-            aLine.X2 = CSng(foo)
+            Dim tickX = m_pointSpacing * aLine.Tag1 + tPointsLeft
+            aLine.X1 = CSng(tickX)
+            aLine.X2 = CSng(tickX)
         Next
 
         '  labels
         For Each aLabel As XLabel In m_displayedPointLabels
             ' The same lower bound as in Refresh keeps the centring offset at least half a pixel.
             If aLabel.Width < 1 Then aLabel.Width = 1
-            Dim foo = m_pointSpacing * aLabel.Tag2 + tPointsLeft
+            Dim tickX = m_pointSpacing * aLabel.Tag2 + tPointsLeft
             ' This centres the label on its tick. For example, a tick at 140 with a label width of
             ' 25 gives 140 - 12.5 + 1 = 128.5. CInt on a Decimal rounds half to even, so the
             ' result is 128.
-            Dim bar = Math.Round(CDec(aLabel.Width / 2), 1)
-            aLabel.Left = CInt(foo - bar + 1)
+            Dim halfWidth = Math.Round(CDec(aLabel.Width / 2), 1)
+            aLabel.Left = CInt(tickX - halfWidth + 1)
         Next
         For Each aLabel As XLabel In m_answerPointLabels
             If aLabel.Width < 1 Then aLabel.Width = 1
-            Dim foo = m_pointSpacing * aLabel.Tag2 + tPointsLeft
-            Dim bar = Math.Round(CDec(aLabel.Width / 2), 1)
-            aLabel.Left = CInt(foo - bar + 1)
+            Dim tickX = m_pointSpacing * aLabel.Tag2 + tPointsLeft
+            Dim halfWidth = Math.Round(CDec(aLabel.Width / 2), 1)
+            aLabel.Left = CInt(tickX - halfWidth + 1)
         Next
         '  answer lines
         For i As Integer = 0 To m_answerLines.Count - 1

@@ -269,8 +269,8 @@ Public Class NumberLinesIntegersNumberLine
         ' Width 440 gives 400 between indents; 11 points give 10 intervals and spacing 40. With 7
         ' points, 400 / 6 rounds to 66.667.
         Dim mySpacing As Double = CDbl(intervalWidth) / CDbl(pointIntervals)
-        Dim myVariant As Double = Math.Round(mySpacing, 3)
-        m_pointSpacing = CDec(myVariant)
+        Dim roundedSpacing As Double = Math.Round(mySpacing, 3)
+        m_pointSpacing = CDec(roundedSpacing)
     End Sub
 
     Public Sub SetAnswerLineOptions(answerLineOptions As Common.AnswerLineProperties)
