@@ -684,8 +684,8 @@ Module Utilities
   Public Function GetDecimalValue(ByVal value As Integer, ByVal decimalPlace As Integer) As String
     ' Scales value down by decimalPlace places, e.g. 1234 with 2 gives 12.34, formatted by this
     ' module's FormatNumber without padding.
-    Dim the1 As Decimal = CDec(0.1 ^ decimalPlace)
-    Dim result As Decimal = value * the1
+    Dim scale As Decimal = CDec(0.1 ^ decimalPlace)
+    Dim result As Decimal = value * scale
     Dim myReturn As String = FormatNumber(result, decimalPlace, False)
 
     Return myReturn
@@ -1021,11 +1021,11 @@ Module Utilities
     Dim listString As String = String.Empty
     ' Indexes repeat only after every token has been used, so up to ranges.Length entries come
     ' from distinct tokens.
-    Dim counter As ArrayList = GetRandomIndexArray(ranges.Length, number)
+    Dim indexes As ArrayList = GetRandomIndexArray(ranges.Length, number)
 
     ReDim myReturn(number - 1)
     For x = 0 To myReturn.Length - 1
-      idx = CInt(counter(x))
+      idx = CInt(indexes(x))
       listString = ranges(idx)
       ' Each token carries a one-character prefix before its number, e.g. "C3" gives 3.
       number1 = CInt(listString.Substring(1))
@@ -1052,11 +1052,11 @@ Module Utilities
     Dim ranges As String() = range.Split(CChar("|"))
     Dim listSize As Integer = ranges.Length      'remove -1 as generator takes values 1 to 9 rather than 0 to 8 because uneven results from Next(0,9)
     Dim idx As Integer
-    Dim counter As ArrayList = GetRandomIndexArray(ranges.Length, number)
+    Dim indexes As ArrayList = GetRandomIndexArray(ranges.Length, number)
 
     ReDim myReturn(number - 1)
     For x = 0 To myReturn.Length - 1
-      idx = CInt(counter(x))
+      idx = CInt(indexes(x))
       myReturn(x) = CInt(ranges(idx))
     Next
 
@@ -1171,26 +1171,26 @@ Module Utilities
     Dim returnArray As New ArrayList
     Dim indexArray As ArrayList = GetRandomIndexArray(myIntegerArray.Count, myIntegerArray.Count)
     Dim index As Integer
-    Dim intTotwoo As Integer
+    Dim candidate As Integer
     For c As Integer = 0 To indexArray.Count - 1
       index = CInt(indexArray(c))
-      intTotwoo = CInt(myIntegerArray(index))
+      candidate = CInt(myIntegerArray(index))
       ' ---------------------------------------------issue 189
-      Dim klash As Boolean
+      Dim tooClose As Boolean
       If returnArray.Count > 0 Then
-        klash = False
-        For Each intTooboo As Integer In returnArray
-          If intTotwoo = intTooboo OrElse intTotwoo + 1 = intTooboo OrElse intTotwoo + 2 = intTooboo OrElse intTotwoo - 1 = intTooboo OrElse intTotwoo - 2 = intTooboo Then
+        tooClose = False
+        For Each chosen As Integer In returnArray
+          If candidate = chosen OrElse candidate + 1 = chosen OrElse candidate + 2 = chosen OrElse candidate - 1 = chosen OrElse candidate - 2 = chosen Then
             ' Too close to a value already chosen
-            klash = True
+            tooClose = True
             Exit For
           End If
         Next
-        If klash = False Then
-          returnArray.Add(intTotwoo)
+        If tooClose = False Then
+          returnArray.Add(candidate)
         End If
       Else
-        returnArray.Add(intTotwoo)
+        returnArray.Add(candidate)
       End If
       ' ----------------------------------------------------------------------------------------------end of issue 189 box.
       If returnArray.Count = returnCount Then Exit For
@@ -1199,24 +1199,24 @@ Module Utilities
       returnArray.Clear()
       For c As Integer = 0 To indexArray.Count - 1
         index = CInt(indexArray(c))
-        intTotwoo = CInt(myIntegerArray(index))
+        candidate = CInt(myIntegerArray(index))
         ' -------------- issue 185 largely retained with patch to allow repeat values but patched in a fashion that was not reversed as with issue 189.
         ' bug 185
-        Dim klash As Boolean
+        Dim tooClose As Boolean
         If returnArray.Count > 0 Then
-          klash = False
-          For Each intTooboo As Integer In returnArray
-            If intTotwoo = intTooboo OrElse intTotwoo + 1 = intTooboo OrElse intTotwoo - 1 = intTooboo Then
+          tooClose = False
+          For Each chosen As Integer In returnArray
+            If candidate = chosen OrElse candidate + 1 = chosen OrElse candidate - 1 = chosen Then
               ' Too close to a value already chosen
-              klash = True
+              tooClose = True
               Exit For
             End If
           Next
-          If klash = False Then
-            returnArray.Add(intTotwoo)
+          If tooClose = False Then
+            returnArray.Add(candidate)
           End If
         Else
-          returnArray.Add(intTotwoo)
+          returnArray.Add(candidate)
         End If
         ' --------- end of bug 185 block.
         If returnArray.Count = returnCount Then Exit For
@@ -1616,8 +1616,8 @@ Module Utilities
   ''' </summary>
   Public Function GetOrderedNumbers(ByVal numbers As TCollection(Of Decimal), ByVal leastToGreatest As Boolean) As TCollection(Of Decimal)
     Dim value As Decimal
-    Dim carrier As Decimal
-    Dim carrier2 As Decimal
+    Dim smallest As Decimal
+    Dim largest As Decimal
     Dim work As New TCollection(Of Decimal)
     Dim returnValue As New TCollection(Of Decimal)
 
@@ -1631,20 +1631,20 @@ Module Utilities
       For i As Integer = 0 To work.Count - 1
         ' Each search starts from the largest Decimal, so any value can be picked. The
         ' descending search starts from the smallest Decimal.
-        carrier = Decimal.MaxValue
+        smallest = Decimal.MaxValue
         For p As Integer = 0 To work.Count - 1
           value = work(p)
 
-          If value <= carrier Then carrier = value
+          If value <= smallest Then smallest = value
 
         Next
-        returnValue.Add(carrier)
+        returnValue.Add(smallest)
 
         For p As Integer = 0 To work.Count - 1
 
           value = work(p)
-          If value = carrier Then
-            work.Remove(carrier)
+          If value = smallest Then
+            work.Remove(smallest)
             Exit For
           End If
         Next
@@ -1653,19 +1653,19 @@ Module Utilities
     Else
 
       For i As Integer = 0 To numbers.Count - 1
-        carrier2 = Decimal.MinValue
+        largest = Decimal.MinValue
         For p As Integer = 0 To work.Count - 1
           value = work(p)
 
-          If value > carrier2 Then carrier2 = value
+          If value > largest Then largest = value
         Next
-        returnValue.Add(carrier2)
+        returnValue.Add(largest)
 
         For p As Integer = 0 To work.Count - 1
 
           value = work(p)
-          If value = carrier2 Then
-            work.Remove(carrier2)
+          If value = largest Then
+            work.Remove(largest)
             Exit For
           End If
         Next
