@@ -142,8 +142,7 @@ Module Utilities
     ' CLng rounds to nearest, so topRange itself can be returned and each end value is about half
     ' as likely as the values between. For 0..10, 0 and 10 each come up about 5% of the time
     ' against 10% for the rest.
-    Dim myReturn As Long = CLng((topRange - bottomRange) * m_myRandom.NextDouble() + bottomRange)
-    Return myReturn
+    Return CLng((topRange - bottomRange) * m_myRandom.NextDouble() + bottomRange)
   End Function
 
   ' Provide Random Integer generator with prioritization
@@ -503,27 +502,23 @@ Module Utilities
   ' Gets the Current cultureinfo decimal separator
   Public Function GetCurrentDecimalSeparator() As Char
     ' CChar keeps only the first character of the separator string.
-    Dim decimalSeparator As Char = CChar(CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator)
-    Return decimalSeparator
+    Return CChar(CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator)
   End Function
 
   ' Gets the Current cultureinfo currency symbol
   Public Function GetCurrentCurrencySymbol() As Char
     ' CChar keeps only the first character of a multi-character currency symbol.
-    Dim currencySymbol As Char = CChar(CultureInfo.CurrentCulture.NumberFormat.CurrencySymbol)
-    Return currencySymbol
+    Return CChar(CultureInfo.CurrentCulture.NumberFormat.CurrencySymbol)
   End Function
 
   ' Gets the Current cultureinfo currency group separator
   Public Function GetCurrentCurrencyGroupSeparator() As Char
-    Dim currencyGroupSeparator As Char = CChar(CultureInfo.CurrentCulture.NumberFormat.CurrencyGroupSeparator)
-    Return currencyGroupSeparator
+    Return CChar(CultureInfo.CurrentCulture.NumberFormat.CurrencyGroupSeparator)
   End Function
 
   ' Gets the Current cultureinfo number group separator
   Public Function GetCurrentNumberGroupSeparator() As Char
-    Dim numberGroupSeparator As Char = CChar(CultureInfo.CurrentCulture.NumberFormat.NumberGroupSeparator)
-    Return numberGroupSeparator
+    Return CChar(CultureInfo.CurrentCulture.NumberFormat.NumberGroupSeparator)
   End Function
 
   ' Ensure current cultureinfo decimal separator is always in Invariantculture format
@@ -1315,8 +1310,7 @@ Module Utilities
   Public Function RemoveTrailingZerosInDecimal(ByVal dec As Decimal) As Decimal
     ' Going through Double drops the scale. The Decimal(Double) constructor keeps at most 15
     ' significant digits, so longer values come back rounded.
-    Dim dbl As New Decimal(Convert.ToDouble(dec))
-    Return dbl
+    Return New Decimal(Convert.ToDouble(dec))
   End Function
 
   ' Removes all trailing zeros from decimals

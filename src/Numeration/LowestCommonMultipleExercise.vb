@@ -328,8 +328,7 @@ Namespace Numeration
         End Function
 
         Public Overrides Function AcquireStringSolution() As String
-            Dim returnString As String = m_valueSet.Solution
-            Return returnString
+            Return m_valueSet.Solution
         End Function
 
         Public Overrides Sub SetAnswerLineOptions(ByVal answerLineOptions As AnswerLineProperties)
