@@ -1173,11 +1173,11 @@ Namespace MyMath
         Public Sub SetRowValues(ByVal rangeLow As Integer, ByVal rangeHigh As Integer, ByVal random As Random, _
                                 ByVal order As Enumerations.OrderEnumeration)
             Dim x As Integer
-            Dim ctr As Integer
+            Dim attempt As Integer
             Dim bIsNew As Boolean
             Dim iNumber As Integer
             Dim numberTable() As Integer = Nothing
-            Dim ctr2 As Integer
+            Dim row As Integer
 
             ' Produces one value per row header, rows 1 to Rows - 1. Rows must be at least 2 so
             ' that numberTable exists before the sort and copy below.
@@ -1186,7 +1186,7 @@ Namespace MyMath
 
                 ' Makes up to 101 draws to find a value not yet used. The upper bound of Next is
                 ' exclusive, hence rangeHigh + 1, so both ends of the range can appear.
-                For ctr = 0 To 100
+                For attempt = 0 To 100
                     iNumber = random.Next(rangeLow, rangeHigh + 1)
 
                     If IsDuplicate(iNumber, numberTable) = False Then
@@ -1216,16 +1216,16 @@ Namespace MyMath
             If order = Enumerations.OrderEnumeration.Descending Then
                 ' Loop through the numbers in descending order (reverse).
                 x = numberTable.Length - 1
-                For ctr2 = 1 To Me.Rows - 1
-                    SetCellValue(ctr2, 0, numberTable(x))
+                For row = 1 To Me.Rows - 1
+                    SetCellValue(row, 0, numberTable(x))
 
                     x -= 1
                 Next
             Else
                 ' Loop through the numbers in ascending order.
                 x = 0
-                For ctr2 = 1 To Me.Rows - 1
-                    SetCellValue(ctr2, 0, numberTable(x))
+                For row = 1 To Me.Rows - 1
+                    SetCellValue(row, 0, numberTable(x))
 
                     x += 1
                 Next
@@ -1243,10 +1243,10 @@ Namespace MyMath
         Public Sub SetColumnValues(ByVal rangeLow As Integer, ByVal rangeHigh As Integer, ByVal random As Random, _
                                    ByVal order As Enumerations.OrderEnumeration)
             Dim x As Integer
-            Dim ctr As Integer
+            Dim attempt As Integer
             Dim iNumber As Integer
             Dim numberTable() As Integer = Nothing
-            Dim ctr2 As Integer
+            Dim column As Integer
             Dim bIsNew As Boolean
 
             ' Works like SetRowValues but fills the column headers in row 0, columns 1 to Columns
@@ -1254,7 +1254,7 @@ Namespace MyMath
             For x = 0 To Me.Columns - 2    ' decrement both rows and cells by one since we skip the first cell.
                 bIsNew = True
 
-                For ctr = 0 To 100
+                For attempt = 0 To 100
                     iNumber = random.Next(rangeLow, rangeHigh + 1)
 
                     If IsDuplicate(iNumber, numberTable) = False Then
@@ -1278,15 +1278,15 @@ Namespace MyMath
             If order = Enumerations.OrderEnumeration.Descending Then
                 ' Loop through the numbers in descending order (reverse).
                 x = numberTable.Length - 1
-                For ctr2 = 1 To Me.Columns - 1
-                    SetCellValue(0, ctr2, numberTable(x))
+                For column = 1 To Me.Columns - 1
+                    SetCellValue(0, column, numberTable(x))
 
                     x -= 1
                 Next
             Else
                 x = 0
-                For ctr2 = 1 To Me.Columns - 1
-                    SetCellValue(0, ctr2, numberTable(x))
+                For column = 1 To Me.Columns - 1
+                    SetCellValue(0, column, numberTable(x))
 
                     x += 1
                 Next
