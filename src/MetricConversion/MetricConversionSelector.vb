@@ -40,50 +40,50 @@ Public Class MetricConversionSelector
     ''' only ticks boxes and never clears them, and the "all" boxes are left unticked.
     ''' </summary>
     Private Sub ConversionMeasuresSelector_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Dim mou As CheckBox() = GetLengthMetricCheckBoxArray()
-        Dim murs As CheckBox() = GetLengthUSCheckBoxArray()
-        Dim mow As CheckBox() = GetMassMetricCheckBoxArray()
-        Dim mos As CheckBox() = GetMassUSCheckBoxArray()
-        Dim vo As CheckBox() = GetVolumeMetricCheckBoxArray()
-        Dim vos As CheckBox() = GetVolumeUSCheckBoxArray()
+        Dim lengthMetric As CheckBox() = GetLengthMetricCheckBoxArray()
+        Dim lengthUS As CheckBox() = GetLengthUSCheckBoxArray()
+        Dim massMetric As CheckBox() = GetMassMetricCheckBoxArray()
+        Dim massUS As CheckBox() = GetMassUSCheckBoxArray()
+        Dim volumeMetric As CheckBox() = GetVolumeMetricCheckBoxArray()
+        Dim volumeUS As CheckBox() = GetVolumeUSCheckBoxArray()
         For Each c In Conversions
-            For i As Integer = 0 To mou.Length - 1
-                If mou(i).Text = c.UnitMetric Then
-                    mou(i).Checked = True
+            For i As Integer = 0 To lengthMetric.Length - 1
+                If lengthMetric(i).Text = c.UnitMetric Then
+                    lengthMetric(i).Checked = True
                 End If
             Next
 
-            For i As Integer = 0 To murs.Length - 1
-                If murs(i).Text = c.UnitUS Then
-                    murs(i).Checked = True
+            For i As Integer = 0 To lengthUS.Length - 1
+                If lengthUS(i).Text = c.UnitUS Then
+                    lengthUS(i).Checked = True
                 End If
             Next
         Next
 
         For Each c In Conversions
-            For i As Integer = 0 To mow.Length - 1
-                If mow(i).Text = c.UnitMetric Then
-                    mow(i).Checked = True
+            For i As Integer = 0 To massMetric.Length - 1
+                If massMetric(i).Text = c.UnitMetric Then
+                    massMetric(i).Checked = True
                 End If
             Next
 
-            For i As Integer = 0 To mos.Length - 1
-                If mos(i).Text = c.UnitUS Then
-                    mos(i).Checked = True
+            For i As Integer = 0 To massUS.Length - 1
+                If massUS(i).Text = c.UnitUS Then
+                    massUS(i).Checked = True
                 End If
             Next
         Next
 
         For Each c In Conversions
-            For i As Integer = 0 To vo.Length - 1
-                If vo(i).Text = c.UnitMetric Then
-                    vo(i).Checked = True
+            For i As Integer = 0 To volumeMetric.Length - 1
+                If volumeMetric(i).Text = c.UnitMetric Then
+                    volumeMetric(i).Checked = True
                 End If
             Next
 
-            For i As Integer = 0 To vos.Length - 1
-                If vos(i).Text = c.UnitUS Then
-                    vos(i).Checked = True
+            For i As Integer = 0 To volumeUS.Length - 1
+                If volumeUS(i).Text = c.UnitUS Then
+                    volumeUS(i).Checked = True
                 End If
             Next
         Next
@@ -93,12 +93,12 @@ Public Class MetricConversionSelector
         ' Cancel, Escape and the close box give a result other than OK, so the collection keeps
         ' its old contents.
         If DialogResult = DialogResult.OK Then
-            Dim mou As CheckBox() = GetLengthMetricCheckBoxArray()
-            Dim murs As CheckBox() = GetLengthUSCheckBoxArray()
-            Dim mow As CheckBox() = GetMassMetricCheckBoxArray()
-            Dim mos As CheckBox() = GetMassUSCheckBoxArray()
-            Dim vo As CheckBox() = GetVolumeMetricCheckBoxArray()
-            Dim vos As CheckBox() = GetVolumeUSCheckBoxArray()
+            Dim lengthMetric As CheckBox() = GetLengthMetricCheckBoxArray()
+            Dim lengthUS As CheckBox() = GetLengthUSCheckBoxArray()
+            Dim massMetric As CheckBox() = GetMassMetricCheckBoxArray()
+            Dim massUS As CheckBox() = GetMassUSCheckBoxArray()
+            Dim volumeMetric As CheckBox() = GetVolumeMetricCheckBoxArray()
+            Dim volumeUS As CheckBox() = GetVolumeUSCheckBoxArray()
 
             ' Each kind yields every ticked metric unit crossed with every ticked US unit. For
             ' example, cm and m against in, ft and yd give 6 items. If either column of a kind has
@@ -107,39 +107,39 @@ Public Class MetricConversionSelector
             Dim conItem As ConversionItem
             ' Output order is length, then mass, then volume. Within each kind, the metric array
             ' order is the outer loop.
-            For i As Integer = 0 To mou.Length - 1
-                If mou(i).Checked Then
-                    For j As Integer = 0 To murs.Length - 1
-                        If murs(j).Checked Then
+            For i As Integer = 0 To lengthMetric.Length - 1
+                If lengthMetric(i).Checked Then
+                    For j As Integer = 0 To lengthUS.Length - 1
+                        If lengthUS(j).Checked Then
                             conItem = New ConversionItem
-                            conItem.UnitMetric = mou(i).Text
-                            conItem.UnitUS = murs(j).Text
+                            conItem.UnitMetric = lengthMetric(i).Text
+                            conItem.UnitUS = lengthUS(j).Text
                             Conversions.Add(conItem)
                         End If
                     Next
                 End If
             Next
 
-            For i As Integer = 0 To mow.Length - 1
-                If mow(i).Checked Then
-                    For j As Integer = 0 To mos.Length - 1
-                        If mos(j).Checked Then
+            For i As Integer = 0 To massMetric.Length - 1
+                If massMetric(i).Checked Then
+                    For j As Integer = 0 To massUS.Length - 1
+                        If massUS(j).Checked Then
                             conItem = New ConversionItem
-                            conItem.UnitMetric = mow(i).Text
-                            conItem.UnitUS = mos(j).Text
+                            conItem.UnitMetric = massMetric(i).Text
+                            conItem.UnitUS = massUS(j).Text
                             Conversions.Add(conItem)
                         End If
                     Next
                 End If
             Next
 
-            For i As Integer = 0 To vo.Length - 1
-                If vo(i).Checked Then
-                    For j As Integer = 0 To vos.Length - 1
-                        If vos(j).Checked Then
+            For i As Integer = 0 To volumeMetric.Length - 1
+                If volumeMetric(i).Checked Then
+                    For j As Integer = 0 To volumeUS.Length - 1
+                        If volumeUS(j).Checked Then
                             conItem = New ConversionItem
-                            conItem.UnitMetric = vo(i).Text
-                            conItem.UnitUS = vos(j).Text
+                            conItem.UnitMetric = volumeMetric(i).Text
+                            conItem.UnitUS = volumeUS(j).Text
                             Conversions.Add(conItem)
                         End If
                     Next
