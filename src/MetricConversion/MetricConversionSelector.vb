@@ -152,33 +152,27 @@ Public Class MetricConversionSelector
     ''' Array order sets the order of generated pairs: mm up to km here, but kg down to mg for mass.
     ''' </summary>
     Private Function GetLengthMetricCheckBoxArray() As CheckBox()
-        Dim ar As CheckBox() = {CheckBox1, CheckBox2, CheckBox3, CheckBox4, CheckBox5, CheckBox6, CheckBox7}
-        Return ar
+        Return {CheckBox1, CheckBox2, CheckBox3, CheckBox4, CheckBox5, CheckBox6, CheckBox7}
     End Function
 
     Private Function GetLengthUSCheckBoxArray() As CheckBox()
-        Dim ar As CheckBox() = {CheckBox8, CheckBox9, CheckBox10, CheckBox11, CheckBox12}
-        Return ar
+        Return {CheckBox8, CheckBox9, CheckBox10, CheckBox11, CheckBox12}
     End Function
 
     Private Function GetMassMetricCheckBoxArray() As CheckBox()
-        Dim ar As CheckBox() = {CheckBox13, CheckBox14, CheckBox15, CheckBox16, CheckBox17, CheckBox18, CheckBox19}
-        Return ar
+        Return {CheckBox13, CheckBox14, CheckBox15, CheckBox16, CheckBox17, CheckBox18, CheckBox19}
     End Function
 
     Private Function GetMassUSCheckBoxArray() As CheckBox()
-        Dim ar As CheckBox() = {CheckBox20, CheckBox21, CheckBox22}
-        Return ar
+        Return {CheckBox20, CheckBox21, CheckBox22}
     End Function
 
     Private Function GetVolumeMetricCheckBoxArray() As CheckBox()
-        Dim ar As CheckBox() = {CheckBox23, CheckBox24, CheckBox25, CheckBox26, CheckBox27, CheckBox28, CheckBox29}
-        Return ar
+        Return {CheckBox23, CheckBox24, CheckBox25, CheckBox26, CheckBox27, CheckBox28, CheckBox29}
     End Function
 
     Private Function GetVolumeUSCheckBoxArray() As CheckBox()
-        Dim ar As CheckBox() = {CheckBox30, CheckBox31, CheckBox32, CheckBox33, CheckBox34, CheckBox35, CheckBox36, CheckBox37, CheckBox38, CheckBox39}
-        Return ar
+        Return {CheckBox30, CheckBox31, CheckBox32, CheckBox33, CheckBox34, CheckBox35, CheckBox36, CheckBox37, CheckBox38, CheckBox39}
     End Function
 
     ''' <summary>
