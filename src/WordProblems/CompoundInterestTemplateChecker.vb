@@ -123,8 +123,8 @@ Public Class CompoundInterestTemplateChecker
         ' This value is displayed, and rateDec below takes it as a percent, so 5
         ' becomes 0.05.
         Dim rateValue As Decimal = rateList(0) * decimalMultipliers(0) 'rate is converted to percentage
-        Dim numPeriods As Int32 = CompoundInterestUtilities.GetNumberOfPeriods(CInt(compoundRate))
-        Dim rateDec As Decimal = CDec(rateValue * 0.01D)
+        Dim numPeriods As Int32 = CompoundInterestUtilities.GetNumberOfPeriods(compoundRate)
+        Dim rateDec As Decimal = rateValue * 0.01D
         ' Effective yearly rate (1 + r/n)^n - 1; the ^ operator works in Double, hence the CDec.
         ' Example: r 0.05 with n 12 gives about 0.05116.
         Dim powerFactor As Decimal = CDec((((1 + rateDec / numPeriods) ^ numPeriods)) - 1)
@@ -145,15 +145,15 @@ Public Class CompoundInterestTemplateChecker
         If Me.PrincipalShowCents Then
             principalText = FormatCurrency(principalCentsValue, 2)
         Else
-            principalText = FormatCurrency(principalCentsValue, CInt(0))
+            principalText = FormatCurrency(principalCentsValue, 0)
         End If
 
         yearsText = StringUtilities.SmallNumToWord(CInt(yearsValue)) & " " & StringUtilities.TimePluralityYears(CInt(yearsValue))
-        rateText = CStr(rateValue & "%")
+        rateText = rateValue & "%"
 
         interestCentsText = FormatCurrency(interestValue, 2)
         endingCentsText = FormatCurrency(endingValue, 2)
-        compoundText = CompoundInterestUtilities.GetCompoundRate(CInt(compoundRate))
+        compoundText = CompoundInterestUtilities.GetCompoundRate(compoundRate)
 
         Dim solution As String = String.Empty
 
