@@ -218,12 +218,12 @@ Public Class NumberLinesIntegersValueSet
             End If
         Next
         ' Shuffled so the order of the list doesn't give away the order on the line.
-        Dim randomOrderIndeces As ArrayList = Utilities.GetRandomIndexArray(answerPoints.Count, answerPoints.Count)
-        For i As Integer = 0 To randomOrderIndeces.Count - 1
-            placementPointsText = placementPointsText & CType(answerPoints(CType(randomOrderIndeces(i), Integer)), String)
+        Dim randomOrderIndexes As ArrayList = Utilities.GetRandomIndexArray(answerPoints.Count, answerPoints.Count)
+        For i As Integer = 0 To randomOrderIndexes.Count - 1
+            placementPointsText = placementPointsText & CType(answerPoints(CType(randomOrderIndexes(i), Integer)), String)
             ' Entries are joined with a comma and two spaces, with none after the last. No answers
             ' gives an empty string.
-            If i < randomOrderIndeces.Count - 1 Then placementPointsText = placementPointsText & ",  "
+            If i < randomOrderIndexes.Count - 1 Then placementPointsText = placementPointsText & ",  "
         Next
         Points = tempPoints
         PlacementPoints = placementPointsText
@@ -304,23 +304,23 @@ Public Class NumberLinesIntegersValueSet
     Private Function GetDisplayedValuesArray(displayedValues As DisplayedValuesEnumeration, pointCount As Integer, pointIncrement As Integer) As ArrayList
         Dim displayedPositionArray As New ArrayList
         Dim myRandom As New Random
-        Dim randomDisplayedIndeces As ArrayList = Utilities.GetRandomIndexArray(pointCount, pointCount)
+        Dim randomDisplayedIndexes As ArrayList = Utilities.GetRandomIndexArray(pointCount, pointCount)
         Select Case displayedValues
             Case DisplayedValuesEnumeration.FirstLast
                 displayedPositionArray.Add(0)
                 displayedPositionArray.Add((pointCount - 1) * pointIncrement)
             Case DisplayedValuesEnumeration.Random2
-                displayedPositionArray.Add(CType(randomDisplayedIndeces(0), Integer) * pointIncrement)
-                displayedPositionArray.Add(CType(randomDisplayedIndeces(1), Integer) * pointIncrement)
+                displayedPositionArray.Add(CType(randomDisplayedIndexes(0), Integer) * pointIncrement)
+                displayedPositionArray.Add(CType(randomDisplayedIndexes(1), Integer) * pointIncrement)
             Case DisplayedValuesEnumeration.Random3
-                displayedPositionArray.Add(CType(randomDisplayedIndeces(0), Integer) * pointIncrement)
-                displayedPositionArray.Add(CType(randomDisplayedIndeces(1), Integer) * pointIncrement)
-                If pointCount > 2 Then displayedPositionArray.Add(CType(randomDisplayedIndeces(2), Integer) * pointIncrement)
+                displayedPositionArray.Add(CType(randomDisplayedIndexes(0), Integer) * pointIncrement)
+                displayedPositionArray.Add(CType(randomDisplayedIndexes(1), Integer) * pointIncrement)
+                If pointCount > 2 Then displayedPositionArray.Add(CType(randomDisplayedIndexes(2), Integer) * pointIncrement)
             Case DisplayedValuesEnumeration.Random4
-                displayedPositionArray.Add(CType(randomDisplayedIndeces(0), Integer) * pointIncrement)
-                displayedPositionArray.Add(CType(randomDisplayedIndeces(1), Integer) * pointIncrement)
-                If pointCount > 2 Then displayedPositionArray.Add(CType(randomDisplayedIndeces(2), Integer) * pointIncrement)
-                If pointCount > 3 Then displayedPositionArray.Add(CType(randomDisplayedIndeces(3), Integer) * pointIncrement)
+                displayedPositionArray.Add(CType(randomDisplayedIndexes(0), Integer) * pointIncrement)
+                displayedPositionArray.Add(CType(randomDisplayedIndexes(1), Integer) * pointIncrement)
+                If pointCount > 2 Then displayedPositionArray.Add(CType(randomDisplayedIndexes(2), Integer) * pointIncrement)
+                If pointCount > 3 Then displayedPositionArray.Add(CType(randomDisplayedIndexes(3), Integer) * pointIncrement)
         End Select
         Return displayedPositionArray
     End Function

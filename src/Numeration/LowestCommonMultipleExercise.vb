@@ -609,18 +609,18 @@ Namespace Numeration
         ''' </summary>
         Private Shared Function AcquireMultiples(value As Integer, numberOfMultiples As Integer,
                                                  lowestCommonMultiple As Integer) As String
-            Dim currentMutiple As Integer
+            Dim currentMultiple As Integer
             Dim myStringBuilder As New StringBuilder
 
             For index As Integer = 1 To numberOfMultiples
-                currentMutiple = value * index
-                If currentMutiple > lowestCommonMultiple Then
+                currentMultiple = value * index
+                If currentMultiple > lowestCommonMultiple Then
                     Return myStringBuilder.ToString
                 Else
                     If index = 1 Then
-                        myStringBuilder.Append(NumberToCurrentCultureFormat(currentMutiple))
+                        myStringBuilder.Append(NumberToCurrentCultureFormat(currentMultiple))
                     Else
-                        myStringBuilder.Append(", " & NumberToCurrentCultureFormat(currentMutiple))
+                        myStringBuilder.Append(", " & NumberToCurrentCultureFormat(currentMultiple))
                     End If
                 End If
             Next

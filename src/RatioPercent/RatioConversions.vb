@@ -119,14 +119,14 @@ Public Class RatioConversions
             Me._colTitlePercent = Value
         End Set
     End Property
-    Private _colTitleFracton As String = "Fraction"
+    Private _colTitleFraction As String = "Fraction"
     <ComponentModel.Browsable(True)>
     Public Property ColTitleFraction As String
         Get
-            Return Me._colTitleFracton
+            Return Me._colTitleFraction
         End Get
         Set(ByVal Value As String)
-            Me._colTitleFracton = Value
+            Me._colTitleFraction = Value
         End Set
     End Property
     Private _colTitleDecimal As String = "Decimal"
