@@ -513,7 +513,7 @@ Public Class CountUpDown
         Dim iExercises As New Items.ItemCollection
         ' These values are used as indexes into both ValueSets and Items, so the list must hold
         ' each of 0 to Count-1 exactly once.
-        Dim collScrambledIntegersRVB As MyCollections.TCollection(Of Integer) =
+        Dim scrambledIntegers As MyCollections.TCollection(Of Integer) =
             MyMath.Utilities.GetScrambledIntegers(ValueSets.Count)
 
         'Valuesets
@@ -522,8 +522,8 @@ Public Class CountUpDown
 
             ' The same permutation is applied to both collections, so ValueSets(i) and Items(i)
             ' still describe the same exercise afterwards.
-            tValueSets.Add(ValueSets(collScrambledIntegersRVB(i)))
-            iExercises.Add(Items(collScrambledIntegersRVB(i)))
+            tValueSets.Add(ValueSets(scrambledIntegers(i)))
+            iExercises.Add(Items(scrambledIntegers(i)))
 
         Next
 
