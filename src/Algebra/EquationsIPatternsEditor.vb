@@ -892,7 +892,7 @@ Public Class EquationsIPatternsEditor
             Case Else
                 'filter all other input and prevent noise
                 e.Handled = True
-                Utilities.ShowWarningMessage(My.Resources.MesssageInvalidCharacter)
+                Utilities.ShowWarningMessage(My.Resources.MessageInvalidCharacter)
         End Select
     End Sub
 

@@ -963,7 +963,7 @@ Handles TextBoxPattern.GotFocus
                 e.Handled = False
             Case Else
                 e.Handled = True
-                Utilities.ShowWarningMessage(My.Resources.MesssageInvalidCharacter)
+                Utilities.ShowWarningMessage(My.Resources.MessageInvalidCharacter)
         End Select
 
     End Sub

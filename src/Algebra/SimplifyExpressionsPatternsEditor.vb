@@ -784,7 +784,7 @@ Public Class SimplifyExpressionsPatternsEditor
                 e.Handled = False
             Case Else
                 e.Handled = True
-                ShowWarningMessage(My.Resources.MesssageInvalidCharacter)
+                ShowWarningMessage(My.Resources.MessageInvalidCharacter)
         End Select
 
     End Sub

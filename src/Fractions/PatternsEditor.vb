@@ -705,7 +705,7 @@ Public Class PatternsEditor
                 e.Handled = False
             Case Else
                 e.Handled = True
-                Utilities.ShowWarningMessage(Me, My.Resources.MesssageInvalidCharacter)
+                Utilities.ShowWarningMessage(Me, My.Resources.MessageInvalidCharacter)
         End Select
     End Sub
     Private Sub CheckCell(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)

@@ -16,7 +16,6 @@ Namespace My.Resources
         Friend ReadOnly Property MessageDocumentFileCannotBeOpened As String = "The document file cannot be opened."
         Friend ReadOnly Property MessageDuplicateExercises As String = "Some activities could not generate enough different exercises and show duplicates:"
         Friend ReadOnly Property MessageInvalidCharacter As String = "The entry holds a character that is not allowed."
-        Friend ReadOnly Property MesssageInvalidCharacter As String = "The entry holds a character that is not allowed."
         Friend ReadOnly Property MessageNoItemsToSave As String = "There are no items to save."
         Friend ReadOnly Property MessageNotValidNumber As String = "The entry is not a valid number."
         Friend ReadOnly Property MessageNumberCannotBeGreaterThan As String = "The number cannot be greater than"
