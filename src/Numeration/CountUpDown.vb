@@ -372,14 +372,14 @@ Public Class CountUpDown
                         direction = FormWorkspace.MyRandom.Next(2)
                     Else
                         If Descending Then
-                            direction = 1
+                            direction = CountDirectionEnumeration.Down
                         Else
-                            direction = 0
+                            direction = CountDirectionEnumeration.Up
                         End If
                     End If
 
                     'Ascending
-                    If direction = 0 Then
+                    If direction = CountDirectionEnumeration.Up Then
                         ' Random.Next excludes its upper bound, so the +1 makes ascHi a possible
                         ' start.
                         countFrom = FormWorkspace.MyRandom.Next(ascLo, ascHi + 1)
@@ -391,18 +391,18 @@ Public Class CountUpDown
                         While countFrom Mod CountBy <> 0
                             countFrom += 1
                         End While
-                        mvs.Direction = 0
+                        mvs.Direction = CountDirectionEnumeration.Up
                     End If
 
                     'Descending
-                    If direction = 1 Then
+                    If direction = CountDirectionEnumeration.Down Then
                         countFrom = FormWorkspace.MyRandom.Next(descLo, descHi + 1)
                         ' Rounds down instead, e.g. CountBy 5 and draw 73 gives 70. The result can
                         ' drop below descLo.
                         While countFrom Mod CountBy <> 0 'Countdown should be divisible by countBy for this range
                             countFrom -= 1
                         End While
-                        mvs.Direction = 1
+                        mvs.Direction = CountDirectionEnumeration.Down
                     End If
 
                     mvs.CountFrom = countFrom
