@@ -69,7 +69,7 @@ Public Class TemperatureConversionValueSet
     ''' </summary>
     Public Sub CalculateConversion()
         'Task 0 = F-C, 1=C-F
-        If Task = 0 Then
+        If Task = TemperatureConversionTaskEnumeration.FahrenheitToCelsius Then
             ConvertedValue = (ConversionValue - 32) * 5 / 9
             FormattedQuestion = MyMath.Utilities.NumberToCurrentCultureFormat(ConversionValue) & " " & Chr(176) & "F"
         Else

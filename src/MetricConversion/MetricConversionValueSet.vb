@@ -116,7 +116,7 @@ Public Class MetricConversionValueSet
 
         ' A ConversionDirection of 0 converts from UnitMetric to UnitUS. Any other value converts
         ' from UnitUS to UnitMetric.
-        If ConversionDirection = 0 Then
+        If ConversionDirection = ConversionDirectionEnumeration.MetricToUs Then
             ' The source unit alone picks length, mass or volume. If the target unit belongs to
             ' another family, its factor stays 0 and the result is 0. For example, "m" to "oz"
             ' gives 0. If the source unit matches no case, ValueConversion keeps whatever value it
@@ -143,7 +143,7 @@ Public Class MetricConversionValueSet
 
                     ' ConversionType is consulted here only to choose between US customary volume
                     ' (0) and imperial volume (any other value).
-                    If ConversionType = 0 Then
+                    If ConversionType = ConversionTypeEnumeration.USCustomary Then
                         ValueConversion = ConvertVolumeFromMetricToUS(UnitMetric, UnitUS, ValueConvert)
                     Else
                         ValueConversion = ConvertVolumeFromMetricToImperial(UnitMetric, UnitUS, ValueConvert)
@@ -173,7 +173,7 @@ Public Class MetricConversionValueSet
                      "c", "pt",
                      "qt", "gal"
 
-                    If ConversionType = 0 Then
+                    If ConversionType = ConversionTypeEnumeration.USCustomary Then
                         ValueConversion = ConvertVolumeFromUSToMetric(UnitUS, UnitMetric, ValueConvert)
                     Else
                         ValueConversion = ConvertVolumeFromImperialToMetric(UnitUS, UnitMetric, ValueConvert)
@@ -289,7 +289,7 @@ Public Class MetricConversionValueSet
                 tempValue2 = 2.2046226218488D * tempValue1
 
             Case "t"
-                If ConversionType = 0 Then
+                If ConversionType = ConversionTypeEnumeration.USCustomary Then
                     tempValue2 = 0.0011023113109244D * tempValue1
                 Else
                     'convert from kg to short ton(US Customary)
