@@ -1415,14 +1415,14 @@ Module Utilities
       digits = CInt(value.ToString(CultureInfo.CurrentCulture).Length - 1)
     End If
 
-    Dim highlow As Integer
+    Dim leadingDigit As Integer
     If value < 0 Then
-      highlow = CInt(value.ToString(CultureInfo.CurrentCulture).Substring(1, 1))
+      leadingDigit = CInt(value.ToString(CultureInfo.CurrentCulture).Substring(1, 1))
     Else
-      highlow = CInt(value.ToString(CultureInfo.CurrentCulture).Substring(0, 1))
+      leadingDigit = CInt(value.ToString(CultureInfo.CurrentCulture).Substring(0, 1))
     End If
 
-    Dim highest As Long = CLng(10 ^ digits * highlow)
+    Dim highest As Long = CLng(10 ^ digits * leadingDigit)
     If negative Then highest = CLng(highest * -1)
     Return highest
   End Function
@@ -1462,14 +1462,14 @@ Module Utilities
     End If
 
     ' Get digits only
-    Dim highlow As Long
+    Dim leadingDigits As Long
     If value < 0 Then
-      highlow = CLng(value.ToString(CultureInfo.CurrentCulture).Substring(1, lowerDigits))
+      leadingDigits = CLng(value.ToString(CultureInfo.CurrentCulture).Substring(1, lowerDigits))
     Else
-      highlow = CLng(value.ToString(CultureInfo.CurrentCulture).Substring(0, lowerDigits))
+      leadingDigits = CLng(value.ToString(CultureInfo.CurrentCulture).Substring(0, lowerDigits))
     End If
     ' Set all other values to 0
-    Dim highest As Long = CLng(10 ^ (digits - lowerDigits) * highlow)
+    Dim highest As Long = CLng(10 ^ (digits - lowerDigits) * leadingDigits)
     If negative Then highest = CLng(highest * -1)
     Return highest
   End Function
