@@ -1409,10 +1409,10 @@ Module Utilities
     If value < 0 Then
       ' Ignore negative numbers except for number of digits
       ' Store negative to Add negative before return
-      digits = CInt(value.ToString(CultureInfo.CurrentCulture).Length - 2)
+      digits = value.ToString(CultureInfo.CurrentCulture).Length - 2
       negative = True
     Else
-      digits = CInt(value.ToString(CultureInfo.CurrentCulture).Length - 1)
+      digits = value.ToString(CultureInfo.CurrentCulture).Length - 1
     End If
 
     Dim leadingDigit As Integer
@@ -1423,7 +1423,7 @@ Module Utilities
     End If
 
     Dim highest As Long = CLng(10 ^ digits * leadingDigit)
-    If negative Then highest = CLng(highest * -1)
+    If negative Then highest = highest * -1
     Return highest
   End Function
 
@@ -1434,10 +1434,10 @@ Module Utilities
     If value < 0 Then
       ' Ignore negative numbers except for number of digits
       ' Store negative to Add negative before return
-      digits = CInt(value.ToString(CultureInfo.CurrentCulture).Length - 1)
+      digits = value.ToString(CultureInfo.CurrentCulture).Length - 1
       negative = True
     Else
-      digits = CInt(value.ToString(CultureInfo.CurrentCulture).Length)
+      digits = value.ToString(CultureInfo.CurrentCulture).Length
     End If
     ' An integer should not be rounded
     If digits < 1 Then Return value
@@ -1470,7 +1470,7 @@ Module Utilities
     End If
     ' Set all other values to 0
     Dim highest As Long = CLng(10 ^ (digits - lowerDigits) * leadingDigits)
-    If negative Then highest = CLng(highest * -1)
+    If negative Then highest = highest * -1
     Return highest
   End Function
 
