@@ -143,7 +143,7 @@ Namespace Puzzles
                 ' before the next try.
                 Do
                     puzzleArray = sudokuArray.GeneratePuzzle()
-                    maskingArray.m(puzzleArray)
+                    maskingArray.Mask(puzzleArray)
                     If maskingArray.LevelChanged Then
                         maskingArray = New SudokuGenerator.MaskPuzzle(Me.DifficultyLevel)
                     End If

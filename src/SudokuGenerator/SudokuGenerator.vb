@@ -51,7 +51,7 @@ Namespace SudokuGenerator
         Public Property NotGood As Boolean
         Public Property LevelChanged As Boolean
 
-        Public Sub m(ByVal cells As CellStateClass(,))
+        Public Sub Mask(ByVal cells As CellStateClass(,))
             Dim givensByLevel As Integer() = {40, 34, 30, 28}
             Dim givens As Integer = givensByLevel(m_level)
             Dim grid(8, 8) As Integer
