@@ -214,8 +214,8 @@ Partial Public Class UDocumentView
             Me.FilePath = newFilePath
             Me.FileName = FileUtilities.GetFileNameFromPath(newFilePath)
 
-            ' portion of the fix for Bug #611 - Title group file path data is
-            '   invalid when List files are renamed by Explorer.
+            ' Title groups show the file's new path and name, also after the file was renamed outside
+            ' the program.
             UpdateFileInfoForTitleGroups()
 
             ' Add new file to the Recent Documents list. 

@@ -992,10 +992,8 @@ Module Utilities
   ' Called from Question.Generator to set data-fields
   ' Changes to strings to use underlying string to develop integer values
   ' very import while generating answer to display to user and Strings made computer friendly
-  ' Issue 295 %RandomMultiples displaying intCount of 4 always rather than user select between 2 and 4
-  ' This was because range was maybe like 3|2|4, which was not parsable by SF and becuase it did not have
-  ' A letter to representit then essentially string was returned and and index is not int. Unintended
-  ' bug using SF CDbl("C3"), CDbl("D2"), CDbl("E4") rather than CDbl(3), CDbl(2), CDbl(4) was causing issue
+  ' Each token of a %RandomMultiples range (e.g. C3|D2|E4) has a letter before its number; the number is
+  ' read from the string past the letter.
   Public Function GetRandomMultiplesArray(ByVal range As String, ByVal number As Integer) As Integer()
 
     If range Is Nothing Then
@@ -1003,11 +1001,9 @@ Module Utilities
     End If
     ' An empty range gives a one-element array holding 0, not an empty array.
     Dim myReturn(0) As Integer
-    ' Issue 116 when range is empty then do not provide value, rather provide empty set
     If range = String.Empty Then Return myReturn
 
-    ' Issue 130 all items present but when build answer much slower than
-    ' it should be. Circumvent SF and do own calculation from strings.
+    ' The values are worked out here from the strings rather than through SF, which is much slower.
     Dim x As Integer
     Dim ranges As String() = range.Split(CChar("|"))
     Dim listSize As Integer = ranges.Length
@@ -1031,12 +1027,11 @@ Module Utilities
   End Function
 
   Public Function GetRandomIntegerArray(ByVal range As String, ByVal number As Integer) As Integer()
-    'issue 200 %From and %To causes FROM to be greater than To
     If range Is Nothing Then
       Throw New ArgumentNullException("range")
     End If
-    ' Issue #1115 These values should be stored in an Array for use by Variable Vxx or @RVxx testing - confusion existed where @RV01 = Value but Answer should be @RV01 0f 8
-    ' @RV01 = Value this in fact not the case now because @RV01 = Value of 8 or 8 and @RV01 had too many meanings, hence all Vxx are unique and there for the one to use for the purpose of correct answer representation.
+    ' These values are stored in an array for the variables Vxx and @RVxx. All Vxx are unique, so a Vxx is
+    ' the one to use for the correct answer (@RV01 has more than one meaning: a value, or a value of 8).
 
     Dim myReturn(0) As Integer
 
@@ -1170,7 +1165,7 @@ Module Utilities
     For c As Integer = 0 To indexArray.Count - 1
       index = CInt(indexArray(c))
       candidate = CInt(myIntegerArray(index))
-      ' ---------------------------------------------issue 189
+      ' First pass: at least 3 from every value already chosen.
       Dim tooClose As Boolean
       If returnArray.Count > 0 Then
         tooClose = False
@@ -1187,7 +1182,6 @@ Module Utilities
       Else
         returnArray.Add(candidate)
       End If
-      ' ----------------------------------------------------------------------------------------------end of issue 189 box.
       If returnArray.Count = returnCount Then Exit For
     Next
     If returnArray.Count < returnCount Then
@@ -1195,8 +1189,7 @@ Module Utilities
       For c As Integer = 0 To indexArray.Count - 1
         index = CInt(indexArray(c))
         candidate = CInt(myIntegerArray(index))
-        ' -------------- issue 185 largely retained with patch to allow repeat values but patched in a fashion that was not reversed as with issue 189.
-        ' bug 185
+        ' Second pass: at least 2 from every value already chosen.
         Dim tooClose As Boolean
         If returnArray.Count > 0 Then
           tooClose = False
@@ -1213,7 +1206,6 @@ Module Utilities
         Else
           returnArray.Add(candidate)
         End If
-        ' --------- end of bug 185 block.
         If returnArray.Count = returnCount Then Exit For
       Next
     End If
