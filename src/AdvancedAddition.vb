@@ -480,8 +480,7 @@ Public Class Addend1Properties
     Public Function Clone() As Object Implements ICloneable.Clone
         ' A shallow copy is a full copy here because every field is a Long, an enumeration or a
         ' Boolean.
-        Dim newAddend1 As Addend1Properties = CType(MemberwiseClone(), Addend1Properties)
-        Return newAddend1
+        Return MemberwiseClone()
     End Function
 
 #Region " Properties "
@@ -608,8 +607,7 @@ Public Class Addend2Properties
     Public Function Clone() As Object Implements ICloneable.Clone
         ' A shallow copy is a full copy here because every field is a Long, an enumeration or a
         ' Boolean.
-        Dim newAddend2 As Addend2Properties = CType(MemberwiseClone(), Addend2Properties)
-        Return newAddend2
+        Return MemberwiseClone()
     End Function
 
 #Region " Properties "

@@ -165,8 +165,7 @@ Public Class Angle
 
 #Region "Cloneable Interface Implementation"
     Public Function Clone() As Object Implements ICloneable.Clone
-        Dim result As Angle = CType(MemberwiseClone(), Angle)
-        Return result
+        Return MemberwiseClone()
     End Function
 #End Region
 End Class

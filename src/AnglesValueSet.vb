@@ -131,8 +131,7 @@ Public Class AnglesValueSet
     ''' Every field is a value type or a String, so a shallow copy is enough.
     ''' </summary>
     Public Function Clone() As Object Implements ICloneable.Clone
-        Dim result As AnglesValueSet = CType(Me.MemberwiseClone, AnglesValueSet)
-        Return result
+        Return Me.MemberwiseClone
     End Function
 #End Region
 End Class

@@ -5,8 +5,7 @@
 Public Class BasicDivisionDivisor
     Implements ICloneable
     Public Function Clone() As Object Implements System.ICloneable.Clone
-        Dim c As BasicDivisionDivisor = CType(Me.MemberwiseClone, BasicDivisionDivisor)
-        Return c
+        Return Me.MemberwiseClone
     End Function
 #Region " Properties "
     Private _rangeHigh As Integer = 9

@@ -5,8 +5,7 @@
 Public Class BasicDivisionQuotient
     Implements ICloneable
     Public Function Clone() As Object Implements System.ICloneable.Clone
-        Dim c As BasicDivisionQuotient = CType(Me.MemberwiseClone, BasicDivisionQuotient)
-        Return c
+        Return Me.MemberwiseClone
     End Function
 #Region " Properties "
     Private _rangeHigh As Integer = 9

@@ -14,8 +14,7 @@ Public Class BasicSubtractionMinuend
 	''' on the clone never changes the original.
 	''' </summary>
 	Public Function Clone() As Object Implements ICloneable.Clone
-		Dim other As BasicSubtractionMinuend = CType(Me.MemberwiseClone(), BasicSubtractionMinuend)
-		Return other
+		Return Me.MemberwiseClone()
 	End Function
 
 	Private _rangeHigh As Integer = 18
@@ -116,8 +115,7 @@ Public Class BasicSubtractionSubtrahend
 	Implements ICloneable
 
 	Public Function Clone() As Object Implements ICloneable.Clone
-		Dim other As BasicSubtractionSubtrahend = CType(Me.MemberwiseClone(), BasicSubtractionSubtrahend)
-		Return other
+		Return Me.MemberwiseClone()
 	End Function
 
 	Private _rangeHigh As Integer = 9
@@ -209,8 +207,7 @@ Public Class LimitDifferencesProperties
 	''' independent.
 	''' </summary>
 	Public Function Clone() As Object Implements ICloneable.Clone
-		Dim other As LimitDifferencesProperties = CType(Me.MemberwiseClone(), LimitDifferencesProperties)
-		Return other
+		Return Me.MemberwiseClone()
 	End Function
 
 	Private _limit As Boolean

@@ -16,8 +16,7 @@ Public Class BasicSubtractionRegroupingMinuend
     Private _distribution As Enumerations.DistributionEnumeration = Enumerations.DistributionEnumeration.Normal
 
     Public Function Clone() As Object Implements System.ICloneable.Clone
-        Dim t As BasicSubtractionRegroupingMinuend = DirectCast(MemberwiseClone(), BasicSubtractionRegroupingMinuend)
-        Return t
+        Return MemberwiseClone()
     End Function
     ''' <summary>
     ''' The validator's bounds of 0 to 99999 must match the hint text built in GetProperties.

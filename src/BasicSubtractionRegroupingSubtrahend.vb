@@ -17,8 +17,7 @@ Public Class BasicSubtractionRegroupingSubtrahend
 
 
     Public Function Clone() As Object Implements System.ICloneable.Clone
-        Dim t As BasicSubtractionRegroupingSubtrahend = DirectCast(MemberwiseClone(), BasicSubtractionRegroupingSubtrahend)
-        Return t
+        Return MemberwiseClone()
     End Function
 
     ''' <summary>

@@ -188,8 +188,7 @@ Public Class Circle
     ''' both use.
     ''' </summary>
     Public Function Clone() As Object Implements ICloneable.Clone
-        Dim result As Circle = CType(MemberwiseClone(), Circle)
-        Return result
+        Return MemberwiseClone()
     End Function
 
     Private disposedValue As Boolean ' To detect redundant calls

@@ -180,8 +180,7 @@ Public Class CirclesValueSet
     Public Function Clone() As Object Implements ICloneable.Clone
         ' A shallow copy is enough because every field is a Decimal, an enum or an immutable
         ' String.
-        Dim cloned As CirclesValueSet = DirectCast(MemberwiseClone(), CirclesValueSet)
-        Return cloned
+        Return MemberwiseClone()
     End Function
 
 #End Region

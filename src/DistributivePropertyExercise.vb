@@ -540,7 +540,6 @@ Public Class DistributivePropertyValueSet
     ''' All fields are value types, so the shallow copy is fully independent.
     ''' </summary>
     Public Function Clone() As Object Implements System.ICloneable.Clone
-        Dim copy As DistributivePropertyValueSet = CType(Me.MemberwiseClone(), DistributivePropertyValueSet)
-        Return copy
+        Return Me.MemberwiseClone()
     End Function
 End Class

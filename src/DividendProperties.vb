@@ -18,8 +18,7 @@ Public Class DividendProperties : Implements ICloneable
     Private _round As Boolean
 
     Public Function Clone() As Object Implements ICloneable.Clone
-        Dim copy As DividendProperties = DirectCast(Me.MemberwiseClone(), DividendProperties)
-        Return copy
+        Return Me.MemberwiseClone()
     End Function
 
     <Browsable(True)> _
@@ -137,8 +136,7 @@ Public Class DivisorProperties : Implements ICloneable
     Private _round As Boolean
 
     Public Function Clone() As Object Implements ICloneable.Clone
-        Dim copy As DivisorProperties = DirectCast(Me.MemberwiseClone(), DivisorProperties)
-        Return copy
+        Return Me.MemberwiseClone()
     End Function
 
     <Browsable(True)> _

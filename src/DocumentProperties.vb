@@ -422,8 +422,7 @@ Public Class LineProperties
     Public Function Clone() As Object Implements ICloneable.Clone
         ' A shallow copy is complete here, since Visible, LineColor, LineWidth and LinePadding are
         ' all value types.
-        Dim myClone As LineProperties = CType(Me.MemberwiseClone, LineProperties)
-        Return myClone
+        Return Me.MemberwiseClone
     End Function
 
 End Class

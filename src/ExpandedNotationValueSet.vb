@@ -753,7 +753,6 @@ Public Class ExpandedNotationValueSet
     Public Function Clone() As Object Implements System.ICloneable.Clone
         ' MemberwiseClone makes a shallow copy. Every field is a String, Decimal or Boolean, so
         ' changes to one copy's properties never show in the other.
-        Dim o As ExpandedNotationValueSet = CType(MemberwiseClone(), ExpandedNotationValueSet)
-        Return o
+        Return MemberwiseClone()
     End Function
 End Class

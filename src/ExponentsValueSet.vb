@@ -172,8 +172,7 @@ Public Class ExponentsValueSet
     Public Function Clone() As Object Implements System.ICloneable.Clone
         ' A shallow copy is enough because every field is an Integer, a Boolean or an
         ' immutable String.
-        Dim newValueSet As ExponentsValueSet = CType(Me.MemberwiseClone, ExponentsValueSet)
-        Return newValueSet
+        Return Me.MemberwiseClone
     End Function
 
 #End Region

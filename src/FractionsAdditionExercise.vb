@@ -127,8 +127,7 @@ Public Class FractionsAdditionAddend1
 
     Public Function Clone() As Object Implements System.ICloneable.Clone
         ' MemberwiseClone is shallow, so the copy shares this instance's CardinalNumbers object.
-        Dim obj As FractionsAdditionAddend1 = CType(Me.MemberwiseClone, FractionsAdditionAddend1)
-        Return obj
+        Return Me.MemberwiseClone
     End Function
 
     <Browsable(True)> _
@@ -244,8 +243,7 @@ Public Class FractionsAdditionAddend2
 #Region " Public Interface "
 
     Public Function Clone() As Object Implements System.ICloneable.Clone
-        Dim obj As FractionsAdditionAddend2 = CType(Me.MemberwiseClone, FractionsAdditionAddend2)
-        Return obj
+        Return Me.MemberwiseClone
     End Function
 
     <Browsable(True)> _

@@ -25,8 +25,7 @@ Public Class FractionsCardinalNumberProperties
 #Region "ICloneable implementation"
     Public Function Clone() As Object Implements ICloneable.Clone
         ' A shallow copy is complete here because every field is a Boolean, an enum or an Integer.
-        Dim c As FractionsCardinalNumberProperties = DirectCast(MemberwiseClone(), FractionsCardinalNumberProperties)
-        Return c
+        Return MemberwiseClone()
     End Function
 #End Region
     <Browsable(True)>

@@ -120,7 +120,6 @@ Public Class MagicSquaresValueSet
     ''' Copies fields only; the clone refers to the same Numbers collection and items.
     ''' </summary>
     Public Function Clone() As Object Implements ICloneable.Clone
-        Dim temp As MagicSquaresValueSet = DirectCast(MemberwiseClone(), MagicSquaresValueSet)
-        Return temp
+        Return MemberwiseClone()
     End Function
 End Class

@@ -12,8 +12,7 @@ Public Class MakeFirstAddendProperties
     Private _distribution As DistributionEnumeration = DistributionEnumeration.Normal
     Public Function Clone() As Object Implements System.ICloneable.Clone
         ' A memberwise copy is enough because every field is an Integer or an enum.
-        Dim myMakeFirstAddendProperties As MakeFirstAddendProperties = CType(Me.MemberwiseClone, MakeFirstAddendProperties)
-        Return myMakeFirstAddendProperties
+        Return Me.MemberwiseClone
     End Function
     ''' <summary>
     ''' The limits 0 to 9999 are repeated in the text built in GetProperties, so both must change

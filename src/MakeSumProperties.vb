@@ -12,8 +12,7 @@ Public Class MakeSumProperties
     Private _distribution As DistributionEnumeration = DistributionEnumeration.Normal
     Public Function Clone() As Object Implements System.ICloneable.Clone
         ' A memberwise copy is enough because every field is an Integer or an enum.
-        Dim myMakeSumProperties As MakeSumProperties = CType(Me.MemberwiseClone, MakeSumProperties)
-        Return myMakeSumProperties
+        Return Me.MemberwiseClone
     End Function
     ''' <summary>
     ''' The limits 0 to 9999 are repeated in the text built in GetProperties, so both must change

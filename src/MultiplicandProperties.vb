@@ -26,8 +26,7 @@ Public Class MultiplicandProperties : Implements ICloneable
     ''' String.
     ''' </summary>
     Public Function Clone() As Object Implements ICloneable.Clone
-        Dim copy As MultiplicandProperties = DirectCast(Me.MemberwiseClone(), MultiplicandProperties)
-        Return copy
+        Return Me.MemberwiseClone()
     End Function
 
     ''' <summary>

@@ -26,8 +26,7 @@ Public Class MultiplierProperties : Implements ICloneable
     ''' String.
     ''' </summary>
     Public Function Clone() As Object Implements ICloneable.Clone
-        Dim copy As MultiplierProperties = DirectCast(Me.MemberwiseClone(), MultiplierProperties)
-        Return copy
+        Return Me.MemberwiseClone()
     End Function
 
     ''' <summary>

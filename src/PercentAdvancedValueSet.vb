@@ -202,8 +202,7 @@ Public Class PercentAdvancedValueSet
     Public Function Clone() As Object Implements ICloneable.Clone
         ' Every field is a value type, so a memberwise copy is already independent of the
         ' original.
-        Dim myDeepCopy As PercentAdvancedValueSet = CType(Me.MemberwiseClone, PercentAdvancedValueSet)
-        Return myDeepCopy
+        Return Me.MemberwiseClone
     End Function
 
 End Class

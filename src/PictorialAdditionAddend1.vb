@@ -11,8 +11,7 @@ Public Class PictorialAdditionAddend1
     Private _rangeLow As Integer = 1
     Public Function Clone() As Object Implements System.ICloneable.Clone
         ' A memberwise copy is enough because both fields are Integers.
-        Dim myPictorialAdditionAddend1 As PictorialAdditionAddend1 = CType(Me.MemberwiseClone, PictorialAdditionAddend1)
-        Return myPictorialAdditionAddend1
+        Return Me.MemberwiseClone
     End Function
     ''' <summary>
     ''' The limits 1 to 20 are repeated in the text built in GetProperties, so both must change

@@ -32,8 +32,7 @@ Public Class PlaceValueName
     ''' Strings are immutable, so the shallow copy shares no editable state.
     ''' </summary>
     Public Function Clone() As Object Implements System.ICloneable.Clone
-        Dim clone1 As PlaceValueName = CType(Me.MemberwiseClone(), PlaceValueName)
-        Return clone1
+        Return Me.MemberwiseClone()
     End Function
 
     Public Function WriteXml(ByVal myWriter As Xml.XmlWriter) As Xml.XmlWriter Implements IWriteRead.WriteXml

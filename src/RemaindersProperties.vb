@@ -18,8 +18,7 @@ Public Class RemaindersDividendProperties
     ''' reference-type field added later would be shared between clones.
     ''' </summary>
     Public Function Clone() As Object Implements System.ICloneable.Clone
-        Dim myClone As RemaindersDividendProperties = CType(MemberwiseClone(), RemaindersDividendProperties)
-        Return myClone
+        Return MemberwiseClone()
     End Function
 
     <ComponentModel.Browsable(True)>
@@ -130,8 +129,7 @@ Public Class RemaindersDivisorProperties
 
     Public Function Clone() As Object Implements System.ICloneable.Clone
         ' The fields are value types only, so this copy shares no state with the original.
-        Dim myClone As RemaindersDivisorProperties = CType(MemberwiseClone(), RemaindersDivisorProperties)
-        Return myClone
+        Return MemberwiseClone()
     End Function
 
     <ComponentModel.Browsable(True)>

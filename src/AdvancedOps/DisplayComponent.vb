@@ -89,8 +89,7 @@ Public Class DisplayComponent
     ''' Shallow copy, so the clone shares the same Font object as the original.
     ''' </summary>
     Public Function Clone() As Object Implements ICloneable.Clone
-        Dim duplicateComponent As DisplayComponent = DirectCast(Me.MemberwiseClone(), DisplayComponent)
-        Return duplicateComponent
+        Return Me.MemberwiseClone()
     End Function
 End Class
 End Namespace

@@ -9,8 +9,7 @@ Public Class NumberProblem
     Public Property Active As Boolean
 
     Public Function Clone() As Object Implements ICloneable.Clone
-        Dim copy = CType(MemberwiseClone(), NumberProblem)
-        Return copy
+        Return MemberwiseClone()
     End Function
 
     Public Function WriteXml(writer As Xml.XmlWriter) As Xml.XmlWriter

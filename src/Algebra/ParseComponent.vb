@@ -134,8 +134,7 @@ Namespace Algebra
         ''' fields are copied by value.
         ''' </summary>
         Public Function Clone() As Object Implements System.ICloneable.Clone
-            Dim c As ParseComponent = DirectCast(MemberwiseClone(), ParseComponent)
-            Return c
+            Return MemberwiseClone()
         End Function
 
 #End Region

@@ -43,8 +43,7 @@ Namespace Algebra
 #Region "ICloneable"
 
         Public Function Clone() As Object Implements System.ICloneable.Clone
-            Dim c As PatternItem = DirectCast(MemberwiseClone(), PatternItem)
-            Return c
+            Return MemberwiseClone()
         End Function
 
 #End Region

@@ -230,8 +230,7 @@ Public Class PreAlgebraEquations2SidesValueSet
 
     Public Function Clone() As Object Implements System.ICloneable.Clone
         ' A shallow copy is enough because every property is a value type or an immutable String.
-        Dim retval As PreAlgebraEquations2SidesValueSet = CType(MemberwiseClone(), PreAlgebraEquations2SidesValueSet)
-        Return retval
+        Return MemberwiseClone()
     End Function
 End Class
 End Namespace

@@ -377,8 +377,7 @@ Namespace BasicNumberOperations
         ''' All fields are value types or a string, so a memberwise copy fully separates the clone.
         ''' </summary>
         Public Function Clone() As Object Implements ICloneable.Clone
-            Dim retVal As OperationValues = CType(MemberwiseClone(), OperationValues)
-            Return retVal
+            Return MemberwiseClone()
         End Function
         Public Function WriteXml(ByVal writer As XmlWriter) As XmlWriter
             ' With no writer nothing is written, and Nothing is returned.

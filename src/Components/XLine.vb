@@ -263,8 +263,7 @@ Public Class XLine
 #Region " ICloneable Implementation "
 
     Public Function Clone() As Object Implements System.ICloneable.Clone
-        Dim xline As XLine = CType(Me.MemberwiseClone(), XLine)
-        Return xline
+        Return Me.MemberwiseClone()
     End Function
 
 #End Region

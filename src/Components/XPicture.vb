@@ -123,8 +123,7 @@ Public Class XPicture
     Public Function Clone() As Object Implements System.ICloneable.Clone
         ' The copy shares the same Image object. Disposing either XPicture disposes that image for
         ' both.
-        Dim xpicture As XPicture = CType(Me.MemberwiseClone(), XPicture)
-        Return xpicture
+        Return Me.MemberwiseClone()
     End Function
 
 #End Region

@@ -139,8 +139,7 @@ Public Class XSymbol
 
     Public Function Clone() As Object Implements System.ICloneable.Clone
         ' Every member is a value type or a string, so the copy is independent of the original.
-        Dim xsymbol As XSymbol = CType(Me.MemberwiseClone(), XSymbol)
-        Return xsymbol
+        Return Me.MemberwiseClone()
     End Function
 
 #End Region

@@ -229,8 +229,7 @@ Namespace ConsumerMath
         Public Function Clone() As Object Implements System.ICloneable.Clone
             ' MemberwiseClone makes a shallow copy, so the clone shares the same Image objects as
             ' the original. Disposing an image through one copy affects the other.
-            Dim moneyUnit As MoneyUnit = CType(Me.MemberwiseClone, MoneyUnit)
-            Return moneyUnit
+            Return Me.MemberwiseClone
         End Function
 
     End Class

@@ -229,8 +229,7 @@ Public Class ShoppingItem
   Public Function Clone() As Object Implements System.ICloneable.Clone
     ' All fields are strings or value types, so the shallow copy shares nothing that can be
     ' changed in place.
-    Dim newShoppingItem As ShoppingItem = DirectCast(Me.MemberwiseClone(), ShoppingItem)
-    Return newShoppingItem
+    Return Me.MemberwiseClone()
   End Function
 
   ''' <summary>

@@ -358,8 +358,7 @@ Public Class ShoppingProblems2ValueSet
     ''' references such as the items are shared with the original.
     ''' </summary>
     Public Function Clone() As Object Implements System.ICloneable.Clone
-        Dim clonedValueSet As ShoppingProblems2ValueSet = CType(MemberwiseClone(), ShoppingProblems2ValueSet)
-        Return clonedValueSet
+        Return MemberwiseClone()
     End Function
 #End Region
 

@@ -560,8 +560,7 @@ Public Class ShoppingProblemsValueSet
     ''' </summary>
     Public Function Clone() As Object Implements ICloneable.Clone
 
-        Dim shoppingProblemsValueSet = DirectCast(MemberwiseClone(), ShoppingProblemsValueSet)
-        Return shoppingProblemsValueSet
+        Return MemberwiseClone()
 
     End Function
 

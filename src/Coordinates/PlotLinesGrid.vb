@@ -1052,8 +1052,7 @@ Namespace Coordinates
         '  Clone this member's values to a
         '  newly created object
         '----------------------------------------
-        Dim x As Column = CType(Me.MemberwiseClone, Column)
-        Return x
+        Return Me.MemberwiseClone
 
       End Function
 
@@ -1222,8 +1221,7 @@ Namespace Coordinates
         '  Clone this member's values to a
         '  newly created object
         '----------------------------------------
-        Dim x As Row = CType(Me.MemberwiseClone, Row)
-        Return x
+        Return Me.MemberwiseClone
 
       End Function
 
@@ -1471,8 +1469,7 @@ Namespace Coordinates
         '  Clone this member's values to a
         '  newly created object
         '----------------------------------------
-        Dim x As Cell = CType(Me.MemberwiseClone, Cell)
-        Return x
+        Return Me.MemberwiseClone
 
       End Function
 

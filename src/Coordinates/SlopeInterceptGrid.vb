@@ -623,8 +623,7 @@ Namespace Coordinates
             End Sub
 
             Public Function Clone() As Object Implements ICloneable.Clone
-                Dim newColumn As Column = DirectCast(Me.MemberwiseClone(), Column)
-                Return newColumn
+                Return Me.MemberwiseClone()
             End Function
 #End Region
 
@@ -701,8 +700,7 @@ Namespace Coordinates
 
 
             Public Function Clone() As Object Implements ICloneable.Clone
-                Dim newRow As Row = DirectCast(Me.MemberwiseClone(), Row)
-                Return newRow
+                Return Me.MemberwiseClone()
             End Function
 #End Region
 
@@ -824,8 +822,7 @@ Namespace Coordinates
             End Sub
 
             Public Function Clone() As Object Implements ICloneable.Clone
-                Dim newCell As Cell = DirectCast(Me.MemberwiseClone(), Cell)
-                Return newCell
+                Return Me.MemberwiseClone()
             End Function
         End Class
 #End Region

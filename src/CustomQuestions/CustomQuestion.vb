@@ -244,8 +244,7 @@ Namespace CustomQuestions
 #Region " Methods "
 
         Public Function Clone() As Object Implements System.ICloneable.Clone
-            Dim copy As CustomObject = CType(Me.MemberwiseClone(), CustomObject)
-            Return copy
+            Return Me.MemberwiseClone()
         End Function
 
 #End Region

@@ -121,8 +121,7 @@ Public Class WordProblemsValueSet
     ''' changed in place.
     ''' </summary>
     Public Function Clone() As Object Implements ICloneable.Clone
-        Dim copy As WordProblemsValueSet = DirectCast(Me.MemberwiseClone, WordProblemsValueSet)
-        Return copy
+        Return Me.MemberwiseClone
     End Function
 End Class
 End Namespace

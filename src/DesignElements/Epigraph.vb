@@ -52,8 +52,7 @@ Public Class Epigraph
     Public Function Clone() As Object Implements System.ICloneable.Clone
         ' The fields are a Boolean and an immutable String, so a shallow copy gives an independent
         ' epigraph.
-        Dim aClone As Epigraph = DirectCast(MemberwiseClone(), Epigraph)
-        Return aClone
+        Return MemberwiseClone()
     End Function
 End Class
 

@@ -163,8 +163,7 @@ Namespace MakeABarGraph
         Public Overloads Function Clone() As Object Implements ICloneable.Clone
             ' The copy is shallow. Since String is immutable, setting Name on the clone leaves the
             ' original unchanged.
-            Dim c As DataLabel = CType(Me.MemberwiseClone, DataLabel)
-            Return c
+            Return Me.MemberwiseClone
         End Function
 
         Public Function WriteXml(writer As System.Xml.XmlWriter) As System.Xml.XmlWriter

@@ -21,8 +21,7 @@ Public Class DataLabel
     ''' one copy's Name leaves the other unchanged.
     ''' </summary>
     Public Function Clone() As Object Implements System.ICloneable.Clone
-        Dim default1 As DataLabel = DirectCast(MemberwiseClone(), DataLabel)
-        Return default1
+        Return MemberwiseClone()
     End Function
 
     Public Function WriteXml(ByVal writer As XmlWriter) As XmlWriter

@@ -183,8 +183,7 @@ Namespace Measurement
 #Region " Methods: ICloneable "
 
         Public Function Clone() As Object Implements ICloneable.Clone
-            Dim copy As Increment = CType(Me.MemberwiseClone(), Increment)
-            Return copy
+            Return Me.MemberwiseClone()
         End Function
 
 #End Region

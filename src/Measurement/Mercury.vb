@@ -126,8 +126,7 @@ Namespace Measurement
 #Region " Methods: ICloneable "
 
         Public Function Clone() As Object Implements ICloneable.Clone
-            Dim copy As Mercury = CType(Me.MemberwiseClone(), Mercury)
-            Return copy
+            Return Me.MemberwiseClone()
         End Function
 
 #End Region

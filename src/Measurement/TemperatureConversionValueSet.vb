@@ -98,8 +98,7 @@ Public Class TemperatureConversionValueSet
 
     Public Function Clone() As Object Implements System.ICloneable.Clone
         ' A shallow copy is enough because every field is a value type or a String.
-        Dim myClone As TemperatureConversionValueSet = CType(Me.MemberwiseClone, TemperatureConversionValueSet)
-        Return myClone
+        Return Me.MemberwiseClone
     End Function
 End Class
 End Namespace

@@ -260,8 +260,7 @@ Public Class Hint : Implements ICloneable
     ''' The only field is a Boolean, so a memberwise copy is complete.
     ''' </summary>
     Public Function Clone() As Object Implements System.ICloneable.Clone
-        Dim newHint As Hint = CType(MemberwiseClone(), Hint)
-        Return newHint
+        Return MemberwiseClone()
     End Function
 
 End Class

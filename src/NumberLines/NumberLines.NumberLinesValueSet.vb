@@ -604,8 +604,7 @@ Namespace NumberLines
         ''' --------------------------------------------------------------------------------
         Public Function Clone() As Object Implements ICloneable.Clone
             ' All fields are value types, so MemberwiseClone gives a fully separate copy.
-            Dim myClone As NumberLinePoint = CType(Me.MemberwiseClone(), NumberLinePoint)
-            Return myClone
+            Return Me.MemberwiseClone()
         End Function
 
 #End Region

@@ -462,8 +462,7 @@ Namespace Probability
             End If
         End Sub
         Public Function Clone() As Object Implements ICloneable.Clone
-            Dim myClone As SpinnerWayToHit = CType(MemberwiseClone(), SpinnerWayToHit)
-            Return myClone
+            Return MemberwiseClone()
         End Function
 
 #End Region 'Read/Write XML
@@ -548,8 +547,7 @@ Namespace Probability
             End If
         End Sub
         Public Function Clone() As Object Implements ICloneable.Clone
-            Dim myClone As SpinnerQuestion = CType(MemberwiseClone(), SpinnerQuestion)
-            Return myClone
+            Return MemberwiseClone()
         End Function
 
 #End Region 'Read/Write XML

@@ -54,8 +54,7 @@ Namespace WordProblems
         End Sub
 
         Public Function Clone() As Object Implements ICloneable.Clone
-            Dim obj As ProblemObject = DirectCast(Me.MemberwiseClone(), ProblemObject)
-            Return obj
+            Return Me.MemberwiseClone()
         End Function
 
     End Class

@@ -93,8 +93,7 @@ Namespace WordProblems
 
 		Public Function Clone() As Object Implements System.ICloneable.Clone
 			' A shallow copy is enough: every field is an Integer, enum or immutable String.
-			Dim myResult As ProblemsAdditionValueSet = CType(Me.MemberwiseClone(), ProblemsAdditionValueSet)
-			Return myResult
+			Return Me.MemberwiseClone()
 		End Function
 
 	End Class

@@ -218,8 +218,7 @@ Namespace WordProblems
         Public Function Clone() As Object Implements ICloneable.Clone
             ' A memberwise copy is enough here: every field is an Integer, String or enum, so the
             ' clone shares no mutable state.
-            Dim objClone As ProblemsDivisionValueSet = CType(Me.MemberwiseClone, ProblemsDivisionValueSet)
-            Return objClone
+            Return Me.MemberwiseClone
         End Function
     End Class
 

@@ -435,8 +435,7 @@ Public Class ProblemsPercentValueSet
     Public Function Clone() As Object Implements System.ICloneable.Clone
         ' Every field is a number or a String, so the member copy does not share mutable state
         ' with the original.
-        Dim nc As ProblemsPercentValueSet = CType(MemberwiseClone, ProblemsPercentValueSet)
-        Return nc
+        Return MemberwiseClone
     End Function
 
 #End Region 'Methods
@@ -601,8 +600,7 @@ Public Class ProblemName
     Public Function Clone() As Object Implements System.ICloneable.Clone
         ' All fields are Integer, Boolean or String, so the member copy does not share mutable
         ' state.
-        Dim nc As ProblemName = CType(MemberwiseClone, ProblemName)
-        Return nc
+        Return MemberwiseClone
     End Function
 
 #End Region
