@@ -168,7 +168,7 @@ Public Class CompoundInterest
         Dim propEnum3 As PropertyEnumerator = Nothing
 
         propEnum1 = GetInitialProperties(propGrid)
-        propEnum2 = propGrid.AppendProperty(propEnum1, 12, "Edit Problem Templates", Me, "TemplatesEditor", String.Empty)
+        propEnum2 = propGrid.AppendProperty(propEnum1, PropertyIdEnumeration.ButtonEditElement1, "Edit Problem Templates", Me, "TemplatesEditor", String.Empty)
         propEnum2.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
         propEnum2.Property.ImageIndex = 0
         propEnum2.Property.Tag = PropertyTagEnumeration.Refresh

@@ -166,7 +166,7 @@ Public Class CountingMoney
 
         ' The edit button carries the generate tag because EditElement1 regenerates exercises
         ' after the editor closes.
-        item = propGrid.AppendProperty(root, 12, "Edit Currency Collection", Me, "CollectionEditor", "")
+        item = propGrid.AppendProperty(root, Enumerations.PropertyIdEnumeration.ButtonEditElement1, "Edit Currency Collection", Me, "CollectionEditor", "")
         item.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
         item.Property.ImageIndex = 0
         item.Property.Tag = Enumerations.PropertyTagEnumeration.ExerciseSetGenerate

@@ -88,19 +88,19 @@ Public Class ShoppingProblems
 
         pInitial = GetInitialProperties(propGrid)
 
-        pUppers = propGrid.AppendProperty(pInitial, 12, "Select Problems", Me, "ProblemsEditor", "")
+        pUppers = propGrid.AppendProperty(pInitial, PropertyIdEnumeration.ButtonEditElement1, "Select Problems", Me, "ProblemsEditor", "")
         pUppers.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
         pUppers.Property.ImageIndex = 0
         pUppers.Property.Tag = PropertyTagEnumeration.Refresh
         pUppers.Property.Comment = "Opens the problem selector."
 
-        pUppers = propGrid.AppendProperty(pInitial, 14, "Edit Problem Names", Me, "NamesEditor", "")
+        pUppers = propGrid.AppendProperty(pInitial, PropertyIdEnumeration.ButtonEditElement3, "Edit Problem Names", Me, "NamesEditor", "")
         pUppers.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
         pUppers.Property.ImageIndex = 2
         pUppers.Property.Tag = PropertyTagEnumeration.Refresh
         pUppers.Property.Comment = "Opens the problem names editor."
 
-        pUppers = propGrid.AppendProperty(pInitial, 15, "Edit Shopping Items", Me, "ShoppingItemsEditor", "")
+        pUppers = propGrid.AppendProperty(pInitial, PropertyIdEnumeration.ButtonEditElement4, "Edit Shopping Items", Me, "ShoppingItemsEditor", "")
         pUppers.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
         pUppers.Property.ImageIndex = 1
         pUppers.Property.Tag = PropertyTagEnumeration.Refresh

@@ -194,7 +194,7 @@ Public Class ShoppingProblems2
         ' final properties.
         topLevelEnumerator = GetInitialProperties(propGrid)
 
-        subLevelEnumerator = propGrid.AppendProperty(topLevelEnumerator, 12, "Edit Problem Templates", Me, "TemplatesEditor", "")
+        subLevelEnumerator = propGrid.AppendProperty(topLevelEnumerator, PropertyIdEnumeration.ButtonEditElement1, "Edit Problem Templates", Me, "TemplatesEditor", "")
         subLevelEnumerator.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
         subLevelEnumerator.Property.ImageIndex = 0
         ' The editor buttons are tagged Refresh, while the range and format settings below are
@@ -202,13 +202,13 @@ Public Class ShoppingProblems2
         subLevelEnumerator.Property.Tag = PropertyTagEnumeration.Refresh
         subLevelEnumerator.Property.Comment = "Opens the problem templates editor."
 
-        subLevelEnumerator = propGrid.AppendProperty(topLevelEnumerator, 14, "Edit Problem Names", Me, "NamesEditor", "")
+        subLevelEnumerator = propGrid.AppendProperty(topLevelEnumerator, PropertyIdEnumeration.ButtonEditElement3, "Edit Problem Names", Me, "NamesEditor", "")
         subLevelEnumerator.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
         subLevelEnumerator.Property.ImageIndex = 2
         subLevelEnumerator.Property.Tag = PropertyTagEnumeration.Refresh
         subLevelEnumerator.Property.Comment = "Opens the problem names editor."
 
-        subLevelEnumerator = propGrid.AppendProperty(topLevelEnumerator, 15, "Edit Shopping Items", Me, "ShoppingItemsEditor", "")
+        subLevelEnumerator = propGrid.AppendProperty(topLevelEnumerator, PropertyIdEnumeration.ButtonEditElement4, "Edit Shopping Items", Me, "ShoppingItemsEditor", "")
         subLevelEnumerator.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
         subLevelEnumerator.Property.ImageIndex = 1
         subLevelEnumerator.Property.Tag = PropertyTagEnumeration.Refresh

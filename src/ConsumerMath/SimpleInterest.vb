@@ -175,7 +175,7 @@ Public Class SimpleInterest
         initialProperties = GetInitialProperties(propGrid)
         '
         'EDIT TEMPLATES Button
-        subCategory = propGrid.AppendProperty(initialProperties, 12, "Edit Problem Templates", Me, "TemplatesEditor", "")
+        subCategory = propGrid.AppendProperty(initialProperties, PropertyIdEnumeration.ButtonEditElement1, "Edit Problem Templates", Me, "TemplatesEditor", "")
         subCategory.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
         subCategory.Property.ImageIndex = 0
         subCategory.Property.Tag = PropertyTagEnumeration.Refresh

@@ -78,7 +78,7 @@ Public Overrides Sub GetProperties(ByVal propGrid As VisualHint.SmartPropertyGri
     '###################################
     '### Problem Templates
     '###################################
-    pe1 = propGrid.AppendProperty(pe0, 12, "Edit Problem Templates", Me, "TemplatesEditor", "")
+    pe1 = propGrid.AppendProperty(pe0, Enumerations.PropertyIdEnumeration.ButtonEditElement1, "Edit Problem Templates", Me, "TemplatesEditor", "")
     pe1.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
     pe1.Property.ImageIndex = 0
     pe1.Property.Tag = Enumerations.PropertyTagEnumeration.Refresh
@@ -87,7 +87,7 @@ Public Overrides Sub GetProperties(ByVal propGrid As VisualHint.SmartPropertyGri
     '###################################
     '### Problem Names
     '###################################
-    pe1 = propGrid.AppendProperty(pe0, 14, "Edit Problem Names", Me, "NamesEditor", "")
+    pe1 = propGrid.AppendProperty(pe0, Enumerations.PropertyIdEnumeration.ButtonEditElement3, "Edit Problem Names", Me, "NamesEditor", "")
     pe1.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
     pe1.Property.ImageIndex = 2
     pe1.Property.Tag = Enumerations.PropertyTagEnumeration.Refresh

@@ -68,19 +68,19 @@ Public Class ProblemsAddition
 
         pInitial = GetInitialProperties(propGrid)
 
-        pUppers = propGrid.AppendProperty(pInitial, 12, "Edit Problem Templates", Me, "TemplatesEditor", "")
+        pUppers = propGrid.AppendProperty(pInitial, PropertyIdEnumeration.ButtonEditElement1, "Edit Problem Templates", Me, "TemplatesEditor", "")
         pUppers.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
         pUppers.Property.ImageIndex = 0
         pUppers.Property.Tag = PropertyTagEnumeration.Refresh
         pUppers.Property.Comment = "Opens the problem templates editor."
 
-        pUppers = propGrid.AppendProperty(pInitial, 13, "Edit Problem Objects", Me, "ObjectsEditor1", "")
+        pUppers = propGrid.AppendProperty(pInitial, PropertyIdEnumeration.ButtonEditElement2, "Edit Problem Objects", Me, "ObjectsEditor1", "")
         pUppers.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
         pUppers.Property.ImageIndex = 1
         pUppers.Property.Tag = PropertyTagEnumeration.Refresh
         pUppers.Property.Comment = "Opens the problem objects editor."
 
-        pUppers = propGrid.AppendProperty(pInitial, 14, "Edit Problem Names", Me, "NamesEditor", "")
+        pUppers = propGrid.AppendProperty(pInitial, PropertyIdEnumeration.ButtonEditElement3, "Edit Problem Names", Me, "NamesEditor", "")
         pUppers.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
         pUppers.Property.ImageIndex = 2
         pUppers.Property.Tag = PropertyTagEnumeration.Refresh
