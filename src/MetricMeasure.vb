@@ -192,7 +192,7 @@ Public Class MetricMeasure
         propEntry = GetInitialProperties(propGrid)
 
         'General
-        propItem = propGrid.AppendProperty(propEntry, 12, "Units of Measure", Me, "SelectMeasures", "")
+        propItem = propGrid.AppendProperty(propEntry, PropertyIdEnumeration.ButtonEditElement1, "Units of Measure", Me, "SelectMeasures", "")
         ' The edit button opens a dialog instead of taking typed text.
         propItem.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
         propItem.Property.ImageIndex = 0

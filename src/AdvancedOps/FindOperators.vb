@@ -171,7 +171,7 @@ Namespace AdvancedOps
 
             ' The edit button opens the patterns editor, and the displayed text is the current
             ' pattern source's name.
-            propertyEnumerator = propGrid.AppendProperty(itemEnumerator, 12, "Edit Patterns", Me, "EditPatterns", "")
+            propertyEnumerator = propGrid.AppendProperty(itemEnumerator, PropertyIdEnumeration.ButtonEditElement1, "Edit Patterns", Me, "EditPatterns", "")
             propertyEnumerator.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
             propertyEnumerator.Property.ImageIndex = 0
             propertyEnumerator.Property.Tag = PropertyTagEnumeration.Refresh

@@ -146,7 +146,7 @@ Public Class MultipleOperations
         Dim propInitial As VisualHint.SmartPropertyGrid.PropertyEnumerator = Nothing
         Dim prop As VisualHint.SmartPropertyGrid.PropertyEnumerator = Nothing
         propInitial = GetInitialProperties(propGrid)
-        prop = propGrid.AppendProperty(propInitial, 12, "Edit Patterns", Me, "EditPatterns", "")
+        prop = propGrid.AppendProperty(propInitial, Enumerations.PropertyIdEnumeration.ButtonEditElement1, "Edit Patterns", Me, "EditPatterns", "")
         prop.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
         prop.Property.ImageIndex = 0
         prop.Property.Tag = Enumerations.PropertyTagEnumeration.Refresh

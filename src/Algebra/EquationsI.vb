@@ -234,7 +234,7 @@ Namespace Algebra
 
             itmInit = GetInitialProperties(propGrid)
 
-            itm = propGrid.AppendProperty(itmInit, 12, "Edit Patterns", Me, "EditPatterns", "")
+            itm = propGrid.AppendProperty(itmInit, PropertyIdEnumeration.ButtonEditElement1, "Edit Patterns", Me, "EditPatterns", "")
             itm.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
             itm.Property.ImageIndex = 0
             itm.Property.Tag = PropertyTagEnumeration.Refresh

@@ -107,7 +107,7 @@ Namespace Algebra
                 '***
                 '*** Add properties to property grid
                 '***
-                writableCollectionKeepExpanded = .AppendProperty(readOnlyCollection, 12, "Select Problems", Me, "SelectProblems", "")
+                writableCollectionKeepExpanded = .AppendProperty(readOnlyCollection, PropertyIdEnumeration.ButtonEditElement1, "Select Problems", Me, "SelectProblems", "")
                 writableCollectionKeepExpanded.Property.Feel = .GetRegisteredFeel("editbutton")
                 writableCollectionKeepExpanded.Property.ImageIndex = 0
                 writableCollectionKeepExpanded.Property.Tag = PropertyTagEnumeration.Refresh

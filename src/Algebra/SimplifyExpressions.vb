@@ -193,7 +193,7 @@ Namespace Algebra
             Dim ptyEnumLast As PropertyEnumerator = Nothing
 
             ptyEnumFirst = Me.GetInitialProperties(propGrid)
-            ptyEnumLast = propGrid.AppendProperty(ptyEnumFirst, 12, "Select Patterns", Me,
+            ptyEnumLast = propGrid.AppendProperty(ptyEnumFirst, PropertyIdEnumeration.ButtonEditElement1, "Select Patterns", Me,
                                                   "SelectPatterns", "")
             ptyEnumLast.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
             ptyEnumLast.Property.ImageIndex = 0

@@ -459,7 +459,7 @@ Public Class PlotLines
         thisProperty.Property.Tag = PropertyTagEnumeration.Refresh
         thisProperty.Property.Comment = "Determines whether labels for the x/y axes are shown on the grid."
 
-        thisProperty = propGrid.AppendProperty(thisSubCategory, 12, "Grid Labels Font", Me, "EditGridFont", "")
+        thisProperty = propGrid.AppendProperty(thisSubCategory, PropertyIdEnumeration.ButtonEditElement1, "Grid Labels Font", Me, "EditGridFont", "")
         thisProperty.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
         thisProperty.Property.Tag = PropertyTagEnumeration.Refresh
         thisProperty.Property.Comment = "The font used to display the point labels and coordinates on the grid. Press the ellipsis button to display the font selection dialog. Maximum font size is 144 points."

@@ -271,7 +271,7 @@ Public Class RectangularCoordinates : Inherits DocData.ExerciseSet
 
       ' Binds the text property, not GridFont, so typed input goes through the parsing and
       ' fallback in EditGridFont.
-      propEnumTable = propGrid.AppendProperty(propEnumGrid, 12, "Grid Labels Font", Me, "EditGridFont", "")
+      propEnumTable = propGrid.AppendProperty(propEnumGrid, PropertyIdEnumeration.ButtonEditElement1, "Grid Labels Font", Me, "EditGridFont", "")
       propEnumTable.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
       propEnumTable.Property.Tag = PropertyTagEnumeration.Refresh
       propEnumTable.Property.Comment = "The font used to display the point labels and coordinates on the grid. Press the ellipsis button to display the font selection dialog. Maximum font size is 144 points."

@@ -290,7 +290,7 @@ Public Class SingleRectangularCoordinates : Inherits ExerciseSet
         childPropItem.Property.Tag = PropertyTagEnumeration.Refresh
         childPropItem.Property.Comment = "Determines whether labels for the x/y axes are shown on the grid."
 
-        childPropItem = propGrid.AppendProperty(subCategoryItem, 12, "Grid Labels Font", Me, "EditGridFont", "")
+        childPropItem = propGrid.AppendProperty(subCategoryItem, PropertyIdEnumeration.ButtonEditElement1, "Grid Labels Font", Me, "EditGridFont", "")
         childPropItem.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
         childPropItem.Property.Tag = PropertyTagEnumeration.Refresh
         childPropItem.Property.Comment = "The font used to display the point labels and coordinates on the grid. Press the ellipsis button to display the font selection dialog. Maximum font size is 144 points."

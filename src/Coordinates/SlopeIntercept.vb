@@ -185,7 +185,7 @@ Public Property AxesLineColor() As Color
         p2.Property.Tag = PropertyTagEnumeration.Refresh
         p2.Property.Comment = "Determines whether labels for the x/y axes are shown on the grid."
 
-        p2 = propGrid.AppendProperty(p1, 12, "Grid Labels Font", Me, "EditGridFont", "")
+        p2 = propGrid.AppendProperty(p1, PropertyIdEnumeration.ButtonEditElement1, "Grid Labels Font", Me, "EditGridFont", "")
         p2.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
         p2.Property.Tag = PropertyTagEnumeration.Refresh
         p2.Property.Comment =

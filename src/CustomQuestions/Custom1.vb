@@ -121,7 +121,7 @@ Namespace CustomQuestions
             propEnum = GetInitialProperties(propGrid)
 
             'edit custom questions
-            newEnum = propGrid.AppendProperty(propEnum, 12, "Edit Custom Questions", Me, "CustomQuestionsEditor", String.Empty)
+            newEnum = propGrid.AppendProperty(propEnum, PropertyIdEnumeration.ButtonEditElement1, "Edit Custom Questions", Me, "CustomQuestionsEditor", String.Empty)
             newEnum.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
             newEnum.Property.ImageIndex = 0
             newEnum.Property.Tag = PropertyTagEnumeration.Refresh

@@ -32,7 +32,7 @@ Namespace Fractions
             'Get Initial Properites
             Dim pc As VisualHint.SmartPropertyGrid.PropertyEnumerator = GetInitialProperties(propGrid)
             'Edit Patterns Property
-            Dim subProp As VisualHint.SmartPropertyGrid.PropertyEnumerator = propGrid.AppendProperty(pc, 12, "Edit Patterns", Me, "EditPatterns", String.Empty)
+            Dim subProp As VisualHint.SmartPropertyGrid.PropertyEnumerator = propGrid.AppendProperty(pc, Enumerations.PropertyIdEnumeration.ButtonEditElement1, "Edit Patterns", Me, "EditPatterns", String.Empty)
             subProp.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
             subProp.Property.ImageIndex = 0
             subProp.Property.Tag = Enumerations.PropertyTagEnumeration.Refresh

@@ -104,7 +104,7 @@ Public Class Polygons
         ' polygon selection draws new questions, and a size change only redoes the layout.
         pe.Property.Tag = PropertyTagEnumeration.ExerciseSetUpdate
 
-        pe = propGrid.AppendProperty(e, 12, "Polygons", Me, "SelectPolygonItems", "")
+        pe = propGrid.AppendProperty(e, PropertyIdEnumeration.ButtonEditElement1, "Polygons", Me, "SelectPolygonItems", "")
         pe.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
         pe.Property.ImageIndex = 0
         pe.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate

@@ -248,7 +248,7 @@ Public Class BarGraphs
 
         peg = propGrid.AppendSubCategory(pec, 1, "Graph Data")
 
-        pe = propGrid.AppendProperty(peg, 12, "Edit Data Labels", Me, "EditDataItems", "")
+        pe = propGrid.AppendProperty(peg, Enumerations.PropertyIdEnumeration.ButtonEditElement1, "Edit Data Labels", Me, "EditDataItems", "")
         pe.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
         pe.Property.ImageIndex = 0
         pe.Property.Tag = Enumerations.PropertyTagEnumeration.Refresh

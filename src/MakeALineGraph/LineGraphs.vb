@@ -213,7 +213,7 @@ Namespace MakeALineGraph
             Dim curEnumerator As PropertyEnumerator = GetInitialProperties(propGrid)
 
             subCatD = propGrid.AppendSubCategory(curEnumerator, 1, "Graph Data")
-            prpD = propGrid.AppendProperty(subCatD, 12, "Edit Data Labels", Me, "EditDataItems", String.Empty)
+            prpD = propGrid.AppendProperty(subCatD, PropertyIdEnumeration.ButtonEditElement1, "Edit Data Labels", Me, "EditDataItems", String.Empty)
             prpD.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
             prpD.Property.ImageIndex = 0
             prpD.Property.Tag = PropertyTagEnumeration.Refresh
