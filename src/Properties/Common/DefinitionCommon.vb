@@ -137,7 +137,7 @@ Namespace Properties.Common
             myEnum.Property.Tag = PropertyTagEnumeration.Refresh
             myEnum.Property.Comment = "Sets the spacing between rows of exercises in 100ths of an inch (25 = 1/4 inch, 40 = 1 cm). Valid range: 0 to 300."
 
-            myEnum = propGrid.AppendProperty(myCategoryEnum, 9, "Font", Me, "EditMyFont", "")
+            myEnum = propGrid.AppendProperty(myCategoryEnum, PropertyIdEnumeration.ButtonEditQuestionsFont, "Font", Me, "EditMyFont", "")
             myEnum.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
             myEnum.Property.Tag = PropertyTagEnumeration.Refresh
             myEnum.Property.Comment = "The font used to display the exercises. Press the ellipsis button to display the font selection dialog. Maximum font size is 144 points."
@@ -315,7 +315,7 @@ Namespace Properties.Common
             myEnum.Property.Tag = PropertyTagEnumeration.Refresh
             myEnum.Property.Comment = "Number by row or by column."
 
-            myEnum = propGrid.AppendProperty(myCategoryEnum, 8, "Font", Me, "EditMyFont", "")
+            myEnum = propGrid.AppendProperty(myCategoryEnum, PropertyIdEnumeration.ButtonEditNumberingFont, "Font", Me, "EditMyFont", "")
             myEnum.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
             myEnum.Property.Tag = PropertyTagEnumeration.Refresh
             myEnum.Property.Comment = "The font used to display the numbering. Press the ellipsis button to display the font selection dialog. Maximum font size is 144 points."
