@@ -146,7 +146,7 @@ Public Class HeaderProperties
         myENumerator3.Property.Comment = "Determines whether the picture is displayed in the header."
 
         ' Picture filename
-        myENumerator3 = propGrid.AppendProperty(myENumerator, 12, "Picture", Picture, "ImageFileName", "")
+        myENumerator3 = propGrid.AppendProperty(myENumerator, PropertyIdEnumeration.ButtonEditElement1, "Picture", Picture, "ImageFileName", "")
         myENumerator3.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
         myENumerator3.Property.Tag = PropertyTagEnumeration.Refresh
         myENumerator3.Property.Comment = "To select or modify a picture, click the ellipsis button to display the Picture Editor."
@@ -472,7 +472,7 @@ Public Class PictureProperties
         myENumerator3.Property.Comment = "Determines whether the picture is displayed in the header."
 
         ' Picture filename
-        myENumerator3 = propGrid.AppendProperty(myENumerator, 12, "Picture", Me, "ImageFileName", "")
+        myENumerator3 = propGrid.AppendProperty(myENumerator, PropertyIdEnumeration.ButtonEditElement1, "Picture", Me, "ImageFileName", "")
         myENumerator3.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
         myENumerator3.Property.Tag = PropertyTagEnumeration.Refresh
         myENumerator3.Property.Comment = "To select or modify a picture, click the ellipsis button to display the Picture Editor."

@@ -195,7 +195,7 @@ Public Class FieldProperties
 
         ' The font row edits the text form EditFieldFont through an edit button, not the Font
         ' object.
-        myProp = propGrid.AppendProperty(parent, 12, "Font", Me, "EditFieldFont", "")
+        myProp = propGrid.AppendProperty(parent, Enumerations.PropertyIdEnumeration.ButtonEditElement1, "Font", Me, "EditFieldFont", "")
         myProp.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
         myProp.Property.Tag = Enumerations.PropertyTagEnumeration.Refresh
         myProp.Property.Comment = "The font used to display the fields. Press the ellipsis button to display the font selection dialog. Maximum font size is 99 points."

@@ -189,7 +189,7 @@ Public Class FooterProperties
         childEnumerator.Property.Value.Look = New PropertyCheckboxLook
         childEnumerator.Property.Tag = PropertyTagEnumeration.Refresh
         childEnumerator.Property.Comment = "Determines whether the picture is displayed in the footer."
-        childEnumerator = propGrid.AppendProperty(enumerator, 12, "Picture", Me.Picture, "ImageFileName", String.Empty)
+        childEnumerator = propGrid.AppendProperty(enumerator, PropertyIdEnumeration.ButtonEditElement1, "Picture", Me.Picture, "ImageFileName", String.Empty)
         childEnumerator.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
         childEnumerator.Property.Tag = PropertyTagEnumeration.Refresh
         childEnumerator.Property.Comment = "To select or modify a picture, click the ellipsis button to display the Picture Editor."
