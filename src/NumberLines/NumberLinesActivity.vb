@@ -136,7 +136,7 @@ Public MustInherit Class NumberLinesActivity
         p2.Property.Comment = "The color of the number lines. Press the ellipsis button to display the color selection dialog."
         p2.Property.Tag = PropertyTagEnumeration.Refresh
 
-        p2 = propGrid.AppendProperty(p1, 13, "Line Labels Font", Me, "EditLineFont", "")
+        p2 = propGrid.AppendProperty(p1, PropertyIdEnumeration.ButtonEditElement1, "Line Labels Font", Me, "EditLineFont", "")
         p2.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
         p2.Property.Comment = "The font of the values on the number lines. Press the ellipsis button to display the font selection dialog."
         p2.Property.Tag = PropertyTagEnumeration.Refresh

@@ -63,6 +63,9 @@ Public Class EnumerationsGridTests
 
         document.AddDesignElement("Text Block")
         Assert.Equal("FormFontDialog", DialogOfButton(document, "Font"))
+
+        document = NewDocumentWith("Number Lines - Decimals")
+        Assert.Equal("FormFontDialog", DialogOfButton(document, "Line Labels Font"))
     End Sub
 
     <Fact>
