@@ -624,7 +624,7 @@ Namespace DocData
 
 #End Region
 
-#Region " GetPrpperties "
+#Region " GetProperties "
 
         Public Sub GetProperties(ByVal propGrid As PropertyGrid, ByVal categoryEnum As PropertyEnumerator)
             If propGrid Is Nothing Then Throw New ArgumentNullException(NameOf(propGrid))
@@ -885,7 +885,7 @@ Namespace DocData
             End Set
         End Property
 
-#Region " GetPrpperties "
+#Region " GetProperties "
 
         Public Sub GetProperties(ByVal propGrid As PropertyGrid, ByVal categoryEnum As PropertyEnumerator)
             If propGrid Is Nothing Then Throw New ArgumentNullException(NameOf(propGrid))
