@@ -367,13 +367,13 @@ Module WordProblemsUtilities
         ' The match on "male" is exact and case-sensitive. Any other gender value, including
         ' Nothing, takes the female branch.
         If gender = "male" Then
-            s = Regex.Replace(s, "her", "him", regexRules)
-            s = Regex.Replace(s, "she", "he", regexRules)
-            s = Regex.Replace(s, "her's", "his", regexRules)
+            s = Regex.Replace(s, "\bher's\b", "his", regexRules)
+            s = Regex.Replace(s, "\bher\b", "him", regexRules)
+            s = Regex.Replace(s, "\bshe\b", "he", regexRules)
         Else
-            s = Regex.Replace(s, "him", "her", regexRules)
-            s = Regex.Replace(s, "he", "she", regexRules)
-            s = Regex.Replace(s, "his", "her's", regexRules)
+            s = Regex.Replace(s, "\bhim\b", "her", regexRules)
+            s = Regex.Replace(s, "\bhe\b", "she", regexRules)
+            s = Regex.Replace(s, "\bhis\b", "her's", regexRules)
         End If
         Return s
     End Function

@@ -161,4 +161,10 @@ Public Class WordProblemActivitiesTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub PronounSwapsChangeWholeWordsAndTheMalePossessive()
+        Assert.Equal("then he gave his to the other.", CustomWordProblems.WordProblemsUtilities.UpdatePronounGender("then she gave her's to the other.", "male"))
+        Assert.Equal("then she told her her's name there.", CustomWordProblems.WordProblemsUtilities.UpdatePronounGender("then he told him his name there.", "female"))
+    End Sub
+
 End Class
