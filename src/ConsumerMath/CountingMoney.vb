@@ -165,7 +165,7 @@ Public Class CountingMoney
         root = GetInitialProperties(propGrid)
 
         ' The edit button carries the generate tag because EditElement1 regenerates exercises
-        ' after the editor closes.
+        ' after the editor closes with OK.
         item = propGrid.AppendProperty(root, Enumerations.PropertyIdEnumeration.ButtonEditElement1, "Edit Currency Collection", Me, "CollectionEditor", "")
         item.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
         item.Property.ImageIndex = 0
@@ -724,12 +724,10 @@ Public Class CountingMoney
             If result = DialogResult.OK Then
                 _myCurrencyCollection = CType(editor.MyCurrencyCollection.Clone, TCollection(Of CurrencyUnit))
                 m_filePath = editor.FilePath
+                Me.ExerciseSetGenerate()
             End If
-            ' This runs whether the dialog returned OK or not, so exercises are regenerated even
-            ' after Cancel.
-            Me.ExerciseSetGenerate()
 
-            Return True
+            Return result = DialogResult.OK
         End Using
     End Function
 

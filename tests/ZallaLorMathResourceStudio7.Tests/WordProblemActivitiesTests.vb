@@ -6,6 +6,7 @@ Imports ZallaLor.MathResourceStudio7.DocData
 ''' the template tags pick the unknown, and a written set reads back with its problems.
 ''' </summary>
 Public Class WordProblemActivitiesTests
+    Inherits DialogAnsweringTests
 
     ''' <summary>Creates the activity by its class name, as the main window does, and generates it.</summary>
     Private Shared Function NewActivity(Of T)(ByVal className As String) As T
@@ -165,6 +166,19 @@ Public Class WordProblemActivitiesTests
     Public Sub PronounSwapsChangeWholeWordsAndTheMalePossessive()
         Assert.Equal("then he gave his to the other.", CustomWordProblems.WordProblemsUtilities.UpdatePronounGender("then she gave her's to the other.", "male"))
         Assert.Equal("then she told her her's name there.", CustomWordProblems.WordProblemsUtilities.UpdatePronounGender("then he told him his name there.", "female"))
+    End Sub
+
+    <Fact>
+    Public Sub CancelInTheCurrencyEditorKeepsTheExercises()
+        Dim paths = Workspace.AppSettings.MyFilePaths
+        Dim saved = paths.CurrentCurrencyCollectionFilePath
+        paths.CurrentCurrencyCollectionFilePath = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Currency Collections", "currency collection USD.xml")
+        Dim counting = NewSet(Of ConsumerMath.CountingMoney)("Counting Money")
+        paths.CurrentCurrencyCollectionFilePath = saved
+        Dim before = counting.ValueSets.Select(Function(v) v.Solution).ToList()
+        Answer("FormCurrencyCollection", DialogResult.Cancel)
+        Assert.False(counting.EditElement1())
+        Assert.Equal(before, counting.ValueSets.Select(Function(v) v.Solution))
     End Sub
 
 End Class
