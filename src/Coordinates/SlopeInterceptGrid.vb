@@ -402,14 +402,15 @@ Namespace Coordinates
                 ' is converted to page units below.
                 Dim mySlope As Single = m_slope
                 Dim myIntercept As Single = m_intercept
-                ' Both the x and y bounds come from the column count, so the box is ±(columns \ 2)
-                ' grid spacings on each axis. For example, xMax 10 gives 22 columns and midOffset
-                ' 11; with spacing 20 the box runs from -220 to 220, the grid's outer edge
+                ' The x bounds come from the column count and the y bounds from the row count, so
+                ' the box is ±(columns \ 2) and ±(rows \ 2) grid spacings, centred where the axes
+                ' cross. For example, xMax 10 and yMax 5 give 22 columns and 12 rows; with spacing
+                ' 20 the box runs from -220 to 220 across and -120 to 120 up, the grid's outer edge
                 ' including the margin cell.
                 Dim midOffset As Integer = m_columns.Count \ 2
                 ' top to bottom
-                Dim minY As Single = -(midOffset * m_gridSpacing)
-                Dim maxY As Single = (midOffset * m_gridSpacing)
+                Dim minY As Single = -((m_rows.Count \ 2) * m_gridSpacing)
+                Dim maxY As Single = ((m_rows.Count \ 2) * m_gridSpacing)
 
                 ' left to right
                 Dim minX As Single = -(midOffset * m_gridSpacing)

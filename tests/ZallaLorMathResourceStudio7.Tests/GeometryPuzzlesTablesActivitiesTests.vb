@@ -112,4 +112,39 @@ Public Class GeometryPuzzlesTablesActivitiesTests
         Next
     End Sub
 
+    ''' <summary>
+    ''' The answer key of a slope-intercept grid, built, sized, placed and drawn as its exercise does it,
+    ''' is the part of y = slope × x + intercept inside the grid, on a grid whose axes differ.
+    ''' </summary>
+    <Fact>
+    Public Sub SlopeInterceptKeyIsThePartOfItsLineInsideTheGrid()
+        ' x axis maximum, y axis maximum, slope, intercept, and the x range of the line inside the grid
+        For Each c In {({10, 5, 1, 2, -8, 4})}
+            Dim grid As New Coordinates.SlopeInterceptGrid
+            grid.Build(New Coordinates.SlopeInterceptValueSet With {.XAxisMaxValue = c(0), .YAxisMaxValue = c(1), .Slope = c(2), .Intercept = c(3)})
+            ' One unit is 20 page units: the longer side of the grid is divided into gridSize.
+            grid.Refresh(New Font("Arial", 8), Color.Black, Color.Red, 20 * (2 * Math.Max(c(0), c(1)) + 2), True, Color.Silver, Color.DimGray, Color.DimGray, True)
+            grid.SetLocationLeft(40)
+            grid.SetLocationTop(40)
+            Dim centreX As Integer = 40 + 20 * (c(0) + 1), centreY As Integer = 40 + 20 * (c(1) + 1)
+            Dim inkLeft As Integer = Integer.MaxValue, inkRight As Integer = Integer.MinValue
+            Using picture As New Bitmap(600, 600), g As Graphics = Graphics.FromImage(picture), format As New StringFormat
+                g.Clear(Color.White)
+                grid.Draw(g, 0, 0, 1.0F, format, True, False)
+                For x As Integer = 0 To picture.Width - 1
+                    For y As Integer = 0 To picture.Height - 1
+                        Dim p = picture.GetPixel(x, y)
+                        If p.R > 200 AndAlso p.G < 100 AndAlso p.B < 100 Then
+                            Assert.InRange(y, 38, centreY + 20 * (c(1) + 1) + 2)
+                            Assert.InRange(Math.Abs((centreY - y) - (c(2) * (x - centreX) + 20 * c(3))) / Math.Sqrt(2), 0, 2.5)
+                            inkLeft = Math.Min(inkLeft, x) : inkRight = Math.Max(inkRight, x)
+                        End If
+                    Next
+                Next
+            End Using
+            Assert.InRange(inkLeft, centreX + 20 * c(4) - 3, centreX + 20 * c(4) + 3)
+            Assert.InRange(inkRight, centreX + 20 * c(5) - 3, centreX + 20 * c(5) + 3)
+        Next
+    End Sub
+
 End Class
