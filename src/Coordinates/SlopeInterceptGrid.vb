@@ -438,10 +438,10 @@ Namespace Coordinates
 
                     Dim localGridSpacing As Single = maxX * 4
 
-                    ' This scans x from 4 × maxX down to 0, one unit at a time, and the first
+                    ' This scans x from 4 × maxX down to minX, one unit at a time, and the first
                     ' point inside the box becomes the right-hand end. Values above maxX always
-                    ' fail the test. If no x ≥ 0 lands inside, x2 and y2 stay 0.
-                    For i As Single = localGridSpacing To 0 Step -1.0F
+                    ' fail the test. If no point lands inside, x2 and y2 stay 0.
+                    For i As Single = localGridSpacing To minX Step -1.0F
                         ' high point
                         myX = i
                         my = (mySlope * myX) + myIntercept
@@ -459,9 +459,9 @@ Namespace Coordinates
 
 
                     localGridSpacing = -(maxX * 4)
-                    ' This mirrors the scan over x ≤ 0 to find the low end. If no point lands
-                    ' inside, x1 and y1 stay 0.
-                    For i As Single = localGridSpacing To 0 Step 1.0F
+                    ' This mirrors the scan, from -4 × maxX up to maxX, to find the low end. If no
+                    ' point lands inside, x1 and y1 stay 0.
+                    For i As Single = localGridSpacing To maxX Step 1.0F
                         ' low point
                         myX = i
                         my = (mySlope * myX) + myIntercept

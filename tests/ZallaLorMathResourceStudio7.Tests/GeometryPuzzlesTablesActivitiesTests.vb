@@ -114,12 +114,13 @@ Public Class GeometryPuzzlesTablesActivitiesTests
 
     ''' <summary>
     ''' The answer key of a slope-intercept grid, built, sized, placed and drawn as its exercise does it,
-    ''' is the part of y = slope × x + intercept inside the grid, on a grid whose axes differ.
+    ''' is the part of y = slope × x + intercept inside the grid: on a grid whose axes differ, and for a
+    ''' line that leaves the grid through its top on the side of x below zero (rising) or above it (falling).
     ''' </summary>
     <Fact>
     Public Sub SlopeInterceptKeyIsThePartOfItsLineInsideTheGrid()
         ' x axis maximum, y axis maximum, slope, intercept, and the x range of the line inside the grid
-        For Each c In {({10, 5, 1, 2, -8, 4})}
+        For Each c In {({10, 5, 1, 2, -8, 4}), ({7, 7, 1, 9, -8, -1}), ({7, 7, -1, 9, 1, 8})}
             Dim grid As New Coordinates.SlopeInterceptGrid
             grid.Build(New Coordinates.SlopeInterceptValueSet With {.XAxisMaxValue = c(0), .YAxisMaxValue = c(1), .Slope = c(2), .Intercept = c(3)})
             ' One unit is 20 page units: the longer side of the grid is divided into gridSize.
