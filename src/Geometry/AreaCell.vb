@@ -160,6 +160,8 @@ Public Class ShapeLine
         Dim copy As ShapeLine
 
         copy = DirectCast(MemberwiseClone(), ShapeLine)
+        copy.Line = DirectCast(Line.Clone(), XLine)
+        copy.Label = DirectCast(Label.Clone(), XFractionLabel)
 
         Return copy
     End Function

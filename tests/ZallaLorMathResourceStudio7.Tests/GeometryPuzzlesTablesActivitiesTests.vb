@@ -148,4 +148,17 @@ Public Class GeometryPuzzlesTablesActivitiesTests
         Next
     End Sub
 
+    ''' <summary>A copy made by Clone is moved and restyled on its own, leaving the original where it was.</summary>
+    <Fact>
+    Public Sub ClonesMoveAndRestyleApartFromTheirOriginals()
+        Dim shapeLine As New ShapeLine
+        Dim shapeCopy = DirectCast(shapeLine.Clone(), ShapeLine)
+        shapeCopy.Line.AdjustLocationLeft(15)
+        shapeCopy.Label.AdjustLocationLeft(15)
+        shapeCopy.Label.Color = Color.Red
+        Assert.Equal(0.0F, shapeLine.Line.X1)
+        Assert.Equal(0, shapeLine.Label.Left)
+        Assert.NotEqual(Color.Red, shapeLine.Label.Color)
+    End Sub
+
 End Class
