@@ -234,11 +234,15 @@ Namespace Items
         End Sub
 
         ''' <summary>
-        ''' This is a shallow copy: tick and label collections are shared, so moving the clone also
-        ''' moves the original's ticks and labels.
+        ''' The tick and label collections are copied, so moving the clone leaves the original's
+        ''' ticks and labels where they are.
         ''' </summary>
         Public Overrides Function Clone() As Object
-            Return Me.MemberwiseClone()
+            Dim copy As FractionLineItem = DirectCast(Me.MemberwiseClone, FractionLineItem)
+            copy.UnitLabels = DirectCast(UnitLabels.Clone, XLabelCollection)
+            copy.UnitLines = DirectCast(UnitLines.Clone, XLineCollection)
+            copy.FractionLines = DirectCast(FractionLines.Clone, XLineCollection)
+            Return copy
         End Function
 
         Overrides Sub Draw(ByVal myGraphics As Drawing.Graphics, ByVal offsetLeft As Integer, ByVal offsetTop As Integer, _

@@ -159,6 +159,30 @@ Public Class GeometryPuzzlesTablesActivitiesTests
         Assert.Equal(0.0F, shapeLine.Line.X1)
         Assert.Equal(0, shapeLine.Label.Left)
         Assert.NotEqual(Color.Red, shapeLine.Label.Color)
+
+        ' A fraction line as the Fraction Line element sets it up: 2 units in fifths, numbered.
+        Dim fractionLine As New Items.FractionLineItem(Color.Black, Color.Black, 400, 1)
+        fractionLine.Setup(0, 0, 2, 0, 5, True, New Font("Arial", 10))
+        Dim drawn = DrawnInk(fractionLine)
+        Dim lineCopy = DirectCast(fractionLine.Clone(), Items.FractionLineItem)
+        lineCopy.AdjustLocationLeft(30)
+        lineCopy.AdjustLocationTop(40)
+        Assert.Equal(drawn, DrawnInk(fractionLine))
     End Sub
+
+    ''' <summary>The points an item inks when drawn on a white page at zoom 1.</summary>
+    Private Shared Function DrawnInk(item As Items.Item) As List(Of Point)
+        Dim ink As New List(Of Point)
+        Using picture As New Bitmap(500, 120), g As Graphics = Graphics.FromImage(picture), format As New StringFormat
+            g.Clear(Color.White)
+            item.Draw(g, 0, 0, 1.0F, format, False, False)
+            For x As Integer = 0 To picture.Width - 1
+                For y As Integer = 0 To picture.Height - 1
+                    If picture.GetPixel(x, y).GetBrightness() < 0.5F Then ink.Add(New Point(x, y))
+                Next
+            Next
+        End Using
+        Return ink
+    End Function
 
 End Class
