@@ -28,7 +28,9 @@ Namespace FractionWordProblems
         End Sub
 
         Public Function Clone() As Object Implements ICloneable.Clone
-            Return MyBase.MemberwiseClone()
+            Dim copy As FractionsSubtraction = DirectCast(MyBase.MemberwiseClone(), FractionsSubtraction)
+            copy._cardinalNumbers = DirectCast(_cardinalNumbers.Clone(), FractionsCardinalNumberProperties)
+            Return copy
         End Function
 
 #End Region

@@ -92,6 +92,21 @@ Public Class FractionsAlgebraActivitiesTests
                      opened.FractionGroups.Select(Function(g) g.Fractions(0).ToString() & ":" & g.Fractions(1).ToString()))
     End Sub
 
+    ''' <summary>Copy and Paste After, then the pasted set's cardinal range is changed: the original keeps its own.</summary>
+    <Theory>
+    <InlineData("Fractions Subtraction", "Minuend")>
+    Public Sub APastedSetKeepsItsOwnCardinalNumbers(listName As String, operand As String)
+        AddActivity(listName)
+        Dim document As UDocumentView = ZallaLor.MathResourceStudio7.My.MyProject.Forms.FormWorkspace.ActiveDocument
+        Dim original As Object = document.AcquireActiveDataSection().AcquireActiveDataElement()
+        document.PasteObject(document.CopyActiveObject(), Enumerations.PastePositionEnumeration.PasteAfter)
+        Dim pasted As Object = document.AcquireActiveDataSection().AcquireActiveDataElement()
+        Assert.NotSame(original, pasted)
+        Dim range As Integer = CallByName(original, operand, CallType.Get).CardinalNumbers.RangeHigh
+        CallByName(pasted, operand, CallType.Get).CardinalNumbers.RangeHigh = range + 10
+        Assert.Equal(range, CallByName(original, operand, CallType.Get).CardinalNumbers.RangeHigh)
+    End Sub
+
     <Fact>
     Public Sub PercentDecimalsAnswersAreTheHundredths()
         Dim activity = DirectCast(AddActivity("Percent and Decimals"), PercentDecimals)
