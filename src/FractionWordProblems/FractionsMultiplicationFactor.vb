@@ -19,8 +19,10 @@ Namespace FractionWordProblems
 
 		Public Function Clone() As Object Implements ICloneable.Clone
 			' MemberwiseClone copies the strings and flags. CardinalNumbers is a reference, so the
-			' copy and the original share one instance.
-			Return Me.MemberwiseClone()
+			' copy is given its own instance.
+			Dim copy As FractionsMultiplicationFactor = DirectCast(Me.MemberwiseClone(), FractionsMultiplicationFactor)
+			copy._cardinalNumbers = DirectCast(Me._cardinalNumbers.Clone(), FractionsCardinalNumberProperties)
+			Return copy
 		End Function
 
 		''' <summary>

@@ -95,6 +95,7 @@ Public Class FractionsAlgebraActivitiesTests
     ''' <summary>Copy and Paste After, then the pasted set's cardinal range is changed: the original keeps its own.</summary>
     <Theory>
     <InlineData("Fractions Subtraction", "Minuend")>
+    <InlineData("Fractions Multiplication", "Factor1")>
     Public Sub APastedSetKeepsItsOwnCardinalNumbers(listName As String, operand As String)
         AddActivity(listName)
         Dim document As UDocumentView = ZallaLor.MathResourceStudio7.My.MyProject.Forms.FormWorkspace.ActiveDocument
