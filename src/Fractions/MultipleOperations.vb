@@ -556,10 +556,13 @@ Namespace Fractions
 
 #Region "Cloning and Disposal"
         Public Overrides Function Clone() As Object
-            ' MemberwiseClone shares the collections, so both are replaced with their own clones.
+            ' MemberwiseClone shares the collections and the fraction settings, so each is replaced
+            ' with its own clone.
             Dim copy As MultipleOperations = DirectCast(MemberwiseClone(), MultipleOperations)
             copy._expressions = DirectCast(Expressions.Clone, MyCollections.TCollection(Of MultipleOperationsExpression))
             copy._patterns = DirectCast(Patterns.Clone, MyCollections.TCollection(Of PatternItem))
+            copy.FractionProperties1 = DirectCast(FractionProperties1.Clone, MultipleOpsFraction)
+            copy.FractionProperties2 = DirectCast(FractionProperties2.Clone, MultipleOpsFraction)
             copy = DirectCast(Clone(copy), MultipleOperations)
             Return copy
         End Function

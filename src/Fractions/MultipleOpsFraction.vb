@@ -35,9 +35,10 @@ Namespace Fractions
 
         Public Function Clone() As Object Implements System.ICloneable.Clone
 
-            ' The copy and this object share the same CardinalNumbers instance. The other
-            ' properties are value types or strings.
+            ' The copy gets its own CardinalNumbers instance. The other properties are value types
+            ' or strings.
             Dim copy As MultipleOpsFraction = CType(MemberwiseClone(), MultipleOpsFraction)
+            copy.CardinalNumbers = CType(CardinalNumbers.Clone(), MultipleOpsCardinalNumberProperties)
 
             Return copy
 

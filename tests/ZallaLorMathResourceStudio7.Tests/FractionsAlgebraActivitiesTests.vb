@@ -96,6 +96,7 @@ Public Class FractionsAlgebraActivitiesTests
     <Theory>
     <InlineData("Fractions Subtraction", "Minuend")>
     <InlineData("Fractions Multiplication", "Factor1")>
+    <InlineData("Fractions: Multiple Operations", "FractionProperties1")>
     Public Sub APastedSetKeepsItsOwnCardinalNumbers(listName As String, operand As String)
         AddActivity(listName)
         Dim document As UDocumentView = ZallaLor.MathResourceStudio7.My.MyProject.Forms.FormWorkspace.ActiveDocument
