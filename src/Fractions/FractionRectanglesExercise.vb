@@ -470,8 +470,8 @@ Public Class FractionRectanglesExercise
     End Function
 
     ''' <summary>
-    ''' ValueSet is not replaced, so the clone and the original share one value set, and an edit to
-    ''' either changes both.
+    ''' ValueSet is replaced with its own clone, so an edit to the clone leaves the original's value
+    ''' set as it was.
     ''' </summary>
     Public Overrides Function Clone() As Object
 
@@ -488,6 +488,7 @@ Public Class FractionRectanglesExercise
         myClone.m_labels = DirectCast(m_labels.Clone, XLabelCollection)
         myClone.m_lines = DirectCast(m_lines.Clone, XLineCollection)
         myClone.ExerciseNumber = DirectCast(ExerciseNumber.Clone, XLabel)
+        myClone.ValueSet = DirectCast(ValueSet.Clone, FractionRectanglesValueSet)
 
         Return myClone
 

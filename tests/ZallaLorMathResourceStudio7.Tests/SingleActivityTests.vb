@@ -272,6 +272,24 @@ Public Class SingleActivityTests
     End Sub
 
     <Fact>
+    Public Sub EditingAPastedRectanglesSetLeavesTheOriginalsFraction()
+        Dim document = NewDocumentWith("Fraction Identification - Rectangles")
+        Dim original = ActiveSet(Of FractionRectangles)(document)
+        Dim fraction = original.ValueSets(0).Fraction.ToString()
+        document.PasteObject(document.CopyActiveObject(), Enumerations.PastePositionEnumeration.PasteAfter)
+        Dim pasted = ActiveSet(Of FractionRectangles)(document)
+        Assert.NotSame(original, pasted)
+        Answer("FractionRectanglesEditor", Sub(f)
+                                               Dim editor = DirectCast(f, FractionRectanglesEditor)
+                                               editor.txtNum1.Text = "1"
+                                               editor.txtDen1.Text = If(fraction = "1/7", "9", "7")
+                                               f.DialogResult = DialogResult.OK
+                                           End Sub)
+        Assert.True(pasted.EditItem(pasted.Items(0)))
+        Assert.Equal(fraction, original.ValueSets(0).Fraction.ToString())
+    End Sub
+
+    <Fact>
     Public Sub PercentDecimalsEditorRefusesADenominatorOfZeros()
         Dim activity = NewSet(Of PercentDecimals)("Percent and Decimals")
         Dim percent = activity.ValueSets(0).Percent
