@@ -126,8 +126,10 @@ Public Class FractionsAdditionAddend1
 #Region " Public Interface "
 
     Public Function Clone() As Object Implements System.ICloneable.Clone
-        ' MemberwiseClone is shallow, so the copy shares this instance's CardinalNumbers object.
-        Return Me.MemberwiseClone
+        ' MemberwiseClone is shallow, so the copy is given its own CardinalNumbers object.
+        Dim copy As FractionsAdditionAddend1 = CType(Me.MemberwiseClone, FractionsAdditionAddend1)
+        copy._cardinalNumbers = CType(_cardinalNumbers.Clone, FractionsCardinalNumberProperties)
+        Return copy
     End Function
 
     <Browsable(True)> _
@@ -243,7 +245,9 @@ Public Class FractionsAdditionAddend2
 #Region " Public Interface "
 
     Public Function Clone() As Object Implements System.ICloneable.Clone
-        Return Me.MemberwiseClone
+        Dim copy As FractionsAdditionAddend2 = CType(Me.MemberwiseClone, FractionsAdditionAddend2)
+        copy._cardinalNumbers = CType(_cardinalNumbers.Clone, FractionsCardinalNumberProperties)
+        Return copy
     End Function
 
     <Browsable(True)> _

@@ -17,12 +17,13 @@ Public Class FractionsDivisionProperties
 
 #Region "Public Functions"
   ''' <summary>
-  ''' MemberwiseClone copies the reference in _cardinalNumbers, so the copy and this instance share
-  ''' one FractionsCardinalNumberProperties object, and edits to its settings show in both.
+  ''' MemberwiseClone copies the reference in _cardinalNumbers, so the copy is given its own
+  ''' FractionsCardinalNumberProperties object.
   ''' </summary>
   Public Function Clone() As Object Implements System.ICloneable.Clone
     ' Perform a member by member shallow copy
     Dim c As FractionsDivisionProperties = DirectCast(MyBase.MemberwiseClone, FractionsDivisionProperties)
+    c._cardinalNumbers = DirectCast(_cardinalNumbers.Clone, FractionsCardinalNumberProperties)
 
     ' Return the copy.  The caller takes full ownership.
     Return c

@@ -11,11 +11,13 @@ Public Class FractionsAdditionAddend
     End Sub
 
     ''' <summary>
-    ''' MemberwiseClone is shallow, so the clone shares the same CardinalNumbers object with the
-    ''' original.
+    ''' The clone gets its own CardinalNumbers object, so an edit to either leaves the other as it
+    ''' was.
     ''' </summary>
     Public Function Clone() As Object Implements System.ICloneable.Clone
-        Return Me.MemberwiseClone()
+        Dim copy As FractionsAdditionAddend = DirectCast(Me.MemberwiseClone(), FractionsAdditionAddend)
+        copy.CardinalNumbers = DirectCast(CardinalNumbers.Clone(), FractionsCardinalNumberProperties)
+        Return copy
     End Function
 
 #Region "Properties"

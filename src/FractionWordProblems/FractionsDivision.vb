@@ -30,10 +30,10 @@ Public Class FractionsDivision
     Public Function Clone() As Object Implements ICloneable.Clone
         Dim result As FractionsDivision
 
-        ' MemberwiseClone copies fields shallowly, so the clone shares this object's
-        ' CardinalNumbers instance, and changes made through either object's CardinalNumbers show
-        ' in both.
+        ' MemberwiseClone copies fields shallowly, so the clone is given its own CardinalNumbers
+        ' instance.
         result = CType(Me.MemberwiseClone, FractionsDivision)
+        result._cardinalNumbers = CType(_cardinalNumbers.Clone, FractionsCardinalNumberProperties)
         Return result
     End Function
 

@@ -97,6 +97,11 @@ Public Class FractionsAlgebraActivitiesTests
     <InlineData("Fractions Subtraction", "Minuend")>
     <InlineData("Fractions Multiplication", "Factor1")>
     <InlineData("Fractions: Multiple Operations", "FractionProperties1")>
+    <InlineData("Fractions Addition", "Addend1")>
+    <InlineData("Fractions Addition", "Addend2")>
+    <InlineData("Fractions Division", "Dividend")>
+    <InlineData("Word Problems: Fractions Addition", "Addend1")>
+    <InlineData("Word Problems: Fractions Division", "Dividend")>
     Public Sub APastedSetKeepsItsOwnCardinalNumbers(listName As String, operand As String)
         AddActivity(listName)
         Dim document As UDocumentView = ZallaLor.MathResourceStudio7.My.MyProject.Forms.FormWorkspace.ActiveDocument
