@@ -600,7 +600,18 @@ RedrawPage:
         If activeSection Is Nothing Then Return 0
         Dim activeElement As Element = activeSection.AcquireActiveDataElement
         If activeElement Is Nothing Then Return 0
-        Return activeElement.ElementType
+        ' The display sections are built in the order of the data sections. In a two-column
+        ' section an element whose column index is not 0 is placed in the second column.
+        Dim activeDisplaySection As DisplaySection
+        Try
+            activeDisplaySection = DocumentDisplay.Sections(DocumentData.ActiveDataSectionIndex)
+        Catch ex As ArgumentOutOfRangeException
+            Return 0
+        End Try
+        If activeSection.SectionType = SectionTypeEnumeration.TwoColumn AndAlso activeElement.AssignedColumnIndex <> 0 Then
+            Return activeDisplaySection.Columns(1).Width
+        End If
+        Return activeDisplaySection.Columns(0).Width
     End Function
 
     Public Sub EditGlobalFonts()

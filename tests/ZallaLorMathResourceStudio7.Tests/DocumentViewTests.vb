@@ -3,8 +3,8 @@ Imports ZallaLor.MathResourceStudio7.DocData
 Imports ZallaLor.MathResourceStudio7.Enumerations
 
 ''' <summary>
-''' Insert > Save Design Group's dialog after an empty name, and Insert > Cumulative Answer Block
-''' while an empty answer block section is active.
+''' Insert > Save Design Group's dialog after an empty name, Insert > Cumulative Answer Block
+''' while an empty answer block section is active, and the width of the active set's column.
 ''' </summary>
 Public Class DocumentViewTests
     Inherits DialogAnsweringTests
@@ -46,6 +46,20 @@ Public Class DocumentViewTests
         Dim shown = ShownAnswers(document).Select(Function(answer) answer.FormattedValue).ToList()
         Assert.Equal(40, expected.Count)
         Assert.Equal(expected, shown)
+    End Sub
+
+    <Fact>
+    Public Sub TheActiveColumnWidthIsTheWidthOfTheColumnTheActiveSetStandsIn()
+        Dim document = NewDocumentWithBasicAddition()
+        document.AddSection(SectionTypeEnumeration.TwoColumn)
+        Dim section = document.AcquireActiveDataSection()
+        section.ColumnWidth = 30
+        section.ActiveSegmentColumnIndex = 1
+        document.AddExerciseSetElement("Basic Addition", True, True)
+
+        Dim shownColumns = document.DocumentPages.Pages.Cast(Of Page).SelectMany(Function(page) page.SectionSegments.Cast(Of PageSectionSegment)).First(Function(segment) segment.SectionIndex = section.Index).Columns
+        Assert.NotEqual(shownColumns(0).Width, shownColumns(1).Width)
+        Assert.Equal(shownColumns(1).Width, document.AcquireActiveColumnWidth())
     End Sub
 
 End Class
