@@ -100,7 +100,7 @@ Partial Public Class UDocumentView
                     Catch ex As IOException
                         Return False
                     End Try
-                    WriteDesignGroup(fs)
+                    If Not WriteDesignGroup(fs) Then Return False
 
                     Return True
                 Finally
@@ -161,6 +161,7 @@ Partial Public Class UDocumentView
         Catch ex As UnauthorizedAccessException
         Finally
         End Try
+        ' A failed write reaches here and returns the default, False.
     End Function
 
     ''' <summary>

@@ -3,8 +3,9 @@ Imports ZallaLor.MathResourceStudio7.DocData
 Imports ZallaLor.MathResourceStudio7.Enumerations
 
 ''' <summary>
-''' Insert > Save Design Group's dialog after an empty name, Insert > Cumulative Answer Block
-''' while an empty answer block section is active, and the width of the active set's column.
+''' Insert > Save Design Group's dialog after an empty name and on a write that fails, Insert >
+''' Cumulative Answer Block while an empty answer block section is active, and the width of the
+''' active set's column.
 ''' </summary>
 Public Class DocumentViewTests
     Inherits DialogAnsweringTests
@@ -27,6 +28,30 @@ Public Class DocumentViewTests
 
         Assert.True(warned)
         Assert.True(dialog.IsDisposed)
+    End Sub
+
+    <Fact>
+    Public Sub SaveDesignGroupReturnsFalse_WhenTheFileTakesNoData()
+        Workspace.NewDocument()
+        Dim document = Workspace.ActiveDocument
+        document.AddSection(SectionTypeEnumeration.OneColumn)
+        document.AddDesignElement("Title")
+        Dim name = Guid.NewGuid().ToString("N")
+        Dim path = (FileUtilities.AcquireZallaLornologiesDocumentsFolder() & "\Design Objects\" & name & ".dsg").Replace("\"c, IO.Path.DirectorySeparatorChar)
+        IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(path))
+        ' As a full disk: the design group's file is the device that refuses every write.
+        Using ln = Process.Start(New ProcessStartInfo("ln", "-s /dev/full """ & path & """") With {.UseShellExecute = False})
+            ln.WaitForExit()
+        End Using
+        Answer("FormAddDesignObject", Sub(f)
+                                          DirectCast(f, FormAddDesignObject).TextBoxName.Text = name
+                                          f.DialogResult = DialogResult.OK
+                                      End Sub)
+        Try
+            Assert.False(document.SaveDesignGroup())
+        Finally
+            IO.File.Delete(path)
+        End Try
     End Sub
 
     <Fact>
