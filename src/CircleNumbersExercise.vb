@@ -326,6 +326,13 @@ Public Class CircleNumbersExercise
         Dim numberToAddToList As Decimal
         Dim userClickedOK As DialogResult
 
+        ' The dialog has one box per number for up to six numbers; an exercise with more is not
+        ' edited, so none of its numbers is lost.
+        If m_valueSet.Numbers.Count > dlg.TextBoxArray.Length Then
+            Utilities.ShowNoEditorMessage()
+            Return False
+        End If
+
         For loopCounter As Integer = 0 To m_valueSet.Numbers.Count - 1
             ' CStr and the later CDec both use the current culture, so the text round-trips in
             ' that culture.

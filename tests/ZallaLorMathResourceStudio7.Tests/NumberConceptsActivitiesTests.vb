@@ -6,6 +6,7 @@ Imports ZallaLor.MathResourceStudio7.NumberLines
 ''' Number concept and number line activities added to a document as the main window adds them.
 ''' </summary>
 Public Class NumberConceptsActivitiesTests
+    Inherits DialogAnsweringTests
 
     Private Shared Function AddSet(listName As String) As UDocumentView
         Dim workspace As FormWorkspace = ZallaLor.MathResourceStudio7.My.MyProject.Forms.FormWorkspace
@@ -98,6 +99,19 @@ Public Class NumberConceptsActivitiesTests
         Next
         Dim shown = Function(s As NumberLinesFractions) s.ValueSets.SelectMany(Function(v) v.Points.Select(Function(p) p.Value.ToString())).ToList()
         Assert.Equal(shown(lines), shown(Reopen(Of NumberLinesFractions)()))
+    End Sub
+
+    <Fact>
+    Public Sub CircleTheNumbersWithEightNumbersIsNotEditedAndKeepsThem()
+        Dim circle = NewSet(Of CircleNumbers)("Circle the Numbers")
+        circle.NumbersPerExercise = 8
+        Workspace.ActiveDocument.GenerateSet()
+        Dim numbers = Function() DirectCast(GetType(CircleNumbersExercise).GetField("m_valueSet", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(circle.Items(0)), CircleNumbersValueSet).Numbers.ToList()
+        Dim before = numbers()
+        Answer("MessageBoxForm", DialogResult.OK)
+        Assert.False(circle.EditItem(circle.Items(0)))
+        Assert.Equal(8, before.Count)
+        Assert.Equal(before, numbers())
     End Sub
 
 End Class
