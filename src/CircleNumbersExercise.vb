@@ -53,6 +53,7 @@ Public Class CircleNumbersExercise
         'the formats are the same because the alignments do the accounting for us
 
         m_labels.Clear()
+        m_numberLines.Clear()
 
         Dim labelBeingConstructed As XLabel
         Dim numberLineBeingConstructed As XLine

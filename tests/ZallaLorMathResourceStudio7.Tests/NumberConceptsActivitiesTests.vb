@@ -114,4 +114,14 @@ Public Class NumberConceptsActivitiesTests
         Assert.Equal(before, numbers())
     End Sub
 
+    <Fact>
+    Public Sub CircleTheNumbersEditedKeepsOneLinePerNumber()
+        Dim circle = NewSet(Of CircleNumbers)("Circle the Numbers")
+        Dim exercise = DirectCast(circle.Items(0), CircleNumbersExercise)
+        Answer("CircleNumbersEditor", Sub(f) DirectCast(f, CircleNumbersEditor).ButtonOk.PerformClick())
+        Assert.True(circle.EditItem(exercise))
+        Dim lines = DirectCast(GetType(CircleNumbersExercise).GetField("m_numberLines", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(exercise), Components.XLineCollection)
+        Assert.Equal(circle.NumbersPerExercise, lines.Count)
+    End Sub
+
 End Class
