@@ -77,9 +77,10 @@ Public Class ExponentsValueSet
 
     Public Sub CalculateSolution()
         Dim w As Double
-        ' Any base to the power 0 gives 1, including 0.
+        ' Any base to the power 0 gives 1, including 0. A negative base without parentheses
+        ' gives -1, since the minus is applied after the power: -2^0 gives -1.
         If Me.Exponent = 0 Then
-            Me.WholeNumber = CStr(1)
+            Me.WholeNumber = If(Me.Base < 0 AndAlso Not Me.EncloseNegativeValues, CStr(-1), CStr(1))
             Me.Numerator = CStr(0)
             Me.Denominator = CStr(0)
         Else

@@ -33,6 +33,20 @@ Public Class NumberConceptsActivitiesTests
     End Sub
 
     <Fact>
+    Public Sub ANegativeBaseWithoutParenthesesToThePowerZeroIsMinusOne()
+        ' -2 to the power 0 is written -2⁰, so the minus comes after the power, as in -2² = -4.
+        Dim powers = NewSet(Of Exponents)("Exponents")
+        powers.RangeLow = -5 : powers.RangeHigh = -1
+        powers.ExponentValues = "0"
+        powers.EncloseNegativeValues = False
+        powers.NumberOfExercises = 3
+        Workspace.ActiveDocument.GenerateSet()
+        For Each exercise As ExponentsExercise In powers.Items
+            Assert.Equal("-1", exercise.AcquireStringSolution())
+        Next
+    End Sub
+
+    <Fact>
     Public Sub RootAnswersRaisedGiveTheRadicands()
         Dim roots = ActiveSet(Of Roots)(AddSet("Roots"))
         For Each valueSet As RootsValueSet In roots.ValueSets
