@@ -423,10 +423,16 @@ Public Class OrderingNumbersExercise
         Using editor As New OrderingNumbersEditor
         editor.GroupBox1.Text = Me.ExerciseNumber.Text
 
+        ' The dialog has one box per number for up to six numbers; an exercise with more is not
+        ' edited, so none of its numbers is lost.
+        If m_valueSet.Numbers.Count > editor.TextBoxArray.Length Then
+            Utilities.ShowNoEditorMessage()
+            Return False
+        End If
+
         'Numbers
         For x As Integer = 0 To m_valueSet.Numbers.Count - 1
-            ' Pre-fills one text box per current number. Numbers.Count must not exceed the
-            ' editor's TextBoxArray length.
+            ' Pre-fills one text box per current number.
             editor.TextBoxArray(x).Text = m_valueSet.Numbers(x)
             editor.TextBoxArray(x).Enabled = True
         Next

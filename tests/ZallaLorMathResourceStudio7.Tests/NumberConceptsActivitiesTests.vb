@@ -115,15 +115,19 @@ Public Class NumberConceptsActivitiesTests
         Assert.Equal(shown(lines), shown(Reopen(Of NumberLinesFractions)()))
     End Sub
 
-    <Fact>
-    Public Sub CircleTheNumbersWithEightNumbersIsNotEditedAndKeepsThem()
-        Dim circle = NewSet(Of CircleNumbers)("Circle the Numbers")
-        circle.NumbersPerExercise = 8
+    ''' <summary>The editors have six boxes; an exercise of eight numbers is not edited and keeps them.</summary>
+    <Theory>
+    <InlineData("Circle the Numbers")>
+    <InlineData("Ordering Numbers")>
+    Public Sub EightNumbersAreNotEditedAndKept(listName As String)
+        Dim activity As Object = NewSet(Of ExerciseSet)(listName)
+        activity.NumbersPerExercise = 8
         Workspace.ActiveDocument.GenerateSet()
-        Dim numbers = Function() DirectCast(GetType(CircleNumbersExercise).GetField("m_valueSet", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(circle.Items(0)), CircleNumbersValueSet).Numbers.ToList()
+        Dim exercise As Object = activity.Items(0)
+        Dim numbers = Function() DirectCast(exercise.GetType().GetField("m_valueSet", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(exercise).Numbers, IEnumerable(Of Decimal)).ToList()
         Dim before = numbers()
         Answer("MessageBoxForm", DialogResult.OK)
-        Assert.False(circle.EditItem(circle.Items(0)))
+        Assert.False(activity.EditItem(exercise))
         Assert.Equal(8, before.Count)
         Assert.Equal(before, numbers())
     End Sub
