@@ -381,9 +381,9 @@ Public Class AssociativePropertyExercise
     End Function
 
     Public Overrides Function Clone() As Object
-        ' MemberwiseClone copies the _valueSet reference, so the clone starts out sharing the same
-        ' value set.
+        ' MemberwiseClone copies the _valueSet reference, so the clone is given its own value set.
         Dim newObj As AssociativePropertyExercise = DirectCast(MyBase.MemberwiseClone(), AssociativePropertyExercise)
+        newObj.ValueSet = DirectCast(ValueSet.Clone, AssociativePropertyValueSet)
         newObj = DirectCast(MyBase.Clone(newObj), AssociativePropertyExercise)
         Return newObj
     End Function

@@ -333,12 +333,13 @@ Public Class PercentDecimalsExercise
 
     Public Overrides Function Clone() As Object
         ' MemberwiseClone copies references, so the visual parts are cloned to let the copy move
-        ' on its own. ValueSet is not cloned and stays shared with the original.
+        ' on its own. ValueSet is cloned too, so an edit to the copy leaves the original's as it was.
         Dim exerciseClone As PercentDecimalsExercise = DirectCast(Me.MemberwiseClone(), PercentDecimalsExercise)
         exerciseClone.m_fractionDisplay = DirectCast(Me.m_fractionDisplay.Clone, XFractionLabel)
         exerciseClone.m_labels = DirectCast(Me.m_labels.Clone, XLabelCollection)
         exerciseClone.m_lines = DirectCast(Me.m_lines.Clone, XLineCollection)
         exerciseClone.ExerciseNumber = DirectCast(Me.ExerciseNumber.Clone, XLabel)
+        exerciseClone.ValueSet = DirectCast(Me.ValueSet.Clone, PercentDecimalsValueSet)
         Return exerciseClone
     End Function
 

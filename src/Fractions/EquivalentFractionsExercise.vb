@@ -272,8 +272,8 @@ Namespace Fractions
         End Function
 
         Public Overrides Function Clone() As Object
-            ' MemberwiseClone would share the label collections, so they are replaced. _valueSet
-            ' is not replaced, so the clone refers to the same value set.
+            ' MemberwiseClone would share the label collections and _valueSet, so they are
+            ' replaced, and an edit to the clone leaves the original's value set as it was.
             Dim exercise As EquivalentFractionsExercise = CType(MyBase.MemberwiseClone, EquivalentFractionsExercise)
 
             Dim newFractions As New TCollection(Of XFractionLabel)
@@ -284,6 +284,7 @@ Namespace Fractions
 
             exercise._labels = CType((_labels.Clone), XLabelCollection)
             exercise.ExerciseNumber = CType((Me.ExerciseNumber.Clone), XLabel)
+            exercise._valueSet = CType(_valueSet.Clone, EquivalentFractionsValueSet)
 
             Return exercise
         End Function

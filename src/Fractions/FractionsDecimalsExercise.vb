@@ -260,13 +260,14 @@ Public Class FractionsDecimalsExercise
 
     Public Overrides Function Clone() As Object
 
-        ' The display parts are cloned so that the copy lays out on its own. ValueSet is not
-        ' cloned, so the copy and the original share it.
+        ' The display parts are cloned so that the copy lays out on its own. ValueSet is cloned
+        ' too, so an edit to the copy leaves the original's as it was.
         Dim newExercise = CType(Me.MemberwiseClone(), FractionsDecimalsExercise)
         newExercise.FractionDisplay = CType(Me.FractionDisplay.Clone(), XFractionLabel)
         newExercise._labels = CType(Me._labels.Clone(), XLabelCollection)
         newExercise._lines = CType(Me._lines.Clone(), XLineCollection)
         newExercise.ExerciseNumber = CType(Me.ExerciseNumber.Clone(), XLabel)
+        newExercise.ValueSet = CType(Me.ValueSet.Clone(), FractionsDecimalsValueSet)
         Return newExercise
 
     End Function

@@ -289,6 +289,27 @@ Public Class SingleActivityTests
         Assert.Equal(fraction, original.ValueSets(0).Fraction.ToString())
     End Sub
 
+    <Theory>
+    <InlineData("Equivalent Fractions", "EquivalentFractionsEditor")>
+    <InlineData("Fractions and Decimals", "FractionsDecimalsEditor")>
+    <InlineData("Percent and Decimals", "PercentDecimalsEditor")>
+    <InlineData("Associative Property", "AssociativePropertyEditor")>
+    Public Sub EditingAPastedSetsExerciseLeavesTheOriginalsSolutions(listName As String, editorName As String)
+        Dim document = NewDocumentWith(listName)
+        Dim original = ActiveSet(Of ExerciseSet)(document)
+        Dim solutions = Me.Solutions(original)
+        document.PasteObject(document.CopyActiveObject(), Enumerations.PastePositionEnumeration.PasteAfter)
+        Dim pasted = ActiveSet(Of ExerciseSet)(document)
+        Answer(editorName, Sub(f)
+                               Dim box = DirectCast(If(f.Controls.Find("txtNum1", True).FirstOrDefault(), f.Controls.Find("TextBox1", True)(0)), TextBox)
+                               box.Text = CStr(CInt(box.Text) + 1)
+                               f.DialogResult = DialogResult.OK
+                           End Sub)
+        Assert.True(pasted.EditItem(pasted.Items(0)))
+        Assert.NotEqual(solutions(0), Me.Solutions(pasted)(0))
+        Assert.Equal(solutions, Me.Solutions(original))
+    End Sub
+
     <Fact>
     Public Sub PercentDecimalsEditorRefusesADenominatorOfZeros()
         Dim activity = NewSet(Of PercentDecimals)("Percent and Decimals")
