@@ -725,10 +725,11 @@ Namespace DesignElements
             CollectionToGrid(m_epigraphs, append)
 
             ' The opened list becomes the new undo base, so earlier edits can no longer be undone.
+            ' An appended list is a change to the current collection, which keeps its own file.
             ResetUndoRedo()
-            m_documentChanged = False
-            RadButtonElementSave.IsEnabled = False
-            UpdateFileInfo(mFilePath)
+            m_documentChanged = append
+            RadButtonElementSave.IsEnabled = append
+            If Not append Then UpdateFileInfo(mFilePath)
 
             My.Forms.FormWorkspace.AppSettings.MyDefaultFolders.Epigraphs = Path.GetDirectoryName(mFilePath)
             Cursor.Current = Cursors.Default

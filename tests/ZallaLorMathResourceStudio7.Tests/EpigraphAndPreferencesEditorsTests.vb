@@ -39,6 +39,40 @@ Public Class EpigraphAndPreferencesEditorsTests
     End Sub
 
     <Fact>
+    Public Sub AFileAppendedToTheCurrentCollectionLeavesItChangedUnderItsOwnName()
+        Dim saved = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".vqr")
+        Dim title As String = Nothing
+        Dim saveEnabled As Boolean
+        Dim rows As Integer
+        Dim inFileDialog = Sub(d As Form, button As String)
+                               Dim all = AllControls(d).ToList()
+                               all.OfType(Of ComboBox).First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso Not c.Text.Contains("(*.")).Text = saved
+                               Dim click = all.OfType(Of Button).First(Function(b) b.Text = button)
+                               d.BeginInvoke(New MethodInvoker(AddressOf click.PerformClick))
+                           End Sub
+        ' "Close the current collection?" No, to append; "save the changes?" No.
+        Answer("MessageBoxForm", DialogResult.No, True)
+        EditNewEpigraph(Sub(editor)
+                            Answer("DialogForm", Sub(d) inFileDialog(d, "Save"))
+                            editor.RadButtonElementSaveAs.PerformClick()
+                            editor.RadButtonElementNew.PerformClick()
+                            editor.DataGridView1.CurrentCell = editor.DataGridView1.Rows(editor.DataGridView1.NewRowIndex).Cells(1)
+                            editor.DataGridView1.BeginEdit(True)
+                            DirectCast(editor.DataGridView1.EditingControl, TextBoxBase).SelectedText = "Well begun is half done."
+                            editor.DataGridView1.EndEdit()
+                            Answer("DialogForm", Sub(d) inFileDialog(d, "Open"))
+                            editor.RadButtonElementOpen.PerformClick()
+                            title = editor.Text
+                            saveEnabled = editor.RadButtonElementSave.IsEnabled
+                            rows = editor.DataGridView1.Rows.Count - 1
+                        End Sub)
+        IO.File.Delete(saved)
+        Assert.Equal(7, rows)
+        Assert.Equal("Epigraphs:  New", title)
+        Assert.True(saveEnabled)
+    End Sub
+
+    <Fact>
     Public Sub PreferencesCancelGivesBackTheValuesTheDialogOpenedWith()
         Dim settings = Workspace.AppSettings
         Dim alert = settings.AlertOnlyIfUpdateAvailable
