@@ -330,8 +330,8 @@ Public Class FractionGridsExercise
     Public Overrides Function Clone() As Object
 
         Dim c As FractionGridsExercise
-        ' MemberwiseClone leaves ValueSet shared with the original. The drawing parts below get
-        ' their own copies so each clone can be placed on its own.
+        ' MemberwiseClone leaves ValueSet shared with the original. It and the drawing parts below
+        ' get their own copies so each clone can be placed and edited on its own.
         c = DirectCast(MyBase.MemberwiseClone, FractionGridsExercise)
 
         c.m_grid = CType(m_grid.Clone, FractionGrid)
@@ -339,6 +339,7 @@ Public Class FractionGridsExercise
         c.m_labels = CType(m_labels.Clone, Components.XLabelCollection)
         c.m_lines = CType(m_lines.Clone, Components.XLineCollection)
         c.ExerciseNumber = CType(ExerciseNumber.Clone, Components.XLabel)
+        c.ValueSet = CType(ValueSet.Clone, FractionGridsValueSet)
 
         Return c
 

@@ -348,8 +348,8 @@ Public Class MultiplicationXWholeNumbersExercise
     Public Overrides Function Clone() As Object
 
         ' MemberwiseClone copies references. The displays, labels, lines and number are replaced
-        ' below so the copy can be laid out on its own. ValueSet is not replaced, so both refer to
-        ' the same value set.
+        ' below so the copy can be laid out on its own. ValueSet is replaced too, so an edit to the
+        ' copy leaves the original's as it was.
         Dim clonedExercise As MultiplicationXWholeNumbersExercise = Me.MemberwiseClone
         ''
         clonedExercise.Fraction1Display = Me.Fraction1Display.Clone
@@ -360,6 +360,7 @@ Public Class MultiplicationXWholeNumbersExercise
         clonedExercise._lines = Me._lines.Clone
         ''
         clonedExercise.ExerciseNumber = Me.ExerciseNumber.Clone
+        clonedExercise._valueSet = Me._valueSet.Clone
         ''
         Return clonedExercise
 

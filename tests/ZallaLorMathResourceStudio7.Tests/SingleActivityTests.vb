@@ -294,6 +294,8 @@ Public Class SingleActivityTests
     <InlineData("Fractions and Decimals", "FractionsDecimalsEditor")>
     <InlineData("Percent and Decimals", "PercentDecimalsEditor")>
     <InlineData("Associative Property", "AssociativePropertyEditor")>
+    <InlineData("Fraction Identification - Grids", "FractionGridsEditor")>
+    <InlineData("Multiplication with Whole Numbers", "MultiplicationXWholeNumbersEditor")>
     Public Sub EditingAPastedSetsExerciseLeavesTheOriginalsSolutions(listName As String, editorName As String)
         Dim document = NewDocumentWith(listName)
         Dim original = ActiveSet(Of ExerciseSet)(document)
@@ -301,7 +303,7 @@ Public Class SingleActivityTests
         document.PasteObject(document.CopyActiveObject(), Enumerations.PastePositionEnumeration.PasteAfter)
         Dim pasted = ActiveSet(Of ExerciseSet)(document)
         Answer(editorName, Sub(f)
-                               Dim box = DirectCast(If(f.Controls.Find("txtNum1", True).FirstOrDefault(), f.Controls.Find("TextBox1", True)(0)), TextBox)
+                               Dim box = DirectCast({"txtNum1", "txtNum", "TextBox1"}.Select(Function(n) f.Controls.Find(n, True).FirstOrDefault()).First(Function(c) c IsNot Nothing), TextBox)
                                box.Text = CStr(CInt(box.Text) + 1)
                                f.DialogResult = DialogResult.OK
                            End Sub)
