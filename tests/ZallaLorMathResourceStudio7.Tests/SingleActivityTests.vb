@@ -296,20 +296,25 @@ Public Class SingleActivityTests
     <InlineData("Associative Property", "AssociativePropertyEditor")>
     <InlineData("Fraction Identification - Grids", "FractionGridsEditor")>
     <InlineData("Multiplication with Whole Numbers", "MultiplicationXWholeNumbersEditor")>
-    Public Sub EditingAPastedSetsExerciseLeavesTheOriginalsSolutions(listName As String, editorName As String)
+    Public Sub EditingAPastedSetsExerciseLeavesTheOriginalsValues(listName As String, editorName As String)
         Dim document = NewDocumentWith(listName)
         Dim original = ActiveSet(Of ExerciseSet)(document)
-        Dim solutions = Me.Solutions(original)
+        Dim valueSets = Function() ElementXml(original).Split({"<ValueSets"}, StringSplitOptions.None)(1)
+        Dim saved = valueSets()
         document.PasteObject(document.CopyActiveObject(), Enumerations.PastePositionEnumeration.PasteAfter)
         Dim pasted = ActiveSet(Of ExerciseSet)(document)
         Answer(editorName, Sub(f)
-                               Dim box = DirectCast({"txtNum1", "txtNum", "TextBox1"}.Select(Function(n) f.Controls.Find(n, True).FirstOrDefault()).First(Function(c) c IsNot Nothing), TextBox)
-                               box.Text = CStr(CInt(box.Text) + 1)
+                               ' The first number becomes 1, or 2 where it was 1; a whole percent's 0/0 becomes 1/9.
+                               Dim boxes = AllControls(f).OfType(Of TextBox)().ToList()
+                               Dim box = boxes.First(Function(b) {"txtNum1", "txtNum", "TextBox1"}.Contains(b.Name))
+                               box.Text = If(box.Text = "1", "2", "1")
+                               For Each denominator In boxes.Where(Function(b) b.Name.StartsWith("txtDen") AndAlso Val(b.Text) = 0)
+                                   denominator.Text = "9"
+                               Next
                                f.DialogResult = DialogResult.OK
                            End Sub)
         Assert.True(pasted.EditItem(pasted.Items(0)))
-        Assert.NotEqual(solutions(0), Me.Solutions(pasted)(0))
-        Assert.Equal(solutions, Me.Solutions(original))
+        Assert.Equal(saved, valueSets())
     End Sub
 
     <Fact>
