@@ -271,24 +271,6 @@ Public Class SingleActivityTests
         Assert.Equal(numbers, original.ValueSets(0).Numbers.ToList())
     End Sub
 
-    <Fact>
-    Public Sub EditingAPastedRectanglesSetLeavesTheOriginalsFraction()
-        Dim document = NewDocumentWith("Fraction Identification - Rectangles")
-        Dim original = ActiveSet(Of FractionRectangles)(document)
-        Dim fraction = original.ValueSets(0).Fraction.ToString()
-        document.PasteObject(document.CopyActiveObject(), Enumerations.PastePositionEnumeration.PasteAfter)
-        Dim pasted = ActiveSet(Of FractionRectangles)(document)
-        Assert.NotSame(original, pasted)
-        Answer("FractionRectanglesEditor", Sub(f)
-                                               Dim editor = DirectCast(f, FractionRectanglesEditor)
-                                               editor.txtNum1.Text = "1"
-                                               editor.txtDen1.Text = If(fraction = "1/7", "9", "7")
-                                               f.DialogResult = DialogResult.OK
-                                           End Sub)
-        Assert.True(pasted.EditItem(pasted.Items(0)))
-        Assert.Equal(fraction, original.ValueSets(0).Fraction.ToString())
-    End Sub
-
     <Theory>
     <InlineData("Equivalent Fractions", "EquivalentFractionsEditor")>
     <InlineData("Fractions and Decimals", "FractionsDecimalsEditor")>
@@ -296,6 +278,7 @@ Public Class SingleActivityTests
     <InlineData("Associative Property", "AssociativePropertyEditor")>
     <InlineData("Fraction Identification - Grids", "FractionGridsEditor")>
     <InlineData("Multiplication with Whole Numbers", "MultiplicationXWholeNumbersEditor")>
+    <InlineData("Fraction Identification - Rectangles", "FractionRectanglesEditor")>
     Public Sub EditingAPastedSetsExerciseLeavesTheOriginalsValues(listName As String, editorName As String)
         Dim document = NewDocumentWith(listName)
         Dim original = ActiveSet(Of ExerciseSet)(document)
